@@ -1,0 +1,4 @@
+Partial Public Class Project
+    Inherits System.Web.UI.Page
+
+End Class
