@@ -461,7 +461,7 @@ Partial Public Class BReview
                             Case Else
                                 lstrSql = lstrSql & "(BSDDate <= #" & mdlGProc.MakeUSDATE(Today, False) & "#)"
                         End Select
-                        Dim ldtCount As DataTable = mdlGProc.gf_GetDataTable(CType(Session("cnGlobal"), OleDbConnection), lstrSql)
+                        Dim ldtCount As DataTable = mdlGProc.gf_GetDataTable2(CType(Session("cnGlobal"), OleDbConnection), lstrSql)
                         Dim lstrCount As String = ldtCount.Rows(0).Item(0)
                         If lstrCount <> "" And lstrCount <> "0" Then
                             lintGoodRow = lintGoodRow + 1

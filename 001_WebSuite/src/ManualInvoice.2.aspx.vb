@@ -294,7 +294,7 @@ Partial Public Class ManualInvoice
 
         strSQL = strSQL & " ORDER BY TransactionInvNum;"
         ddInvNum.DataSource = Nothing
-        ddInvNum.DataSource = gf_GetDataTable(Session("cnGlobal"), strSQL)
+        ddInvNum.DataSource = gf_GetDataTable2(Session("cnGlobal"), strSQL)
         ddInvNum.DataTextField = "TransactionInvNum"
         ' The value is TransactionID, so ddInvNum.SelectedValue passed to
         ' fp_CreateInvFromExistingInv is the transaction ID, not the invoice number.

@@ -592,13 +592,13 @@ Public Class Payment
             Case "CREDIT"
                 Return BQENUMS.DORVEDOR_PayMethod.CREDIT
             Case "CREDIT CARD"
-                Return BQENUMS.DORVEDOR_PayMethod.CREDITCARD
+                Return BQENUMS.DORVEDOR_PayMethod.Credit_Card
             Case "DEBIT"
                 Return BQENUMS.DORVEDOR_PayMethod.DEBIT
             Case "EFT"
-                Return BQENUMS.DORVEDOR_PayMethod.ELECTRONICFUNDSTRANSFER
+                Return BQENUMS.DORVEDOR_PayMethod.EFT
             Case "MONEY ORDER"
-                Return BQENUMS.DORVEDOR_PayMethod.MONEYORDER
+                Return BQENUMS.DORVEDOR_PayMethod.Money_Order
             Case "WRITEOFF"
                 Return BQENUMS.DORVEDOR_PayMethod.WRITEOFF
             Case "OTHER"

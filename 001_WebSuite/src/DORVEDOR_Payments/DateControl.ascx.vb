@@ -1,0 +1,16 @@
+' Date entry user control that Payments/Payment.aspx registers as Payment_DateControl.
+Namespace Global
+    Public Class DateControl
+        Inherits System.Web.UI.UserControl
+        Protected WithEvents txtDate As Global.System.Web.UI.WebControls.TextBox
+
+        Public Property PDate() As Date
+            Get
+                Return CDate(txtDate.Text)
+            End Get
+            Set(ByVal value As Date)
+                txtDate.Text = value.ToShortDateString
+            End Set
+        End Property
+    End Class
+End Namespace
