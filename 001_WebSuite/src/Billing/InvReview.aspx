@@ -1,0 +1,110 @@
+<%@ Page Language="C#" AutoEventWireup="false" Inherits="WebSuite.InvReview" %>
+<html><head runat="server"><title></title><script type="text/javascript" src="../Script/Billing.js"></script></head><body>
+<form id="Form1" runat="server">
+<asp:Label ID="Label8" runat="server" />
+<asp:ImageButton ID="cmdMemo" runat="server" />
+<asp:LinkButton ID="lnkMemo" runat="server" Text="lnkMemo" />
+<asp:ImageButton ID="cmdUpdateInvNo" runat="server" />
+<asp:LinkButton ID="lnkUpdateInvNo" runat="server" Text="lnkUpdateInvNo" />
+<asp:DropDownList ID="ddRows" runat="server" AutoPostBack="true" />
+<asp:ImageButton ID="cmdMarkPrinted" runat="server" />
+<asp:LinkButton ID="lnkClose" runat="server" Text="lnkClose" />
+<asp:ImageButton ID="cmdClose" runat="server" />
+<asp:LinkButton ID="lnkPrint" runat="server" Text="lnkPrint" />
+<asp:ImageButton ID="cmdPrint" runat="server" />
+<asp:LinkButton ID="lnkHelp" runat="server" Text="lnkHelp" />
+<asp:LinkButton ID="lnkMarkPrinted" runat="server" Text="lnkMarkPrinted" />
+<asp:ImageButton ID="cmdReverse" runat="server" />
+<asp:LinkButton ID="lnkReverse" runat="server" Text="lnkReverse" />
+<asp:CheckBox ID="chkFilters" runat="server" AutoPostBack="true" />
+<asp:ImageButton ID="cmdRefresh" runat="server" />
+<asp:LinkButton ID="lnkRefresh" runat="server" Text="lnkRefresh" />
+<asp:LinkButton ID="lnkColChooser" runat="server" Text="lnkColChooser" />
+<asp:Panel ID="pnlTB" runat="server"></asp:Panel>
+<asp:Label ID="lblCompany" runat="server" />
+<asp:CheckBox ID="chkDraftInv" runat="server" AutoPostBack="true" />
+<asp:CheckBox ID="chkUnprinted" runat="server" />
+<asp:CheckBox ID="chkPrinted" runat="server" />
+<asp:CheckBox ID="chkISC" runat="server" />
+<asp:CheckBox ID="chkISO" runat="server" />
+<asp:CheckBox ID="chkShowVoidInvoices" runat="server" />
+<asp:LinkButton ID="lnkCalLateFee" runat="server" Text="lnkCalLateFee" />
+<asp:Label ID="Label10" runat="server" />
+<asp:DropDownList ID="ddLFDay" runat="server" />
+<asp:DropDownList ID="ddLFMonth" runat="server" />
+<asp:DropDownList ID="ddLFYear" runat="server" />
+<asp:CheckBox ID="chkLateFee" runat="server" />
+<asp:LinkButton ID="lnkLFToday" runat="server" Text="lnkLFToday" />
+<asp:LinkButton ID="lnkLFPrevDay" runat="server" Text="lnkLFPrevDay" />
+<asp:LinkButton ID="lnkLFNextDay" runat="server" Text="lnkLFNextDay" />
+<asp:Panel ID="Panel3" runat="server"></asp:Panel>
+<asp:LinkButton ID="lnkPMFilters" runat="server" Text="lnkPMFilters" />
+<asp:CheckBox ID="chkPM" runat="server" />
+<asp:Label ID="Label3" runat="server" />
+<asp:TextBox ID="txtPM" runat="server" />
+<asp:ListBox ID="lbPM" runat="server" />
+<asp:CheckBox ID="chkPG" runat="server" />
+<asp:Label ID="Label4" runat="server" />
+<asp:TextBox ID="txtPG" runat="server" />
+<asp:ListBox ID="lbPG" runat="server" />
+<asp:CheckBox ID="chkCG" runat="server" />
+<asp:Label ID="Label5" runat="server" />
+<asp:TextBox ID="txtCG" runat="server" />
+<asp:ListBox ID="lbCG" runat="server" />
+<asp:LinkButton ID="lnkProjFilter" runat="server" Text="lnkProjFilter" />
+<asp:CheckBox ID="chkProj" runat="server" />
+<asp:Label ID="Label1" runat="server" />
+<asp:TextBox ID="txtProj" runat="server" />
+<asp:ListBox ID="lstMatch" runat="server" />
+<asp:LinkButton ID="lnkClientFilters" runat="server" Text="lnkClientFilters" />
+<asp:CheckBox ID="chkClient" runat="server" />
+<asp:Label ID="Label2" runat="server" />
+<asp:TextBox ID="txtClient" runat="server" />
+<asp:ListBox ID="lbClient" runat="server" />
+<asp:CheckBox ID="chkDated" runat="server" />
+<asp:DropDownList ID="ddToDay" runat="server" />
+<asp:DropDownList ID="ddToMonth" runat="server" />
+<asp:Label ID="Label7" runat="server" />
+<asp:DropDownList ID="ddToYear" runat="server" />
+<asp:LinkButton ID="lnkFromPrevDay" runat="server" Text="lnkFromPrevDay" />
+<asp:LinkButton ID="lnkToToday" runat="server" Text="lnkToToday" />
+<asp:LinkButton ID="lnkFromNextDay" runat="server" Text="lnkFromNextDay" />
+<asp:DropDownList ID="ddFromDay" runat="server" />
+<asp:DropDownList ID="ddFromMonth" runat="server" />
+<asp:Label ID="Label6" runat="server" />
+<asp:DropDownList ID="ddFromYear" runat="server" />
+<asp:LinkButton ID="lnkToPrevDay" runat="server" Text="lnkToPrevDay" />
+<asp:LinkButton ID="lnkFromToday" runat="server" Text="lnkFromToday" />
+<asp:LinkButton ID="lnkToNextDay" runat="server" Text="lnkToNextDay" />
+<asp:Label ID="lblViewBy" runat="server" />
+<asp:CheckBox ID="chkInv" runat="server" />
+<asp:TextBox ID="txtInvNo" runat="server" />
+<asp:ListBox ID="lbInvNo" runat="server" />
+<asp:Image ID="lstproj" runat="server" />
+<asp:Image ID="lstclient" runat="server" />
+<asp:Image ID="lstemp" runat="server" />
+<asp:Panel ID="pnlMain" runat="server"></asp:Panel>
+<asp:DataGrid ID="gridIR" runat="server" AutoGenerateColumns="false" AllowSorting="true" AllowPaging="true" PagerStyle-Position="TopAndBottom">
+<Columns>
+<asp:BoundColumn DataField="Row" HeaderText="Row" SortExpression="Row" />
+<asp:ButtonColumn CommandName="Select" Text="Select" HeaderText="Select" />
+<asp:TemplateColumn HeaderText="Inv #" SortExpression="Inv#"><ItemTemplate><asp:TextBox ID="txtInvoiceNo" runat="server" Text='<%# Eval("Inv#") %>' /></ItemTemplate></asp:TemplateColumn>
+<asp:BoundColumn DataField="Date" HeaderText="Date" SortExpression="Date" DataFormatString="{0:d}" />
+<asp:BoundColumn DataField="Project ID" SortExpression="Project ID" />
+<asp:BoundColumn DataField="Project Name" SortExpression="Project Name" />
+<asp:BoundColumn DataField="Net Amount" HeaderText="Net Amount" SortExpression="Net Amount" />
+<asp:BoundColumn DataField="Paid" HeaderText="Paid" SortExpression="Paid" />
+<asp:BoundColumn DataField="Balance" HeaderText="Balance" SortExpression="Balance" />
+<asp:BoundColumn DataField="Late Fee" HeaderText="Late Fee" SortExpression="Late Fee" />
+<asp:BoundColumn DataField="Client ID" SortExpression="Client ID" />
+<asp:BoundColumn DataField="Amount" HeaderText="Amount" SortExpression="Amount" />
+<asp:BoundColumn DataField="MST" HeaderText="Service Tax" SortExpression="MST" />
+<asp:BoundColumn DataField="MET" HeaderText="Expense Tax" SortExpression="MET" />
+<asp:BoundColumn DataField="Total Tax" HeaderText="Total Tax" SortExpression="Total Tax" />
+<asp:BoundColumn DataField="Due Date" HeaderText="Due Date" SortExpression="Due Date" DataFormatString="{0:d}" />
+<asp:BoundColumn DataField="Memo" HeaderText="Memo" />
+<asp:TemplateColumn HeaderText="Void"><ItemTemplate><asp:CheckBox ID="chkIsVoid" runat="server" Enabled="false" Checked='<%# Eval("IsVoid").Equals(1) %>' /></ItemTemplate></asp:TemplateColumn>
+<asp:TemplateColumn HeaderText="Journal"><ItemTemplate><asp:LinkButton ID="lstProjJournal" runat="server" Text="Journal" /></ItemTemplate></asp:TemplateColumn>
+</Columns>
+</asp:DataGrid>
+</form></body></html>

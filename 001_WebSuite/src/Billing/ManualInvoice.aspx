@@ -1,0 +1,115 @@
+<%@ Page Language="C#" AutoEventWireup="false" Inherits="WebSuite.ManualInvoice" %>
+<html><head runat="server"><title></title><script type="text/javascript" src="../Script/Billing.js"></script></head><body>
+<form id="Form2" runat="server">
+<asp:TextBox ID="lblsubtotal" runat="server" />
+<asp:Label ID="Label15" runat="server" />
+<asp:Label ID="Label14" runat="server" />
+<asp:Label ID="Label13" runat="server" />
+<asp:Label ID="Label4" runat="server" />
+<asp:Label ID="Label2" runat="server" />
+<asp:TextBox ID="txtExpAmt" runat="server" />
+<asp:TextBox ID="txtServiceAmt" runat="server" />
+<asp:TextBox ID="txtRetAva" runat="server" />
+<asp:TextBox ID="txtClientRetainer" runat="server" />
+<asp:Label ID="lblTax" runat="server" />
+<asp:TextBox ID="lblTaxTot" runat="server" />
+<asp:Label ID="Label1" runat="server" />
+<asp:TextBox ID="mskMisc" runat="server" />
+<asp:Label ID="Label3" runat="server" />
+<asp:TextBox ID="mskDisc" runat="server" />
+<asp:TextBox ID="mskRetainer" runat="server" />
+<asp:Label ID="Label8" runat="server" />
+<asp:TextBox ID="lblTotal" runat="server" />
+<asp:Label ID="Label5" runat="server" />
+<asp:Label ID="Label6" runat="server" />
+<asp:TextBox ID="mskPaidToday" runat="server" />
+<asp:TextBox ID="lblBalDue" runat="server" />
+<asp:Label ID="Label9" runat="server" />
+<asp:TextBox ID="txtServiceTaxAmt" runat="server" />
+<asp:TextBox ID="txtExpTaxAmt" runat="server" />
+<asp:TextBox ID="TaxAmt" runat="server" />
+<asp:Label ID="Label18" runat="server" />
+<asp:Panel ID="pnlMain" runat="server"></asp:Panel>
+<asp:TextBox ID="txtProjectID" runat="server" AutoPostBack="true" />
+<asp:Label ID="lblProjectID" runat="server" />
+<asp:LinkButton ID="lnkdtPrev" runat="server" Text="lnkdtPrev" />
+<asp:LinkButton ID="lnkdtToday" runat="server" Text="lnkdtToday" />
+<asp:LinkButton ID="lnkdtNext" runat="server" Text="lnkdtNext" />
+<asp:Label ID="lblInvoiceDate" runat="server" />
+<asp:DropDownList ID="ddday" runat="server" />
+<asp:DropDownList ID="ddMonth" runat="server" />
+<asp:DropDownList ID="ddYear" runat="server" />
+<asp:TextBox ID="lblClient" runat="server" />
+<asp:Label ID="lblBillTo" runat="server" />
+<asp:Label ID="lblInvoiceNo" runat="server" />
+<asp:TextBox ID="txtInv" runat="server" />
+<asp:Label ID="lblLoadFrom" runat="server" />
+<asp:Label ID="lblLoadFromTE" runat="server" />
+<asp:DropDownList ID="ddBudget" runat="server" AutoPostBack="true" />
+<asp:DropDownList ID="ddPrevInvoice" runat="server" AutoPostBack="true" />
+<asp:DropDownList ID="ddEstimate" runat="server" AutoPostBack="true" />
+<asp:Label ID="lblBudget" runat="server" />
+<asp:Label ID="lblEstimate" runat="server" />
+<asp:Label ID="lblPrevInvoiceNo" runat="server" />
+<asp:Panel ID="pnlLoadFrom" runat="server"></asp:Panel>
+<asp:DropDownList ID="ddTEDayFrom" runat="server" />
+<asp:DropDownList ID="ddTEMonthFrom" runat="server" />
+<asp:DropDownList ID="ddTEYearFrom" runat="server" />
+<asp:DropDownList ID="ddTEDayTo" runat="server" />
+<asp:DropDownList ID="ddTEMonthTo" runat="server" />
+<asp:DropDownList ID="ddTEYearTo" runat="server" />
+<asp:Label ID="lblPeriodFrom" runat="server" />
+<asp:Label ID="lblPeriodTo" runat="server" />
+<asp:LinkButton ID="lnkTEFromPrev" runat="server" Text="lnkTEFromPrev" />
+<asp:LinkButton ID="lnkTEFromToday" runat="server" Text="lnkTEFromToday" />
+<asp:LinkButton ID="lnkTEFromNext" runat="server" Text="lnkTEFromNext" />
+<asp:LinkButton ID="lnkTEToPrev" runat="server" Text="lnkTEToPrev" />
+<asp:LinkButton ID="lnkTEToToday" runat="server" Text="lnkTEToToday" />
+<asp:LinkButton ID="lnkTEToNext" runat="server" Text="lnkTEToNext" />
+<asp:CheckBox ID="chkNonBilllableItems" runat="server" />
+<asp:CheckBox ID="chkShowDates" runat="server" />
+<asp:ImageButton ID="cmdRefreshTE" runat="server" />
+<asp:LinkButton ID="lnkRefreshTE" runat="server" Text="lnkRefreshTE" />
+<asp:Panel ID="pnlLoadFromTE" runat="server"></asp:Panel>
+<asp:DropDownList ID="ddInvNum" runat="server" AutoPostBack="true" />
+<asp:Image ID="imgListProjectID" runat="server" />
+<asp:Label ID="Label7" runat="server" />
+<asp:TextBox ID="txtMemo" runat="server" TextMode="MultiLine" />
+<asp:Label ID="Label10" runat="server" />
+<asp:Panel ID="Panel1" runat="server"></asp:Panel>
+<asp:ImageButton ID="cmdExpDetails" runat="server" />
+<asp:LinkButton ID="lnkClose" runat="server" Text="lnkClose" />
+<asp:ImageButton ID="cmdClose" runat="server" />
+<asp:LinkButton ID="lnkPrint" runat="server" Text="lnkPrint" />
+<asp:ImageButton ID="cmdPrint" runat="server" />
+<asp:LinkButton ID="lnkHelp" runat="server" Text="lnkHelp" />
+<asp:LinkButton ID="lnkTD" runat="server" Text="lnkTD" />
+<asp:ImageButton ID="cmdTD" runat="server" />
+<asp:LinkButton ID="lnkExpDetails" runat="server" Text="lnkExpDetails" />
+<asp:LinkButton ID="lnkNew" runat="server" Text="lnkNew" />
+<asp:ImageButton ID="cmdNew" runat="server" />
+<asp:ImageButton ID="cmdProcess" runat="server" />
+<asp:LinkButton ID="lnkProcess" runat="server" Text="lnkProcess" />
+<asp:Label ID="lblRows" runat="server" />
+<asp:DropDownList ID="ddRows" runat="server" AutoPostBack="true" />
+<asp:CheckBox ID="chkFilters" runat="server" AutoPostBack="true" />
+<asp:ImageButton ID="cmdRefresh" runat="server" />
+<asp:LinkButton ID="lnkRefresh" runat="server" Text="lnkRefresh" />
+<asp:LinkButton ID="lnkProjJournal" runat="server" Text="lnkProjJournal" />
+<asp:ImageButton ID="cmdProjJournal" runat="server" />
+<asp:Panel ID="pnlToolBar" runat="server"></asp:Panel>
+<asp:DataGrid ID="grdManualInv" runat="server" AutoGenerateColumns="false" AllowSorting="true" AllowPaging="true" ShowFooter="true">
+<Columns>
+<asp:EditCommandColumn EditText="Edit" UpdateText="Update" CancelText="Cancel" />
+<asp:ButtonColumn CommandName="Delete" Text="Delete" />
+<asp:TemplateColumn HeaderText="Item ID" SortExpression="ManInvItemID"><ItemTemplate><%# Eval("ManInvItemID") %></ItemTemplate><EditItemTemplate><asp:TextBox ID="txtEditItemID" runat="server" Text='<%# Eval("ManInvItemID") %>' /></EditItemTemplate><FooterTemplate><asp:TextBox ID="txtNewItemID" runat="server" /></FooterTemplate></asp:TemplateColumn>
+<asp:TemplateColumn HeaderText="Description" SortExpression="Description"><ItemTemplate><%# Eval("Description") %></ItemTemplate><EditItemTemplate><asp:TextBox ID="txtEditDescription" runat="server" Text='<%# Eval("Description") %>' /></EditItemTemplate><FooterTemplate><asp:TextBox ID="txtNewDescription" runat="server" /></FooterTemplate></asp:TemplateColumn>
+<asp:TemplateColumn HeaderText="Amount" SortExpression="Amount"><ItemTemplate><%# Eval("Amount") %></ItemTemplate><EditItemTemplate><asp:TextBox ID="txtEditAmount" runat="server" Text='<%# Eval("Amount") %>' /></EditItemTemplate><FooterTemplate><asp:TextBox ID="txtNewAmount" runat="server" /></FooterTemplate></asp:TemplateColumn>
+<asp:TemplateColumn HeaderText="% Complete" SortExpression="PercentComplete"><ItemTemplate><%# Eval("PercentComplete") %></ItemTemplate><EditItemTemplate><asp:TextBox ID="txtEditPercentComplete" runat="server" Text='<%# Eval("PercentComplete") %>' /></EditItemTemplate><FooterTemplate><asp:TextBox ID="txtNewPercentComplete" runat="server" /></FooterTemplate></asp:TemplateColumn>
+<asp:TemplateColumn HeaderText="Tax %" SortExpression="Taxpercent"><ItemTemplate><%# Eval("Taxpercent") %></ItemTemplate><EditItemTemplate><asp:TextBox ID="txtEditTaxPerc" runat="server" Text='<%# Eval("Taxpercent") %>' /></EditItemTemplate><FooterTemplate><asp:TextBox ID="txtNewTaxPerc" runat="server" /></FooterTemplate></asp:TemplateColumn>
+<asp:BoundColumn DataField="TaxAmt" HeaderText="Tax" SortExpression="TaxAmt" ReadOnly="true" />
+<asp:BoundColumn DataField="TotalAmt" HeaderText="Total" SortExpression="TotalAmt" ReadOnly="true" />
+<asp:TemplateColumn HeaderText="Expense"><ItemTemplate><%# Eval("ExpFlag") %></ItemTemplate><EditItemTemplate><asp:CheckBox ID="chkEditIsExpense" runat="server" Checked='<%# Eval("ExpFlag").Equals(true) %>' /></EditItemTemplate><FooterTemplate><asp:CheckBox ID="chkNewIsExpense" runat="server" /><asp:LinkButton ID="lnkInsert" runat="server" CommandName="Insert" Text="Insert" /></FooterTemplate></asp:TemplateColumn>
+</Columns>
+</asp:DataGrid>
+</form></body></html>
