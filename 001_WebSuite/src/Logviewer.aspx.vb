@@ -1,5 +1,4 @@
 Imports System.Web
-Imports System.Web.UI.WebControls
 Imports System.Text
 Imports System.Math
 Imports System.IO

@@ -450,7 +450,10 @@ Public Class TimeEntry
             _IGNORE_OTRatesFor_COMP_VAC_SICK_HOL = value
         End Set
     End Property
-    Public WriteOnly Property GeneralTimeEntry() As GeneralTimeEntry
+    Public Property GeneralTimeEntry() As GeneralTimeEntry
+        Get
+            Return _GeneralTEFunction
+        End Get
         Set(ByVal value As GeneralTimeEntry)
             _GeneralTEFunction = value
         End Set
