@@ -44,6 +44,12 @@ Namespace Global.CrystalDecisions.Web
         Public Event ReportRefresh(ByVal source As Object, ByVal e As ViewerEventArgs)
         Public Event ReportPartBookmarkNavigation(ByVal source As Object, ByVal e As ReportPartBookmarkNavigationEventArgs)
 
+        Protected Overrides ReadOnly Property TagKey As System.Web.UI.HtmlTextWriterTag
+            Get
+                Return System.Web.UI.HtmlTextWriterTag.Div
+            End Get
+        End Property
+
         Protected Overrides Sub RenderContents(ByVal writer As System.Web.UI.HtmlTextWriter)
             Dim doc = TryCast(ReportSource, Global.CrystalDecisions.CrystalReports.Engine.ReportDocument)
             If doc IsNot Nothing Then writer.Write(doc.ToHtml())
