@@ -539,15 +539,13 @@ Partial Public Class WriteUpPage
     Private Function ff_GetTemplateCellValue(ByVal rowID As Integer, ByVal controlName As String) As Boolean
         Dim ctlID As String
 
-        ' The checkbox is found through the unique ID the grid gives each item: a two-digit
-        ' counter that starts at 02 for row 0. Row 0 gives gridTE$ctl02$chkSelect and row 8 gives
-        ' gridTE$ctl10$chkSelect. Adding rows before the items shifts this numbering.
+        ' The checkbox is found in grid item rowID itself.
         If rowID + 2 <= 9 Then
             ctlID = "0" & rowID + 2
         Else
             ctlID = (rowID + 2).ToString
         End If
-        Dim chkSelect As CheckBox = CType(FindControl("gridTE$ctl" & ctlID & "$" & controlName), CheckBox)
+        Dim chkSelect As CheckBox = CType(gridTE.Items(rowID).FindControl(controlName), CheckBox)
 
         If Not chkSelect Is Nothing Then
             ff_GetTemplateCellValue = chkSelect.Checked

@@ -561,15 +561,13 @@ Partial Public Class BReview
             Dim strRowID As String
             Dim chkBox As System.Web.UI.WebControls.CheckBox
 
-            ' Row indexes map to the grid's generated control names with an offset of 3, padded to
-            ' two digits: row 0 is "ctl03", row 6 "ctl09", row 7 "ctl10".
             If 6 >= rowID Then
                 strRowID = "0" & (rowID + 3)
             Else
                 strRowID = CStr(rowID + 3)
             End If
 
-            chkBox = CType(FindControl("gridBr$ctl" & strRowID & "$" & controlName), System.Web.UI.WebControls.CheckBox)
+            chkBox = CType(gridBR.Items(rowID).FindControl(controlName), System.Web.UI.WebControls.CheckBox)
             ' A control that is not found is skipped without error.
             If chkBox Is Nothing Then
             Else
@@ -586,7 +584,7 @@ Partial Public Class BReview
                 strRowID = CStr(rowID + 3)
             End If
 
-            txtBox = CType(FindControl("gridBr$ctl" & strRowID & "$" & controlName), System.Web.UI.WebControls.TextBox)
+            txtBox = CType(gridBR.Items(rowID).FindControl(controlName), System.Web.UI.WebControls.TextBox)
             If txtBox Is Nothing Then
             Else
                 txtBox.Text = value
@@ -619,7 +617,7 @@ Partial Public Class BReview
                 strRowID = CStr(rowID + 3)
             End If
 
-            chkBox = CType(FindControl("gridBr$ctl" & strRowID & "$" & controlName), System.Web.UI.WebControls.CheckBox)
+            chkBox = CType(gridBR.Items(rowID).FindControl(controlName), System.Web.UI.WebControls.CheckBox)
             ' A missing control of either kind falls through to String.Empty.
             If chkBox Is Nothing Then
             Else
@@ -636,7 +634,7 @@ Partial Public Class BReview
                 strRowID = CStr(rowID + 3)
             End If
 
-            txtBox = CType(FindControl("gridBr$ctl" & strRowID & "$" & controlName), System.Web.UI.WebControls.TextBox)
+            txtBox = CType(gridBR.Items(rowID).FindControl(controlName), System.Web.UI.WebControls.TextBox)
             If txtBox Is Nothing Then
             Else
                 Return txtBox.Text.Trim

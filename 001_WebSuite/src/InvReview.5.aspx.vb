@@ -169,9 +169,9 @@ Partial Class InvReview
 		Dim objTextBox As TextBox
 
 		If rowID < 7 Then
-			objTextBox = CType(FindControl("gridIR$ctl0" & (rowID + 3) & "$" & controlName), TextBox)
+			objTextBox = CType(gridIR.Items(rowID).FindControl(controlName), TextBox)
 		Else
-			objTextBox = CType(FindControl("gridIR$ctl" & (rowID + 3) & "$" & controlName), TextBox)
+			objTextBox = CType(gridIR.Items(rowID).FindControl(controlName), TextBox)
 		End If
 
 		If Not objTextBox Is Nothing Then

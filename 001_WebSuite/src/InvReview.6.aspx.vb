@@ -242,11 +242,9 @@ Partial Public Class InvReview
 
         'First find the control in the template column.
         If rowID < 7 Then
-            ' Data rows use control ids offset by 3 and padded to two digits. Row 0 is
-            ' "gridIR$ctl03$...", row 6 is "ctl09" and row 7 is "ctl10".
-            objTextbox = CType(FindControl("gridIR$ctl0" & rowID + 3 & "$" & controlName), TextBox)
+            objTextbox = CType(gridIR.Items(rowID).FindControl(controlName), TextBox)
         Else
-            objTextbox = CType(FindControl("gridIR$ctl" & rowID + 3 & "$" & controlName), TextBox)
+            objTextbox = CType(gridIR.Items(rowID).FindControl(controlName), TextBox)
         End If
 
         'Now find value of the cell.

@@ -1038,7 +1038,7 @@ Public Class Payment
             Dim cntname As String
             cntname = "grdApplyPayments$ctl" & controlVal & "$chkSelInv"
             Dim SelChk As CheckBox
-            SelChk = CType(Page.FindControl(cntname), CheckBox)
+            SelChk = CType(grdApplyPayments.Items(i).FindControl("chkSelInv"), CheckBox)
             If SelChk IsNot Nothing Then
                 If SelChk.Checked = True Then
                     Obj_DL_Payment.PayAmtApplied = CDbl(gf_ConvertUSNumToGlobalDecimal(CType(grdApplyPayments.Items(i).Cells(1).Controls(1), TextBox).Text))
@@ -1095,7 +1095,7 @@ Public Class Payment
             Dim cntname As String
             cntname = "grdApplyPayments$ctl" & controlVal & "$chkSelInv"
             Dim SelChk As CheckBox
-            SelChk = CType(Page.FindControl(cntname), CheckBox)
+            SelChk = CType(grdApplyPayments.Items(i).FindControl("chkSelInv"), CheckBox)
             If SelChk IsNot Nothing Then
                 If SelChk.Checked = True Then
                     Journalid = CStr(grdApplyPayments.Items(i).Cells(4).Text) + "{}"
