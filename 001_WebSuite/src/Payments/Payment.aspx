@@ -5,13 +5,13 @@
 <asp:ListBox ID="lstbxReference" runat="server" />
 <asp:CheckBox ID="chkHidePaidInvoices" runat="server" AutoPostBack="true" />
 <asp:Label ID="lblReference" runat="server" />
-<asp:DropDownList ID="ddViewBy" runat="server" AutoPostBack="true" />
+<asp:DropDownList ID="ddViewBy" runat="server" AutoPostBack="true"><asp:ListItem Value="1">Client</asp:ListItem><asp:ListItem Value="2">Project</asp:ListItem><asp:ListItem Value="3">Invoice</asp:ListItem></asp:DropDownList>
 <asp:Label ID="lblClient_Inv_ID" runat="server" />
 <asp:Label ID="lblProjectID" runat="server" />
 <asp:CheckBox ID="chkShowActiveClientOnly" runat="server" AutoPostBack="true" />
 <asp:CheckBox ID="chkShowActiveProjectIDonly" runat="server" AutoPostBack="true" />
 <asp:CheckBox ID="chkApplyRet" runat="server" />
-<asp:DropDownList ID="ddPayMethod" runat="server" />
+<asp:DropDownList ID="ddPayMethod" runat="server"><asp:ListItem Value="1">Check</asp:ListItem><asp:ListItem Value="2">Cash</asp:ListItem><asp:ListItem Value="3">Credit</asp:ListItem><asp:ListItem Value="4">Writeoff</asp:ListItem><asp:ListItem Value="5">Other</asp:ListItem><asp:ListItem Value="6">Debit</asp:ListItem><asp:ListItem Value="7">Credit Card</asp:ListItem><asp:ListItem Value="8">EFT</asp:ListItem><asp:ListItem Value="9">Money Order</asp:ListItem><asp:ListItem Value="10">Use Retainer</asp:ListItem></asp:DropDownList>
 <asp:CheckBox ID="chkAutoApply" runat="server" />
 <asp:TextBox ID="txtAmount" runat="server" />
 <asp:Label ID="lblMemo" runat="server" />
@@ -87,7 +87,7 @@
 <asp:ImageButton ID="btnNew" runat="server" />
 <asp:LinkButton ID="lnkSave" runat="server" Text="lnkSave" />
 <asp:ImageButton ID="btnSave" runat="server" />
-<asp:DropDownList ID="ddRows" runat="server" AutoPostBack="true" />
+<asp:DropDownList ID="ddRows" runat="server" AutoPostBack="true"><asp:ListItem Value="10">10</asp:ListItem><asp:ListItem Value="20">20</asp:ListItem><asp:ListItem Value="50">50</asp:ListItem><asp:ListItem Value="100">100</asp:ListItem></asp:DropDownList>
 <asp:Label ID="lblRows" runat="server" />
 <asp:Panel ID="pnlTB" runat="server"></asp:Panel>
 </form></body></html>
