@@ -1,0 +1,168 @@
+' Stand-in for System.Data.OleDb.OleDbDataReader (Mono has no OleDb; see OleDbConnection.vb): hands every
+' call on to the Mono.Data.Sqlite reader, and frees the SQLite command when closed.
+Imports System.Data.Common
+Imports Mono.Data.Sqlite
+
+Namespace Global.System.Data.OleDb
+
+    Public NotInheritable Class OleDbDataReader
+        Inherits DbDataReader
+
+        Private ReadOnly _cmd As SqliteCommand
+        Private ReadOnly _r As SqliteDataReader
+
+        Friend Sub New(ByVal cmd As SqliteCommand, ByVal reader As SqliteDataReader)
+            _cmd = cmd
+            _r = reader
+        End Sub
+
+        Public Overrides Sub Close()
+            _r.Close()
+            _cmd.Dispose()
+        End Sub
+
+        Public Overrides Function GetSchemaTable() As DataTable
+            Return _r.GetSchemaTable()
+        End Function
+
+        Public Overrides ReadOnly Property Depth As Integer
+            Get
+                Return _r.Depth
+            End Get
+        End Property
+
+        Public Overrides ReadOnly Property FieldCount As Integer
+            Get
+                Return _r.FieldCount
+            End Get
+        End Property
+
+        Public Overrides ReadOnly Property HasRows As Boolean
+            Get
+                Return _r.HasRows
+            End Get
+        End Property
+
+        Public Overrides ReadOnly Property IsClosed As Boolean
+            Get
+                Return _r.IsClosed
+            End Get
+        End Property
+
+        Public Overrides ReadOnly Property RecordsAffected As Integer
+            Get
+                Return _r.RecordsAffected
+            End Get
+        End Property
+
+        Default Public Overloads Overrides ReadOnly Property Item(ByVal ordinal As Integer) As Object
+            Get
+                Return _r.GetValue(ordinal)
+            End Get
+        End Property
+
+        Default Public Overloads Overrides ReadOnly Property Item(ByVal name As String) As Object
+            Get
+                Return _r.GetValue(_r.GetOrdinal(name))
+            End Get
+        End Property
+
+        Public Overrides Function Read() As Boolean
+            Return _r.Read()
+        End Function
+
+        Public Overrides Function NextResult() As Boolean
+            Return _r.NextResult()
+        End Function
+
+        Public Overrides Function GetBoolean(ByVal ordinal As Integer) As Boolean
+            Return _r.GetBoolean(ordinal)
+        End Function
+
+        Public Overrides Function GetByte(ByVal ordinal As Integer) As Byte
+            Return _r.GetByte(ordinal)
+        End Function
+
+        Public Overrides Function GetBytes(ByVal ordinal As Integer, ByVal dataOffset As Long, ByVal buffer() As Byte, ByVal bufferOffset As Integer, ByVal length As Integer) As Long
+            Return _r.GetBytes(ordinal, dataOffset, buffer, bufferOffset, length)
+        End Function
+
+        Public Overrides Function GetChar(ByVal ordinal As Integer) As Char
+            Return _r.GetChar(ordinal)
+        End Function
+
+        Public Overrides Function GetChars(ByVal ordinal As Integer, ByVal dataOffset As Long, ByVal buffer() As Char, ByVal bufferOffset As Integer, ByVal length As Integer) As Long
+            Return _r.GetChars(ordinal, dataOffset, buffer, bufferOffset, length)
+        End Function
+
+        Public Overrides Function GetDataTypeName(ByVal ordinal As Integer) As String
+            Return _r.GetDataTypeName(ordinal)
+        End Function
+
+        Public Overrides Function GetDateTime(ByVal ordinal As Integer) As Date
+            Return _r.GetDateTime(ordinal)
+        End Function
+
+        Public Overrides Function GetDecimal(ByVal ordinal As Integer) As Decimal
+            Return _r.GetDecimal(ordinal)
+        End Function
+
+        Public Overrides Function GetDouble(ByVal ordinal As Integer) As Double
+            Return _r.GetDouble(ordinal)
+        End Function
+
+        Public Overrides Function GetEnumerator() As IEnumerator
+            Return New DbEnumerator(Me)
+        End Function
+
+        Public Overrides Function GetFieldType(ByVal ordinal As Integer) As Type
+            Return _r.GetFieldType(ordinal)
+        End Function
+
+        Public Overrides Function GetFloat(ByVal ordinal As Integer) As Single
+            Return _r.GetFloat(ordinal)
+        End Function
+
+        Public Overrides Function GetGuid(ByVal ordinal As Integer) As Guid
+            Return _r.GetGuid(ordinal)
+        End Function
+
+        Public Overrides Function GetInt16(ByVal ordinal As Integer) As Short
+            Return _r.GetInt16(ordinal)
+        End Function
+
+        Public Overrides Function GetInt32(ByVal ordinal As Integer) As Integer
+            Return _r.GetInt32(ordinal)
+        End Function
+
+        Public Overrides Function GetInt64(ByVal ordinal As Integer) As Long
+            Return _r.GetInt64(ordinal)
+        End Function
+
+        Public Overrides Function GetName(ByVal ordinal As Integer) As String
+            Return _r.GetName(ordinal)
+        End Function
+
+        Public Overrides Function GetOrdinal(ByVal name As String) As Integer
+            Return _r.GetOrdinal(name)
+        End Function
+
+        Public Overrides Function GetString(ByVal ordinal As Integer) As String
+            Return _r.GetString(ordinal)
+        End Function
+
+        Public Overrides Function GetValue(ByVal ordinal As Integer) As Object
+            Return _r.GetValue(ordinal)
+        End Function
+
+        Public Overrides Function GetValues(ByVal values() As Object) As Integer
+            Return _r.GetValues(values)
+        End Function
+
+        Public Overrides Function IsDBNull(ByVal ordinal As Integer) As Boolean
+            Return _r.IsDBNull(ordinal)
+        End Function
+
+    End Class
+
+End Namespace
