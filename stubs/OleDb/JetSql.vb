@@ -3,9 +3,12 @@
 '   True/False -> -1/0; #date# -> 'yyyy-MM-dd HH:mm:ss' (the text Mono.Data.Sqlite stores for a date);
 '   "text" -> 'text'; SELECT TOP n -> LIMIT n; DISTINCTROW -> DISTINCT; @name -> ? (bound by position);
 '   a + b -> jetadd(a, b) (adds numbers, joins strings); a & b -> jetcat(a, b) (Null joins as '');
-'   ISNULL(x) / ISNULL(x, y) -> jetisnull(...); CONVERT(type, x) -> CAST(x AS type).
+'   ISNULL(x) / ISNULL(x, y) -> jetisnull(...); CONVERT(type, x) -> CAST(x AS type);
+'   {guid {...}} and GUID text -> lowercase GUID text; UPDATE .. SET T.c = -> SET c =; UNION (SELECT ..) ->
+'   UNION SELECT ..; DELETE T.c FROM -> DELETE FROM.
 ' IIf, Coalesce, Abs, CASE, CAST and the aggregates are SQLite's own.
 Imports System.Globalization
+Imports System.Text.RegularExpressions
 Imports Mono.Data.Sqlite
 
 Namespace Global.System.Data.OleDb
@@ -33,6 +36,14 @@ Namespace Global.System.Data.OleDb
             End If
             placeholders = hit.Item2
             Return hit.Item1
+        End Function
+
+        Private ReadOnly GuidPattern As New Regex("^\{?[0-9a-fA-F]{8}-[0-9a-fA-F]{4}-[0-9a-fA-F]{4}-[0-9a-fA-F]{4}-[0-9a-fA-F]{12}\}?$")
+
+        ''' <summary>GUIDs are kept as lowercase text without braces; other text passes unchanged.</summary>
+        Public Function GuidText(ByVal text As String) As String
+            If text.Length < 36 OrElse text.Length > 38 OrElse Not GuidPattern.IsMatch(text) Then Return text
+            Return New Guid(text).ToString("D")
         End Function
 
         Private Function Tok(ByVal kind As Char, ByVal text As String) As Item
@@ -72,7 +83,16 @@ Namespace Global.System.Data.OleDb
                         i += 1
                     End While
                     i += 1
-                    list.Add(Tok("S"c, "'" & sb.ToString().Replace("'", "''") & "'"))
+                    list.Add(Tok("S"c, "'" & GuidText(sb.ToString()).Replace("'", "''") & "'"))
+                ElseIf c = "{"c AndAlso s.IndexOf("}"c, i) > i Then
+                    Dim e As Integer = s.IndexOf("}"c, i)
+                    Dim inner As String = s.Substring(i + 1, e - i - 1)
+                    If inner.StartsWith("guid", StringComparison.OrdinalIgnoreCase) Then
+                        inner = inner.Substring(4).Trim().TrimStart("{"c)
+                        e = s.IndexOf("}"c, e + 1)
+                    End If
+                    i = e + 1
+                    list.Add(Tok("S"c, "'" & GuidText(inner) & "'"))
                 ElseIf c = "#"c AndAlso s.IndexOf("#"c, i + 1) > i Then
                     Dim e As Integer = s.IndexOf("#"c, i + 1)
                     Dim d As Date = Date.Parse(s.Substring(i + 1, e - i - 1), CultureInfo.InvariantCulture)
@@ -151,6 +171,7 @@ Namespace Global.System.Data.OleDb
         ' Rewrites one level (and the groups inside it) in place; counts the placeholders.
         Private Sub Rewrite(ByVal items As List(Of Item), ByRef count As Integer)
             Dim limit As String = Nothing
+            Dim inSet As Boolean = False
             Dim k As Integer = 0
             While k < items.Count
                 Dim it As Item = items(k)
@@ -158,6 +179,24 @@ Namespace Global.System.Data.OleDb
                 If it.Kind = "W"c Then
                     Dim nx As Integer = NextSolid(items, k)
                     Dim nextIsGroup As Boolean = nx < items.Count AndAlso items(nx).Kind = "G"c
+                    If IsWord(it, "SET") Then inSet = True
+                    If IsWord(it, "WHERE") OrElse IsWord(it, "FROM") Then inSet = False
+                    If inSet AndAlso it.Text.Contains(".") AndAlso nx < items.Count AndAlso items(nx).Text = "=" Then
+                        it.Text = it.Text.Substring(it.Text.LastIndexOf("."c) + 1)     ' Jet: SET Table.Column = ...
+                    End If
+                    If (IsWord(it, "UNION") OrElse IsWord(it, "ALL")) AndAlso nextIsGroup Then
+                        Dim g As List(Of Item) = items(nx).Children
+                        Dim first As Item = g.FirstOrDefault(Function(x) x.Kind <> " "c)
+                        If IsWord(first, "SELECT") Then                                      ' Jet: UNION (SELECT ...)
+                            items.RemoveAt(nx)
+                            items.InsertRange(nx, g)
+                            items.Insert(nx + g.Count, Tok(" "c, " "))
+                        End If
+                    End If
+                    If IsWord(it, "DELETE") AndAlso nx < items.Count AndAlso Not IsWord(items(nx), "FROM") Then
+                        Dim f As Integer = items.FindIndex(nx, Function(x) IsWord(x, "FROM"))
+                        If f > nx Then items.RemoveRange(nx, f - nx)                         ' Jet: DELETE Table.* FROM ...
+                    End If
                     If IsWord(it, "True") Then
                         it.Kind = "N"c : it.Text = "-1"
                     ElseIf IsWord(it, "False") Then

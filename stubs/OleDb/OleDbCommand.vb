@@ -93,6 +93,8 @@ Namespace Global.System.Data.OleDb
                 Dim v As Object = _parameters(i).Value
                 If v Is Nothing Then v = DBNull.Value
                 If TypeOf v Is Boolean Then v = If(CBool(v), -1, 0)
+                If TypeOf v Is Guid Then v = v.ToString()
+                If TypeOf v Is String Then v = JetSql.GuidText(CStr(v))
                 cmd.Parameters.Add(New SqliteParameter() With {.Value = v})
             Next
             Return cmd

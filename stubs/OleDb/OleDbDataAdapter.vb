@@ -21,6 +21,10 @@ Namespace Global.System.Data.OleDb
             Me.SelectCommand = New OleDbCommand(selectCommandText, selectConnection)
         End Sub
 
+        Public Sub New(ByVal selectCommandText As String, ByVal selectConnectionString As String)
+            Me.SelectCommand = New OleDbCommand(selectCommandText, New OleDbConnection(selectConnectionString))
+        End Sub
+
         Public Shadows Property SelectCommand As OleDbCommand
             Get
                 Return CType(MyBase.SelectCommand, OleDbCommand)
