@@ -71,6 +71,8 @@ Namespace Global.System.Data.OleDb
         Inherits DbCommandBuilder
 
         Public Sub New(ByVal adapter As OleDbDataAdapter)
+            ' Rows are found by their key alone: SQLite may hold a value in another form than it reads back.
+            ConflictOption = ConflictOption.OverwriteChanges
             QuotePrefix = "["
             QuoteSuffix = "]"
             DataAdapter = adapter

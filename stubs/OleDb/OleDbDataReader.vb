@@ -1,5 +1,6 @@
 ' Stand-in for System.Data.OleDb.OleDbDataReader (Mono has no OleDb; see OleDbConnection.vb): hands every
-' call on to the Mono.Data.Sqlite reader, and frees the SQLite command when closed.
+' call on to the Mono.Data.Sqlite reader, and frees the SQLite command when closed. A computed column
+' (no declared type, e.g. Max(TEDate)) that holds a stored date's text gives a Date, as Jet does.
 Imports System.Data.Common
 Imports Mono.Data.Sqlite
 
@@ -57,13 +58,13 @@ Namespace Global.System.Data.OleDb
 
         Default Public Overloads Overrides ReadOnly Property Item(ByVal ordinal As Integer) As Object
             Get
-                Return _r.GetValue(ordinal)
+                Return GetValue(ordinal)
             End Get
         End Property
 
         Default Public Overloads Overrides ReadOnly Property Item(ByVal name As String) As Object
             Get
-                Return _r.GetValue(_r.GetOrdinal(name))
+                Return GetValue(_r.GetOrdinal(name))
             End Get
         End Property
 
@@ -151,12 +152,22 @@ Namespace Global.System.Data.OleDb
             Return _r.GetString(ordinal)
         End Function
 
+        Private Shared ReadOnly StoredDate As New Global.System.Text.RegularExpressions.Regex("^\d{4}-\d{2}-\d{2} \d{2}:\d{2}:\d{2}(\.\d{1,7})?$")
+
         Public Overrides Function GetValue(ByVal ordinal As Integer) As Object
-            Return _r.GetValue(ordinal)
+            Dim v As Object = _r.GetValue(ordinal)
+            If TypeOf v Is String AndAlso StoredDate.IsMatch(CStr(v)) AndAlso _r.GetDataTypeName(ordinal) = "" Then
+                Return Date.Parse(CStr(v), Global.System.Globalization.CultureInfo.InvariantCulture)
+            End If
+            Return v
         End Function
 
         Public Overrides Function GetValues(ByVal values() As Object) As Integer
-            Return _r.GetValues(values)
+            Dim n As Integer = Math.Min(values.Length, FieldCount)
+            For i As Integer = 0 To n - 1
+                values(i) = GetValue(i)
+            Next
+            Return n
         End Function
 
         Public Overrides Function IsDBNull(ByVal ordinal As Integer) As Boolean
