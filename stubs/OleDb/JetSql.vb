@@ -32,6 +32,7 @@ Namespace Global.System.Data.OleDb
                 Dim count As Integer = 0
                 Rewrite(items, count)
                 hit = Tuple.Create(Emit(items), count)
+                If Cache.Count > 5000 Then Cache.Clear()
                 Cache(sql) = hit
             End If
             placeholders = hit.Item2
@@ -53,6 +54,7 @@ Namespace Global.System.Data.OleDb
         ' Splits the text into tokens, nesting parenthesised parts as groups; a dotted name is one word.
         Private Function Parse(ByVal s As String, ByRef i As Integer) As List(Of Item)
             Dim list As New List(Of Item)
+            Dim d As Date
             While i < s.Length
                 Dim c As Char = s(i)
                 Dim start As Integer = i
@@ -93,10 +95,9 @@ Namespace Global.System.Data.OleDb
                     End If
                     i = e + 1
                     list.Add(Tok("S"c, "'" & GuidText(inner) & "'"))
-                ElseIf c = "#"c AndAlso s.IndexOf("#"c, i + 1) > i Then
-                    Dim e As Integer = s.IndexOf("#"c, i + 1)
-                    Dim d As Date = Date.Parse(s.Substring(i + 1, e - i - 1), CultureInfo.InvariantCulture)
-                    i = e + 1
+                ElseIf c = "#"c AndAlso s.IndexOf("#"c, i + 1) > i AndAlso
+                       Date.TryParse(s.Substring(i + 1, s.IndexOf("#"c, i + 1) - i - 1), CultureInfo.InvariantCulture, DateTimeStyles.None, d) Then
+                    i = s.IndexOf("#"c, i + 1) + 1
                     list.Add(Tok("S"c, "'" & d.ToString("yyyy-MM-dd HH:mm:ss", CultureInfo.InvariantCulture) & "'"))
                 ElseIf Char.IsDigit(c) OrElse (c = "."c AndAlso i + 1 < s.Length AndAlso Char.IsDigit(s(i + 1))) Then
                     While i < s.Length AndAlso (Char.IsLetterOrDigit(s(i)) OrElse s(i) = "."c)

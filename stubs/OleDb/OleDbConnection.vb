@@ -92,6 +92,11 @@ Namespace Global.System.Data.OleDb
             End If
         End Sub
 
+        Protected Overrides Sub Dispose(ByVal disposing As Boolean)
+            If disposing Then Close()
+            MyBase.Dispose(disposing)
+        End Sub
+
         Public Overrides ReadOnly Property State As ConnectionState
             Get
                 If Inner Is Nothing Then Return ConnectionState.Closed
