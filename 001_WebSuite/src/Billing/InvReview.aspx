@@ -46,11 +46,11 @@
 <asp:CheckBox ID="chkPG" runat="server" />
 <asp:Label ID="Label4" runat="server" />
 <asp:TextBox ID="txtPG" runat="server" />
-<asp:ListBox ID="lbPG" runat="server" />
+<asp:ListBox ID="lbPG" runat="server" DataTextField="ID" DataValueField="ID" />
 <asp:CheckBox ID="chkCG" runat="server" />
 <asp:Label ID="Label5" runat="server" />
 <asp:TextBox ID="txtCG" runat="server" />
-<asp:ListBox ID="lbCG" runat="server" />
+<asp:ListBox ID="lbCG" runat="server" DataTextField="ID" DataValueField="ID" />
 <asp:LinkButton ID="lnkProjFilter" runat="server" Text="lnkProjFilter" />
 <asp:CheckBox ID="chkProj" runat="server" />
 <asp:Label ID="Label1" runat="server" />

@@ -7,14 +7,14 @@
 <asp:Label ID="lblBillingDateFrom" runat="server" />
 <asp:Label ID="lblTextProjectName" runat="server" />
 <asp:Label ID="lblTextProjectID" runat="server" />
-<asp:DropDownList ID="cmbTo" runat="server" />
+<asp:DropDownList ID="cmbTo" runat="server" DataTextField="ID" DataValueField="ID" />
 <asp:Label ID="Label7" runat="server" />
 <asp:Label ID="Label6" runat="server" />
 <asp:Label ID="Label5" runat="server" />
 <asp:Label ID="Label4" runat="server" />
 <asp:Label ID="Label3" runat="server" />
 <asp:Label ID="lblProjectName" runat="server" />
-<asp:DropDownList ID="cmbFrom" runat="server" />
+<asp:DropDownList ID="cmbFrom" runat="server" DataTextField="ID" DataValueField="ID" />
 <asp:DropDownList ID="cmbViewBy" runat="server" AutoPostBack="true" />
 <asp:Label ID="lblProjectID" runat="server" />
 <asp:ImageButton ID="cmdRefresh" runat="server" />
