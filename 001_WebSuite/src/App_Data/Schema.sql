@@ -450,6 +450,7 @@ CREATE TABLE Project (
   SeparatePhaseInvoice INTEGER,
   SkipELEval INTEGER,
   SkipTEEVal INTEGER,
+  Status TEXT,
   StopatCtrlExp INTEGER,
   StopatCtrlHrs INTEGER,
   StopatLimit INTEGER,
