@@ -900,7 +900,7 @@ INSERT INTO ActivityGroupDetail (AGDetailID, ActivityID, AGID) VALUES
   ('{7430CE90-EBC0-4542-8400-4966C409190E}', 'GEN:SICK', 'ALL'),
   ('{56241B08-37B5-460F-8A06-EC27E5E77CAF}', 'GEN:VAC', 'ALL');
 INSERT INTO EmpSecurityTemplate (ModuleID, SettingName, Settings) VALUES
-  (0, 'Default', '||1|1|1|0|1|1|1|0|1|1|1|1|1|1|1|1|1|1|0|0|0|1|0|1|0|0|0|1|1|1|0|0|0|1|1|1|1|1|1|1|1|1|1|1|'),
+  (0, 'Default', '|1|1|1|0|1|1|1|0|1|1|1|1|1|1|1|1|1|1|0|0|0|1|0|1|0|0|0|1|1|1|0|0|0|1|1|1|1|1|1|1|1|1|1|1|'),
   (1, 'Default', '1|1|1|1|1|1|1|1|1|1|1|1|'),
   (2, 'Default', '1|1|1|1|1|1|'),
   (3, 'Default', '1|1|1|'),
@@ -947,7 +947,7 @@ INSERT INTO EmpSecurityTemplate (ModuleID, SettingName, Settings) VALUES
   (44, 'Default', '1|1|1|1|1|1|1|'),
   (45, 'Default', '1|1|1|1|1|'),
   (46, 'Default', '1|1|1|1|1|1|'),
-  (0, 'Full Access', '||0|1|1|1|1|1|1|1|1|1|1|1|1|1|1|1|1|1|1|1|1|1|1|1|1|1|1|1|1|1|1|1|1|1|1|1|1|1|1|1|1|1|1|1|'),
+  (0, 'Full Access', '|0|1|1|1|1|1|1|1|1|1|1|1|1|1|1|1|1|1|1|1|1|1|1|1|1|1|1|1|1|1|1|1|1|1|1|1|1|1|1|1|1|1|1|1|'),
   (1, 'Full Access', '1|1|1|1|1|1|1|1|1|1|1|1|'),
   (2, 'Full Access', '1|1|1|1|1|1|'),
   (3, 'Full Access', '1|1|1|'),
