@@ -878,9 +878,11 @@ CREATE TABLE ReportControl (
   LastUpdated DATETIME
 );
 CREATE VIEW TimeExpense AS
-  SELECT TEDate, EmployeeID, ProjectID, TEBill, TEBillStatus, TEPosted, TEOT, ApprovalStatus FROM TimeEntry
+  SELECT TEDate, EmployeeID, ProjectID, ActivityID, IsSub, TEBill, TEBillRate, TEBillStatus, TECostRate,
+    TEFlag1, TEFlag2, TEFlag3, TEMemoExists, TEOT, TEPosted, TEXtraWork, ApprovalStatus FROM TimeEntry
   UNION ALL
-  SELECT ELDate, EmployeeID, ProjectID, ELBillable, ELBilled, ELPosted, 0, ApprovalStatus FROM ExpenseLog;
+  SELECT ELDate, EmployeeID, ProjectID, ExpID, isSub, ELBillable, ELChgAmt, ELBilled, ELCost,
+    ELFlag1, ELFlag2, ELFlag3, ELMemoFlag, 0, ELPosted, 0, ApprovalStatus FROM ExpenseLog;
 
 -- Rows a new data file needs (the supervisor logs in with the code's default settings: no row)
 INSERT INTO Miscellaneous (VersionNum) VALUES ('9.00');
