@@ -1,0 +1,22 @@
+// Client functions that the pages' markup and code-behind attributes call.
+function OpenCustomizedPage(url, name, features) {
+    var w = window.open(url, name, features);
+    if (w) w.focus();
+    return false;
+}
+function DisplayHelp(page, inHelpFolder) {
+    var url = (inHelpFolder === true || inHelpFolder === 1) ? 'WebiHelp/' + page.replace(/^\//, '') : page;
+    var w = window.open(url, 'Help', 'status=1,toolbar=0,scrollbars=1,resizable=1');
+    if (w) w.focus();
+}
+function showNavigator(link, url) {
+    var f = document.getElementById('ifrmNavigator');
+    if (f) f.src = url.replace(/^[\\\/]/, ''); else window.location = url;
+    return false;
+}
+function setBackgroungImage(id, img) {
+    var e = document.getElementById(id);
+    if (e) e.style.backgroundImage = 'url(' + img + ')';
+}
+function btn_onmouseover(btn, img) { btn.src = img; }
+function btn_onmouseout(btn, img) { btn.src = img; }
