@@ -4,6 +4,11 @@ Namespace Global
         Inherits System.Web.UI.UserControl
         Protected WithEvents txtDate As Global.System.Web.UI.WebControls.TextBox
 
+        ' A new form starts at today's date.
+        Private Sub Page_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Load
+            If Not IsPostBack AndAlso txtDate.Text = "" Then txtDate.Text = Today.ToShortDateString
+        End Sub
+
         Public Property PDate() As Date
             Get
                 Return CDate(txtDate.Text)
