@@ -1,6 +1,7 @@
 <%@ Page Language="C#" AutoEventWireup="false" Inherits="WebSuite.ManualInvoice" %>
 <html><head runat="server"><title></title><script type="text/javascript" src="../Script/Billing.js"></script></head><body>
 <form id="Form2" runat="server">
+<input type="hidden" id="Hidden1" name="Hidden1" />
 <asp:TextBox ID="lblsubtotal" runat="server" />
 <asp:Label ID="Label15" runat="server" />
 <asp:Label ID="Label14" runat="server" />
