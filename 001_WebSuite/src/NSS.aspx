@@ -15,6 +15,6 @@
 <asp:ImageButton ID="btnDel" runat="server" />
 <asp:ImageButton ID="cmbLoad" runat="server" />
 <asp:Panel ID="pannelTB" runat="server"></asp:Panel>
-<asp:DropDownList ID="cmdTemplate" runat="server" />
+<asp:DropDownList ID="cmdTemplate" runat="server" DataTextField="myText" DataValueField="myText" />
 <asp:Panel ID="Panel1" runat="server"></asp:Panel>
 </form></body></html>
