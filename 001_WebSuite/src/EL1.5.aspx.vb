@@ -166,7 +166,7 @@ Partial Public Class EL1
         ' permission.
         strSetting = strSetting.Replace("||", "|1|").Replace("||", "|1|").Replace("||", "|1|")
         'Parse the returned string into the security byte array.
-        For X = 0 To Len(Trim(strSetting)) - 1 Step 2 'Every other character because a delimitter is being placed between each entry.
+        For X = 0 To Len(Strings.Trim(strSetting)) - 1 Step 2 'Every other character because a delimitter is being placed between each entry.
 
             Try
                 bytSecurity(Y) = CByte("1")

@@ -1032,7 +1032,7 @@ Public Class TimeExpense_SimpleTE
         End If
         'Z______________________________ allow zero Z
         ' Perform All Time Checkings First
-        Dim diffFromRightNow As Integer = DateDiff(DateInterval.Day, CType(tempDate, DateTime), Now.ToShortDateString(), Microsoft.VisualBasic.FirstDayOfWeek.Sunday)
+        Dim diffFromRightNow As Integer = DateDiff(DateInterval.Day, CType(tempDate, DateTime), CDate(Now.ToShortDateString()), Microsoft.VisualBasic.FirstDayOfWeek.Sunday)
         If CBool(Session("giTEAdjustDateBeyondSystemSettings")) = False Then
 
             Dim intDateEntOlder As Integer = CType(Session("DATE_ENT_OLDER"), Integer)
@@ -1267,7 +1267,7 @@ Public Class TimeExpense_SimpleTE
         'Z______________________________ allow zero Z
         ' Perform All Time Checkings First
 
-        Dim diffFromRightNow As Integer = DateDiff(DateInterval.Day, CType(tempDate, DateTime), Now.ToShortDateString(), Microsoft.VisualBasic.FirstDayOfWeek.Sunday)
+        Dim diffFromRightNow As Integer = DateDiff(DateInterval.Day, CType(tempDate, DateTime), CDate(Now.ToShortDateString()), Microsoft.VisualBasic.FirstDayOfWeek.Sunday)
         If CBool(Session("giTEAdjustDateBeyondSystemSettings")) = False Then
 
             Dim intDateEntOlder As Integer = CType(Session("DATE_ENT_OLDER"), Integer)

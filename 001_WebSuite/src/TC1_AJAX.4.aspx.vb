@@ -202,7 +202,7 @@ Partial Public Class TC1_AJAX
         Dim leftDate As Date = CDate(strDate)
         Dim rightDate As Date = Now()
 
-        Dim DiffFoun As Integer = DateDiff(inouts, leftDate, CDate(rightDate.ToShortDateString), FirstDayOfWeek.Sunday, FirstWeekOfYear.Jan1)
+        Dim DiffFoun As Integer = DateDiff(inouts, leftDate, CDate(rightDate.ToShortDateString), Microsoft.VisualBasic.FirstDayOfWeek.Sunday, FirstWeekOfYear.Jan1)
 
         If Session("giTEAdjustDateBeyondSystemSettings") = False Then
             'Verify
@@ -448,7 +448,7 @@ Partial Public Class TC1_AJAX
         objTimeEntry.TEDate = CDate("#" & strDate & "#")
         objTimeEntry.Memo = Me.txtTEMemo.Text
 
-        IIf(Me.chkSubmit.Checked = True, objTimeEntry.ApprovalStatus = ApprovalStatusTimeEntry.Submited, objTimeEntry.ApprovalStatus = ApprovalStatusTimeEntry.Unsubmited)
+        objTimeEntry.ApprovalStatus = IIf(Me.chkSubmit.Checked = True, ApprovalStatusTimeEntry.Submited, ApprovalStatusTimeEntry.Unsubmited)
 
         'TimeEntry object
         If Session("HasCustomField1") = "True" Then
