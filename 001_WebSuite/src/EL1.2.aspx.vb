@@ -73,18 +73,18 @@ Partial Public Class EL1
                 strToDate = strFromDate
             Case "WEEK"
                 strFromDate = CStr(pDate)
-                If Weekday(CDate(strFromDate), Microsoft.VisualBasic.FirstDayOfWeek.Sunday) <> CInt(Session("FirstDayOfWeek")) Then
+                If Weekday(CDate(strFromDate), FirstDayOfWeek.Sunday) <> CInt(Session("FirstDayOfWeek")) Then
                     'Determine the number of days between the first day of the week and the selected date.
-                    intW = CShort(-1 * (Weekday(CDate(strFromDate), Microsoft.VisualBasic.FirstDayOfWeek.Sunday) - CInt(Session("FirstDayOfWeek"))))
+                    intW = CShort(-1 * (Weekday(CDate(strFromDate), FirstDayOfWeek.Sunday) - CInt(Session("FirstDayOfWeek"))))
                     strFromDate = CStr(DateAdd(DateInterval.Day, intW, CDate(strFromDate)))
                     If intW > 0 Then strFromDate = CStr(DateAdd(DateInterval.Day, -7, CDate(strFromDate)))
                 End If
                 strToDate = CStr(DateAdd("d", 6, CDate(strFromDate)))
             Case "BI-WEEKLY"
                 strFromDate = CStr(pDate)
-                If Weekday(CDate(strFromDate), Microsoft.VisualBasic.FirstDayOfWeek.Sunday) <> CInt(Session("FirstDayOfWeek")) Then
+                If Weekday(CDate(strFromDate), FirstDayOfWeek.Sunday) <> CInt(Session("FirstDayOfWeek")) Then
                     'Determine the number of days between the first day of the week and the selected date.
-                    intBW = CShort(-1 * (Weekday(CDate(strFromDate), Microsoft.VisualBasic.FirstDayOfWeek.Sunday) - CInt(Session("FirstDayOfWeek"))))
+                    intBW = CShort(-1 * (Weekday(CDate(strFromDate), FirstDayOfWeek.Sunday) - CInt(Session("FirstDayOfWeek"))))
                     strFromDate = CStr(DateAdd(DateInterval.Day, intBW, CDate(strFromDate)))
                     If intBW > 0 Then strFromDate = CStr(DateAdd(DateInterval.Day, -7, CDate(strFromDate)))
                 End If
@@ -92,15 +92,15 @@ Partial Public Class EL1
             Case "MONTH"
                 strFromDate = CStr(pDate)
                 strToDate = CStr(pDate)
-                intD = CShort(Val(CStr(DatePart(DateInterval.Day, CDate(strFromDate), Microsoft.VisualBasic.FirstDayOfWeek.Sunday, FirstWeekOfYear.Jan1))) - 1)
+                intD = CShort(Val(CStr(DatePart(DateInterval.Day, CDate(strFromDate), FirstDayOfWeek.Sunday, FirstWeekOfYear.Jan1))) - 1)
                 strFromDate = CStr(DateAdd(DateInterval.Day, -1 * intD, CDate(strFromDate)))
                 strToDate = CStr(DateAdd(DateInterval.Month, 1, CDate(strFromDate)))
                 strToDate = CStr(DateAdd(DateInterval.Day, -1, CDate(strToDate)))
             Case "BI-MONTHLY"
                 strFromDate = CStr(pDate)
-                If Weekday(CDate(strFromDate), Microsoft.VisualBasic.FirstDayOfWeek.Sunday) <> CInt(Session("FirstDayOfWeek")) Then
+                If Weekday(CDate(strFromDate), FirstDayOfWeek.Sunday) <> CInt(Session("FirstDayOfWeek")) Then
                     'Determine the number of days between the first day of the week and the selected date.
-                    intBM = CShort(-1 * (Weekday(CDate(strFromDate), Microsoft.VisualBasic.FirstDayOfWeek.Sunday) - CInt(Session("FirstDayOfWeek"))))
+                    intBM = CShort(-1 * (Weekday(CDate(strFromDate), FirstDayOfWeek.Sunday) - CInt(Session("FirstDayOfWeek"))))
                     strFromDate = CStr(DateAdd(DateInterval.Day, intBM, CDate(strFromDate)))
                     If intBM > 0 Then strFromDate = CStr(DateAdd(DateInterval.Day, -7, CDate(strFromDate)))
                 End If
