@@ -11,7 +11,7 @@ Partial Public Class EL1
     Inherits System.Web.UI.Page
     Implements System.Web.SessionState.IRequiresSessionState, System.Web.UI.ICallbackEventHandler
 
-    Private Sub gridEL_SortCommand(ByVal source As Object, ByVal e As System.Web.UI.WebControls.DataGridSortCommandEventArgs)
+    Private Sub gridEL_SortCommand(ByVal source As Object, ByVal e As System.Web.UI.WebControls.DataGridSortCommandEventArgs) Handles gridEL.SortCommand
         Dim SortExpression As String
 
         'This routine sorts the grid by the data field clicked by the user
@@ -44,7 +44,7 @@ Partial Public Class EL1
         gf_WriteSettings(CType(Session("cnGlobal"), OleDbConnection), "ELGRID_SORTFLD", SortExpression, True, Session("gs_UserID").ToUpper())
     End Sub
 
-    Private Sub gridEL_PageIndexChanged(ByVal source As Object, ByVal e As System.Web.UI.WebControls.DataGridPageChangedEventArgs)
+    Private Sub gridEL_PageIndexChanged(ByVal source As Object, ByVal e As System.Web.UI.WebControls.DataGridPageChangedEventArgs) Handles gridEL.PageIndexChanged
         gridEL.CurrentPageIndex = e.NewPageIndex
 
         dt = gf_GetDataTable(CType(Session("cnGlobal"), OleDbConnection), Session("EL_sSQL"), CShort(e.NewPageIndex), ddRows.SelectedValue, Session("MaximumRecords"), False)
@@ -175,7 +175,7 @@ Partial Public Class EL1
 
     End Function
 
-    Private Sub cmdRefresh_Click(ByVal sender As System.Object, ByVal e As System.Web.UI.ImageClickEventArgs)
+    Private Sub cmdRefresh_Click(ByVal sender As System.Object, ByVal e As System.Web.UI.ImageClickEventArgs) Handles cmdRefresh.Click
         'Refresh the form using the selected filters.
         'determine if employee/project/etc is selected
         If txtEmpProj.Text = String.Empty Then
@@ -186,7 +186,7 @@ Partial Public Class EL1
 
     End Sub
 
-    Private Sub lnkRefresh_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub lnkRefresh_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles lnkRefresh.Click
         'Refresh the form using the selected filters.
         'determine if employee/project/etc is selected
         If txtEmpProj.Text = String.Empty Then
@@ -196,7 +196,7 @@ Partial Public Class EL1
         End If
     End Sub
 
-    Private Sub cmbViewBy_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub cmbViewBy_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmbViewBy.SelectedIndexChanged
         txtEmpProj.Text = String.Empty
         txtEmpProj2.Text = String.Empty
         txtExpense.Text = String.Empty
@@ -220,7 +220,7 @@ Partial Public Class EL1
         fp_Refresh(0)
     End Sub
 
-    Private Sub cmdUpdate_Click(ByVal sender As Object, ByVal e As System.Web.UI.ImageClickEventArgs)
+    Private Sub cmdUpdate_Click(ByVal sender As Object, ByVal e As System.Web.UI.ImageClickEventArgs) Handles cmdUpdate.Click
         'Save the current record and refresh form display.
         If Not fp_updateEL(True) Then
             If Session("RBAddNewModeEE") = True Then
@@ -239,7 +239,7 @@ Partial Public Class EL1
         End If
     End Sub
 
-    Private Sub lnkUpdate_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub lnkUpdate_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles lnkUpdate.Click
         'Save the current record and refresh form display.
         If Not fp_updateEL(True) Then
             If Session("RBAddNewModeEE") = True Then

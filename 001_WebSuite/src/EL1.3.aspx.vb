@@ -175,7 +175,7 @@ Partial Class EL1
     ''' Returns to page 0, so a larger page size cannot leave the grid on a page that no longer
     ''' exists.
     ''' </summary>
-    Private Sub ddRows_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub ddRows_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles ddRows.SelectedIndexChanged
         'PURPOSE: Redisplay grid based on new user-selected parameters (i.e. rows per page, page location)
         'NOTES: Grid index set to 0 so user not thrown to nonexistent page
 
@@ -332,10 +332,10 @@ Partial Class EL1
 #End Region
 
 #Region " Action BUTTONS !!!"
-    Private Sub cmdClose_Click(ByVal sender As Object, ByVal e As System.Web.UI.ImageClickEventArgs)
+    Private Sub cmdClose_Click(ByVal sender As Object, ByVal e As System.Web.UI.ImageClickEventArgs) Handles cmdClose.Click
         fp_NavigateToHome()
     End Sub
-    Private Sub lnkClose_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub lnkClose_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles lnkClose.Click
         fp_NavigateToHome()
     End Sub
 

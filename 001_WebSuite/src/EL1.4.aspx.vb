@@ -146,14 +146,14 @@ Partial Public Class EL1
         Session.Remove("PreviousMarkUP")
 
     End Sub
-    Private Sub lnkNew_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub lnkNew_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles lnkNew.Click
         fp_NewEL()
     End Sub
-    Private Sub cmdNew_Click(ByVal sender As System.Object, ByVal e As System.Web.UI.ImageClickEventArgs)
+    Private Sub cmdNew_Click(ByVal sender As System.Object, ByVal e As System.Web.UI.ImageClickEventArgs) Handles cmdNew.Click
         fp_NewEL()
     End Sub
 
-    Private Sub lnkSave_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub lnkSave_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles lnkSave.Click
         If fp_updateEL(False) = False Then
             If Session("RBAddNewModeEE") = True Then
                 fp_NewEL()
@@ -192,7 +192,7 @@ Partial Public Class EL1
             End If
         End If
     End Sub
-    Private Sub cmdSave_Click(ByVal sender As System.Object, ByVal e As System.Web.UI.ImageClickEventArgs)
+    Private Sub cmdSave_Click(ByVal sender As System.Object, ByVal e As System.Web.UI.ImageClickEventArgs) Handles cmdSave.Click
         If fp_updateEL(False) = False Then
             If Session("RBAddNewModeEE") = True Then
                 fp_NewEL()
@@ -244,7 +244,7 @@ Partial Public Class EL1
         End If
     End Sub
 
-    Private Sub LnkEmpProjFilters_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub LnkEmpProjFilters_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles LnkEmpProjFilters.Click
         Session("ReturnURL") = "TimeExpense/EL1.aspx"
 
         If cmbViewBy.SelectedIndex = 0 Or cmbViewBy.SelectedIndex = 2 Then
@@ -262,7 +262,7 @@ Partial Public Class EL1
         Response.Redirect("../FilterPageExpense.aspx")
     End Sub
 
-    Private Sub chkFilters_CheckedChanged(ByVal sender As Object, ByVal e As EventArgs)
+    Private Sub chkFilters_CheckedChanged(ByVal sender As Object, ByVal e As EventArgs) Handles chkFilters.CheckedChanged
         On Error Resume Next
 
         Dim blnValue As Boolean = chkFilters.Checked
@@ -276,7 +276,7 @@ Partial Public Class EL1
         Session("EL_LastExpenseID") = Session("EL_CurrentExpenseID")
     End Sub
 
-    Private Sub Calendar1_SelectionChanged(ByVal sender As Object, ByVal e As EventArgs)
+    Private Sub Calendar1_SelectionChanged(ByVal sender As Object, ByVal e As EventArgs) Handles Calendar1.SelectionChanged
         Dim dtPickedDate As Date
 
         dtPickedDate = Calendar1.SelectedDate
@@ -293,7 +293,7 @@ Partial Public Class EL1
 
         End If
     End Sub
-    Private Sub lnkDelete_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub lnkDelete_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles lnkDelete.Click
         fp_DeleteTE()
         ShowHideEditPanel(False)
 
@@ -311,7 +311,7 @@ Partial Public Class EL1
         End If
         ShowHideEditPanel(True)
     End Sub
-    Private Sub cmdDelete_Click(ByVal sender As System.Object, ByVal e As System.Web.UI.ImageClickEventArgs)
+    Private Sub cmdDelete_Click(ByVal sender As System.Object, ByVal e As System.Web.UI.ImageClickEventArgs) Handles cmdDelete.Click
         fp_DeleteTE()
         ShowHideEditPanel(False)
     End Sub
@@ -485,10 +485,10 @@ Partial Public Class EL1
 
     End Sub
 
-    Private Sub lnkSubmit_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub lnkSubmit_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles lnkSubmit.Click
         fp_SubmitAll()
     End Sub
-    Private Sub cmdSubmit_Click(ByVal sender As System.Object, ByVal e As System.Web.UI.ImageClickEventArgs)
+    Private Sub cmdSubmit_Click(ByVal sender As System.Object, ByVal e As System.Web.UI.ImageClickEventArgs) Handles cmdSubmit.Click
         fp_SubmitAll()
     End Sub
 

@@ -249,7 +249,7 @@ Partial Public Class EL1
         End Select
     End Sub
 
-    Private Sub cmdCancelAll_Click(ByVal sender As System.Object, ByVal e As System.Web.UI.ImageClickEventArgs)
+    Private Sub cmdCancelAll_Click(ByVal sender As System.Object, ByVal e As System.Web.UI.ImageClickEventArgs) Handles cmdCancelAll.Click
         ' Same steps as lnkCancelAll_Click. The image and link buttons are kept in matching
         ' states, so change both handlers together. Cancel disables itself, and New is left as the
         ' only enabled action.
@@ -268,7 +268,7 @@ Partial Public Class EL1
     End Sub
 
     'Do not Exclude the code.
-    Private Sub lnkCancelAll_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub lnkCancelAll_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles lnkCancelAll.Click
         ' Same steps as cmdCancelAll_Click; keep the two handlers identical.
         ShowHideEditPanel(False)
         cmdUpdate.Enabled = False

@@ -176,10 +176,10 @@ Partial Public Class EL1
     End Sub
 
     ''' <summary>
-    ''' This handles txtEmpProj2 changes and is also called from Page_PreRender. It sets every
+    ''' This handles txtEmpProj and txtEmpProj2 changes and is also called from Page_PreRender. It sets every
     ''' filter on obj_GetDataTable first, then reloads all lookup tables.
     ''' </summary>
-    Protected Sub txtEmpProj_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles txtEmpProj2.TextChanged
+    Protected Sub txtEmpProj_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles txtEmpProj.TextChanged, txtEmpProj2.TextChanged
         'Set other control Empl//Project based on previous Empl//Project
         If cmbViewBy.SelectedIndex = 0 Or cmbViewBy.SelectedIndex = 2 Then
             obj_GetDataTable.CurrentEmployeeID = txtEmpProj.Text

@@ -251,7 +251,7 @@ Partial Public Class EL1
         End If
     End Sub
 
-    Private Sub gridEL_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub gridEL_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles gridEL.SelectedIndexChanged
         GetExpenseEntryDetails()
     End Sub
 
