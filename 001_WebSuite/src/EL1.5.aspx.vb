@@ -238,7 +238,7 @@ Partial Public Class EL1
     ''It is added in both HTML and in MVC project
     ''Notes when a change has to be made in both pages
     ''******************************************************************************
-    Private Sub gridEL_ItemDataBound(sender As Object, e As DataGridItemEventArgs)
+    Private Sub gridEL_ItemDataBound(sender As Object, e As DataGridItemEventArgs) Handles gridEL.ItemDataBound
         Select Case e.Item.ItemType
             Case ListItemType.Header
                 ' A header without chkSelectHeader is skipped, so the cast never runs on Nothing.

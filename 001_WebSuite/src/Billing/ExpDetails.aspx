@@ -1,0 +1,16 @@
+<%@ Page Language="C#" AutoEventWireup="false" Inherits="WebSuite.ExpDetails" %>
+<html>
+<head><title></title></head>
+<body>
+<form id="Form2" runat="server">
+<asp:DataGrid ID="gridED" runat="server" AutoGenerateColumns="false" AllowSorting="true"><Columns><asp:BoundColumn DataField="ELID" HeaderText="ELID" SortExpression="ELID" /><asp:BoundColumn DataField="ELDate" HeaderText="ELDate" SortExpression="ELDate" /><asp:BoundColumn DataField="ELDescription" HeaderText="ELDescription" SortExpression="ELDescription" /><asp:BoundColumn DataField="ELUnits" HeaderText="ELUnits" SortExpression="ELUnits" /><asp:BoundColumn DataField="ProjectID" HeaderText="ProjectID" SortExpression="ProjectID" /><asp:BoundColumn DataField="EmployeeID" HeaderText="EmployeeID" SortExpression="EmployeeID" /><asp:BoundColumn DataField="ExpID" HeaderText="ExpID" SortExpression="ExpID" /><asp:BoundColumn DataField="ELCost" HeaderText="ELCost" SortExpression="ELCost" /><asp:BoundColumn DataField="ELMarkup" HeaderText="ELMarkup" SortExpression="ELMarkup" /><asp:BoundColumn DataField="ELChgAmt" HeaderText="ELChgAmt" SortExpression="ELChgAmt" /><asp:BoundColumn DataField="ELBilled" HeaderText="ELBilled" SortExpression="ELBilled" /><asp:TemplateColumn><HeaderTemplate>Exclude</HeaderTemplate><ItemTemplate> <asp:CheckBox ID="chkExclude" runat="server" /></ItemTemplate></asp:TemplateColumn><asp:TemplateColumn><HeaderTemplate>Mark Billed</HeaderTemplate><ItemTemplate> <asp:CheckBox ID="chkMarkBilled" runat="server" /></ItemTemplate></asp:TemplateColumn></Columns></asp:DataGrid>
+<asp:ImageButton ID="cmdSave" runat="server" AlternateText="Save" />
+<asp:LinkButton ID="lnkSave" runat="server" Text="Save" />
+<asp:ImageButton ID="cmdReturn" runat="server" AlternateText="Return" />
+<asp:LinkButton ID="lnkReturn" runat="server" Text="Return" />
+<asp:Panel ID="Panel1" runat="server"></asp:Panel>
+<asp:Label ID="Label1" runat="server" />
+<asp:Panel ID="Panel4" runat="server"></asp:Panel>
+</form>
+</body>
+</html>

@@ -1,0 +1,21 @@
+<%@ Page Language="C#" AutoEventWireup="false" Inherits="WebSuite.SubmitForm" %>
+<html>
+<head><title></title></head>
+<body>
+<form id="Form1" runat="server">
+<asp:RadioButton ID="rbReject" runat="server" />
+<asp:LinkButton ID="lnkCancel" runat="server" Text="Cancel" />
+<asp:RadioButton ID="rbApprove" runat="server" />
+<asp:RadioButton ID="rbUnSubmit" runat="server" />
+<asp:RadioButton ID="rbSubmitTo" runat="server" />
+<asp:RadioButton ID="rbEmpManager" runat="server" />
+<asp:RadioButton ID="rbClientmanager" runat="server" />
+<asp:RadioButton ID="rbProjManager" runat="server" />
+<asp:ImageButton ID="imgbtnOK" runat="server" AlternateText="btnOK" />
+<asp:ImageButton ID="imgbtnCancel" runat="server" AlternateText="btnCancel" />
+<asp:DropDownList ID="cmbEmp" runat="server" />
+<asp:LinkButton ID="lnkOK" runat="server" Text="OK" />
+<asp:Panel ID="Panel1" runat="server"></asp:Panel>
+</form>
+</body>
+</html>

@@ -1,0 +1,37 @@
+<%@ Page Language="C#" AutoEventWireup="false" Inherits="WebSuite.TimeExpense_TimeExpense" %>
+<html>
+<head><title></title></head>
+<body>
+<form id="ListExplorer" runat="server">
+<asp:Label ID="lblCompany" runat="server" />
+<asp:Label ID="lblVersion" runat="server" />
+<asp:Panel ID="pnlHdrTop" runat="server"></asp:Panel>
+<asp:Panel ID="pnlHdrLogo" runat="server"></asp:Panel>
+<asp:Panel ID="pnlHdrBottom" runat="server"></asp:Panel>
+<asp:Panel ID="pnlTabEmployee" runat="server"></asp:Panel>
+<asp:Panel ID="pnlTabVendor" runat="server"></asp:Panel>
+<asp:Panel ID="pnlTabActivity" runat="server"></asp:Panel>
+<asp:Panel ID="pnlTabExpense" runat="server"></asp:Panel>
+<asp:Panel ID="pnlTabClientContact" runat="server"></asp:Panel>
+<asp:Panel ID="pnlTabClient" runat="server"></asp:Panel>
+<asp:LinkButton ID="LnkBtnCliContact" runat="server" Text="BtnCliContact" />
+<asp:Panel ID="pnlTabProject" runat="server"></asp:Panel>
+<asp:Panel ID="pnlTabReports" runat="server"></asp:Panel>
+<asp:Panel ID="pnlTabChartofAccounts" runat="server"></asp:Panel>
+<asp:LinkButton ID="lnkEmployee" runat="server" Text="Employee" />
+<asp:LinkButton ID="lnkVendor" runat="server" Text="Vendor" />
+<asp:LinkButton ID="lnkActivity" runat="server" Text="Activity" />
+<asp:LinkButton ID="lnkExpense" runat="server" Text="Expense" />
+<asp:LinkButton ID="lnkClient" runat="server" Text="Client" />
+<asp:LinkButton ID="lnkProject" runat="server" Text="Project" />
+<asp:LinkButton ID="lnkReports" runat="server" Text="Reports" />
+<asp:LinkButton ID="lnkChartofAccounts" runat="server" Text="ChartofAccounts" />
+<asp:LinkButton ID="lnkLogout" runat="server" Text="Logout" />
+<asp:Panel ID="pnlLogOut" runat="server"></asp:Panel>
+<asp:Panel ID="pnlHdrMain" runat="server"></asp:Panel>
+<asp:Panel ID="pnliFrame" runat="server"></asp:Panel>
+<iframe id="objiframe" runat="server"></iframe>
+<asp:Panel ID="pnlMain" runat="server"></asp:Panel>
+</form>
+</body>
+</html>
