@@ -3,6 +3,7 @@
 <head runat="server"><title></title></head>
 <body>
 <form id="Form1" runat="server">
+<script type="text/javascript" src="../Script/TimeExpense.js"></script>
 <asp:ImageButton ID="cmdDummy" runat="server" AlternateText="Dummy" />
 <asp:LinkButton ID="lnkPreviousDay2" runat="server" Text="PreviousDay2" />
 <asp:LinkButton ID="lnkNextDay2" runat="server" Text="NextDay2" />

@@ -3,6 +3,7 @@
 <head runat="server"><title></title></head>
 <body>
 <form id="Form1" runat="server">
+<script type="text/javascript" src="../Script/TimeExpense.js"></script>
 <asp:Label ID="lblCompany" runat="server" />
 <asp:TextBox ID="txtMsg" runat="server" />
 <asp:LinkButton ID="lnkPrintTE" runat="server" Text="PrintTE" />

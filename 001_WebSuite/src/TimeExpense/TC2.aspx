@@ -3,6 +3,7 @@
 <head><title></title></head>
 <body>
 <form id="Form1" runat="server">
+<script type="text/javascript" src="../Script/TimeExpense.js"></script>
 <asp:TextBox ID="txtTETax2" runat="server" />
 <asp:TextBox ID="txtTETax3" runat="server" />
 <asp:TextBox ID="txtProjectName" runat="server" />

@@ -3,6 +3,7 @@
 <head><title></title></head>
 <body>
 <form id="TimeandExpense" runat="server">
+<script type="text/javascript" src="../Script/TimeExpense.js"></script>
 <asp:Panel ID="pnlHdrTop" runat="server"></asp:Panel>
 <asp:Panel ID="pnlHdrLogo" runat="server"></asp:Panel>
 <asp:Panel ID="pnlHdrBottom" runat="server"></asp:Panel>

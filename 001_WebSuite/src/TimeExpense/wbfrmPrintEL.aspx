@@ -3,6 +3,7 @@
 <head><title></title></head>
 <body>
 <form id="Form1" runat="server">
+<script type="text/javascript" src="../Script/TimeExpense.js"></script>
 <asp:Label ID="lblCoName" runat="server" />
 <asp:LinkButton ID="lnkShowMemos" runat="server" Text="ShowMemos" />
 <asp:Label ID="Label2" runat="server" />
