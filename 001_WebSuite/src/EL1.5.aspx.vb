@@ -166,7 +166,7 @@ Partial Public Class EL1
         ' permission.
         strSetting = strSetting.Replace("||", "|1|").Replace("||", "|1|").Replace("||", "|1|")
         'Parse the returned string into the security byte array.
-        For X = 0 To Len(Trim(strSetting)) - 1 Step 2 'Every other character because a delimitter is being placed between each entry.
+        For X = 0 To Len(Strings.Trim(strSetting)) - 1 Step 2 'Every other character because a delimitter is being placed between each entry.
 
             Try
                 bytSecurity(Y) = CByte("1")
@@ -238,7 +238,7 @@ Partial Public Class EL1
     ''It is added in both HTML and in MVC project
     ''Notes when a change has to be made in both pages
     ''******************************************************************************
-    Private Sub gridEL_ItemDataBound(sender As Object, e As DataGridItemEventArgs)
+    Private Sub gridEL_ItemDataBound(sender As Object, e As DataGridItemEventArgs) Handles gridEL.ItemDataBound
         Select Case e.Item.ItemType
             Case ListItemType.Header
                 ' A header without chkSelectHeader is skipped, so the cast never runs on Nothing.
@@ -249,7 +249,7 @@ Partial Public Class EL1
         End Select
     End Sub
 
-    Private Sub cmdCancelAll_Click(ByVal sender As System.Object, ByVal e As System.Web.UI.ImageClickEventArgs)
+    Private Sub cmdCancelAll_Click(ByVal sender As System.Object, ByVal e As System.Web.UI.ImageClickEventArgs) Handles cmdCancelAll.Click
         ' Same steps as lnkCancelAll_Click. The image and link buttons are kept in matching
         ' states, so change both handlers together. Cancel disables itself, and New is left as the
         ' only enabled action.
@@ -268,7 +268,7 @@ Partial Public Class EL1
     End Sub
 
     'Do not Exclude the code.
-    Private Sub lnkCancelAll_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub lnkCancelAll_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles lnkCancelAll.Click
         ' Same steps as cmdCancelAll_Click; keep the two handlers identical.
         ShowHideEditPanel(False)
         cmdUpdate.Enabled = False
