@@ -45,7 +45,7 @@ CREATE TABLE WebUsers (
 );
 CREATE TABLE SecurityTable (
   ModuleID INTEGER,
-  EmployeeID TEXT,
+  EmployeeID TEXT COLLATE NOCASE,
   Settings TEXT,
   PRIMARY KEY (ModuleID, EmployeeID)
 );
@@ -884,8 +884,10 @@ CREATE VIEW TimeExpense AS
   SELECT ELDate, EmployeeID, ProjectID, ExpID, isSub, ELBillable, ELChgAmt, ELBilled, ELCost,
     ELFlag1, ELFlag2, ELFlag3, ELMemoFlag, 0, ELPosted, 0, ApprovalStatus FROM ExpenseLog;
 
--- Rows a new data file needs (the supervisor logs in with the code's default settings: no row)
+-- Rows a new data file needs. The supervisor's general settings (module 0): password 'supervisor' as
+-- DoEncrypt stores it, security off, all rights; change_password updates this row.
 INSERT INTO Miscellaneous (VersionNum) VALUES ('9.00');
+INSERT INTO SecurityTable (ModuleID, EmployeeID, Settings) VALUES (0, 'SUPERVISOR', '10BF50AE779B6BA46CB24A|0|1|1|1|1|1|1|1|1|1|1|1|1|1|1|1|1|1|1|1|1|1|1|1|1|1|1|1|1|1|1|1|1|1|1|1|1|1|1|1|1|1|1|1|');
 INSERT INTO BQSTable (ParamName, ParamValue) VALUES
   ('MAX_RECORDS', '1000'), ('MISC_DECIMAL_PLACES', '2'),
   ('ACTIVITY_COMP', 'GEN:COMP'), ('ACTIVITY_HOL', 'GEN:HOL'), ('ACTIVITY_SICK', 'GEN:SICK'), ('ACTIVITY_VAC', 'GEN:VAC');
