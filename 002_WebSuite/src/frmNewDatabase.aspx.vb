@@ -950,11 +950,11 @@ Public Class frmNewdatabase
         'does a max of 100 times 
 
         Do While count <= 100
-            Scrambled = gf_crypt("E", "BRINOMEX", StringPassed)
+            Scrambled = gf_crypt("E", "<encryption-key>", StringPassed)
             ' Remove any Null characters
             Scrambled = Scrambled.Replace(vbNullChar, "")
 
-            Unscrambled = gf_crypt("D", "BRINOMEX", Scrambled)
+            Unscrambled = gf_crypt("D", "<encryption-key>", Scrambled)
             ' Remove any Null characters
             Unscrambled = Unscrambled.Replace(vbNullChar, "")
 
@@ -987,15 +987,15 @@ Public Class frmNewdatabase
 
         Do While count <= 100
 
-            Unscrambled = gf_crypt("D", "BRINOMEX", StringPassed)
+            Unscrambled = gf_crypt("D", "<encryption-key>", StringPassed)
             ' Remove any Null characters
             Unscrambled = Unscrambled.Replace(vbNullChar, "")
 
-            Scrambled = gf_crypt("E", "BRINOMEX", Unscrambled)
+            Scrambled = gf_crypt("E", "<encryption-key>", Unscrambled)
             ' Remove any Null characters
             Scrambled = Scrambled.Replace(vbNullChar, "")
 
-            If Unscrambled = gf_crypt("D", "BRINOMEX", Scrambled) Then
+            If Unscrambled = gf_crypt("D", "<encryption-key>", Scrambled) Then
                 Return Unscrambled
             End If
             count = count + 1
