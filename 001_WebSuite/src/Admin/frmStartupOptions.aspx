@@ -14,7 +14,7 @@
 <asp:Panel ID="Panel1" runat="server">
 <asp:RadioButtonList ID="radCompanyFileOptions" runat="server" AutoPostBack="true">
 <asp:ListItem Value="0" Text="Open an existing data file" />
-<asp:ListItem Value="1" Text="Create a new data file" Selected="True" />
+<asp:ListItem Value="1" Text="Create a new data file" />
 <asp:ListItem Value="2" Text="Open the sample data file" />
 </asp:RadioButtonList>
 </asp:Panel>
