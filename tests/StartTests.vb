@@ -98,6 +98,13 @@ Public Class StartTests
     End Sub
 
     <Fact>
+    Public Sub The_sample_data_file_opens_at_the_login_page()
+        Dim b As Browser = StartupOptions("SAMPLE")
+        b.Click("cmdOK")
+        Assert.Equal("Sample Company Using (Sample_Datafile2008.mdb)", b.Text("lblCompany"))
+    End Sub
+
+    <Fact>
     Public Sub Login_refuses_a_blank_user_id_and_a_wrong_password()
         Dim b As Browser = NewDataFile("Login Co")
         b.Click("cmdOK", F("txtID", "", "txtPW", ""))
