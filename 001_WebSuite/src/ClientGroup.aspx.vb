@@ -92,7 +92,7 @@ Public Class ClientGroup
             End If
             strSQLID += " ORDER BY Client.ClientID;"
 
-            tblCliId = gf_GetDataTable(CType(Session("cnGlobal"), OleDb.OleDbConnection), strSQLID, DatasetTypeEnum.DTCliId, 10, Session("MaximumRecords"), True)
+            tblCliId = gf_GetDataTable(CType(Session("cnGlobal"), OleDb.OleDbConnection), strSQLID, 0, 10, Session("MaximumRecords"), True)
 
             Return tblCliId
         Catch ex As Exception
@@ -117,7 +117,7 @@ Public Class ClientGroup
 
             Sql = "SELECT CGID,CGName,IsInActive FROM ClientGroup where IsInActive<>-1 ORDER BY CGID;"
 
-            dt = gf_GetDataTable(CType(Session("cnGlobal"), OleDb.OleDbConnection), Sql, DatasetTypeEnum.DTClientGroup, 100, Session("MaximumRecords"), False)
+            dt = gf_GetDataTable(CType(Session("cnGlobal"), OleDb.OleDbConnection), Sql, 0, 100, Session("MaximumRecords"), False)
 
             If dt.Rows.Count > 0 Then
                 gridGroup.DataSource = dt
@@ -171,7 +171,7 @@ Public Class ClientGroup
 
         strSQL = "SELECT CGID,CGName,IsInActive FROM ClientGroup where IsInActive<>-1 ORDER BY CGID;"
 
-        dt = gf_GetDataTable(CType(Session("cnGlobal"), OleDb.OleDbConnection), strSQL, DatasetTypeEnum.DTClientGroup, 100, Session("MaximumRecords"), False)
+        dt = gf_GetDataTable(CType(Session("cnGlobal"), OleDb.OleDbConnection), strSQL, 0, 100, Session("MaximumRecords"), False)
         gridGroup.DataSource = dt
         gridGroup.DataBind()
 
@@ -273,7 +273,7 @@ Public Class ClientGroup
         strSQL = "SELECT CGID, CGName,IsInActive FROM ClientGroup " _
         & " ORDER BY " & sSort & ";"
 
-        dt = gf_GetDataTable(CType(Session("cnGlobal"), OleDb.OleDbConnection), strSQL, DatasetTypeEnum.DTClientGroup, 10, Session("MaximumRecords"), True)
+        dt = gf_GetDataTable(CType(Session("cnGlobal"), OleDb.OleDbConnection), strSQL, 0, 10, Session("MaximumRecords"), True)
         gridGroup.DataSource = dt
         gridGroup.DataBind()
         fp_LoadGroups()

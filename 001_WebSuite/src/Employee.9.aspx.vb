@@ -69,7 +69,7 @@ Partial Public Class Employee_Employee
 
             strSelStatement = strSelStatement & " ORDER BY EmployeeID;"
             ' On any exception, Session("EmpManagerData") keeps its previous value.
-            Dim dt As DataTable = gf_GetDataTable(CType(Session("cnGlobal"), OleDb.OleDbConnection), strSelStatement, enumRecordNavigation.CurrentRecord, 10, CInt(Session("MaximumRecords")), True)
+            Dim dt As DataTable = gf_GetDataTable(CType(Session("cnGlobal"), OleDb.OleDbConnection), strSelStatement, 0, 10, CInt(Session("MaximumRecords")), True)
             Session("EmpManagerData") = dt
         Catch ex As Exception
 

@@ -174,7 +174,7 @@ Public Class VendorGroup
 
             intRowCount = gridGroup.Items.Count
             If bLoad = True Then
-                strAllowAccess = gf_GetGroupSettings(Session("cnGlobal"), UCase(Session("gs_UserID")), "EMP_GROUP")
+                strAllowAccess = gf_GetGroupSettings(Session("cnGlobal"), UCase(Session("gs_UserID")), "EMP_GROUP", "")
             Else
                 strAllowAccess = Session("EmpGroup_" & PageNumber)
             End If
