@@ -1,4 +1,4 @@
-<%@ page language="vb" autoeventwireup="false" codebehind="EmployeeClone.aspx.vb" inherits="WebSuite.EmployeeClone" enableEventValidation="false" enableViewStateMac="False" %>
+<%@ page language="C#" autoeventwireup="false" codebehind="EmployeeClone.aspx.vb" inherits="WebSuite.EmployeeClone" enableEventValidation="false" enableViewStateMac="False" %>
 
 <%@ OutputCache Location="none" VaryByParam="*" %>
 

@@ -1,0 +1,190 @@
+<%@ Page Language="C#" AutoEventWireup="false" Inherits="WebSuite.Client" %>
+<html>
+<head runat="server" id="Head1"><title id="title1" runat="server"></title>
+<script src="../Script/General.js" type="text/javascript"></script>
+</head>
+<body>
+<form id="Form1" runat="server">
+<asp:Panel ID="Panel1" runat="server"></asp:Panel>
+<asp:CheckBox ID="chkAutoAdd" runat="server" /><br />
+<asp:TextBox ID="txtCliSt" runat="server" /><br />
+<asp:Label ID="lblClient" runat="server" /><br />
+<asp:Label ID="lblCompany" runat="server" /><br />
+<asp:Label ID="lblStreet" runat="server" /><br />
+<asp:Label ID="lblClientState" runat="server" /><br />
+<asp:Label ID="Label7" runat="server" /><br />
+<asp:Label ID="Label9" runat="server" /><br />
+<asp:Label ID="lblClientOther1" runat="server" /><br />
+<asp:Label ID="lblMemo" runat="server" /><br />
+<asp:TextBox ID="txtCliMemo" runat="server" /><br />
+<asp:TextBox ID="txtOther1" runat="server" /><br />
+<asp:TextBox ID="txtCliEmail" runat="server" /><br />
+<asp:TextBox ID="txtCliCountry" runat="server" /><br />
+<asp:TextBox ID="txtCliState" runat="server" /><br />
+<asp:TextBox ID="txtCliCo" runat="server" /><br />
+<asp:TextBox ID="txtcClientManager" runat="server" /><br />
+<asp:Image ID="imgListCli" runat="server" /><br />
+<asp:TextBox ID="txtCliID" runat="server" /><br />
+<asp:Label ID="Label4" runat="server" /><br />
+<asp:Label ID="Label8" runat="server" /><br />
+<asp:Label ID="Label11" runat="server" /><br />
+<asp:Label ID="lblClientOther2" runat="server" /><br />
+<asp:TextBox ID="txtOther2" runat="server" /><br />
+<asp:TextBox ID="txtCliWeb" runat="server" /><br />
+<asp:TextBox ID="txtCliPhone" runat="server" /><br />
+<asp:TextBox ID="txtCliCity" runat="server" /><br />
+<asp:Panel ID="pnlAddNewProj" runat="server"></asp:Panel>
+<asp:Label ID="Label3" runat="server" /><br />
+<asp:Label ID="Label14" runat="server" /><br />
+<asp:TextBox ID="txtProjCode" runat="server" /><br />
+<asp:TextBox ID="txtcProjectID" runat="server" /><br />
+<asp:Image ID="ImgListCliProj" runat="server" /><br />
+<asp:Label ID="Label5" runat="server" /><br />
+<asp:TextBox ID="txtProjPhase" runat="server" /><br />
+<asp:Label ID="lblClientZip" runat="server" /><br />
+<asp:TextBox ID="txtCliZip" runat="server" /><br />
+<asp:Label ID="Label10" runat="server" /><br />
+<asp:TextBox ID="txtCliFax" runat="server" /><br />
+<asp:Label ID="Label12" runat="server" /><br />
+<asp:TextBox ID="txtCliFedId" runat="server" /><br />
+<asp:Label ID="Label16" runat="server" /><br />
+<asp:DropDownList ID="cmbClientStatus" runat="server" /><br />
+<asp:Label ID="Label6" runat="server" /><br />
+<asp:DropDownList ID="cmbDay" runat="server" /><br />
+<asp:DropDownList ID="cmbMonth" runat="server" /><br />
+<asp:DropDownList ID="cmbYear" runat="server" /><br />
+<asp:Label ID="Label17" runat="server" /><br />
+<asp:TextBox ID="txtStreet2" runat="server" /><br />
+<asp:Label ID="Label18" runat="server" /><br />
+<asp:Panel ID="ClientGeneral" runat="server"></asp:Panel>
+<asp:LinkButton ID="lnkClose" runat="server" Text="Close" /><br />
+<asp:LinkButton ID="lnkCancel" runat="server" Text="Cancel" /><br />
+<asp:LinkButton ID="lnkHelp" runat="server" Text="Help" /><br />
+<asp:LinkButton ID="lnkPrint" runat="server" Text="Print" /><br />
+<asp:LinkButton ID="lnkDelete" runat="server" Text="Delete" /><br />
+<asp:ImageButton ID="cmdClose" runat="server" AlternateText="Close" /><br />
+<asp:ImageButton ID="cmdCancel" runat="server" AlternateText="Cancel" /><br />
+<asp:ImageButton ID="cmdPrint" runat="server" AlternateText="Print" /><br />
+<asp:ImageButton ID="cmdDelete" runat="server" AlternateText="Delete" /><br />
+<asp:LinkButton ID="lnkNew" runat="server" Text="New" /><br />
+<asp:ImageButton ID="cmdNew" runat="server" AlternateText="New" /><br />
+<asp:LinkButton ID="lnkSave" runat="server" Text="Save" /><br />
+<asp:ImageButton ID="cmdSave" runat="server" AlternateText="Save" /><br />
+<asp:ImageButton ID="cmdUpdate" runat="server" AlternateText="Update" /><br />
+<asp:LinkButton ID="lnkUpdate" runat="server" Text="Update" /><br />
+<asp:ImageButton ID="cmdHelp" runat="server" AlternateText="Help" /><br />
+<asp:Button ID="cmdFind" runat="server" Text="Find" /><br />
+<asp:TextBox ID="txtFind" runat="server" /><br />
+<asp:Label ID="Label1" runat="server" /><br />
+<asp:LinkButton ID="lnkClone" runat="server" Text="Clone" /><br />
+<asp:ImageButton ID="cmdClone" runat="server" AlternateText="Clone" /><br />
+<asp:LinkButton ID="lnkGroup" runat="server" Text="Group" /><br />
+<asp:CheckBox ID="chkFilters" runat="server" /><br />
+<asp:DataGrid ID="gridClient" runat="server" AutoGenerateColumns="True"></asp:DataGrid>
+<asp:Panel ID="btnAccount" runat="server"></asp:Panel>
+<asp:Panel ID="btnOther" runat="server"></asp:Panel>
+<asp:Panel ID="btnGeneral" runat="server"></asp:Panel>
+<asp:LinkButton ID="lnkClientHistory" runat="server" Text="ClientHistory" /><br />
+<asp:ImageButton ID="cmdGroup" runat="server" AlternateText="Group" /><br />
+<asp:Label ID="Label2" runat="server" /><br />
+<asp:DropDownList ID="ddRows" runat="server" /><br />
+<asp:ImageButton ID="cmdContact" runat="server" AlternateText="Contact" /><br />
+<asp:LinkButton ID="LnkContact" runat="server" Text="Contact" /><br />
+<asp:CheckBox ID="chk_Status" runat="server" /><br />
+<asp:Panel ID="pnlBottom" runat="server"></asp:Panel>
+<asp:TextBox ID="lblTotalAmtOwed" runat="server" /><br />
+<asp:Label ID="Label33" runat="server" /><br />
+<asp:TextBox ID="lblTotAmtPaid" runat="server" /><br />
+<asp:Label ID="Label32" runat="server" /><br />
+<asp:TextBox ID="lblRetainerPaid" runat="server" /><br />
+<asp:Label ID="Label31" runat="server" /><br />
+<asp:TextBox ID="lblTotAmtBilled" runat="server" /><br />
+<asp:Label ID="Label30" runat="server" /><br />
+<asp:TextBox ID="lblTotAmtBillable" runat="server" /><br />
+<asp:Label ID="Label34" runat="server" /><br />
+<asp:TextBox ID="lblTotExpBillAmt" runat="server" /><br />
+<asp:Label ID="Label29" runat="server" /><br />
+<asp:TextBox ID="lblTotLbrBillAmt" runat="server" /><br />
+<asp:Label ID="Label28" runat="server" /><br />
+<asp:TextBox ID="lblExtraLaborAmt" runat="server" /><br />
+<asp:Label ID="Label27" runat="server" /><br />
+<asp:TextBox ID="lblNetLaborBillAmt" runat="server" /><br />
+<asp:Label ID="Label26" runat="server" /><br />
+<asp:TextBox ID="lblTEHours" runat="server" /><br />
+<asp:Label ID="Label25" runat="server" /><br />
+<asp:TextBox ID="lblaHours" runat="server" /><br />
+<asp:Label ID="Label24" runat="server" /><br />
+<asp:Label ID="Label23" runat="server" /><br />
+<asp:TextBox ID="lblTotalCost" runat="server" /><br />
+<asp:TextBox ID="lblTotExpCostAmt" runat="server" /><br />
+<asp:TextBox ID="lblReimbExpCost" runat="server" /><br />
+<asp:TextBox ID="lblNonReimbExpCost" runat="server" /><br />
+<asp:TextBox ID="lblTotLbrCostAmt" runat="server" /><br />
+<asp:TextBox ID="lblExtraLaborCost" runat="server" /><br />
+<asp:TextBox ID="lblNetLaborCost" runat="server" /><br />
+<asp:Label ID="Label22" runat="server" /><br />
+<asp:Label ID="Label21" runat="server" /><br />
+<asp:Label ID="Label46" runat="server" /><br />
+<asp:Label ID="Label47" runat="server" /><br />
+<asp:Label ID="Label48" runat="server" /><br />
+<asp:Label ID="Label49" runat="server" /><br />
+<asp:ImageButton ID="btnRefresh" runat="server" AlternateText="Refresh" /><br />
+<asp:LinkButton ID="lnkRefresh" runat="server" Text="Refresh" /><br />
+<asp:ImageButton ID="btnPrint" runat="server" AlternateText="Print" /><br />
+<asp:LinkButton ID="Linkbutton1" runat="server" Text="Linkbutton1" /><br />
+<asp:Label ID="Label50" runat="server" /><br />
+<asp:TextBox ID="lblRetainerAvail" runat="server" /><br />
+<asp:Label ID="Label55" runat="server" /><br />
+<asp:TextBox ID="lblNetAmtBilled" runat="server" /><br />
+<asp:Panel ID="ClientAccounts" runat="server"></asp:Panel>
+<asp:Label ID="Label13" runat="server" /><br />
+<asp:Label ID="Label19" runat="server" /><br />
+<asp:DropDownList ID="ddClientCurrency" runat="server" /><br />
+<asp:Label ID="Label20" runat="server" /><br />
+<asp:Label ID="Label35" runat="server" /><br />
+<asp:Label ID="Label51" runat="server" /><br />
+<asp:Label ID="Label36" runat="server" /><br />
+<asp:Label ID="Label37" runat="server" /><br />
+<asp:TextBox ID="txtFName" runat="server" /><br />
+<asp:Label ID="Label38" runat="server" /><br />
+<asp:TextBox ID="txtMI" runat="server" /><br />
+<asp:Label ID="Label39" runat="server" /><br />
+<asp:TextBox ID="txtLastName" runat="server" /><br />
+<asp:TextBox ID="txtPhone" runat="server" /><br />
+<asp:Label ID="Label40" runat="server" /><br />
+<asp:Label ID="Label41" runat="server" /><br />
+<asp:TextBox ID="txtExt" runat="server" /><br />
+<asp:Label ID="Label42" runat="server" /><br />
+<asp:TextBox ID="txtFax" runat="server" /><br />
+<asp:Label ID="Label43" runat="server" /><br />
+<asp:Label ID="Label54" runat="server" /><br />
+<asp:Label ID="lblClientMST" runat="server" /><br />
+<asp:TextBox ID="MainServiceTax" runat="server" /><br />
+<asp:Label ID="lblClientMET" runat="server" /><br />
+<asp:TextBox ID="MainExpenseTax" runat="server" /><br />
+<asp:Label ID="Label44" runat="server" /><br />
+<asp:Label ID="Label53" runat="server" /><br />
+<asp:Label ID="Label45" runat="server" /><br />
+<asp:Label ID="Label52" runat="server" /><br />
+<asp:TextBox ID="txtOther3" runat="server" /><br />
+<asp:Label ID="lblClientOther3" runat="server" /><br />
+<asp:Label ID="lblClientOther4" runat="server" /><br />
+<asp:TextBox ID="txtOther4" runat="server" /><br />
+<asp:TextBox ID="txtOther5" runat="server" /><br />
+<asp:Label ID="lblClientOther5" runat="server" /><br />
+<asp:CheckBox ID="chkEmailInvoice" runat="server" /><br />
+<asp:CheckBox ID="chkJointInvoice" runat="server" /><br />
+<asp:DropDownList ID="ddClientTerm" runat="server" /><br />
+<asp:DropDownList ID="ddClientSalute" runat="server" /><br />
+<asp:Label ID="Label56" runat="server" /><br />
+<asp:TextBox ID="txtMobile" runat="server" /><br />
+<asp:CheckBox ID="chkTaxExempted" runat="server" /><br />
+<asp:Label ID="Label15" runat="server" /><br />
+<asp:TextBox ID="txtMsgOnInvoice" runat="server" /><br />
+<asp:Label ID="Label57" runat="server" /><br />
+<asp:Label ID="Label58" runat="server" /><br />
+<asp:Panel ID="ClientDetails" runat="server"></asp:Panel>
+<asp:HiddenField ID="txtDecPlaces" runat="server" /><br />
+</form>
+</body>
+</html>

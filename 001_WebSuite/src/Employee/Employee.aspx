@@ -1,0 +1,280 @@
+<%@ Page Language="C#" AutoEventWireup="false" Inherits="WebSuite.Employee_Employee" %>
+<html>
+<head runat="server"><title></title>
+<script src="../Script/General.js" type="text/javascript"></script>
+</head>
+<body>
+<form id="form1" runat="server">
+<asp:Label ID="Label40" runat="server" /><br />
+<asp:Label ID="Label42" runat="server" /><br />
+<asp:TextBox ID="txtEmpAccNo" runat="server" /><br />
+<asp:Label ID="Label43" runat="server" /><br />
+<asp:Label ID="Label54" runat="server" /><br />
+<asp:CheckBox ID="chkEmpAutoDep" runat="server" /><br />
+<asp:Label ID="lblOverHeadMult" runat="server" /><br />
+<asp:TextBox ID="txtOverHeadMult" runat="server" /><br />
+<asp:Label ID="Label27" runat="server" /><br />
+<asp:Label ID="Label28" runat="server" /><br />
+<asp:DropDownList ID="txtEmpPayPeriod" runat="server" /><br />
+<asp:Panel ID="Panel3" runat="server"></asp:Panel>
+<asp:Label ID="Label29" runat="server" /><br />
+<asp:Label ID="Label30" runat="server" /><br />
+<asp:TextBox ID="txtStateUnemp" runat="server" /><br />
+<asp:TextBox ID="txtEmpLocalStatus" runat="server" /><br />
+<asp:TextBox ID="txtEmpStateStatus" runat="server" /><br />
+<asp:TextBox ID="txtEmpFedStatus" runat="server" /><br />
+<asp:TextBox ID="txtEmpLocalW2" runat="server" /><br />
+<asp:TextBox ID="txtStateWith" runat="server" /><br />
+<asp:TextBox ID="txtEmpStateW2" runat="server" /><br />
+<asp:TextBox ID="txtEmpStateDI" runat="server" /><br />
+<asp:Label ID="Label31" runat="server" /><br />
+<asp:TextBox ID="txtEmpLocalAllow" runat="server" /><br />
+<asp:Label ID="Label32" runat="server" /><br />
+<asp:Label ID="Label33" runat="server" /><br />
+<asp:Label ID="Label34" runat="server" /><br />
+<asp:Label ID="Label41" runat="server" /><br />
+<asp:Label ID="Label44" runat="server" /><br />
+<asp:TextBox ID="txtEmpStateExtra" runat="server" /><br />
+<asp:CheckBox ID="chkEmpPension" runat="server" /><br />
+<asp:CheckBox ID="chkEmpSocSec" runat="server" /><br />
+<asp:CheckBox ID="chkEmpMedicare" runat="server" /><br />
+<asp:CheckBox ID="chkEmpIncTax" runat="server" /><br />
+<asp:CheckBox ID="chkEmpFuta" runat="server" /><br />
+<asp:Label ID="Label45" runat="server" /><br />
+<asp:Label ID="Label46" runat="server" /><br />
+<asp:TextBox ID="txtEmpStateDis" runat="server" /><br />
+<asp:TextBox ID="txtEmpStateUnemp" runat="server" /><br />
+<asp:Label ID="Label47" runat="server" /><br />
+<asp:TextBox ID="txtEmpStateMisc" runat="server" /><br />
+<asp:Label ID="Label48" runat="server" /><br />
+<asp:TextBox ID="txtEmpStateWith" runat="server" /><br />
+<asp:TextBox ID="txtEmpFedAllow" runat="server" /><br />
+<asp:Label ID="Label49" runat="server" /><br />
+<asp:Label ID="Label50" runat="server" /><br />
+<asp:Label ID="Label52" runat="server" /><br />
+<asp:Label ID="Label53" runat="server" /><br />
+<asp:Label ID="Label55" runat="server" /><br />
+<asp:Label ID="Label56" runat="server" /><br />
+<asp:Label ID="Label57" runat="server" /><br />
+<asp:Label ID="Label58" runat="server" /><br />
+<asp:Label ID="Label59" runat="server" /><br />
+<asp:Label ID="Label60" runat="server" /><br />
+<asp:Label ID="Label61" runat="server" /><br />
+<asp:TextBox ID="txtEmpFedExtra" runat="server" /><br />
+<asp:Label ID="Label62" runat="server" /><br />
+<asp:Label ID="Label63" runat="server" /><br />
+<asp:TextBox ID="txtEmpStateAllow" runat="server" /><br />
+<asp:CheckBox ID="chkEmpDeffered" runat="server" /><br />
+<asp:Panel ID="Panel4" runat="server"></asp:Panel>
+<asp:Label ID="Label64" runat="server" /><br />
+<asp:DropDownList ID="ddNxtRemindYear" runat="server" /><br />
+<asp:DropDownList ID="ddNxtRemindDay" runat="server" /><br />
+<asp:DropDownList ID="ddRemindMonth" runat="server" /><br />
+<asp:DropDownList ID="ddNxtRemindMonth" runat="server" /><br />
+<asp:DropDownList ID="ddRemindDay" runat="server" /><br />
+<asp:DropDownList ID="ddRemindYear" runat="server" /><br />
+<asp:Label ID="Label65" runat="server" /><br />
+<asp:Label ID="Label66" runat="server" /><br />
+<asp:CheckBox ID="chkEmpRemind" runat="server" /><br />
+<asp:Label ID="Label67" runat="server" /><br />
+<asp:Label ID="lblEmpOtherHour2" runat="server" /><br />
+<asp:TextBox ID="txtEmpVacc" runat="server" /><br />
+<asp:Label ID="lblEmpOtherHour1" runat="server" /><br />
+<asp:TextBox ID="txtEmpOthHour2" runat="server" /><br />
+<asp:Label ID="Label68" runat="server" /><br />
+<asp:Label ID="Label69" runat="server" /><br />
+<asp:Label ID="Label70" runat="server" /><br />
+<asp:TextBox ID="txtEmpDetFName" runat="server" /><br />
+<asp:Label ID="Label71" runat="server" /><br />
+<asp:TextBox ID="txtEmpRelation" runat="server" /><br />
+<asp:Label ID="Label72" runat="server" /><br />
+<asp:TextBox ID="txtEmpPh" runat="server" /><br />
+<asp:TextBox ID="txtEmpOthHour1" runat="server" /><br />
+<asp:Label ID="Label73" runat="server" /><br />
+<asp:Label ID="Label74" runat="server" /><br />
+<asp:TextBox ID="txtEmpHol" runat="server" /><br />
+<asp:Label ID="Label75" runat="server" /><br />
+<asp:DataGrid ID="gridEmp" runat="server" AutoGenerateColumns="True"></asp:DataGrid>
+<asp:HiddenField ID="Hidden3" runat="server" /><br />
+<asp:ImageButton ID="cmdClose" runat="server" AlternateText="Close" /><br />
+<asp:ImageButton ID="cmdCancel" runat="server" AlternateText="Cancel" /><br />
+<asp:ImageButton ID="cmdPrint" runat="server" AlternateText="Print" /><br />
+<asp:ImageButton ID="cmdDelete" runat="server" AlternateText="Delete" /><br />
+<asp:ImageButton ID="cmdNew" runat="server" AlternateText="New" /><br />
+<asp:ImageButton ID="cmdSave" runat="server" AlternateText="Save" /><br />
+<asp:ImageButton ID="cmdUpdate" runat="server" AlternateText="Update" /><br />
+<asp:ImageButton ID="cmdHelp" runat="server" AlternateText="Help" /><br />
+<asp:TextBox ID="txtFind" runat="server" /><br />
+<asp:Label ID="Label1" runat="server" /><br />
+<asp:ImageButton ID="cmdClone" runat="server" AlternateText="Clone" /><br />
+<asp:ImageButton ID="cmdGroup" runat="server" AlternateText="Group" /><br />
+<asp:Label ID="Label2" runat="server" /><br />
+<asp:CheckBox ID="chk_Status" runat="server" /><br />
+<asp:DropDownList ID="ddRows" runat="server" /><br />
+<asp:Button ID="cmdFind" runat="server" Text="Find" /><br />
+<asp:CheckBox ID="chkFilters" runat="server" /><br />
+<asp:LinkButton ID="lnkClose" runat="server" Text="Close" /><br />
+<asp:LinkButton ID="lnkCancel" runat="server" Text="Cancel" /><br />
+<asp:LinkButton ID="lnkHelp" runat="server" Text="Help" /><br />
+<asp:LinkButton ID="lnkPrint" runat="server" Text="Print" /><br />
+<asp:LinkButton ID="lnkDelete" runat="server" Text="Delete" /><br />
+<asp:LinkButton ID="lnkNew" runat="server" Text="New" /><br />
+<asp:LinkButton ID="lnkSave" runat="server" Text="Save" /><br />
+<asp:LinkButton ID="lnkUpdate" runat="server" Text="Update" /><br />
+<asp:LinkButton ID="lnkClone" runat="server" Text="Clone" /><br />
+<asp:LinkButton ID="lnkGroup" runat="server" Text="Group" /><br />
+<asp:Panel ID="pnlBottom" runat="server"></asp:Panel>
+<asp:TextBox ID="txtMobNo" runat="server" /><br />
+<asp:Label ID="lblMobNo" runat="server" /><br />
+<asp:Label ID="lblEmpRole" runat="server" /><br />
+<asp:DropDownList ID="ddEmpRole" runat="server" /><br />
+<asp:Label ID="lblSubmitTo" runat="server" /><br />
+<asp:DropDownList ID="ddSubmitTo" runat="server" /><br />
+<asp:TextBox ID="txtMangr" runat="server" /><br />
+<asp:TextBox ID="txtEmpDept" runat="server" /><br />
+<asp:CheckBox ID="chkWebUser" runat="server" /><br />
+<asp:TextBox ID="txtEmpTitle" runat="server" /><br />
+<asp:Label ID="lblEmpTitle" runat="server" /><br />
+<asp:Label ID="lblEmpDep" runat="server" /><br />
+<asp:Label ID="lblEmpSecurity" runat="server" /><br />
+<asp:DropDownList ID="ddEmpSecurity" runat="server" /><br />
+<asp:Label ID="lblEmpManager" runat="server" /><br />
+<asp:TextBox ID="txtEmpExt" runat="server" /><br />
+<asp:Label ID="lblEmpExt" runat="server" /><br />
+<asp:Label ID="lblEmpMI" runat="server" /><br />
+<asp:TextBox ID="txtEmpMI" runat="server" /><br />
+<asp:TextBox ID="txtEmpSS" runat="server" /><br />
+<asp:Label ID="lblEmpName" runat="server" /><br />
+<asp:DropDownList ID="ddEmpSalute" runat="server" /><br />
+<asp:Label ID="lblEmpSS" runat="server" /><br />
+<asp:TextBox ID="txtEmpLName" runat="server" /><br />
+<asp:Label ID="lblEmpLName" runat="server" /><br />
+<asp:DropDownList ID="ddEmpStatus" runat="server" /><br />
+<asp:TextBox ID="txtEmpFName" runat="server" /><br />
+<asp:Label ID="lblEmpFName" runat="server" /><br />
+<asp:TextBox ID="txtEmpCity" runat="server" /><br />
+<asp:Label ID="lblEmpCity" runat="server" /><br />
+<asp:Label ID="lblEmpState" runat="server" /><br />
+<asp:TextBox ID="txtEmpState" runat="server" /><br />
+<asp:Label ID="lblEmpZip" runat="server" /><br />
+<asp:TextBox ID="txtEmpZip" runat="server" /><br />
+<asp:Label ID="lblEmpCountry" runat="server" /><br />
+<asp:TextBox ID="txtEmpCountry" runat="server" /><br />
+<asp:Label ID="lblEmpPhone" runat="server" /><br />
+<asp:TextBox ID="txtEmpPhone" runat="server" /><br />
+<asp:Label ID="lblEmpFax" runat="server" /><br />
+<asp:TextBox ID="txtEmpFax" runat="server" /><br />
+<asp:Label ID="lblEmpEmail" runat="server" /><br />
+<asp:TextBox ID="txtEmpEmail" runat="server" /><br />
+<asp:TextBox ID="txtEmpOther1" runat="server" /><br />
+<asp:Label ID="lblEmpOther1" runat="server" /><br />
+<asp:TextBox ID="txtEmpOther2" runat="server" /><br />
+<asp:Label ID="lblEmpOther2" runat="server" /><br />
+<asp:Label ID="lblEmpStatus" runat="server" /><br />
+<asp:CheckBox ID="chkEmpBQUser" runat="server" /><br />
+<asp:TextBox ID="txtEmpStreet" runat="server" /><br />
+<asp:Label ID="lblEmpID" runat="server" /><br />
+<asp:Label ID="lblEmpStreet" runat="server" /><br />
+<asp:TextBox ID="txtEmpID" runat="server" /><br />
+<asp:TextBox ID="txtEmpstreet2" runat="server" /><br />
+<asp:Label ID="lblEmpStreet2" runat="server" /><br />
+<asp:TextBox ID="txtEmpMemo" runat="server" /><br />
+<asp:Label ID="lblMemo" runat="server" /><br />
+<asp:RequiredFieldValidator ID="rfEmpID" runat="server" ControlToValidate="txtEmpID" ErrorMessage="*" /><br />
+<asp:Image ID="imgList" runat="server" /><br />
+<asp:Panel ID="Panel2" runat="server"></asp:Panel>
+<asp:Panel ID="btnEmpRate" runat="server"></asp:Panel>
+<asp:Panel ID="btnEmpDetail" runat="server"></asp:Panel>
+<asp:Panel ID="btnEmpGeneral" runat="server"></asp:Panel>
+<asp:Panel ID="btnEmpTax" runat="server"></asp:Panel>
+<asp:Panel ID="Panel1" runat="server"></asp:Panel>
+<asp:Label ID="lblEmpDedAmt2" runat="server" /><br />
+<asp:Label ID="Label26" runat="server" /><br />
+<asp:TextBox ID="txtEmpCafPerc" runat="server" /><br />
+<asp:TextBox ID="txtEmpDentalPerc" runat="server" /><br />
+<asp:Label ID="Label25" runat="server" /><br />
+<asp:TextBox ID="txtEmpDedAmt2Amt" runat="server" /><br />
+<asp:TextBox ID="txtEmpDedAmt1Amt" runat="server" /><br />
+<asp:Label ID="Label12" runat="server" /><br />
+<asp:DropDownList ID="ddHireDay" runat="server" /><br />
+<asp:DropDownList ID="ddHireMonth" runat="server" /><br />
+<asp:DropDownList ID="ddReleaseYear" runat="server" /><br />
+<asp:DropDownList ID="ddReleaseDay" runat="server" /><br />
+<asp:DropDownList ID="ddReleaseMonth" runat="server" /><br />
+<asp:DropDownList ID="ddRaiseYear" runat="server" /><br />
+<asp:DropDownList ID="ddRaiseday" runat="server" /><br />
+<asp:DropDownList ID="ddRaiseMonth" runat="server" /><br />
+<asp:DropDownList ID="ddHireYear" runat="server" /><br />
+<asp:Label ID="Label23" runat="server" /><br />
+<asp:TextBox ID="txtEmpBankRoute" runat="server" /><br />
+<asp:Label ID="Label22" runat="server" /><br />
+<asp:TextBox ID="txtEmpPayAmt" runat="server" /><br />
+<asp:Label ID="Label20" runat="server" /><br />
+<asp:Label ID="Label35" runat="server" /><br />
+<asp:Label ID="Label19" runat="server" /><br />
+<asp:TextBox ID="txtEmpDedAmt2Perc" runat="server" /><br />
+<asp:TextBox ID="txtEmpCafAmt" runat="server" /><br />
+<asp:Label ID="Label18" runat="server" /><br />
+<asp:TextBox ID="txtEmpDeferPerc" runat="server" /><br />
+<asp:TextBox ID="txtEmpDeferAmt" runat="server" /><br />
+<asp:TextBox ID="txtEmpVisionPerc" runat="server" /><br />
+<asp:TextBox ID="txtEmpVisionAmt" runat="server" /><br />
+<asp:Label ID="Label17" runat="server" /><br />
+<asp:Label ID="Label16" runat="server" /><br />
+<asp:Label ID="Label15" runat="server" /><br />
+<asp:Label ID="lblEmpDedAmt1" runat="server" /><br />
+<asp:TextBox ID="txtEmpPensPerc" runat="server" /><br />
+<asp:TextBox ID="txtEmpPensAmt" runat="server" /><br />
+<asp:Label ID="Label13" runat="server" /><br />
+<asp:TextBox ID="txtEmpDedAmt1Perc" runat="server" /><br />
+<asp:TextBox ID="txtEmpMedAmt" runat="server" /><br />
+<asp:Label ID="lblEmpPension" runat="server" /><br />
+<asp:TextBox ID="txtEmpMedPerc" runat="server" /><br />
+<asp:TextBox ID="txtEmpBROT" runat="server" /><br />
+<asp:Label ID="Label11" runat="server" /><br />
+<asp:Label ID="Label10" runat="server" /><br />
+<asp:Label ID="Label9" runat="server" /><br />
+<asp:Label ID="Label8" runat="server" /><br />
+<asp:Label ID="Label7" runat="server" /><br />
+<asp:Label ID="Label6" runat="server" /><br />
+<asp:Label ID="Label5" runat="server" /><br />
+<asp:Label ID="Label4" runat="server" /><br />
+<asp:Label ID="Label3" runat="server" /><br />
+<asp:Label ID="Label14" runat="server" /><br />
+<asp:Label ID="Label24" runat="server" /><br />
+<asp:Label ID="Label51" runat="server" /><br />
+<asp:Label ID="Label36" runat="server" /><br />
+<asp:TextBox ID="txtEmpBR" runat="server" /><br />
+<asp:Label ID="Label37" runat="server" /><br />
+<asp:TextBox ID="txtEmpDentalAmt" runat="server" /><br />
+<asp:Label ID="Label38" runat="server" /><br />
+<asp:TextBox ID="txtEmpCR" runat="server" /><br />
+<asp:Label ID="Label39" runat="server" /><br />
+<asp:TextBox ID="txtEmpCROT" runat="server" /><br />
+<asp:TextBox ID="txtEmpSick" runat="server" /><br />
+<asp:Label ID="Label76" runat="server" /><br />
+<asp:Label ID="Label77" runat="server" /><br />
+<asp:Label ID="Label78" runat="server" /><br />
+<asp:TextBox ID="txtEmpPerDay" runat="server" /><br />
+<asp:Label ID="Label79" runat="server" /><br />
+<asp:TextBox ID="txtEmpPerWeek" runat="server" /><br />
+<asp:Label ID="Label80" runat="server" /><br />
+<asp:Label ID="Label81" runat="server" /><br />
+<asp:TextBox ID="txtEmpOther5" runat="server" /><br />
+<asp:Label ID="lblEmpOther3" runat="server" /><br />
+<asp:Label ID="lblEmpOther4" runat="server" /><br />
+<asp:TextBox ID="txtEmpOther4" runat="server" /><br />
+<asp:TextBox ID="txtEmpOther3" runat="server" /><br />
+<asp:Label ID="lblEmpOther5" runat="server" /><br />
+<asp:CheckBox ID="chkEmpDate" runat="server" /><br />
+<asp:CheckBox ID="chkEmpAutoOvertime" runat="server" /><br />
+<asp:TextBox ID="txtEmpRemindMess" runat="server" /><br />
+<asp:Label ID="lblCTHrs" runat="server" /><br />
+<asp:TextBox ID="txtCTHrs" runat="server" /><br />
+<asp:Label ID="lblCTFrequency" runat="server" /><br />
+<asp:DropDownList ID="ddCTFreq" runat="server" /><br />
+<asp:Panel ID="Panel5" runat="server"></asp:Panel>
+<asp:HiddenField ID="txtDecPlaces" runat="server" /><br />
+</form>
+</body>
+</html>

@@ -1,0 +1,36 @@
+<%@ Page Language="C#" AutoEventWireup="false" Inherits="WebSuite.EmployeeGroup" %>
+<html>
+<head runat="server"><title></title>
+<script src="../Script/General.js" type="text/javascript"></script>
+</head>
+<body>
+<form id="Form1" runat="server">
+<asp:DataGrid ID="gridGroup" runat="server" AutoGenerateColumns="True"></asp:DataGrid>
+<asp:HiddenField ID="HiddenField1" runat="server" /><br />
+<asp:HiddenField ID="hiddenTest" runat="server" /><br />
+<asp:Label ID="lblNoGroup" runat="server" /><br />
+<asp:Label ID="lblTitle" runat="server" /><br />
+<asp:Panel ID="Panel1" runat="server"></asp:Panel>
+<asp:ImageButton ID="cmdNewHelp" runat="server" AlternateText="NewHelp" /><br />
+<asp:LinkButton ID="lnkNewHelp" runat="server" Text="NewHelp" /><br />
+<asp:LinkButton ID="lnkClearAll" runat="server" Text="ClearAll" /><br />
+<asp:ImageButton ID="cmdClearAll" runat="server" AlternateText="ClearAll" /><br />
+<asp:LinkButton ID="LnkReturn" runat="server" Text="Return" /><br />
+<asp:ImageButton ID="cmdReturn" runat="server" AlternateText="Return" /><br />
+<asp:ImageButton ID="cmdSave" runat="server" AlternateText="Save" /><br />
+<asp:LinkButton ID="lnkSave" runat="server" Text="Save" /><br />
+<asp:LinkButton ID="lnkNew" runat="server" Text="New" /><br />
+<asp:ImageButton ID="cmdNew" runat="server" AlternateText="New" /><br />
+<asp:Panel ID="Panel3" runat="server"></asp:Panel>
+<asp:TextBox ID="txtEmpManager" runat="server" /><br />
+<asp:TextBox ID="txtEmpGrp" runat="server" /><br />
+<asp:LinkButton ID="listlink" runat="server" Text="listlink" /><br />
+<asp:TextBox ID="txtEmpName" runat="server" /><br />
+<asp:Label ID="lblEmpId" runat="server" /><br />
+<asp:Label ID="lblEmpName" runat="server" /><br />
+<asp:Label ID="lblNewGroupID" runat="server" /><br />
+<asp:Image ID="imgList" runat="server" /><br />
+<asp:Panel ID="pnlEmpGroup" runat="server"></asp:Panel>
+</form>
+</body>
+</html>

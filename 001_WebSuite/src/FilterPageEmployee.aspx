@@ -1,0 +1,20 @@
+<%@ Page Language="C#" AutoEventWireup="false" Inherits="WebSuite.filterpageemployee" %>
+<html>
+<head runat="server"><title></title>
+<script src="Script/General.js" type="text/javascript"></script>
+</head>
+<body>
+<form id="Form1" runat="server">
+<asp:Label ID="Label1" runat="server" /><br />
+<asp:Panel ID="Panel4" runat="server"></asp:Panel>
+<asp:Label ID="Label2" runat="server" /><br />
+<asp:CheckBox ID="chkVendorOnly" runat="server" /><br />
+<asp:LinkButton ID="LinkReturn" runat="server" Text="LinkReturn" /><br />
+<asp:ImageButton ID="cmdReturn" runat="server" AlternateText="Return" /><br />
+<asp:LinkButton ID="lnkSaveProjFilters" runat="server" Text="SaveProjFilters" /><br />
+<asp:ImageButton ID="cmdSaveProjFilters" runat="server" AlternateText="SaveProjFilters" /><br />
+<asp:Panel ID="Panel1" runat="server"></asp:Panel>
+<asp:DataGrid ID="gridEmployee" runat="server" AutoGenerateColumns="True"></asp:DataGrid>
+</form>
+</body>
+</html>

@@ -1,0 +1,19 @@
+<%@ Page Language="C#" AutoEventWireup="false" Inherits="WebSuite.FilterPageExpense" %>
+<html>
+<head runat="server"><title></title>
+<script src="Script/General.js" type="text/javascript"></script>
+</head>
+<body>
+<form id="Form1" runat="server">
+<asp:DataGrid ID="gridExpense" runat="server" AutoGenerateColumns="True"></asp:DataGrid>
+<asp:Label ID="Label1" runat="server" /><br />
+<asp:Panel ID="Panel4" runat="server"></asp:Panel>
+<asp:Label ID="Label2" runat="server" /><br />
+<asp:ImageButton ID="cmdReturn" runat="server" AlternateText="Return" /><br />
+<asp:LinkButton ID="LinkReturn" runat="server" Text="LinkReturn" /><br />
+<asp:LinkButton ID="lnkSaveProjFilters" runat="server" Text="SaveProjFilters" /><br />
+<asp:ImageButton ID="cmdSaveProjFilters" runat="server" AlternateText="SaveProjFilters" /><br />
+<asp:Panel ID="Panel1" runat="server"></asp:Panel>
+</form>
+</body>
+</html>

@@ -1,0 +1,33 @@
+<%@ Page Language="C#" AutoEventWireup="false" Inherits="WebSuite.VendorGroup" %>
+<html>
+<head runat="server"><title></title>
+<script src="../Script/General.js" type="text/javascript"></script>
+</head>
+<body>
+<form id="Form1" runat="server">
+<asp:DataGrid ID="gridGroup" runat="server" AutoGenerateColumns="True"></asp:DataGrid>
+<asp:Label ID="lblTitle" runat="server" /><br />
+<asp:Panel ID="Panel3" runat="server"></asp:Panel>
+<asp:TextBox ID="txtEmpGrp" runat="server" /><br />
+<asp:LinkButton ID="listlink" runat="server" Text="listlink" /><br />
+<asp:Label ID="lblEmpId" runat="server" /><br />
+<asp:Label ID="lblEmpName" runat="server" /><br />
+<asp:TextBox ID="txtEmpName" runat="server" /><br />
+<asp:Image ID="imgList" runat="server" /><br />
+<asp:Panel ID="Panel1" runat="server"></asp:Panel>
+<asp:HiddenField ID="hiddenTest" runat="server" /><br />
+<asp:LinkButton ID="lnkClearAll" runat="server" Text="ClearAll" /><br />
+<asp:ImageButton ID="cmdClearAll" runat="server" AlternateText="ClearAll" /><br />
+<asp:LinkButton ID="LnkReturn" runat="server" Text="Return" /><br />
+<asp:ImageButton ID="cmdReturn" runat="server" AlternateText="Return" /><br />
+<asp:ImageButton ID="cmdSave" runat="server" AlternateText="Save" /><br />
+<asp:LinkButton ID="lnkSave" runat="server" Text="Save" /><br />
+<asp:LinkButton ID="lnkHelp" runat="server" Text="Help" /><br />
+<asp:ImageButton ID="cmdHelp" runat="server" AlternateText="Help" /><br />
+<asp:LinkButton ID="lnkNew" runat="server" Text="New" /><br />
+<asp:ImageButton ID="cmdNew" runat="server" AlternateText="New" /><br />
+<asp:Panel ID="Panel2" runat="server"></asp:Panel>
+<asp:Label ID="lblNoGroup" runat="server" /><br />
+</form>
+</body>
+</html>

@@ -1,0 +1,51 @@
+<%@ Page Language="C#" AutoEventWireup="false" Inherits="WebSuite.Wbfrm_Find" %>
+<html>
+<head runat="server"><title></title>
+<script src="Script/General.js" type="text/javascript"></script>
+</head>
+<body>
+<form id="Form1" runat="server">
+<asp:Label ID="lblStatus1" runat="server" /><br />
+<asp:Label ID="lblTitle" runat="server" /><br />
+<asp:Panel ID="Panel3" runat="server"></asp:Panel>
+<asp:ListBox ID="lb_DataTables" runat="server" /><br />
+<asp:Label ID="lbl_DataTables" runat="server" /><br />
+<asp:Panel ID="Panel2" runat="server"></asp:Panel>
+<asp:Label ID="lbl_keyword" runat="server" /><br />
+<asp:Label ID="lbl_match" runat="server" /><br />
+<asp:CheckBox ID="ckb_1" runat="server" /><br />
+<asp:Label ID="Label2" runat="server" /><br />
+<asp:Label ID="Label3" runat="server" /><br />
+<asp:TextBox ID="txt_keyword1" runat="server" /><br />
+<asp:DropDownList ID="cmbMatch1" runat="server" /><br />
+<asp:CheckBox ID="ckb_2" runat="server" /><br />
+<asp:RadioButtonList ID="chk1" runat="server" /><br />
+<asp:TextBox ID="txt_keyword2" runat="server" /><br />
+<asp:DropDownList ID="cmbMatch2" runat="server" /><br />
+<asp:CheckBox ID="ckb_3" runat="server" /><br />
+<asp:RadioButtonList ID="chk2" runat="server" /><br />
+<asp:TextBox ID="txt_keyword3" runat="server" /><br />
+<asp:DropDownList ID="cmbMatch3" runat="server" /><br />
+<asp:CheckBox ID="ckb_4" runat="server" /><br />
+<asp:RadioButtonList ID="chk3" runat="server" /><br />
+<asp:TextBox ID="txt_keyword4" runat="server" /><br />
+<asp:DropDownList ID="cmbMatch4" runat="server" /><br />
+<asp:CheckBox ID="ckb_5" runat="server" /><br />
+<asp:RadioButtonList ID="chk4" runat="server" /><br />
+<asp:TextBox ID="txt_keyword5" runat="server" /><br />
+<asp:DropDownList ID="cmbMatch5" runat="server" /><br />
+<asp:RadioButtonList ID="chk_optall" runat="server" /><br />
+<asp:DropDownList ID="ddl_values" runat="server" /><br />
+<asp:Label ID="Label1" runat="server" /><br />
+<asp:Panel ID="Pnl_Right" runat="server"></asp:Panel>
+<asp:TextBox ID="TextBox1" runat="server" /><br />
+<asp:ImageButton ID="cmdClear2" runat="server" AlternateText="Clear2" /><br />
+<asp:ImageButton ID="cmdFind" runat="server" AlternateText="Find" /><br />
+<asp:LinkButton ID="cmdClose" runat="server" Text="Close" /><br />
+<asp:LinkButton ID="cmdSearch" runat="server" Text="Search" /><br />
+<asp:LinkButton ID="cmdClear" runat="server" Text="Clear" /><br />
+<asp:LinkButton ID="cmdHelp" runat="server" Text="Help" /><br />
+<asp:Panel ID="Panel1" runat="server"></asp:Panel>
+</form>
+</body>
+</html>
