@@ -13,7 +13,7 @@
 <asp:LinkButton ID="lnkSaveProjFilters" runat="server" Text="SaveProjFilters" /><br />
 <asp:ImageButton ID="cmdSaveProjFilters" runat="server" AlternateText="SaveProjFilters" /><br />
 <asp:Panel ID="Panel1" runat="server"></asp:Panel>
-<asp:DataGrid ID="gridProject" runat="server" AutoGenerateColumns="True"></asp:DataGrid>
+<asp:DataGrid ID="gridProject" runat="server" AutoGenerateColumns="False" AllowPaging="True" AllowCustomPaging="True" AllowSorting="True"><Columns><asp:TemplateColumn><HeaderTemplate><asp:CheckBox ID="chkHeader" runat="server" /></HeaderTemplate><ItemTemplate><asp:CheckBox ID="chkProj" runat="server" /></ItemTemplate></asp:TemplateColumn><asp:BoundColumn DataField="ProjectID" HeaderText="ProjectID" SortExpression="ProjectID" /><asp:BoundColumn DataField="ProjectName" HeaderText="ProjectName" SortExpression="ProjectName" /></Columns></asp:DataGrid>
 </form>
 </body>
 </html>

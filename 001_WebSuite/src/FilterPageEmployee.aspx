@@ -8,13 +8,13 @@
 <asp:Label ID="Label1" runat="server" /><br />
 <asp:Panel ID="Panel4" runat="server"></asp:Panel>
 <asp:Label ID="Label2" runat="server" /><br />
-<asp:CheckBox ID="chkVendorOnly" runat="server" /><br />
+<asp:CheckBox ID="chkVendorOnly" runat="server" AutoPostBack="True" /><br />
 <asp:LinkButton ID="LinkReturn" runat="server" Text="LinkReturn" /><br />
 <asp:ImageButton ID="cmdReturn" runat="server" AlternateText="Return" /><br />
 <asp:LinkButton ID="lnkSaveProjFilters" runat="server" Text="SaveProjFilters" /><br />
 <asp:ImageButton ID="cmdSaveProjFilters" runat="server" AlternateText="SaveProjFilters" /><br />
 <asp:Panel ID="Panel1" runat="server"></asp:Panel>
-<asp:DataGrid ID="gridEmployee" runat="server" AutoGenerateColumns="True"></asp:DataGrid>
+<asp:DataGrid ID="gridEmployee" runat="server" AutoGenerateColumns="False" AllowSorting="True"><Columns><asp:TemplateColumn><HeaderTemplate><asp:CheckBox ID="chkHeader" runat="server" /></HeaderTemplate><ItemTemplate><asp:CheckBox ID="chkEmp" runat="server" /></ItemTemplate></asp:TemplateColumn><asp:BoundColumn DataField="EmployeeID" HeaderText="EmployeeID" SortExpression="EmployeeID" /><asp:BoundColumn DataField="EmpFName" HeaderText="EmpFName" SortExpression="EmpFName" /><asp:BoundColumn DataField="EmpLName" HeaderText="EmpLName" SortExpression="EmpLName" /></Columns></asp:DataGrid>
 </form>
 </body>
 </html>

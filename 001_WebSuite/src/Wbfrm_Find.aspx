@@ -8,7 +8,7 @@
 <asp:Label ID="lblStatus1" runat="server" /><br />
 <asp:Label ID="lblTitle" runat="server" /><br />
 <asp:Panel ID="Panel3" runat="server"></asp:Panel>
-<asp:ListBox ID="lb_DataTables" runat="server" /><br />
+<asp:ListBox ID="lb_DataTables" runat="server" AutoPostBack="True"><asp:ListItem Selected="True">Activity</asp:ListItem><asp:ListItem>Expense</asp:ListItem><asp:ListItem>Client</asp:ListItem><asp:ListItem>Project</asp:ListItem><asp:ListItem>Time Entry</asp:ListItem><asp:ListItem>Expense Log</asp:ListItem></asp:ListBox><br />
 <asp:Label ID="lbl_DataTables" runat="server" /><br />
 <asp:Panel ID="Panel2" runat="server"></asp:Panel>
 <asp:Label ID="lbl_keyword" runat="server" /><br />
@@ -17,24 +17,24 @@
 <asp:Label ID="Label2" runat="server" /><br />
 <asp:Label ID="Label3" runat="server" /><br />
 <asp:TextBox ID="txt_keyword1" runat="server" /><br />
-<asp:DropDownList ID="cmbMatch1" runat="server" /><br />
+<asp:DropDownList ID="cmbMatch1" runat="server"><asp:ListItem>Any Part of Field</asp:ListItem><asp:ListItem>Whole Field</asp:ListItem><asp:ListItem>Start of Field</asp:ListItem></asp:DropDownList><br />
 <asp:CheckBox ID="ckb_2" runat="server" /><br />
-<asp:RadioButtonList ID="chk1" runat="server" /><br />
+<asp:RadioButtonList ID="chk1" runat="server"><asp:ListItem Selected="True">And</asp:ListItem><asp:ListItem>Or</asp:ListItem></asp:RadioButtonList><br />
 <asp:TextBox ID="txt_keyword2" runat="server" /><br />
-<asp:DropDownList ID="cmbMatch2" runat="server" /><br />
+<asp:DropDownList ID="cmbMatch2" runat="server"><asp:ListItem>Any Part of Field</asp:ListItem><asp:ListItem>Whole Field</asp:ListItem><asp:ListItem>Start of Field</asp:ListItem></asp:DropDownList><br />
 <asp:CheckBox ID="ckb_3" runat="server" /><br />
-<asp:RadioButtonList ID="chk2" runat="server" /><br />
+<asp:RadioButtonList ID="chk2" runat="server"><asp:ListItem Selected="True">And</asp:ListItem><asp:ListItem>Or</asp:ListItem></asp:RadioButtonList><br />
 <asp:TextBox ID="txt_keyword3" runat="server" /><br />
-<asp:DropDownList ID="cmbMatch3" runat="server" /><br />
+<asp:DropDownList ID="cmbMatch3" runat="server"><asp:ListItem>Any Part of Field</asp:ListItem><asp:ListItem>Whole Field</asp:ListItem><asp:ListItem>Start of Field</asp:ListItem></asp:DropDownList><br />
 <asp:CheckBox ID="ckb_4" runat="server" /><br />
-<asp:RadioButtonList ID="chk3" runat="server" /><br />
+<asp:RadioButtonList ID="chk3" runat="server"><asp:ListItem Selected="True">And</asp:ListItem><asp:ListItem>Or</asp:ListItem></asp:RadioButtonList><br />
 <asp:TextBox ID="txt_keyword4" runat="server" /><br />
-<asp:DropDownList ID="cmbMatch4" runat="server" /><br />
+<asp:DropDownList ID="cmbMatch4" runat="server"><asp:ListItem>Any Part of Field</asp:ListItem><asp:ListItem>Whole Field</asp:ListItem><asp:ListItem>Start of Field</asp:ListItem></asp:DropDownList><br />
 <asp:CheckBox ID="ckb_5" runat="server" /><br />
-<asp:RadioButtonList ID="chk4" runat="server" /><br />
+<asp:RadioButtonList ID="chk4" runat="server"><asp:ListItem Selected="True">And</asp:ListItem><asp:ListItem>Or</asp:ListItem></asp:RadioButtonList><br />
 <asp:TextBox ID="txt_keyword5" runat="server" /><br />
-<asp:DropDownList ID="cmbMatch5" runat="server" /><br />
-<asp:RadioButtonList ID="chk_optall" runat="server" /><br />
+<asp:DropDownList ID="cmbMatch5" runat="server"><asp:ListItem>Any Part of Field</asp:ListItem><asp:ListItem>Whole Field</asp:ListItem><asp:ListItem>Start of Field</asp:ListItem></asp:DropDownList><br />
+<asp:RadioButtonList ID="chk_optall" runat="server"><asp:ListItem>All Fields</asp:ListItem><asp:ListItem Selected="True">Selected Field</asp:ListItem></asp:RadioButtonList><br />
 <asp:DropDownList ID="ddl_values" runat="server" /><br />
 <asp:Label ID="Label1" runat="server" /><br />
 <asp:Panel ID="Pnl_Right" runat="server"></asp:Panel>

@@ -12,7 +12,7 @@
 <asp:Panel ID="pnl_result" runat="server"></asp:Panel>
 <asp:Label ID="lblSearchResults" runat="server" /><br />
 <asp:Panel ID="Panel3" runat="server"></asp:Panel>
-<asp:DataGrid ID="gridResults" runat="server" AutoGenerateColumns="True"></asp:DataGrid>
+<asp:DataGrid ID="gridResults" runat="server" AllowPaging="True" PageSize="20"></asp:DataGrid>
 <asp:Label ID="lblMessage" runat="server" /><br />
 </form>
 </body>

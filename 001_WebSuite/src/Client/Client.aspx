@@ -6,7 +6,7 @@
 <body>
 <form id="Form1" runat="server">
 <asp:Panel ID="Panel1" runat="server"></asp:Panel>
-<asp:CheckBox ID="chkAutoAdd" runat="server" /><br />
+<asp:CheckBox ID="chkAutoAdd" runat="server" AutoPostBack="True" /><br />
 <asp:TextBox ID="txtCliSt" runat="server" /><br />
 <asp:Label ID="lblClient" runat="server" /><br />
 <asp:Label ID="lblCompany" runat="server" /><br />
@@ -48,11 +48,11 @@
 <asp:Label ID="Label12" runat="server" /><br />
 <asp:TextBox ID="txtCliFedId" runat="server" /><br />
 <asp:Label ID="Label16" runat="server" /><br />
-<asp:DropDownList ID="cmbClientStatus" runat="server" /><br />
+<asp:DropDownList ID="cmbClientStatus" runat="server"><asp:ListItem>Active</asp:ListItem><asp:ListItem>InActive</asp:ListItem></asp:DropDownList><br />
 <asp:Label ID="Label6" runat="server" /><br />
-<asp:DropDownList ID="cmbDay" runat="server" /><br />
-<asp:DropDownList ID="cmbMonth" runat="server" /><br />
-<asp:DropDownList ID="cmbYear" runat="server" /><br />
+<asp:DropDownList ID="cmbDay" runat="server"><asp:ListItem>DD</asp:ListItem><asp:ListItem>1</asp:ListItem><asp:ListItem>2</asp:ListItem><asp:ListItem>3</asp:ListItem><asp:ListItem>4</asp:ListItem><asp:ListItem>5</asp:ListItem><asp:ListItem>6</asp:ListItem><asp:ListItem>7</asp:ListItem><asp:ListItem>8</asp:ListItem><asp:ListItem>9</asp:ListItem><asp:ListItem>10</asp:ListItem><asp:ListItem>11</asp:ListItem><asp:ListItem>12</asp:ListItem><asp:ListItem>13</asp:ListItem><asp:ListItem>14</asp:ListItem><asp:ListItem>15</asp:ListItem><asp:ListItem>16</asp:ListItem><asp:ListItem>17</asp:ListItem><asp:ListItem>18</asp:ListItem><asp:ListItem>19</asp:ListItem><asp:ListItem>20</asp:ListItem><asp:ListItem>21</asp:ListItem><asp:ListItem>22</asp:ListItem><asp:ListItem>23</asp:ListItem><asp:ListItem>24</asp:ListItem><asp:ListItem>25</asp:ListItem><asp:ListItem>26</asp:ListItem><asp:ListItem>27</asp:ListItem><asp:ListItem>28</asp:ListItem><asp:ListItem>29</asp:ListItem><asp:ListItem>30</asp:ListItem><asp:ListItem>31</asp:ListItem></asp:DropDownList><br />
+<asp:DropDownList ID="cmbMonth" runat="server"><asp:ListItem>MM</asp:ListItem><asp:ListItem>1</asp:ListItem><asp:ListItem>2</asp:ListItem><asp:ListItem>3</asp:ListItem><asp:ListItem>4</asp:ListItem><asp:ListItem>5</asp:ListItem><asp:ListItem>6</asp:ListItem><asp:ListItem>7</asp:ListItem><asp:ListItem>8</asp:ListItem><asp:ListItem>9</asp:ListItem><asp:ListItem>10</asp:ListItem><asp:ListItem>11</asp:ListItem><asp:ListItem>12</asp:ListItem></asp:DropDownList><br />
+<asp:DropDownList ID="cmbYear" runat="server"><asp:ListItem>YYYY</asp:ListItem><asp:ListItem>1990</asp:ListItem><asp:ListItem>1991</asp:ListItem><asp:ListItem>1992</asp:ListItem><asp:ListItem>1993</asp:ListItem><asp:ListItem>1994</asp:ListItem><asp:ListItem>1995</asp:ListItem><asp:ListItem>1996</asp:ListItem><asp:ListItem>1997</asp:ListItem><asp:ListItem>1998</asp:ListItem><asp:ListItem>1999</asp:ListItem><asp:ListItem>2000</asp:ListItem><asp:ListItem>2001</asp:ListItem><asp:ListItem>2002</asp:ListItem><asp:ListItem>2003</asp:ListItem><asp:ListItem>2004</asp:ListItem><asp:ListItem>2005</asp:ListItem><asp:ListItem>2006</asp:ListItem><asp:ListItem>2007</asp:ListItem><asp:ListItem>2008</asp:ListItem><asp:ListItem>2009</asp:ListItem><asp:ListItem>2010</asp:ListItem><asp:ListItem>2011</asp:ListItem><asp:ListItem>2012</asp:ListItem><asp:ListItem>2013</asp:ListItem><asp:ListItem>2014</asp:ListItem><asp:ListItem>2015</asp:ListItem><asp:ListItem>2016</asp:ListItem><asp:ListItem>2017</asp:ListItem><asp:ListItem>2018</asp:ListItem><asp:ListItem>2019</asp:ListItem><asp:ListItem>2020</asp:ListItem><asp:ListItem>2021</asp:ListItem><asp:ListItem>2022</asp:ListItem><asp:ListItem>2023</asp:ListItem><asp:ListItem>2024</asp:ListItem><asp:ListItem>2025</asp:ListItem><asp:ListItem>2026</asp:ListItem><asp:ListItem>2027</asp:ListItem><asp:ListItem>2028</asp:ListItem><asp:ListItem>2029</asp:ListItem><asp:ListItem>2030</asp:ListItem><asp:ListItem>2031</asp:ListItem><asp:ListItem>2032</asp:ListItem><asp:ListItem>2033</asp:ListItem><asp:ListItem>2034</asp:ListItem><asp:ListItem>2035</asp:ListItem><asp:ListItem>2036</asp:ListItem><asp:ListItem>2037</asp:ListItem><asp:ListItem>2038</asp:ListItem><asp:ListItem>2039</asp:ListItem><asp:ListItem>2040</asp:ListItem></asp:DropDownList><br />
 <asp:Label ID="Label17" runat="server" /><br />
 <asp:TextBox ID="txtStreet2" runat="server" /><br />
 <asp:Label ID="Label18" runat="server" /><br />
@@ -80,17 +80,17 @@
 <asp:ImageButton ID="cmdClone" runat="server" AlternateText="Clone" /><br />
 <asp:LinkButton ID="lnkGroup" runat="server" Text="Group" /><br />
 <asp:CheckBox ID="chkFilters" runat="server" /><br />
-<asp:DataGrid ID="gridClient" runat="server" AutoGenerateColumns="True"></asp:DataGrid>
+<asp:DataGrid ID="gridClient" runat="server" AutoGenerateColumns="False" AllowPaging="True" AllowCustomPaging="True" AllowSorting="True"><Columns><asp:ButtonColumn CommandName="Select" Text="Select" /><asp:BoundColumn DataField="ClientID" HeaderText="ClientID" SortExpression="ClientID" /><asp:BoundColumn DataField="ClientCompany" HeaderText="ClientCompany" SortExpression="ClientCompany" /><asp:BoundColumn DataField="ClientFName" HeaderText="ClientFName" SortExpression="ClientFName" /><asp:BoundColumn DataField="ClientLName" HeaderText="ClientLName" SortExpression="ClientLName" /><asp:BoundColumn DataField="Status" HeaderText="Status" SortExpression="Status" /></Columns></asp:DataGrid>
 <asp:Panel ID="btnAccount" runat="server"></asp:Panel>
 <asp:Panel ID="btnOther" runat="server"></asp:Panel>
 <asp:Panel ID="btnGeneral" runat="server"></asp:Panel>
 <asp:LinkButton ID="lnkClientHistory" runat="server" Text="ClientHistory" /><br />
 <asp:ImageButton ID="cmdGroup" runat="server" AlternateText="Group" /><br />
 <asp:Label ID="Label2" runat="server" /><br />
-<asp:DropDownList ID="ddRows" runat="server" /><br />
+<asp:DropDownList ID="ddRows" runat="server" AutoPostBack="True"><asp:ListItem>10</asp:ListItem><asp:ListItem>20</asp:ListItem><asp:ListItem>50</asp:ListItem><asp:ListItem>100</asp:ListItem></asp:DropDownList><br />
 <asp:ImageButton ID="cmdContact" runat="server" AlternateText="Contact" /><br />
 <asp:LinkButton ID="LnkContact" runat="server" Text="Contact" /><br />
-<asp:CheckBox ID="chk_Status" runat="server" /><br />
+<asp:CheckBox ID="chk_Status" runat="server" AutoPostBack="True" Text="Active only" /><br />
 <asp:Panel ID="pnlBottom" runat="server"></asp:Panel>
 <asp:TextBox ID="lblTotalAmtOwed" runat="server" /><br />
 <asp:Label ID="Label33" runat="server" /><br />
@@ -175,7 +175,7 @@
 <asp:CheckBox ID="chkEmailInvoice" runat="server" /><br />
 <asp:CheckBox ID="chkJointInvoice" runat="server" /><br />
 <asp:DropDownList ID="ddClientTerm" runat="server" /><br />
-<asp:DropDownList ID="ddClientSalute" runat="server" /><br />
+<asp:DropDownList ID="ddClientSalute" runat="server"><asp:ListItem></asp:ListItem><asp:ListItem>Mr.</asp:ListItem><asp:ListItem>Mrs.</asp:ListItem><asp:ListItem>Ms.</asp:ListItem><asp:ListItem>Miss</asp:ListItem><asp:ListItem>Dr.</asp:ListItem></asp:DropDownList><br />
 <asp:Label ID="Label56" runat="server" /><br />
 <asp:TextBox ID="txtMobile" runat="server" /><br />
 <asp:CheckBox ID="chkTaxExempted" runat="server" /><br />

@@ -5,7 +5,7 @@
 </head>
 <body>
 <form id="Form1" runat="server">
-<asp:DataGrid ID="gridClientContact" runat="server" AutoGenerateColumns="True"></asp:DataGrid>
+<asp:DataGrid ID="gridClientContact" runat="server" AutoGenerateColumns="False" AllowPaging="True" AllowCustomPaging="True" AllowSorting="True"><Columns><asp:ButtonColumn CommandName="Select" Text="Select" /><asp:BoundColumn DataField="CliConID" HeaderText="CliConID" SortExpression="CliConID" /><asp:BoundColumn DataField="CliConCompany" HeaderText="CliConCompany" SortExpression="CliConCompany" /><asp:BoundColumn DataField="CliconFName" HeaderText="CliconFName" SortExpression="CliconFName" /><asp:BoundColumn DataField="CliConLName" HeaderText="CliConLName" SortExpression="CliConLName" /><asp:BoundColumn DataField="CliConMain" HeaderText="CliConMain" SortExpression="CliConMain" /></Columns></asp:DataGrid>
 <asp:Label ID="Label57" runat="server" /><br />
 <asp:CheckBox ID="chkCliMainContact" runat="server" /><br />
 <asp:TextBox ID="txtCliCo" runat="server" /><br />
@@ -27,7 +27,7 @@
 <asp:Label ID="LblDeptt" runat="server" /><br />
 <asp:TextBox ID="txtcClientID" runat="server" /><br />
 <asp:Image ID="imgListCli" runat="server" /><br />
-<asp:DropDownList ID="ddClientSalute" runat="server" /><br />
+<asp:DropDownList ID="ddClientSalute" runat="server"><asp:ListItem></asp:ListItem><asp:ListItem>Mr.</asp:ListItem><asp:ListItem>Mrs.</asp:ListItem><asp:ListItem>Ms.</asp:ListItem><asp:ListItem>Miss</asp:ListItem><asp:ListItem>Dr.</asp:ListItem></asp:DropDownList><br />
 <asp:Label ID="LblFirstname" runat="server" /><br />
 <asp:TextBox ID="txtFName" runat="server" /><br />
 <asp:Label ID="LblMi" runat="server" /><br />
@@ -82,7 +82,7 @@
 <asp:LinkButton ID="lnkClone" runat="server" Text="Clone" /><br />
 <asp:ImageButton ID="cmdClone" runat="server" AlternateText="Clone" /><br />
 <asp:Label ID="Label2" runat="server" /><br />
-<asp:DropDownList ID="ddRows" runat="server" /><br />
+<asp:DropDownList ID="ddRows" runat="server" AutoPostBack="True"><asp:ListItem>10</asp:ListItem><asp:ListItem>20</asp:ListItem><asp:ListItem>50</asp:ListItem><asp:ListItem>100</asp:ListItem></asp:DropDownList><br />
 <asp:Panel ID="pnlBottom" runat="server"></asp:Panel>
 </form>
 </body>

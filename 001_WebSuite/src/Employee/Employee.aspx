@@ -94,7 +94,7 @@
 <asp:Label ID="Label74" runat="server" /><br />
 <asp:TextBox ID="txtEmpHol" runat="server" /><br />
 <asp:Label ID="Label75" runat="server" /><br />
-<asp:DataGrid ID="gridEmp" runat="server" AutoGenerateColumns="True"></asp:DataGrid>
+<asp:DataGrid ID="gridEmp" runat="server" AutoGenerateColumns="False" AllowPaging="True" AllowCustomPaging="True" AllowSorting="True"><Columns><asp:ButtonColumn CommandName="Select" Text="Select" /><asp:BoundColumn DataField="EmployeeID" HeaderText="EmployeeID" SortExpression="EmployeeID" /><asp:BoundColumn DataField="EmpFName" HeaderText="EmpFName" SortExpression="EmpFName" /><asp:BoundColumn DataField="EmpLName" HeaderText="EmpLName" SortExpression="EmpLName" /><asp:BoundColumn DataField="EmpDepartment" HeaderText="EmpDepartment" SortExpression="EmpDepartment" /><asp:BoundColumn DataField="EmpTitle" HeaderText="EmpTitle" SortExpression="EmpTitle" /><asp:BoundColumn DataField="Status" HeaderText="Status" SortExpression="Status" /></Columns></asp:DataGrid>
 <asp:HiddenField ID="Hidden3" runat="server" /><br />
 <asp:ImageButton ID="cmdClose" runat="server" AlternateText="Close" /><br />
 <asp:ImageButton ID="cmdCancel" runat="server" AlternateText="Cancel" /><br />
@@ -109,8 +109,8 @@
 <asp:ImageButton ID="cmdClone" runat="server" AlternateText="Clone" /><br />
 <asp:ImageButton ID="cmdGroup" runat="server" AlternateText="Group" /><br />
 <asp:Label ID="Label2" runat="server" /><br />
-<asp:CheckBox ID="chk_Status" runat="server" /><br />
-<asp:DropDownList ID="ddRows" runat="server" /><br />
+<asp:CheckBox ID="chk_Status" runat="server" AutoPostBack="True" Text="Active only" /><br />
+<asp:DropDownList ID="ddRows" runat="server" AutoPostBack="True"><asp:ListItem>10</asp:ListItem><asp:ListItem>20</asp:ListItem><asp:ListItem>50</asp:ListItem><asp:ListItem>100</asp:ListItem></asp:DropDownList><br />
 <asp:Button ID="cmdFind" runat="server" Text="Find" /><br />
 <asp:CheckBox ID="chkFilters" runat="server" /><br />
 <asp:LinkButton ID="lnkClose" runat="server" Text="Close" /><br />

@@ -18,8 +18,8 @@
 <asp:LinkButton ID="lnkGroup" runat="server" Text="Group" /><br />
 <asp:ImageButton ID="cmdGroup" runat="server" AlternateText="Group" /><br />
 <asp:Label ID="Label2" runat="server" /><br />
-<asp:CheckBox ID="chk_Status" runat="server" /><br />
-<asp:DropDownList ID="ddRows" runat="server" /><br />
+<asp:CheckBox ID="chk_Status" runat="server" AutoPostBack="True" Text="Active only" /><br />
+<asp:DropDownList ID="ddRows" runat="server" AutoPostBack="True"><asp:ListItem>10</asp:ListItem><asp:ListItem>20</asp:ListItem><asp:ListItem>50</asp:ListItem><asp:ListItem>100</asp:ListItem></asp:DropDownList><br />
 <asp:Button ID="cmdFind" runat="server" Text="Find" /><br />
 <asp:Panel ID="pnlBottom" runat="server"></asp:Panel>
 <asp:TextBox ID="txtMobNo" runat="server" /><br />
@@ -84,7 +84,7 @@
 <asp:DropDownList ID="ddHireYear" runat="server" /><br />
 <asp:Label ID="Label35" runat="server" /><br />
 <asp:TextBox ID="txtEmpBROT" runat="server" /><br />
-<asp:DataGrid ID="gridEmp" runat="server" AutoGenerateColumns="True"></asp:DataGrid>
+<asp:DataGrid ID="gridEmp" runat="server" AutoGenerateColumns="False" AllowPaging="True" AllowCustomPaging="True" AllowSorting="True"><Columns><asp:ButtonColumn CommandName="Select" Text="Select" /><asp:BoundColumn DataField="EmployeeID" HeaderText="EmployeeID" SortExpression="EmployeeID" /><asp:BoundColumn DataField="EmpFName" HeaderText="EmpFName" SortExpression="EmpFName" /><asp:BoundColumn DataField="EmpLName" HeaderText="EmpLName" SortExpression="EmpLName" /><asp:BoundColumn DataField="Status" HeaderText="Status" SortExpression="Status" /></Columns></asp:DataGrid>
 <asp:LinkButton ID="lnkClose" runat="server" Text="Close" /><br />
 <asp:LinkButton ID="lnkCancel" runat="server" Text="Cancel" /><br />
 <asp:LinkButton ID="lnkHelp" runat="server" Text="Help" /><br />
