@@ -184,7 +184,7 @@
 <asp:Label ID="Label57" runat="server" /><br />
 <asp:Label ID="Label58" runat="server" /><br />
 <asp:Panel ID="ClientDetails" runat="server"></asp:Panel>
-<asp:HiddenField ID="txtDecPlaces" runat="server" /><br />
+<asp:HiddenField ID="txtDecPlaces" runat="server" /><input type="hidden" id="Hidden1" name="Hidden1" value="0" /><input type="hidden" id="Hidden2" name="Hidden2" value="0" /><input type="hidden" id="Hidden3" name="Hidden3" value="0" />
 </form>
 </body>
 </html>

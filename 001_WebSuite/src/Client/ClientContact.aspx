@@ -25,7 +25,7 @@
 <asp:TextBox ID="txtStreet2" runat="server" /><br />
 <asp:Label ID="LblEmail" runat="server" /><br />
 <asp:Label ID="LblDeptt" runat="server" /><br />
-<asp:TextBox ID="txtcClientID" runat="server" /><br />
+<asp:TextBox ID="txtcClientID" runat="server" AutoPostBack="True" /><br /><input type="hidden" id="Hidden1" name="Hidden1" value="0" /><input type="hidden" id="Hidden2" name="Hidden2" value="0" /><input type="hidden" id="HdnChkReportWinFocus" name="HdnChkReportWinFocus" value="0" />
 <asp:Image ID="imgListCli" runat="server" /><br />
 <asp:DropDownList ID="ddClientSalute" runat="server"><asp:ListItem></asp:ListItem><asp:ListItem>Mr.</asp:ListItem><asp:ListItem>Mrs.</asp:ListItem><asp:ListItem>Ms.</asp:ListItem><asp:ListItem>Miss</asp:ListItem><asp:ListItem>Dr.</asp:ListItem></asp:DropDownList><br />
 <asp:Label ID="LblFirstname" runat="server" /><br />

@@ -25,7 +25,7 @@
 <asp:Label ID="lblCliName" runat="server" /><br />
 <asp:Label ID="Label4" runat="server" /><br />
 <asp:Label ID="lblCliManager" runat="server" /><br />
-<asp:TextBox ID="txtcClientIDGr" runat="server" /><br />
+<asp:TextBox ID="txtcClientIDGr" runat="server" AutoPostBack="True" /><br /><input type="hidden" id="Hidden1" name="Hidden1" value="0" /><input type="hidden" id="Hidden2" name="Hidden2" value="0" />
 <asp:Image ID="imgListCli" runat="server" /><br />
 <asp:Panel ID="pnlClientGroup" runat="server"></asp:Panel>
 </form>

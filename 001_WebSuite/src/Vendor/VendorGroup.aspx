@@ -8,7 +8,7 @@
 <asp:DataGrid ID="gridGroup" runat="server" AutoGenerateColumns="False" AllowSorting="True"><Columns><asp:TemplateColumn><ItemTemplate><asp:CheckBox ID="chkSel" runat="server" /></ItemTemplate></asp:TemplateColumn><asp:BoundColumn DataField="EGID" HeaderText="EGID" SortExpression="EGID" /><asp:BoundColumn DataField="EGName" HeaderText="EGName" SortExpression="EGName" /></Columns></asp:DataGrid>
 <asp:Label ID="lblTitle" runat="server" /><br />
 <asp:Panel ID="Panel3" runat="server"></asp:Panel>
-<asp:TextBox ID="txtEmpGrp" runat="server" /><br />
+<asp:TextBox ID="txtEmpGrp" runat="server" AutoPostBack="True" /><br />
 <asp:LinkButton ID="listlink" runat="server" Text="listlink" /><br />
 <asp:Label ID="lblEmpId" runat="server" /><br />
 <asp:Label ID="lblEmpName" runat="server" /><br />
