@@ -95,7 +95,7 @@
 <asp:TextBox ID="txtEmpHol" runat="server" /><br />
 <asp:Label ID="Label75" runat="server" /><br />
 <asp:DataGrid ID="gridEmp" runat="server" AutoGenerateColumns="False" AllowPaging="True" AllowCustomPaging="True" AllowSorting="True"><Columns><asp:ButtonColumn CommandName="Select" Text="Select" /><asp:BoundColumn DataField="EmployeeID" HeaderText="EmployeeID" SortExpression="EmployeeID" /><asp:BoundColumn DataField="EmpFName" HeaderText="EmpFName" SortExpression="EmpFName" /><asp:BoundColumn DataField="EmpLName" HeaderText="EmpLName" SortExpression="EmpLName" /><asp:BoundColumn DataField="EmpDepartment" HeaderText="EmpDepartment" SortExpression="EmpDepartment" /><asp:BoundColumn DataField="EmpTitle" HeaderText="EmpTitle" SortExpression="EmpTitle" /><asp:BoundColumn DataField="Status" HeaderText="Status" SortExpression="Status" /></Columns></asp:DataGrid>
-<asp:HiddenField ID="Hidden3" runat="server" /><br />
+<asp:HiddenField ID="Hidden3" runat="server" Value="0" />
 <asp:ImageButton ID="cmdClose" runat="server" AlternateText="Close" /><br />
 <asp:ImageButton ID="cmdCancel" runat="server" AlternateText="Cancel" /><br />
 <asp:ImageButton ID="cmdPrint" runat="server" AlternateText="Print" /><br />

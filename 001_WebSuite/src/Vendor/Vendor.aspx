@@ -145,7 +145,7 @@
 <asp:Panel ID="btnEmpDetail" runat="server"></asp:Panel>
 <asp:Panel ID="btnEmpGeneral" runat="server"></asp:Panel>
 <asp:Panel ID="Panel4" runat="server"></asp:Panel>
-<asp:HiddenField ID="Hidden3" runat="server" /><br />
+<asp:HiddenField ID="Hidden3" runat="server" Value="0" />
 <asp:HiddenField ID="txtDecPlaces" runat="server" /><br />
 </form>
 </body>
