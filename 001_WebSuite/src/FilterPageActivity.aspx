@@ -5,7 +5,7 @@
 </head>
 <body>
 <form id="Form1" runat="server">
-<asp:DataGrid ID="gridActivity" runat="server" AutoGenerateColumns="False" AllowSorting="True"><Columns><asp:TemplateColumn><HeaderTemplate><asp:CheckBox ID="chkHeader" runat="server" /></HeaderTemplate><ItemTemplate><asp:CheckBox ID="chkSel" runat="server" /></ItemTemplate></asp:TemplateColumn><asp:BoundColumn DataField="ActivityID" HeaderText="ActivityID" SortExpression="ActivityID" /><asp:BoundColumn DataField="ActivityDescription" HeaderText="ActivityDescription" SortExpression="ActivityDescription" /><asp:BoundColumn DataField="ActivityBillable" HeaderText="ActivityBillable" SortExpression="ActivityBillable" /></Columns></asp:DataGrid>
+<asp:DataGrid ID="gridActivity" runat="server" AutoGenerateColumns="False" AllowPaging="True" PageSize="10000" PagerStyle-Visible="False" AllowSorting="True"><Columns><asp:TemplateColumn><HeaderTemplate><asp:CheckBox ID="chkHeader" runat="server" /></HeaderTemplate><ItemTemplate><asp:CheckBox ID="chkSel" runat="server" /></ItemTemplate></asp:TemplateColumn><asp:BoundColumn DataField="ActivityID" HeaderText="ActivityID" SortExpression="ActivityID" /><asp:BoundColumn DataField="ActivityDescription" HeaderText="ActivityDescription" SortExpression="ActivityDescription" /><asp:BoundColumn DataField="ActivityBillable" HeaderText="ActivityBillable" SortExpression="ActivityBillable" /></Columns></asp:DataGrid>
 <asp:Label ID="Label1" runat="server" /><br />
 <asp:Panel ID="Panel4" runat="server"></asp:Panel>
 <asp:Label ID="Label2" runat="server" /><br />

@@ -5,7 +5,7 @@
 </head>
 <body>
 <form id="Form1" runat="server">
-<asp:DataGrid ID="gridClient" runat="server" AutoGenerateColumns="False" AllowSorting="True"><Columns><asp:TemplateColumn><HeaderTemplate><asp:CheckBox ID="chkHeader" runat="server" /></HeaderTemplate><ItemTemplate><asp:CheckBox ID="chkClie" runat="server" /></ItemTemplate></asp:TemplateColumn><asp:BoundColumn DataField="ClientID" HeaderText="ClientID" SortExpression="ClientID" /><asp:BoundColumn DataField="ClientFName" HeaderText="ClientFName" SortExpression="ClientFName" /><asp:BoundColumn DataField="ClientLName" HeaderText="ClientLName" SortExpression="ClientLName" /></Columns></asp:DataGrid>
+<asp:DataGrid ID="gridClient" runat="server" AutoGenerateColumns="False" AllowPaging="True" PageSize="10000" PagerStyle-Visible="False" AllowSorting="True"><Columns><asp:TemplateColumn><HeaderTemplate><asp:CheckBox ID="chkHeader" runat="server" /></HeaderTemplate><ItemTemplate><asp:CheckBox ID="chkClie" runat="server" /></ItemTemplate></asp:TemplateColumn><asp:BoundColumn DataField="ClientID" HeaderText="ClientID" SortExpression="ClientID" /><asp:BoundColumn DataField="ClientFName" HeaderText="ClientFName" SortExpression="ClientFName" /><asp:BoundColumn DataField="ClientLName" HeaderText="ClientLName" SortExpression="ClientLName" /></Columns></asp:DataGrid>
 <asp:Label ID="Label1" runat="server" /><br />
 <asp:Panel ID="Panel4" runat="server"></asp:Panel>
 <asp:Label ID="Label2" runat="server" /><br />

@@ -14,7 +14,7 @@
 <asp:LinkButton ID="lnkSaveProjFilters" runat="server" Text="SaveProjFilters" /><br />
 <asp:ImageButton ID="cmdSaveProjFilters" runat="server" AlternateText="SaveProjFilters" /><br />
 <asp:Panel ID="Panel1" runat="server"></asp:Panel>
-<asp:DataGrid ID="gridEmployee" runat="server" AutoGenerateColumns="False" AllowSorting="True"><Columns><asp:TemplateColumn><HeaderTemplate><asp:CheckBox ID="chkHeader" runat="server" /></HeaderTemplate><ItemTemplate><asp:CheckBox ID="chkEmp" runat="server" /></ItemTemplate></asp:TemplateColumn><asp:BoundColumn DataField="EmployeeID" HeaderText="EmployeeID" SortExpression="EmployeeID" /><asp:BoundColumn DataField="EmpFName" HeaderText="EmpFName" SortExpression="EmpFName" /><asp:BoundColumn DataField="EmpLName" HeaderText="EmpLName" SortExpression="EmpLName" /></Columns></asp:DataGrid>
+<asp:DataGrid ID="gridEmployee" runat="server" AutoGenerateColumns="False" AllowPaging="True" PageSize="10000" PagerStyle-Visible="False" AllowSorting="True"><Columns><asp:TemplateColumn><HeaderTemplate><asp:CheckBox ID="chkHeader" runat="server" /></HeaderTemplate><ItemTemplate><asp:CheckBox ID="chkEmp" runat="server" /></ItemTemplate></asp:TemplateColumn><asp:BoundColumn DataField="EmployeeID" HeaderText="EmployeeID" SortExpression="EmployeeID" /><asp:BoundColumn DataField="EmpFName" HeaderText="EmpFName" SortExpression="EmpFName" /><asp:BoundColumn DataField="EmpLName" HeaderText="EmpLName" SortExpression="EmpLName" /></Columns></asp:DataGrid>
 </form>
 </body>
 </html>

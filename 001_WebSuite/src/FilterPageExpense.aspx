@@ -5,7 +5,7 @@
 </head>
 <body>
 <form id="Form1" runat="server">
-<asp:DataGrid ID="gridExpense" runat="server" AutoGenerateColumns="False" AllowSorting="True"><Columns><asp:TemplateColumn><HeaderTemplate><asp:CheckBox ID="chkHeader" runat="server" /></HeaderTemplate><ItemTemplate><asp:CheckBox ID="chkSel" runat="server" /></ItemTemplate></asp:TemplateColumn><asp:BoundColumn DataField="ExpID" HeaderText="ExpID" SortExpression="ExpID" /><asp:BoundColumn DataField="ExpDescription" HeaderText="ExpDescription" SortExpression="ExpDescription" /><asp:BoundColumn DataField="ExpBillable" HeaderText="ExpBillable" SortExpression="ExpBillable" /></Columns></asp:DataGrid>
+<asp:DataGrid ID="gridExpense" runat="server" AutoGenerateColumns="False" AllowPaging="True" PageSize="10000" PagerStyle-Visible="False" AllowSorting="True"><Columns><asp:TemplateColumn><HeaderTemplate><asp:CheckBox ID="chkHeader" runat="server" /></HeaderTemplate><ItemTemplate><asp:CheckBox ID="chkSel" runat="server" /></ItemTemplate></asp:TemplateColumn><asp:BoundColumn DataField="ExpID" HeaderText="ExpID" SortExpression="ExpID" /><asp:BoundColumn DataField="ExpDescription" HeaderText="ExpDescription" SortExpression="ExpDescription" /><asp:BoundColumn DataField="ExpBillable" HeaderText="ExpBillable" SortExpression="ExpBillable" /></Columns></asp:DataGrid>
 <asp:Label ID="Label1" runat="server" /><br />
 <asp:Panel ID="Panel4" runat="server"></asp:Panel>
 <asp:Label ID="Label2" runat="server" /><br />

@@ -6,7 +6,7 @@
 <body>
 <form id="Form1" runat="server">
 <asp:Label ID="lblNoGroup" runat="server" /><br />
-<asp:DataGrid ID="gridGroup" runat="server" AutoGenerateColumns="False" AllowSorting="True"><Columns><asp:TemplateColumn><ItemTemplate><asp:CheckBox ID="chkSel" runat="server" /></ItemTemplate></asp:TemplateColumn><asp:BoundColumn DataField="CGID" HeaderText="CGID" SortExpression="CGID" /><asp:BoundColumn DataField="CGName" HeaderText="CGName" SortExpression="CGName" /><asp:TemplateColumn><ItemTemplate><asp:CheckBox ID="ChkGSel" runat="server" /></ItemTemplate></asp:TemplateColumn></Columns></asp:DataGrid>
+<asp:DataGrid ID="gridGroup" runat="server" AutoGenerateColumns="False" AllowPaging="True" AllowCustomPaging="True" AllowSorting="True"><Columns><asp:TemplateColumn><ItemTemplate><asp:CheckBox ID="chkSel" runat="server" /></ItemTemplate></asp:TemplateColumn><asp:BoundColumn DataField="CGID" HeaderText="CGID" SortExpression="CGID" /><asp:BoundColumn DataField="CGName" HeaderText="CGName" SortExpression="CGName" /><asp:TemplateColumn><ItemTemplate><asp:CheckBox ID="ChkGSel" runat="server" /></ItemTemplate></asp:TemplateColumn></Columns></asp:DataGrid>
 <asp:Label ID="lblTitle" runat="server" /><br />
 <asp:Panel ID="Panel1" runat="server"></asp:Panel>
 <asp:ImageButton ID="cmdNewHelp" runat="server" AlternateText="NewHelp" /><br />

@@ -5,7 +5,7 @@
 </head>
 <body>
 <form id="Form1" runat="server">
-<asp:DataGrid ID="gridGroup" runat="server" AutoGenerateColumns="False" AllowSorting="True"><Columns><asp:TemplateColumn><ItemTemplate><asp:CheckBox ID="chkSel" runat="server" /></ItemTemplate></asp:TemplateColumn><asp:BoundColumn DataField="EGID" HeaderText="EGID" SortExpression="EGID" /><asp:BoundColumn DataField="EGName" HeaderText="EGName" SortExpression="EGName" /></Columns></asp:DataGrid>
+<asp:DataGrid ID="gridGroup" runat="server" AutoGenerateColumns="False" AllowPaging="True" AllowSorting="True"><Columns><asp:TemplateColumn><ItemTemplate><asp:CheckBox ID="chkSel" runat="server" /></ItemTemplate></asp:TemplateColumn><asp:BoundColumn DataField="EGID" HeaderText="EGID" SortExpression="EGID" /><asp:BoundColumn DataField="EGName" HeaderText="EGName" SortExpression="EGName" /></Columns></asp:DataGrid>
 <asp:HiddenField ID="HiddenField1" runat="server" /><br />
 <asp:HiddenField ID="hiddenTest" runat="server" /><br />
 <asp:Label ID="lblNoGroup" runat="server" /><br />

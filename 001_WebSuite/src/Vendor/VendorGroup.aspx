@@ -5,7 +5,7 @@
 </head>
 <body>
 <form id="Form1" runat="server">
-<asp:DataGrid ID="gridGroup" runat="server" AutoGenerateColumns="False" AllowSorting="True"><Columns><asp:TemplateColumn><ItemTemplate><asp:CheckBox ID="chkSel" runat="server" /></ItemTemplate></asp:TemplateColumn><asp:BoundColumn DataField="EGID" HeaderText="EGID" SortExpression="EGID" /><asp:BoundColumn DataField="EGName" HeaderText="EGName" SortExpression="EGName" /></Columns></asp:DataGrid>
+<asp:DataGrid ID="gridGroup" runat="server" AutoGenerateColumns="False" AllowPaging="True" AllowCustomPaging="True" AllowSorting="True"><Columns><asp:TemplateColumn><ItemTemplate><asp:CheckBox ID="chkSel" runat="server" /></ItemTemplate></asp:TemplateColumn><asp:BoundColumn DataField="EGID" HeaderText="EGID" SortExpression="EGID" /><asp:BoundColumn DataField="EGName" HeaderText="EGName" SortExpression="EGName" /></Columns></asp:DataGrid>
 <asp:Label ID="lblTitle" runat="server" /><br />
 <asp:Panel ID="Panel3" runat="server"></asp:Panel>
 <asp:TextBox ID="txtEmpGrp" runat="server" AutoPostBack="True" /><br />
