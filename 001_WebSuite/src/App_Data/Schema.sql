@@ -587,7 +587,8 @@ CREATE TABLE ClientContact (
   CliConWFax TEXT,
   CliConWPhone TEXT,
   CliConZip TEXT,
-  ClientID TEXT
+  ClientID TEXT,
+  LastUpdated DATETIME
 );
 CREATE TABLE Employee (
   EmployeeID TEXT PRIMARY KEY,
