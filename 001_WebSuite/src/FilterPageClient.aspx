@@ -2,6 +2,7 @@
 <html>
 <head runat="server"><title></title>
 <script src="Script/General.js" type="text/javascript"></script>
+<script src="Script/TimeExpense.js" type="text/javascript"></script>
 </head>
 <body>
 <form id="Form1" runat="server">

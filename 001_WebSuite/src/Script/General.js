@@ -20,3 +20,4 @@ function setBackgroungImage(id, img) {
 }
 function btn_onmouseover(btn, img) { btn.src = img; }
 function btn_onmouseout(btn, img) { btn.src = img; }
+function popitup(url) { var w = window.open(url, 'popitup', 'status=0,scrollbars=1,resizable=1,width=470,height=580'); if (w) w.focus(); return false; }
