@@ -14,6 +14,8 @@ fi
 if [ "$port" -lt 50000 ]; then fcgi=$((port + 10000)); else fcgi=$((port - 10000)); fi
 run=$(mktemp -d /tmp/websuite-host.XXXXXX)
 mkdir -p "$run/tmp"
+# nginx's workers run as nobody: they write request bodies and large answers there
+chmod 755 "$run" && chmod 777 "$run/tmp"
 cat > "$run/nginx.conf" <<CONF
 worker_processes 1;
 pid $run/nginx.pid;
@@ -28,7 +30,6 @@ http {
     uwsgi_temp_path $run/tmp/uwsgi;
     scgi_temp_path $run/tmp/scgi;
     client_max_body_size 20m;
-    client_body_buffer_size 20m;
     server {
         listen 127.0.0.1:$port;
         root $root;
