@@ -302,7 +302,7 @@ Partial Class Project
                         Dim objCmd1 As New OleDbCommand(strCmd, Session("cnGlobal"))
                         objCmd1.Parameters.AddWithValue("?", txtProjPhase.Text)
                         Dim dblPhaseAmt As Double = objCmd1.ExecuteScalar
-                        txtContractAmt.Text = CStr(Decimal.Round((CDbl(txtPhasePercent.Text) * dblPhaseAmt) / 100, 2))
+                        txtContractAmt.Text = CStr(Decimal.Round(CDec((CDbl(txtPhasePercent.Text) * dblPhaseAmt) / 100), 2))
                     End If
                 Catch ex As Exception
                 Finally

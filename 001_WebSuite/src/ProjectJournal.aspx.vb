@@ -257,22 +257,22 @@ Private Sub Page_Load(ByVal sender As System.Object, ByVal e As System.EventArgs
             ls_tempdatefrom = Now.ToString
             ls_tempdateto = Now.ToString
             Dim li_day As Short
-            li_day = Val(DatePart(DateInterval.Day, ls_tempdatefrom, FirstDayOfWeek.Sunday, FirstWeekOfYear.Jan1)) - 1
-            ls_tempdatefrom = DateAdd(DateInterval.Day, -1 * li_day, ls_tempdatefrom)
+            li_day = Val(DatePart(DateInterval.Day, CDate(ls_tempdatefrom), Microsoft.VisualBasic.FirstDayOfWeek.Sunday, FirstWeekOfYear.Jan1)) - 1
+            ls_tempdatefrom = DateAdd(DateInterval.Day, -1 * li_day, CDate(ls_tempdatefrom))
 
             '******Last day of Month*****
-            ls_tempdateto = DateAdd(DateInterval.Month, 1, ls_tempdatefrom)
-            ls_tempdateto = DateAdd(DateInterval.Day, -1, ls_tempdateto)
+            ls_tempdateto = DateAdd(DateInterval.Month, 1, CDate(ls_tempdatefrom))
+            ls_tempdateto = DateAdd(DateInterval.Day, -1, CDate(ls_tempdateto))
         ElseIf ls_str = "Last Month" Then
             ls_tempdatefrom = DateAdd(DateInterval.Month, -1, Now).ToString
             ls_tempdateto = DateAdd(DateInterval.Month, -1, Now).ToString
             Dim li_day As Short
-            li_day = Val(DatePart(DateInterval.Day, ls_tempdatefrom, FirstDayOfWeek.Sunday, FirstWeekOfYear.Jan1)) - 1
-            ls_tempdatefrom = DateAdd(DateInterval.Day, -1 * li_day, ls_tempdatefrom)
+            li_day = Val(DatePart(DateInterval.Day, CDate(ls_tempdatefrom), Microsoft.VisualBasic.FirstDayOfWeek.Sunday, FirstWeekOfYear.Jan1)) - 1
+            ls_tempdatefrom = DateAdd(DateInterval.Day, -1 * li_day, CDate(ls_tempdatefrom))
 
             '******Last day of Month*****
-            ls_tempdateto = DateAdd(DateInterval.Month, 1, ls_tempdatefrom)
-            ls_tempdateto = DateAdd(DateInterval.Day, -1, ls_tempdateto)
+            ls_tempdateto = DateAdd(DateInterval.Month, 1, CDate(ls_tempdatefrom))
+            ls_tempdateto = DateAdd(DateInterval.Day, -1, CDate(ls_tempdateto))
         ElseIf ls_str = "All To End Of Last Month" Then
             If UCase(Session("gs_DataProvider")) = "SQL" Then
                 ls_tempdatefrom = "Jan 01 1900"
@@ -281,8 +281,8 @@ Private Sub Page_Load(ByVal sender As System.Object, ByVal e As System.EventArgs
             End If
             ls_tempdateto = DateAdd(DateInterval.Month, -1, Now).ToString
             Dim li_day As Short
-            li_day = Val(DatePart(DateInterval.Day, ls_tempdateto, FirstDayOfWeek.Sunday, FirstWeekOfYear.Jan1)) - 1
-            ls_tempdateto = DateAdd(DateInterval.Day, -1 * li_day, ls_tempdateto)
+            li_day = Val(DatePart(DateInterval.Day, CDate(ls_tempdateto), Microsoft.VisualBasic.FirstDayOfWeek.Sunday, FirstWeekOfYear.Jan1)) - 1
+            ls_tempdateto = DateAdd(DateInterval.Day, -1 * li_day, CDate(ls_tempdateto))
         ElseIf ls_str = "All" Then
             If UCase(Session("gs_DataProvider")) = "SQL" Then
                 ls_tempdatefrom = "Jan 01 1900"
