@@ -1,0 +1,25 @@
+<%@ Page Language="C#" AutoEventWireup="false" Inherits="WebSuite.NewEstimate" %>
+<html>
+<head runat="server"><title></title></head>
+<body>
+<form id="Form1" runat="server">
+<asp:ImageButton ID="cmdNewHelp" runat="server" AlternateText="cmdNewHelp" />
+<asp:ImageButton ID="cmdNewOk" runat="server" AlternateText="cmdNewOk" />
+<asp:ImageButton ID="cmdNewCancel" runat="server" AlternateText="cmdNewCancel" />
+<asp:LinkButton ID="lnkNewOk" runat="server" Text="lnkNewOk" />
+<asp:LinkButton ID="lnkNewCancel" runat="server" Text="lnkNewCancel" />
+<asp:LinkButton ID="lnkNewHelp" runat="server" Text="lnkNewHelp" />
+<asp:Panel ID="Panel2" runat="server" />
+<asp:Label ID="lblID2" runat="server" />
+<asp:Label ID="lblSchedDesc" runat="server" />
+<asp:CheckBox ID="chkBasedOn" runat="server" />
+<asp:TextBox ID="txtDesc" runat="server" />
+<asp:RequiredFieldValidator ID="RequiredFieldValidator1" runat="server" ControlToValidate="txtID" ErrorMessage="*" />
+<asp:TextBox ID="txtID" runat="server" />
+<asp:DropDownList ID="ddBasedOn" runat="server" />
+<asp:Panel ID="pnlNewScheduleID" runat="server" />
+<asp:Label ID="lblTitle" runat="server" />
+<asp:Panel ID="Panel1" runat="server" />
+</form>
+</body>
+</html>

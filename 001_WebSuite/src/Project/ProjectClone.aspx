@@ -1,0 +1,26 @@
+<%@ Page Language="C#" AutoEventWireup="false" Inherits="WebSuite.ProjectClone" %>
+<html>
+<head runat="server"><title></title></head>
+<body>
+<form id="Form1" runat="server">
+<asp:CheckBox ID="chkClonePhase" runat="server" />
+<asp:TextBox ID="txtProjClone" runat="server" />
+<asp:Image ID="imgList" runat="server" />
+<asp:TextBox ID="txtCloneID" runat="server" />
+<asp:TextBox ID="txtCloneCode" runat="server" />
+<asp:TextBox ID="txtClonePhase" runat="server" />
+<asp:TextBox ID="txtCloneDescrpt" runat="server" />
+<asp:Label ID="Label2" runat="server" />
+<asp:Label ID="Label3" runat="server" />
+<asp:Label ID="Label4" runat="server" />
+<asp:Label ID="Label5" runat="server" />
+<asp:Label ID="Label1" runat="server" />
+<asp:Label ID="lblPrj" runat="server" />
+<asp:ImageButton ID="cmdSave" runat="server" AlternateText="cmdSave" />
+<asp:ImageButton ID="cmdCancel" runat="server" AlternateText="cmdCancel" />
+<asp:LinkButton ID="lnkSave" runat="server" Text="lnkSave" />
+<asp:LinkButton ID="lnkCancel" runat="server" Text="lnkCancel" />
+<asp:Panel ID="pnlClone" runat="server" />
+</form>
+</body>
+</html>
