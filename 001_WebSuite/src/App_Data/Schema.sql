@@ -147,11 +147,11 @@ CREATE TABLE ExpenseLog (
   WUD DOUBLE
 );
 CREATE TABLE EmployeeProjectData (
-  ID GUID PRIMARY KEY,
+  ID TEXT,
   EmployeeID TEXT,
   IsExpense INTEGER,
   LastUpdated DATETIME,
-  LineID GUID,
+  LineID GUID PRIMARY KEY,
   ProjectID TEXT,
   Units DOUBLE
 );
@@ -483,12 +483,12 @@ CREATE TABLE Budget (
   BudgetID TEXT PRIMARY KEY,
   BudgetGroupDesc TEXT,
   Status TEXT,
-  IsEstimate INTEGER,
+  IsEstimate INTEGER DEFAULT 0,
   BudgetMiscAmt DOUBLE,
   EmployeeID TEXT,
   FSExpID TEXT,
   FSID TEXT,
-  IsLocked INTEGER
+  IsLocked INTEGER DEFAULT 0
 );
 CREATE TABLE BudgetActivity (
   BAID GUID PRIMARY KEY,
