@@ -176,15 +176,16 @@ Partial Public Class Budget
 
     ' Writes each shown row's amount into the grid's txtAmtSer / txtAmtExp template box.
     Private Sub fp_FillAmtGridColumn(ByVal gridtype As String)
-        Dim grid As DataGrid = IIf(gridtype = "Services", gridService, GridExpense)
-        Dim dtData As DataTable = Session(IIf(gridtype = "Services", "BudgetServTb", "BudgetExpTb"))
+        Dim bService As Boolean = (gridtype = "Services")
+        Dim grid As DataGrid = gridService
+        If Not bService Then grid = GridExpense
+        Dim dtData As DataTable = CType(Session(If(bService, "BudgetServTb", "BudgetExpTb")), DataTable)
         If dtData Is Nothing Then Exit Sub
         For Each item As DataGridItem In grid.Items
-            Dim sKey As String = IIf(gridtype = "Services", "BAID", "BEID")
             For Each row As DataRow In dtData.Rows
-                If row(sKey).ToString = item.Cells(0).Text Then
-                    Dim tbx As TextBox = item.FindControl(IIf(gridtype = "Services", "txtAmtSer", "txtAmtExp"))
-                    Dim dValue As Double = IIf(gridtype = "Services", Val(row("BAHours") & "") * Val(row("BARate") & ""), fp_ExpenseAmount(row))
+                If row(If(bService, "BAID", "BEID")).ToString = item.Cells(0).Text Then
+                    Dim tbx As TextBox = CType(item.FindControl(If(bService, "txtAmtSer", "txtAmtExp")), TextBox)
+                    Dim dValue As Double = If(bService, Val(row("BAHours") & "") * Val(row("BARate") & ""), fp_ExpenseAmount(row))
                     If tbx IsNot Nothing Then tbx.Text = FormatCurrency(dValue, CInt(Val(Session("No_Decimals") & "")))
                 End If
             Next
