@@ -663,11 +663,8 @@ Public Class Estimate
 
     Private Sub fp_SetTemplateCellValue(ByVal gridname As String, ByVal rowID As Integer, ByVal controlName As String, ByVal value As Double)
         Dim tbx_ControlRef As TextBox
-        If rowID < 7 Then
-            tbx_ControlRef = FindControl(gridname & "$ctl0" & rowID + 3 & "$" & controlName)
-        Else
-            tbx_ControlRef = FindControl(gridname & "$ctl" & rowID + 3 & "$" & controlName)
-        End If
+        ' The row is found by position, not by the generated control names (the host names grid rows from ctl02).
+        tbx_ControlRef = CType(FindControl(gridname), DataGrid).Items(rowID).FindControl(controlName)
         If tbx_ControlRef IsNot Nothing Then
             tbx_ControlRef.Text = FormatCurrency(value, CInt(Session("No_Decimals")))
         End If
