@@ -73,7 +73,7 @@
 <asp:Label ID="Label7" runat="server" />
 <asp:Label ID="Label14" runat="server" />
 <asp:Label ID="lblEstimate" runat="server" />
-<asp:DropDownList ID="cmbContractType" runat="server" AutoPostBack="true" />
+<asp:DropDownList ID="cmbContractType" runat="server" AutoPostBack="true"><asp:ListItem Value=""></asp:ListItem><asp:ListItem Value="Fixed">Fixed</asp:ListItem><asp:ListItem Value="Hourly">Hourly</asp:ListItem><asp:ListItem Value="Hourly Not to Exceed">Hourly Not to Exceed</asp:ListItem><asp:ListItem Value="Percentage">Percentage</asp:ListItem><asp:ListItem Value="Recurring">Recurring</asp:ListItem><asp:ListItem Value="Recurring + Expense">Recurring + Expense</asp:ListItem><asp:ListItem Value="Recurring With Cap">Recurring With Cap</asp:ListItem><asp:ListItem Value="Marketing">Marketing</asp:ListItem><asp:ListItem Value="Overhead">Overhead</asp:ListItem></asp:DropDownList>
 <asp:Label ID="Label16" runat="server" />
 <asp:Label ID="Label17" runat="server" />
 <asp:Label ID="Label18" runat="server" />
