@@ -3,7 +3,7 @@
 <head runat="server"><title></title></head>
 <body>
 <form id="form1" runat="server">
-<asp:DataGrid ID="grdProjectHistory" runat="server" AutoGenerateColumns="false" AllowSorting="true" AllowPaging="true" PageSize="10"><Columns><asp:BoundColumn DataField="TranType" HeaderText="TranType" SortExpression="TranType" /><asp:BoundColumn DataField="TranDate" HeaderText="TranDate" SortExpression="TranDate" /><asp:BoundColumn DataField="Invoice" HeaderText="Invoice" SortExpression="Invoice" /><asp:BoundColumn DataField="Amount" HeaderText="Amount" SortExpression="Amount" /></Columns></asp:DataGrid>
+<asp:DataGrid ID="grdProjectHistory" runat="server" AutoGenerateColumns="false" AllowSorting="true" AllowPaging="true" PageSize="10" AllowCustomPaging="true"><Columns><asp:BoundColumn DataField="TranType" HeaderText="TranType" SortExpression="TranType" /><asp:BoundColumn DataField="TranDate" HeaderText="TranDate" SortExpression="TranDate" /><asp:BoundColumn DataField="Invoice" HeaderText="Invoice" SortExpression="Invoice" /><asp:BoundColumn DataField="Amount" HeaderText="Amount" SortExpression="Amount" /></Columns></asp:DataGrid>
 <asp:Label ID="lblProjHistory" runat="server" />
 <asp:Panel ID="pnlBottom" runat="server" />
 <asp:ImageButton ID="cmdClose" runat="server" AlternateText="cmdClose" />
