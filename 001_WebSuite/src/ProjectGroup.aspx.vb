@@ -140,9 +140,9 @@ Partial Class ProjectGroup
             'Create CheckBox Object 
             If intNum1 < 7 Then
                 intNum = 0 & CStr(intNum1 + 2)
-                ChkAll = CType(FindControl("gridProject$ctl" & intNum & "$chkSel"), CheckBox)
+                ChkAll = CType(e.Item.FindControl("chkSel"), CheckBox)
             Else
-                ChkAll = CType(FindControl("gridProject$ctl" & CStr(intNum1 + 2) & "$chkSel"), CheckBox)
+                ChkAll = CType(e.Item.FindControl("chkSel"), CheckBox)
             End If
             If ChkAll IsNot Nothing Then
                 ChkAll.Checked = True
@@ -196,7 +196,7 @@ Partial Class ProjectGroup
                     If strGroupstring.IndexOf(strGroupContent) >= 0 Then
                         Dim chkAllocated As CheckBox
                         'Create CheckBox Object 
-                        chkAllocated = CType(FindControl("gridProject$ctl" & intNum & "$chkSel"), CheckBox)
+                        chkAllocated = CType(gridProject.Items(intCount).FindControl("chkSel"), CheckBox)
                         If chkAllocated IsNot Nothing Then
                             chkAllocated.Checked = True
                         End If
@@ -261,7 +261,7 @@ Partial Class ProjectGroup
                     Else
                         intNum = CStr(i + 2)
                     End If
-                    chkGroups = CType(FindControl("gridProject$ctl" & intNum & "$chkSel"), CheckBox)
+                    chkGroups = CType(gridProject.Items(i).FindControl("chkSel"), CheckBox)
                     If chkGroups IsNot Nothing Then
                         If rdoData("PGID") = gridProject.Items(i).Cells(1).Text Then
                             chkGroups.Checked = True
@@ -276,7 +276,7 @@ Partial Class ProjectGroup
                 Else
                     intNum = CStr(i + 2)
                 End If
-                chkGroups = CType(FindControl("gridProject$ctl" & intNum & "$chkSel"), CheckBox)
+                chkGroups = CType(gridProject.Items(i).FindControl("chkSel"), CheckBox)
                 If chkGroups IsNot Nothing Then
                     chkGroups.Checked = False
                 End If
@@ -342,7 +342,7 @@ Partial Class ProjectGroup
                     intNum = CStr(i + 2)
                 End If
                 Dim chkGroups As CheckBox
-                chkGroups = CType(FindControl("gridProject$ctl" & intNum & "$chkSel"), CheckBox)
+                chkGroups = CType(gridProject.Items(i).FindControl("chkSel"), CheckBox)
                 If chkGroups IsNot Nothing Then
                     If chkGroups.Checked = True Then
                         chkGroups.Checked = False
@@ -371,7 +371,7 @@ Partial Class ProjectGroup
                 strFinalSuffix = CStr(i + 2)
             End If
             Dim chkGroups As CheckBox
-            chkGroups = CType(FindControl("gridProject$ctl" & strFinalSuffix & "$chkSel"), CheckBox)
+            chkGroups = CType(gridProject.Items(i).FindControl("chkSel"), CheckBox)
             If chkGroups IsNot Nothing Then
                 If chkGroups.Checked = True Then
                     strCheck = strCheck + gridProject.Items(i).Cells(1).Text + ","
