@@ -143,19 +143,19 @@
 <asp:Label ID="Label40" runat="server" />
 <asp:Label ID="Label41" runat="server" />
 <asp:Label ID="Label42" runat="server" />
-<asp:DropDownList ID="cmbBudget" runat="server" />
-<asp:DropDownList ID="cmbFS2" runat="server" />
-<asp:DropDownList ID="cmbFSExp2" runat="server" />
+<asp:DropDownList ID="cmbBudget" runat="server" DataValueField="BudgetID" DataTextField="myText" />
+<asp:DropDownList ID="cmbFS2" runat="server" DataValueField="FSID" />
+<asp:DropDownList ID="cmbFSExp2" runat="server" DataValueField="FSExpID" DataTextField="myText" />
 <asp:Label ID="Label43" runat="server" />
 <asp:Label ID="Label44" runat="server" />
 <asp:Label ID="Label45" runat="server" />
 <asp:TextBox ID="txtProfileCode" runat="server" />
-<asp:DropDownList ID="cmbContact2" runat="server" />
+<asp:DropDownList ID="cmbContact2" runat="server" DataValueField="CliConID" DataTextField="myText" />
 <asp:TextBox ID="mskRetainerAmt" runat="server" />
 <asp:Label ID="Label46" runat="server" />
-<asp:DropDownList ID="cmbDFS2" runat="server" />
+<asp:DropDownList ID="cmbDFS2" runat="server" DataValueField="FSID" DataTextField="myText" />
 <asp:Label ID="lbEstimate" runat="server" />
-<asp:DropDownList ID="ddlEstimate" runat="server" />
+<asp:DropDownList ID="ddlEstimate" runat="server" DataValueField="BudgetID" DataTextField="myText" />
 <asp:Label ID="lblTriggerType" runat="server" />
 <asp:Label ID="lblTriggerValue" runat="server" />
 <asp:DropDownList ID="ddlTriggerType" runat="server"><asp:ListItem Value=""></asp:ListItem><asp:ListItem Value="Days">Days</asp:ListItem><asp:ListItem Value="Percent">Percent</asp:ListItem></asp:DropDownList>
