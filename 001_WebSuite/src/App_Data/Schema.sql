@@ -891,6 +891,7 @@ INSERT INTO BQSTable (ParamName, ParamValue) VALUES
   ('ACTIVITY_COMP', 'GEN:COMP'), ('ACTIVITY_HOL', 'GEN:HOL'), ('ACTIVITY_SICK', 'GEN:SICK'), ('ACTIVITY_VAC', 'GEN:VAC');
 INSERT INTO ActivityGroup (AGID, AGDesc, IncludesAll, IsInActive) VALUES ('ALL', 'All Activities', -1, 0);
 INSERT INTO ClientGroup (CGID, CGName, IncludesAll, IsInActive) VALUES ('ALL', 'All Clients', -1, 0);
+INSERT INTO ProjectGroup (PGID, PGName, IncludesAll, IsInActive) VALUES ('ALL', 'All Projects', -1, 0);
 INSERT INTO Activity (ActivityID, ActivityCode, ActivitySub, ActivityDescription, ActivityBillable, IsInActive) VALUES
   ('GEN:COMP', 'GEN', 'COMP', 'Comp Time', 0, 0),
   ('GEN:HOL', 'GEN', 'HOL', 'Holiday', 0, 0),
