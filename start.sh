@@ -13,6 +13,7 @@ if [ $build = 1 ]; then
 fi
 if [ "$port" -lt 50000 ]; then fcgi=$((port + 10000)); else fcgi=$((port - 10000)); fi
 run=$(mktemp -d /tmp/websuite-host.XXXXXX)
+chmod 755 "$run"  # nginx workers (nobody) write large request bodies under $run/tmp
 mkdir -p "$run/tmp"
 cat > "$run/nginx.conf" <<CONF
 worker_processes 1;
