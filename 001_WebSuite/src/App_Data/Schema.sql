@@ -560,7 +560,7 @@ CREATE TABLE Client (
   CurrencyID GUID,
   MessageOnInvoice TEXT COLLATE NOCASE,
   MobileNumber TEXT COLLATE NOCASE,
-  NoTax INTEGER,
+  NoTax INTEGER DEFAULT 0,
   TermID GUID
 );
 CREATE TABLE ClientContact (
