@@ -169,4 +169,86 @@ Public Class ProjectTests
         Assert.True(allRow.Success)
         Assert.Matches("<input[^>]*chkSel[^>]*checked", allRow.Value)
     End Sub
+    Private Shared Sub NewProject(ByVal b As Browser, ByVal code As String, ByVal name As String)
+        NewClient(b)
+        b.Get("Project/Project.aspx")
+        ClickImage(b, "cmdNew")
+        ClickImage(b, "cmdSave", Fields("txtCode", code, "txtPhase", "01", "txtName", name, "txtClientAjax", "C1", "txtMangr", "supervisor", "cmbContractType", "Hourly"))
+    End Sub
+
+    <Fact>
+    Public Sub A_project_is_edited_and_deleted()
+        Dim b As Browser = LoggedIn()
+        NewProject(b, "P710", "Old name")
+        b.Post(Nothing, SelectTarget(b, "gridProject", "P710:01"))
+        ClickImage(b, "cmdUpdate", Fields("txtName", "New name"))
+        b.Get("Project/Project.aspx")
+        b.Post(Nothing, SelectTarget(b, "gridProject", "P710:01"))
+        Assert.Equal("New name", b.FormFields()("txtName"))
+        ClickImage(b, "cmdDelete")
+        b.Get("Project/Project.aspx")
+        Assert.Null(SelectTarget(b, "gridProject", "P710:01"))
+    End Sub
+
+    <Fact>
+    Public Sub A_project_is_cloned_under_a_new_unique_code()
+        Dim b As Browser = LoggedIn()
+        NewProject(b, "P720", "Original")
+        b.Post(Nothing, SelectTarget(b, "gridProject", "P720:01"))
+        b.Get("Project/ProjectClone.aspx")
+        ClickImage(b, "cmdSave", Fields("txtCloneCode", "", "txtClonePhase", "01"))
+        Assert.Contains("cannot be left blank", Alerts(b))
+        ClickImage(b, "cmdSave", Fields("txtCloneCode", "P720", "txtClonePhase", "01"))
+        Assert.Contains("duplicate", Alerts(b))
+        ClickImage(b, "cmdSave", Fields("txtCloneCode", "P721", "txtClonePhase", "01", "txtCloneDescrpt", "Copy"))
+        b.Get("Project/Project.aspx")
+        Assert.NotNull(SelectTarget(b, "gridProject", "P721:01"))
+    End Sub
+
+    <Fact>
+    Public Sub A_journal_note_is_added_to_a_project_and_deleted()
+        Dim b As Browser = LoggedIn()
+        NewProject(b, "P730", "Journaled")
+        b.Get("Project/ProjectJournal.aspx")
+        b.Post(Fields("txtProjectID", "P730:01"), "txtProjectID")
+        ClickImage(b, "cmdNew")
+        ClickImage(b, "cmdSave", Fields("txtNewJournalNote", "Called the client"))
+        b.Get("Project/ProjectJournal.aspx")
+        b.Post(Fields("txtProjectID", "P730:01"), "txtProjectID")
+        Dim row As String = SelectTarget(b, "grdProjectJournal", "Called the client")
+        Assert.NotNull(row)
+        b.Post(Nothing, row)
+        ClickImage(b, "cmdDelete")
+        b.Get("Project/ProjectJournal.aspx")
+        b.Post(Fields("txtProjectID", "P730:01"), "txtProjectID")
+        Assert.Null(SelectTarget(b, "grdProjectJournal", "Called the client"))
+    End Sub
+
+    <Fact>
+    Public Sub A_budget_is_assigned_to_a_project()
+        Dim b As Browser = LoggedIn()
+        NewProject(b, "P740", "Budgeted")
+        NewBudget(b, "BASGN")
+        b.Get("Project/Assign.aspx?VWBY=Budget&SchdlID=BASGN")
+        Dim row As Match = Regex.Match(b.Html, "<tr[^>]*>(?:(?!</tr>).)*P740:01(?:(?!</tr>).)*</tr>", RegexOptions.Singleline)
+        Dim box As String = Regex.Match(row.Value, "name=""(gridAssignFS\$ctl\d+\$ChkAsn)""").Groups(1).Value
+        Assert.NotEqual("", box)
+        ClickImage(b, "cmdSaveFS", Fields(box, "on"))
+        b.Get("Project/Project.aspx")
+        b.Post(Nothing, SelectTarget(b, "gridProject", "P740:01"))
+        Assert.Equal("BASGN", b.FormFields()("cmbBudget"))
+    End Sub
+
+    <Fact>
+    Public Sub An_estimate_converts_to_a_budget_once()
+        Dim b As Browser = LoggedIn()
+        b.Get("Estimate/NewEstimate.aspx")
+        ClickImage(b, "cmdNewOk", Fields("txtID", "EEST", "txtDesc", "estimate"))
+        b.Get("Estimate/ConvertEstimateToBudget.aspx?Estimateid=EEST")
+        ClickImage(b, "cmdNewOk", Fields("txtBudgetID", "BFROME", "txtBudgetDesc", "from estimate"))
+        ClickImage(b, "cmdNewOk", Fields("txtBudgetID", "BFROME", "txtBudgetDesc", "again"))
+        Assert.Contains("already exists", Alerts(b))
+        b.Get("Budget/Budget.aspx")
+        Assert.Contains("BFROME", b.Html)
+    End Sub
 End Class
