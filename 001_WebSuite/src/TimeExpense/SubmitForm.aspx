@@ -3,14 +3,14 @@
 <head><title></title></head>
 <body>
 <form id="Form1" runat="server">
-<asp:RadioButton ID="rbReject" runat="server" />
+<asp:RadioButton ID="rbReject" runat="server" GroupName="Action" Text="Reject" />
 <asp:LinkButton ID="lnkCancel" runat="server" Text="Cancel" />
-<asp:RadioButton ID="rbApprove" runat="server" />
-<asp:RadioButton ID="rbUnSubmit" runat="server" />
-<asp:RadioButton ID="rbSubmitTo" runat="server" />
-<asp:RadioButton ID="rbEmpManager" runat="server" />
-<asp:RadioButton ID="rbClientmanager" runat="server" />
-<asp:RadioButton ID="rbProjManager" runat="server" />
+<asp:RadioButton ID="rbApprove" runat="server" GroupName="Action" Text="Approve" />
+<asp:RadioButton ID="rbUnSubmit" runat="server" GroupName="Action" Text="Unsubmit" />
+<asp:RadioButton ID="rbSubmitTo" runat="server" GroupName="Action" Text="Submit to" />
+<asp:RadioButton ID="rbEmpManager" runat="server" GroupName="Action" Text="Employee manager" />
+<asp:RadioButton ID="rbClientmanager" runat="server" GroupName="Action" Text="Client manager" />
+<asp:RadioButton ID="rbProjManager" runat="server" GroupName="Action" Text="Project manager" />
 <asp:ImageButton ID="imgbtnOK" runat="server" AlternateText="btnOK" />
 <asp:ImageButton ID="imgbtnCancel" runat="server" AlternateText="btnCancel" />
 <asp:DropDownList ID="cmbEmp" runat="server" />
