@@ -22,7 +22,7 @@
 <asp:Label ID="lblPhone" runat="server" />
 <asp:Label ID="lblCity" runat="server" />
 <asp:Label ID="lblAddress" runat="server" />
-<asp:DataGrid ID="gridTEPrint" runat="server" AutoGenerateColumns="true" AllowSorting="true" />
+<asp:DataGrid ID="gridTEPrint" runat="server" AutoGenerateColumns="false" AllowSorting="true"><Columns><asp:TemplateColumn /><asp:BoundColumn DataField="TEDate" HeaderText="TEDate" SortExpression="TEDate" /><asp:BoundColumn DataField="ID" HeaderText="ID" SortExpression="ID" /><asp:BoundColumn DataField="ProjectName" HeaderText="ProjectName" SortExpression="ProjectName" /><asp:BoundColumn DataField="ActivityID" HeaderText="ActivityID" SortExpression="ActivityID" /><asp:BoundColumn DataField="TEDescription" HeaderText="TEDescription" SortExpression="TEDescription" /><asp:BoundColumn DataField="aHours" HeaderText="aHours" SortExpression="aHours" /><asp:BoundColumn DataField="TEOT" HeaderText="TEOT" SortExpression="TEOT" /><asp:BoundColumn DataField="TEHours" HeaderText="TEHours" SortExpression="TEHours" /><asp:BoundColumn DataField="TEMemo" HeaderText="TEMemo" SortExpression="TEMemo" /></Columns></asp:DataGrid>
 <asp:Label ID="lblBHours" runat="server" />
 <asp:Label ID="Label6" runat="server" />
 <asp:Label ID="lblNBHours" runat="server" />
