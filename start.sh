@@ -30,7 +30,6 @@ http {
     uwsgi_temp_path $run/tmp/uwsgi;
     scgi_temp_path $run/tmp/scgi;
     client_max_body_size 20m;
-    client_body_buffer_size 20m;
     server {
         listen 127.0.0.1:$port;
         root $root;
