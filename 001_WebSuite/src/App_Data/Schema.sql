@@ -147,11 +147,11 @@ CREATE TABLE ExpenseLog (
   WUD DOUBLE
 );
 CREATE TABLE EmployeeProjectData (
-  ID GUID PRIMARY KEY,
+  ID TEXT COLLATE NOCASE,
   EmployeeID TEXT COLLATE NOCASE,
   IsExpense INTEGER,
   LastUpdated DATETIME,
-  LineID GUID,
+  LineID GUID PRIMARY KEY,
   ProjectID TEXT COLLATE NOCASE,
   Units DOUBLE
 );
@@ -483,12 +483,12 @@ CREATE TABLE Budget (
   BudgetID TEXT COLLATE NOCASE PRIMARY KEY,
   BudgetGroupDesc TEXT COLLATE NOCASE,
   Status TEXT COLLATE NOCASE,
-  IsEstimate INTEGER,
+  IsEstimate INTEGER DEFAULT 0,
   BudgetMiscAmt DOUBLE,
   EmployeeID TEXT COLLATE NOCASE,
   FSExpID TEXT COLLATE NOCASE,
   FSID TEXT COLLATE NOCASE,
-  IsLocked INTEGER
+  IsLocked INTEGER DEFAULT 0
 );
 CREATE TABLE BudgetActivity (
   BAID GUID PRIMARY KEY,
@@ -560,7 +560,7 @@ CREATE TABLE Client (
   CurrencyID GUID,
   MessageOnInvoice TEXT COLLATE NOCASE,
   MobileNumber TEXT COLLATE NOCASE,
-  NoTax INTEGER,
+  NoTax INTEGER DEFAULT 0,
   TermID GUID
 );
 CREATE TABLE ClientContact (
@@ -894,6 +894,7 @@ INSERT INTO BQSTable (ParamName, ParamValue) VALUES
   ('ACTIVITY_COMP', 'GEN:COMP'), ('ACTIVITY_HOL', 'GEN:HOL'), ('ACTIVITY_SICK', 'GEN:SICK'), ('ACTIVITY_VAC', 'GEN:VAC');
 INSERT INTO ActivityGroup (AGID, AGDesc, IncludesAll, IsInActive) VALUES ('ALL', 'All Activities', -1, 0);
 INSERT INTO ClientGroup (CGID, CGName, IncludesAll, IsInActive) VALUES ('ALL', 'All Clients', -1, 0);
+INSERT INTO ProjectGroup (PGID, PGName, IncludesAll, IsInActive) VALUES ('ALL', 'All Projects', -1, 0);
 INSERT INTO EmpSecurityTemplate (ModuleID, SettingName, Settings) VALUES
   (0, 'Default', '|1|1|1|0|1|1|1|0|1|1|1|1|1|1|1|1|1|1|0|0|0|1|0|1|0|0|0|1|1|1|0|0|0|1|1|1|1|1|1|1|1|1|1|1|'),
   (1, 'Default', '1|1|1|1|1|1|1|1|1|1|1|1|'),
