@@ -31,9 +31,10 @@ Public Class Site
                 Using resp As WebResponse = req.GetResponse()
                 End Using
                 Exit Do
-            Catch ex As WebException When ex.Response IsNot Nothing
+            Catch ex As WebException When ex.Response IsNot Nothing AndAlso CType(ex.Response, HttpWebResponse).StatusCode = HttpStatusCode.NotFound
                 Exit Do
             Catch ex As WebException
+                If ex.Response IsNot Nothing Then ex.Response.Close()
                 If Now > until Then Throw New InvalidOperationException("The site did not start on " & BaseUrl)
                 Threading.Thread.Sleep(300)
             End Try

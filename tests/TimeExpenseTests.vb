@@ -11,19 +11,13 @@ Public Class TimeExpenseSite
     Public ReadOnly DataFile As String
 
     Public Sub New()
-        ' A new file's password is stored encrypted with a random salt, and some salts give a
-        ' settings value the login cannot read back; then the settings file is reset and it is tried again.
-        For attempt As Integer = 1 To 5
-            Dim name As String = Guid.NewGuid().ToString("N")
-            DataFile = Root & "/data/" & name & "/" & name & ".mdb"
-            Dim b As Browser = Browser()
-            b.Get("")
-            b.Get("Admin/frmStartupOptions.aspx?ReturnURL=" & BaseUrl & "default.aspx&ReturnPath=" & Root & "&OpenAs=NEW")
-            b.Click("cmdOK")
-            b.Click("cmdOK", New Dictionary(Of String, String) From {{"txtCompanyName", "Time Co"}, {"txtDatabaseName", DataFile.Replace("/", "\")}})
-            If b.Html.Contains("txtPW") Then Exit For
-            File.Copy(Path.Combine(RepoRoot(), "001_WebSuite", "src", "Setting", "BQWEBIS2008.ini"), Path.Combine(Root, "Setting", "BQWEBIS2008.ini"), True)
-        Next
+        Dim name As String = Guid.NewGuid().ToString("N")
+        DataFile = Root & "/data/" & name & "/" & name & ".mdb"
+        Dim b As Browser = Browser()
+        b.Get("")
+        b.Get("Admin/frmStartupOptions.aspx?ReturnURL=" & BaseUrl & "default.aspx&ReturnPath=" & Root & "&OpenAs=NEW")
+        b.Click("cmdOK")
+        b.Click("cmdOK", New Dictionary(Of String, String) From {{"txtCompanyName", "Time Co"}, {"txtDatabaseName", DataFile.Replace("/", "\")}})
         Insert("Employee", "EmployeeID", "E1", "EmpFName", "Jordan", "EmpLName", "Lee", "EmpBillRate", 100, "EmpCostRate", 40, "EmpOTBillRate", 150, "EmpOTCostRate", 60, "OverheadFactor", 1)
         Insert("Employee", "EmployeeID", "E2", "EmpFName", "Sam", "EmpLName", "Day", "EmpBillRate", 100, "EmpCostRate", 40, "EmpOTBillRate", 150, "EmpOTCostRate", 60, "OverheadFactor", 1, "AutoOTCheck", -1, "StandardDayHours", "8")
         Insert("Employee", "EmployeeID", "E3", "EmpFName", "Kim", "EmpLName", "Week", "EmpBillRate", 100, "EmpCostRate", 40, "EmpOTBillRate", 150, "EmpOTCostRate", 60, "OverheadFactor", 1, "CompTimeHours", 8, "CompTimeFreq", 1)
