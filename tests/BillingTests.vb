@@ -1,13 +1,29 @@
 Imports Mono.Data.Sqlite
 
+''' <summary>The site with its own new JET data file, under the site's scratch root.</summary>
+Public Class BillingSite
+    Inherits Site
+
+    Public ReadOnly DataFile As String
+
+    Public Sub New()
+        Dim name As String = Guid.NewGuid().ToString("N")
+        DataFile = Root & "/data/" & name & "/" & name & ".mdb"
+        Dim b As Browser = Browser()
+        b.Get("")
+        b.Get("Admin/frmStartupOptions.aspx?ReturnURL=" & BaseUrl & "default.aspx&ReturnPath=" & Root & "&OpenAs=NEW")
+        b.Click("cmdOK")
+        b.Click("cmdOK", New Dictionary(Of String, String) From {{"txtCompanyName", "Billing Co"}, {"txtDatabaseName", DataFile.Replace("/", "\")}})
+    End Sub
+End Class
+
 ''' <summary>Billing pages (issue 5): bill review, write-up, invoice review and memo, manual invoices, payments.</summary>
 Public Class BillingTests
-    Implements IClassFixture(Of Site)
+    Implements IClassFixture(Of BillingSite)
 
-    Private ReadOnly _site As Site
-    Private Shared ReadOnly _lock As New Object
+    Private ReadOnly _site As BillingSite
 
-    Public Sub New(ByVal site As Site)
+    Public Sub New(ByVal site As BillingSite)
         _site = site
     End Sub
 
@@ -106,43 +122,23 @@ Public Class BillingTests
         b.Post(Nothing, edit)
         Dim row As String = RowPrefix(b.Html, "grdManualInv", "txtEditAmount")
         b.Post(New Dictionary(Of String, String) From {{row & "txtEditDescription", "Survey"}, {row & "txtEditAmount", "400"}, {row & "txtEditTaxPerc", "0"}}, edit)
+        Assert.True(b.FormFields().ContainsKey("Hidden1"), "the process confirm has no Hidden1 field to fill")
         b.Post(New Dictionary(Of String, String) From {{"Hidden1", "false"}}, "lnkProcess")
         Assert.Equal("400", Scalar("SELECT TransactionInvBillAmt FROM TransactionTable WHERE ProjectID='PMI' AND TransactionManInv=-1").ToString())
     End Sub
 
     ' --- helpers ---
 
-    ''' <summary>A logged-in browser: the first call creates the data file through the first run.</summary>
     Private Function LoggedIn() As Browser
         Dim b As Browser = _site.Browser()
-        SyncLock _lock
-            b.Get("")
-            If b.Url.IndexOf("frmStartupOptions", StringComparison.OrdinalIgnoreCase) >= 0 Then
-                b.Click("cmdOK")
-                Dim name As String = "bil" & Guid.NewGuid().ToString("N").Substring(0, 8)
-                Try
-                    b.Click("cmdOK", New Dictionary(Of String, String) From {{"txtCompanyName", name}, {"txtDatabaseName", name}})
-                Catch ex As WebException
-                End Try
-                Dim until As Date = Now.AddMinutes(4)
-                Do
-                    Threading.Thread.Sleep(2000)
-                    b = _site.Browser()
-                    Try
-                        b.Get("")
-                    Catch ex As WebException
-                    End Try
-                Loop Until b.Html.Contains("txtPW") OrElse Now > until
-            End If
-        End SyncLock
+        b.Get("default.aspx")
         b.Click("cmdOK", New Dictionary(Of String, String) From {{"txtID", "supervisor"}, {"txtPW", "supervisor"}})
-        Assert.True(b.Url.EndsWith("/wbFrmMain.aspx", StringComparison.OrdinalIgnoreCase), "login ended at " & b.Url & ": " & Left(b.Html, 3000))
+        Assert.EndsWith("/wbFrmMain.aspx", New Uri(b.Url).AbsolutePath)
         Return b
     End Function
 
     Private Function DataFile() As String
-        Dim ini As String = File.ReadAllText(Path.Combine(_site.Root, "Setting", "BQWEBIS2008.ini"))
-        Return Regex.Match(ini, "DBName=(.*)").Groups(1).Value.Trim().Replace("\", "/")
+        Return _site.DataFile
     End Function
 
     Private Function Exec(ByVal sql As String, ParamArray args() As Object) As Integer
