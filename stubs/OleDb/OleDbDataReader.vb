@@ -1,6 +1,7 @@
 ' Stand-in for System.Data.OleDb.OleDbDataReader (Mono has no OleDb; see OleDbConnection.vb): hands every
 ' call on to the Mono.Data.Sqlite reader, and frees the SQLite command when closed. A computed column
-' (no declared type, e.g. Max(TEDate)) that holds a stored date's text gives a Date, as Jet does.
+' (no declared type, e.g. Max(TEDate)) that holds a stored date's text gives a Date, as Jet does; so does a
+' date column that was given a date as text in another form.
 Imports System.Data.Common
 Imports Mono.Data.Sqlite
 
@@ -155,7 +156,13 @@ Namespace Global.System.Data.OleDb
         Private Shared ReadOnly StoredDate As New Global.System.Text.RegularExpressions.Regex("^\d{4}-\d{2}-\d{2} \d{2}:\d{2}:\d{2}(\.\d{1,7})?$")
 
         Public Overrides Function GetValue(ByVal ordinal As Integer) As Object
-            Dim v As Object = _r.GetValue(ordinal)
+            Dim v As Object
+            Try
+                v = _r.GetValue(ordinal)
+            Catch ex As FormatException
+                ' A date column given a date as text ('12/14/2026 10:24:02 PM'): Jet stores it as a date.
+                Return Date.Parse(_r.GetString(ordinal), Global.System.Globalization.CultureInfo.InvariantCulture)
+            End Try
             If TypeOf v Is String AndAlso StoredDate.IsMatch(CStr(v)) AndAlso _r.GetDataTypeName(ordinal) = "" Then
                 Return Date.Parse(CStr(v), Global.System.Globalization.CultureInfo.InvariantCulture)
             End If

@@ -687,7 +687,7 @@ Namespace BQWebSuite_ProjectControl
             ' above.
             PCProp.EControlType = WebSuite.BQENUMS.DORVEDOR_EmployeeControlType.Activity
             If strItemToRemove.Length = 1 And strItemToRemove.Length > 0 Then
-                PCProp.EmployeeControlID = strItemToRemove(0)
+                PCProp.ControlID = strItemToRemove(0)
                 PCProp.DeleteECItem()
             ElseIf strItemToRemove.Length = 0 Then
                 ' do nothing

@@ -75,7 +75,7 @@ Public Class ProjectControl_Clone
             .CommandType = CommandType.Text
         End With
 
-        oledbConn.ConnectionString = ConnectionString
+        _ConnectionString = ConnectionString
         oledbConn = GetConnection()
         oledbCmd.Connection = oledbConn
 
