@@ -251,4 +251,41 @@ Public Class ProjectTests
         b.Get("Budget/Budget.aspx")
         Assert.Contains("BFROME", b.Html)
     End Sub
+
+    ''' <summary>The Assigned box (its input tag) in the row of a project control grid that shows this ID.</summary>
+    Private Shared Function AssignedBox(ByVal b As Browser, ByVal grid As String, ByVal id As String) As String
+        For Each row As Match In Regex.Matches(b.Html, "<tr[^>]*>(.*?)</tr>", RegexOptions.Singleline)
+            Dim box As Match = Regex.Match(row.Groups(1).Value, "<input[^>]*name=""" & grid & "\$ctl\d+\$chkAssigned""[^>]*>")
+            If box.Success AndAlso row.Groups(1).Value.Contains(">" & id & "<") Then Return box.Value
+        Next
+        Return Nothing
+    End Function
+
+    <Fact>
+    Public Sub Project_control_saves_the_employee_and_activity_assigned_to_a_project()
+        Dim b As Browser = LoggedIn()
+        NewProject(b, "P750", "Controlled")
+        b.Get("Employee/Employee.aspx")
+        b.Post(Fields("txtEmpID", "E750", "txtEmpFName", "Ann", "txtEmpLName", "Lee", "txtEmpBR", "100", "txtEmpCR", "50"), "lnkSave")
+        b.Get("Project/ProjectControl.aspx")
+        b.Post(Fields("cmbID", "P750:01"), "cmbID")
+        Dim emp As String = Regex.Match(AssignedBox(b, "gridItems", "E750"), "name=""([^""]*)""").Groups(1).Value
+        Dim act As String = Regex.Match(AssignedBox(b, "gridActivity", "GEN:HOL"), "name=""([^""]*)""").Groups(1).Value
+        ClickImage(b, "cmdSave", Fields(emp, "on", act, "on"))
+        ClickImage(b, "cmdSave")
+        Assert.Contains("checked", AssignedBox(b, "gridItems", "E750"))
+        Assert.Contains("checked", AssignedBox(b, "gridActivity", "GEN:HOL"))
+        Assert.DoesNotContain("checked", AssignedBox(b, "gridActivity", "GEN:SICK"))
+    End Sub
+
+    <Fact>
+    Public Sub Project_control_leads_on_to_ProjectControl2_with_the_chosen_project()
+        Dim b As Browser = LoggedIn()
+        NewProject(b, "P760", "Hours")
+        b.Get("Project/ProjectControl.aspx")
+        b.Post(Fields("cmbID", "P760:01"), "cmbID")
+        b.Post(Nothing, "lnkProjectControl2")
+        Assert.Contains("ProjectControl2.aspx", b.Url)
+        Assert.Equal("P760:01", b.FormFields()("txtProject"))
+    End Sub
 End Class
