@@ -41,5 +41,56 @@ Partial Public Class Report_View
         Response.Write("<CENTER><br><br><br><br><br><br><br><br><br><FONT Face= 'Verdana' Color ='Red'>You are not Authorized to view this Report...</B></FONT><br><P><P><FONT Face= 'Verdana'  size='2'>Contact your administrator.<BR>Thank You!</FONT></CENTER>")
     End Sub
 
+    ''' <summary>
+    ''' Written from its callers: loads the report that Session("Report_Name") names (a file path, or a
+    ''' report name kept in ReportList), gives it the session's date and range filters as its selection
+    ''' formula and hands it to the viewer. A user barred from the report in ReportControl gets the
+    ''' security message; a report that cannot be loaded gets the error screen.
+    ''' </summary>
+    Private Function InitCrystalViewer() As Boolean
+        s_RName = Session("Report_Name") & ""
+        Try
+            If Not s_RName.Contains("\") Then
+                Dim cmd As New OleDb.OleDbCommand("SELECT ReportList.ReportFileName, Count(ReportControl.EmployeeID) FROM ReportList LEFT JOIN ReportControl ON ReportList.ReportID = ReportControl.ReportID AND ReportControl.EmployeeID = ? WHERE ReportList.ReportName = ? GROUP BY ReportList.ReportFileName", Session("cnGlobal"))
+                cmd.Parameters.AddWithValue("EmployeeID", Session("gs_UserID") & "")
+                cmd.Parameters.AddWithValue("ReportName", s_RName)
+                Dim rd As OleDb.OleDbDataReader = cmd.ExecuteReader()
+                If rd.Read() Then
+                    If Session("gb_SecurityOn") = True And UCase(Session("gs_UserID")) <> "SUPERVISOR" And rd.GetValue(1) > 0 Then
+                        rd.Close()
+                        message_SecurityOn()
+                        Hide_Controls()
+                        Return False
+                    End If
+                    s_RName = Request.PhysicalApplicationPath & "Reports\" & rd.GetValue(0)
+                End If
+                rd.Close()
+            End If
+            crReportDocument.Load(s_RName)
+            Dim ci As New CrystalDecisions.Shared.ConnectionInfo With {.ServerName = Session("DBName") & "", .Password = vbLf & Session("Password")}
+            For Each t As CrystalDecisions.CrystalReports.Engine.Table In crReportDocument.Database.Tables
+                Dim li As CrystalDecisions.Shared.TableLogOnInfo = t.LogOnInfo
+                li.ConnectionInfo = ci
+                t.ApplyLogOnInfo(li)
+            Next
+            hash = "#"
+            date1a = Session("DateFilter1a") & "" : date1b = Session("DateFilter1b") & ""
+            date2a = Session("DateFilter2a") & "" : date2b = Session("DateFilter2b") & ""
+            filterDate1("TimeEntry.TEDate")
+            filterDate2("ExpenseLog.ELDate")
+            filterProjectID("Project.ProjectID")
+            filterClientID("Client.ClientID")
+            Record_Selection = filterEmployeeID("Employee.EmployeeID")
+            crReportDocument.DataDefinition.RecordSelectionFormula = Selection_Formula
+            Session("crReportDocument") = crReportDocument
+            CrystalReportViewer1.ReportSource = crReportDocument
+            Return True
+        Catch ex As Exception
+            Label1.Visible = True
+            Label1.Text = gf_BuildHTMLErrMsg(ex.Message)
+            Hide_Controls()
+            Return False
+        End Try
+    End Function
 
 End Class

@@ -2,71 +2,9 @@ Imports WebSuite
 Imports System.Data.OleDb
 Imports WebSuite.mdlGProc
 Imports WebSuite.GLOBALSMTP
-Namespace Global.DRARARA.Setting
 Partial Public Class GlobalSettings
     Inherits System.Web.UI.Page
 
-    Protected WithEvents pnlTimeExp As Global.System.Web.UI.WebControls.Panel
-    Protected WithEvents pnlTabActivity As Global.System.Web.UI.WebControls.Panel
-    Protected WithEvents pnlTabTemplate As Global.System.Web.UI.WebControls.Panel
-    Protected WithEvents pnlTabOptions As Global.System.Web.UI.WebControls.Panel
-    Protected WithEvents pnlTabMisc As Global.System.Web.UI.WebControls.Panel
-    Protected WithEvents pnlMailSettings As Global.System.Web.UI.WebControls.Panel
-    Protected WithEvents pnlTabMore As Global.System.Web.UI.WebControls.Panel
-    Protected WithEvents lnkTimeExp As Global.System.Web.UI.WebControls.LinkButton
-    Protected WithEvents lnkActivity As Global.System.Web.UI.WebControls.LinkButton
-    Protected WithEvents lnkTemplates As Global.System.Web.UI.WebControls.LinkButton
-    Protected WithEvents lnkOptions As Global.System.Web.UI.WebControls.LinkButton
-    Protected WithEvents lnkMisc As Global.System.Web.UI.WebControls.LinkButton
-    Protected WithEvents lnkMore As Global.System.Web.UI.WebControls.LinkButton
-    Protected WithEvents LinkMailSettings As Global.System.Web.UI.WebControls.LinkButton
-    Protected WithEvents itxtDateEntGreater As Global.System.Web.UI.WebControls.TextBox
-    Protected WithEvents ichkShowBHrs As Global.System.Web.UI.WebControls.CheckBox
-    Protected WithEvents ichkShowAHrs As Global.System.Web.UI.WebControls.CheckBox
-    Protected WithEvents itxtDateEntOlder As Global.System.Web.UI.WebControls.TextBox
-    Protected WithEvents lnkHelp As Global.System.Web.UI.WebControls.LinkButton
-    Protected WithEvents lnkSave As Global.System.Web.UI.WebControls.LinkButton
-    Protected WithEvents cmdSave As Global.System.Web.UI.WebControls.ImageButton
-    Protected WithEvents ddVacationTime As Global.System.Web.UI.WebControls.DropDownList
-    Protected WithEvents ddSickTime As Global.System.Web.UI.WebControls.DropDownList
-    Protected WithEvents ddHolidayTime As Global.System.Web.UI.WebControls.DropDownList
-    Protected WithEvents ddCompTime As Global.System.Web.UI.WebControls.DropDownList
-    Protected WithEvents itxtMaxRecords As Global.System.Web.UI.WebControls.TextBox
-    Protected WithEvents txtDSFixed As Global.System.Web.UI.WebControls.TextBox
-    Protected WithEvents txtDSHourly As Global.System.Web.UI.WebControls.TextBox
-    Protected WithEvents txtDSManual As Global.System.Web.UI.WebControls.TextBox
-    Protected WithEvents txtDIManual As Global.System.Web.UI.WebControls.TextBox
-    Protected WithEvents txtDITnte As Global.System.Web.UI.WebControls.TextBox
-    Protected WithEvents txtDIPercent As Global.System.Web.UI.WebControls.TextBox
-    Protected WithEvents txtDIOverhead As Global.System.Web.UI.WebControls.TextBox
-    Protected WithEvents txtDIMarketing As Global.System.Web.UI.WebControls.TextBox
-    Protected WithEvents txtDIHnte As Global.System.Web.UI.WebControls.TextBox
-    Protected WithEvents txtDIHourly As Global.System.Web.UI.WebControls.TextBox
-    Protected WithEvents txtDIFixed As Global.System.Web.UI.WebControls.TextBox
-    Protected WithEvents txtDSRecurring As Global.System.Web.UI.WebControls.TextBox
-    Protected WithEvents txtDSPercent As Global.System.Web.UI.WebControls.TextBox
-    Protected WithEvents txtDSOverhead As Global.System.Web.UI.WebControls.TextBox
-    Protected WithEvents txtDSMarketing As Global.System.Web.UI.WebControls.TextBox
-    Protected WithEvents txtDSHnte As Global.System.Web.UI.WebControls.TextBox
-    Protected WithEvents cmdBrowseFixed As Global.System.Web.UI.WebControls.Image
-    Protected WithEvents cmdBrowseHourly As Global.System.Web.UI.WebControls.Image
-    Protected WithEvents cmdBrowseHnte As Global.System.Web.UI.WebControls.Image
-    Protected WithEvents cmdBrowseMarketing As Global.System.Web.UI.WebControls.Image
-    Protected WithEvents cmdBrowseOverhead As Global.System.Web.UI.WebControls.Image
-    Protected WithEvents cmdBrowsePercent As Global.System.Web.UI.WebControls.Image
-    Protected WithEvents cmdBrowseRecurring As Global.System.Web.UI.WebControls.Image
-    Protected WithEvents cmdBrowseTnte As Global.System.Web.UI.WebControls.Image
-    Protected WithEvents cmdBrowseManual As Global.System.Web.UI.WebControls.Image
-    Protected WithEvents cmdBrowseSFixed As Global.System.Web.UI.WebControls.Image
-    Protected WithEvents cmdBrowseSHourly As Global.System.Web.UI.WebControls.Image
-    Protected WithEvents cmdBrowseSHnte As Global.System.Web.UI.WebControls.Image
-    Protected WithEvents cmdBrowseSMarketing As Global.System.Web.UI.WebControls.Image
-    Protected WithEvents cmdBrowseSOverhead As Global.System.Web.UI.WebControls.Image
-    Protected WithEvents cmdBrowseSPercent As Global.System.Web.UI.WebControls.Image
-    Protected WithEvents cmdBrowseSRecurring As Global.System.Web.UI.WebControls.Image
-    Protected WithEvents cmdBrowseSManual As Global.System.Web.UI.WebControls.Image
-    Protected WithEvents txtDIJoin As Global.System.Web.UI.WebControls.TextBox
-    Protected WithEvents cmdBrowseJoint As Global.System.Web.UI.WebControls.Image
 
     ''' <summary>
     ''' Reads the Session flags set by fp_GetSettingSecurity, so it must run after that call. The
@@ -243,4 +181,3 @@ Partial Public Class GlobalSettings
     End Sub
 
 End Class
-End Namespace
