@@ -1,0 +1,206 @@
+<%@ Page Language="C#" AutoEventWireup="false" Inherits="WebSuite.GlobalSettings" %>
+<html>
+<head><title>GlobalSettings</title></head>
+<body><form id="form1" runat="server">
+<asp:Panel id="pnlOptions" runat="server"></asp:Panel>
+<asp:CheckBox id="ichkAutoCompleteProject" runat="server" />
+<asp:TextBox id="itxtLastPrintInvoice" runat="server" />
+<asp:Label id="Label20" runat="server" />
+<asp:Label id="Label21" runat="server" />
+<asp:TextBox id="txtAgingPeriod" runat="server" />
+<asp:TextBox id="txtMinBillAmt" runat="server" />
+<asp:Label id="Label41" runat="server" />
+<asp:Label id="Label42" runat="server" />
+<asp:CheckBox id="chkTETax1" runat="server" />
+<asp:CheckBox id="chkTETax3" runat="server" />
+<asp:CheckBox id="chkTETax2" runat="server" />
+<asp:CheckBox id="chkELTax3" runat="server" />
+<asp:CheckBox id="chkELTax2" runat="server" />
+<asp:CheckBox id="chkELTax1" runat="server" />
+<asp:Panel id="pnlMisc" runat="server"></asp:Panel>
+<asp:TextBox id="txtAutoIncrProjCode" runat="server" />
+<asp:CheckBox id="chkAutoIncrProjCode" runat="server" />
+<asp:TextBox id="itxtMaxRecords" runat="server" />
+<asp:CheckBox id="chkDntDelInv" runat="server" />
+<asp:TextBox id="txtEmailBdy" runat="server" />
+<asp:Label id="lblEmail" runat="server" />
+<asp:CheckBox id="chkContAmtIncTax" runat="server" />
+<asp:CheckBox id="chkMrkProCompWenBilled" runat="server" />
+<asp:CheckBox id="chkRevWrtUpWrtDwnWenInvRev" runat="server" />
+<asp:CheckBox id="chkShowProjMemoOnInv" runat="server" />
+<asp:CheckBox id="chkShowBillingThruOnInv" runat="server" />
+<asp:CheckBox id="chkAutoApplyRet" runat="server" />
+<asp:CheckBox id="chkVoidInvPayOnDel" runat="server" />
+<asp:Panel id="pnlMore" runat="server"></asp:Panel>
+<asp:Label id="Label22" runat="server" />
+<asp:Label id="Label23" runat="server" />
+<asp:Label id="Label24" runat="server" />
+<asp:Label id="Label25" runat="server" />
+<asp:Label id="Label26" runat="server" />
+<asp:Label id="Label27" runat="server" />
+<asp:Label id="Label28" runat="server" />
+<asp:Label id="Label29" runat="server" />
+<asp:Label id="Label30" runat="server" />
+<asp:Label id="Label31" runat="server" />
+<asp:Label id="Label32" runat="server" />
+<asp:Label id="Label33" runat="server" />
+<asp:Label id="Label34" runat="server" />
+<asp:Label id="Label35" runat="server" />
+<asp:Label id="Label36" runat="server" />
+<asp:Label id="Label37" runat="server" />
+<asp:Label id="Label38" runat="server" />
+<asp:Label id="Label39" runat="server" />
+<asp:TextBox id="txtDSFixed" runat="server" />
+<asp:TextBox id="txtDSHourly" runat="server" />
+<asp:TextBox id="txtDSManual" runat="server" />
+<asp:TextBox id="txtDSRnte" runat="server" />
+<asp:TextBox id="txtDIManual" runat="server" />
+<asp:TextBox id="txtDITnte" runat="server" />
+<asp:TextBox id="txtRecurring" runat="server" />
+<asp:TextBox id="txtDIPercent" runat="server" />
+<asp:TextBox id="txtDIOverhead" runat="server" />
+<asp:TextBox id="txtDIMarketing" runat="server" />
+<asp:TextBox id="txtDIHnte" runat="server" />
+<asp:TextBox id="txtDIHourly" runat="server" />
+<asp:TextBox id="txtDIFixed" runat="server" />
+<asp:TextBox id="txtDSRecurring" runat="server" />
+<asp:TextBox id="txtDSPercent" runat="server" />
+<asp:TextBox id="txtDSOverhead" runat="server" />
+<asp:TextBox id="txtDSMarketing" runat="server" />
+<asp:TextBox id="txtDSHnte" runat="server" />
+<asp:Image id="cmdBrowseFixed" runat="server" />
+<asp:Image id="cmdBrowseHourly" runat="server" />
+<asp:Image id="cmdBrowseHnte" runat="server" />
+<asp:Image id="cmdBrowseMarketing" runat="server" />
+<asp:Image id="cmdBrowseOverhead" runat="server" />
+<asp:Image id="cmdBrowsePercent" runat="server" />
+<asp:Image id="cmdBrowseRecurring" runat="server" />
+<asp:Image id="cmdBrowseTnte" runat="server" />
+<asp:Image id="cmdBrowseManual" runat="server" />
+<asp:Image id="cmdBrowseSFixed" runat="server" />
+<asp:Image id="cmdBrowseSHourly" runat="server" />
+<asp:Image id="cmdBrowseSHnte" runat="server" />
+<asp:Image id="cmdBrowseSMarketing" runat="server" />
+<asp:Image id="cmdBrowseSOverhead" runat="server" />
+<asp:Image id="cmdBrowseSPercent" runat="server" />
+<asp:Image id="cmdBrowseSRecurring" runat="server" />
+<asp:Image id="cmdBrowseSRnte" runat="server" />
+<asp:Image id="cmdBrowseSManual" runat="server" />
+<asp:Label id="Label45" runat="server" />
+<asp:TextBox id="txtDIJoin" runat="server" />
+<asp:Image id="cmdBrowseJoint" runat="server" />
+<asp:Panel id="pnlHdrTop" runat="server"></asp:Panel>
+<asp:Panel id="pnlHdrBottom" runat="server"></asp:Panel>
+<asp:Panel id="pnlTimeExp" runat="server"></asp:Panel>
+<asp:Panel id="pnlTabActivity" runat="server"></asp:Panel>
+<asp:Panel id="pnlTabTemplate" runat="server"></asp:Panel>
+<asp:Panel id="pnlTabOptions" runat="server"></asp:Panel>
+<asp:Panel id="pnlTabMisc" runat="server"></asp:Panel>
+<asp:Panel id="pnlMailSettings" runat="server"></asp:Panel>
+<asp:Panel id="pnlTabMore" runat="server"></asp:Panel>
+<asp:LinkButton id="lnkTimeExp" runat="server" Text="lnkTimeExp" />
+<asp:LinkButton id="lnkActivity" runat="server" Text="lnkActivity" />
+<asp:LinkButton id="lnkTemplates" runat="server" Text="lnkTemplates" />
+<asp:LinkButton id="lnkOptions" runat="server" Text="lnkOptions" />
+<asp:LinkButton id="lnkMisc" runat="server" Text="lnkMisc" />
+<asp:LinkButton id="lnkMore" runat="server" Text="lnkMore" />
+<asp:LinkButton id="LinkMailSettings" runat="server" Text="LinkMailSettings" />
+<asp:Label id="lblCompany" runat="server" />
+<asp:Panel id="pnlHdrMain" runat="server"></asp:Panel>
+<asp:Panel id="pnliFrame" runat="server"></asp:Panel>
+<asp:TextBox id="itxtDateEntGreaterexp" runat="server" />
+<asp:TextBox id="itxtDateEntOlderexp" runat="server" />
+<asp:TextBox id="itxtDateEntGreater" runat="server" />
+<asp:CheckBox id="chkAllowZeroHrTE" runat="server" />
+<asp:CheckBox id="chkTEAuto" runat="server" />
+<asp:CheckBox id="ichkUseProjectCtrl" runat="server" />
+<asp:CheckBox id="ichkShowBHrs" runat="server" />
+<asp:CheckBox id="ichkShowAHrs" runat="server" />
+<asp:CheckBox id="ichkAllowNegTE" runat="server" />
+<asp:CheckBox id="ichkDoNotShowTotals" runat="server" />
+<asp:TextBox id="itxtDateEntOlder" runat="server" />
+<asp:Label id="Label40" runat="server" />
+<asp:TextBox id="txtMinTIncVal" runat="server" />
+<asp:CheckBox id="chkTnEentryEval" runat="server" />
+<asp:CheckBox id="chkAppExpLog" runat="server" />
+<asp:Label id="Label43" runat="server" />
+<asp:Label id="Label58" runat="server" />
+<asp:Label id="Label59" runat="server" />
+<asp:TextBox id="txtSSTimeIncr" runat="server" />
+<asp:ImageButton id="cmdApplyAutoApproveEL" runat="server" AlternateText="cmdApplyAutoApproveEL" />
+<asp:ImageButton id="cmdApplyAutoApproveTE" runat="server" AlternateText="cmdApplyAutoApproveTE" />
+<asp:Panel id="pnlTE" runat="server"></asp:Panel>
+<asp:LinkButton id="lnkHelp" runat="server" Text="lnkHelp" />
+<asp:LinkButton id="lnkSave" runat="server" Text="lnkSave" />
+<asp:ImageButton id="cmdSave" runat="server" AlternateText="cmdSave" />
+<asp:Panel id="pnlTop" runat="server"></asp:Panel>
+<asp:Label id="Label2" runat="server" />
+<asp:Label id="Label5" runat="server" />
+<asp:Label id="Label6" runat="server" />
+<asp:Label id="Label7" runat="server" />
+<asp:Label id="Label8" runat="server" />
+<asp:DropDownList id="ddVacationTime" runat="server" />
+<asp:DropDownList id="ddSickTime" runat="server" />
+<asp:DropDownList id="ddHolidayTime" runat="server" />
+<asp:DropDownList id="ddCompTime" runat="server" />
+<asp:Panel id="pnlActivity" runat="server"></asp:Panel>
+<asp:TextBox id="txtEmpStndHrsDay" runat="server" />
+<asp:Label id="Label1" runat="server" />
+<asp:TextBox id="txtEmpStndHrsWeek" runat="server" />
+<asp:Label id="Label3" runat="server" />
+<asp:Label id="Label4" runat="server" />
+<asp:Label id="Label9" runat="server" />
+<asp:Label id="Label10" runat="server" />
+<asp:DropDownList id="ddDecNo" runat="server" />
+<asp:Label id="Label11" runat="server" />
+<asp:Label id="Label12" runat="server" />
+<asp:Label id="Label13" runat="server" />
+<asp:Label id="Label14" runat="server" />
+<asp:DropDownList id="ddDaysofWeek" runat="server" />
+<asp:DropDownList id="ddFDOYDay" runat="server" />
+<asp:DropDownList id="ddFDOYMonth" runat="server" />
+<asp:DropDownList id="ddFDOYYear" runat="server" />
+<asp:DropDownList id="ddLDOYDay" runat="server" />
+<asp:DropDownList id="ddLDOYMonth" runat="server" />
+<asp:DropDownList id="ddLDOYYear" runat="server" />
+<asp:Label id="Label15" runat="server" />
+<asp:Label id="Label16" runat="server" />
+<asp:Label id="Label19" runat="server" />
+<asp:Label id="Label17" runat="server" />
+<asp:Label id="Label18" runat="server" />
+<asp:TextBox id="txtRate1" runat="server" />
+<asp:TextBox id="txtRate2" runat="server" />
+<asp:TextBox id="txtRate3" runat="server" />
+<asp:DropDownList id="ddCulture" runat="server" />
+<asp:Label id="Label44" runat="server" />
+<asp:Label id="Label46" runat="server" />
+<asp:TextBox id="txtDSRetainer" runat="server" />
+<asp:Image id="cmdBrowseRetainer" runat="server" />
+<asp:Panel id="pnlTemplate" runat="server"></asp:Panel>
+<asp:Label id="Label47" runat="server" />
+<asp:Label id="lblOutgoingserver" runat="server" />
+<asp:Label id="Label48" runat="server" />
+<asp:Label id="Label49" runat="server" />
+<asp:Label id="Label50" runat="server" />
+<asp:TextBox id="txtOutGoingMailServer" runat="server" />
+<asp:TextBox id="txtLoginID" runat="server" />
+<asp:TextBox id="txtPassword" runat="server" />
+<asp:TextBox id="txtOutGoingEmailAdd" runat="server" />
+<asp:Label id="Label51" runat="server" />
+<asp:CheckBox id="chkUseSMTPServerAuth" runat="server" />
+<asp:Label id="Label52" runat="server" />
+<asp:Label id="Label53" runat="server" />
+<asp:Label id="Label54" runat="server" />
+<asp:Label id="Label55" runat="server" />
+<asp:Label id="Label56" runat="server" />
+<asp:Label id="Label57" runat="server" />
+<asp:TextBox id="txtUserName" runat="server" />
+<asp:TextBox id="txtUserPassword" runat="server" />
+<asp:TextBox id="txtPortNo" runat="server" />
+<asp:TextBox id="txtDirName" runat="server" />
+<asp:DropDownList id="ddAuthenticate" runat="server" />
+<asp:DropDownList id="ddDeliveryMethod" runat="server" />
+<asp:Image id="Image1" runat="server" />
+<asp:CheckBox id="chkUseSSL" runat="server" />
+<asp:Panel id="pnlMail" runat="server"></asp:Panel>
+</form></body></html>

@@ -1,0 +1,72 @@
+<%@ Page Language="C#" AutoEventWireup="false" Inherits="WebSuite.MoreReports" %>
+<html>
+<head><title>MoreReports</title></head>
+<body><form id="form1" runat="server">
+<asp:TreeView id="tv" runat="server" />
+<asp:Panel id="Panel1" runat="server"></asp:Panel>
+<asp:DropDownList id="cmbDate1" runat="server" AutoPostBack="true" />
+<asp:DropDownList id="cmbField1" runat="server" />
+<asp:TextBox id="dateFrom1" runat="server" />
+<asp:TextBox id="dateTo1" runat="server" />
+<asp:CheckBox id="chk1" runat="server" />
+<asp:RadioButton id="opt1a" runat="server" />
+<asp:RadioButton id="opt1o" runat="server" />
+<asp:DropDownList id="cmbDate2" runat="server" AutoPostBack="true" />
+<asp:DropDownList id="cmbField2" runat="server" />
+<asp:TextBox id="dateFrom2" runat="server" />
+<asp:TextBox id="dateTo2" runat="server" />
+<asp:CheckBox id="chk2" runat="server" />
+<asp:RadioButton id="opt2a" runat="server" />
+<asp:RadioButton id="opt2o" runat="server" />
+<asp:DropDownList id="cmbField3" runat="server" AutoPostBack="true" />
+<asp:CheckBox id="chk3" runat="server" />
+<asp:RadioButton id="Opt3a" runat="server" />
+<asp:RadioButton id="Opt3o" runat="server" />
+<asp:DropDownList id="cmbField4" runat="server" AutoPostBack="true" />
+<asp:CheckBox id="chk4" runat="server" />
+<asp:RadioButton id="Opt4a" runat="server" />
+<asp:RadioButton id="Opt4o" runat="server" />
+<asp:DropDownList id="cmbField5" runat="server" AutoPostBack="true" />
+<asp:CheckBox id="chk5" runat="server" />
+<asp:RadioButton id="Opt5a" runat="server" />
+<asp:RadioButton id="Opt5o" runat="server" />
+<asp:DropDownList id="cmbField6" runat="server" AutoPostBack="true" />
+<asp:CheckBox id="chk6" runat="server" />
+<asp:RadioButton id="Opt6a" runat="server" />
+<asp:RadioButton id="Opt6o" runat="server" />
+<asp:Label id="lblDateFrom" runat="server" />
+<asp:Label id="lblDateTo" runat="server" />
+<asp:Label id="Label1" runat="server" />
+<asp:Label id="Label2" runat="server" />
+<asp:Label id="Label3" runat="server" />
+<asp:Label id="Label4" runat="server" />
+<asp:Label id="Label5" runat="server" />
+<asp:Label id="Label6" runat="server" />
+<asp:Label id="Label7" runat="server" />
+<asp:Label id="Label8" runat="server" />
+<asp:Label id="Label9" runat="server" />
+<asp:Label id="Label10" runat="server" />
+<asp:TextBox id="txtQuery" runat="server" />
+<asp:Label id="Label11" runat="server" />
+<asp:CheckBox id="chkAppend" runat="server" />
+<asp:RadioButton id="OptQSa" runat="server" />
+<asp:RadioButton id="OptQSo" runat="server" />
+<asp:Label id="lblReportName" runat="server" />
+<asp:DropDownList id="cmbFrom3" runat="server" />
+<asp:DropDownList id="cmbTo3" runat="server" />
+<asp:DropDownList id="cmbFrom4" runat="server" />
+<asp:DropDownList id="cmbTo4" runat="server" />
+<asp:DropDownList id="cmbFrom5" runat="server" />
+<asp:DropDownList id="cmbTo5" runat="server" />
+<asp:DropDownList id="cmbFrom6" runat="server" />
+<asp:DropDownList id="cmbTo6" runat="server" />
+<asp:Label id="Label12" runat="server" />
+<asp:Panel id="Panel2" runat="server"></asp:Panel>
+<asp:Image id="Image1" runat="server" />
+<asp:ImageButton id="cmdViewReports" runat="server" AlternateText="cmdViewReports" />
+<asp:LinkButton id="lnkHelp" runat="server" Text="lnkHelp" />
+<asp:LinkButton id="lnkViewReport" runat="server" Text="lnkViewReport" />
+<asp:LinkButton id="lnkClose" runat="server" Text="lnkClose" />
+<asp:ImageButton id="cmdClose" runat="server" AlternateText="cmdClose" />
+<asp:Panel id="Panel3" runat="server"></asp:Panel>
+</form></body></html>
