@@ -50,7 +50,7 @@
 <asp:DropDownList id="DDExpnseAccntID" runat="server" />
 <asp:DropDownList id="DDIncAccntID" runat="server" />
 <asp:Label id="Label9" runat="server" />
-<asp:DropDownList id="ddExpenseType" runat="server" />
+<asp:DropDownList id="ddExpenseType" runat="server"><asp:ListItem Value="0">Other Charge Item</asp:ListItem><asp:ListItem Value="1">Inventory</asp:ListItem><asp:ListItem Value="2">Non-Inventory</asp:ListItem></asp:DropDownList>
 <asp:Panel id="pnlOther" runat="server"></asp:Panel>
 <asp:LinkButton id="lnkClose" runat="server" Text="lnkClose" />
 <asp:LinkButton id="lnkCancel" runat="server" Text="lnkCancel" />

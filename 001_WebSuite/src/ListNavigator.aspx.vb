@@ -120,7 +120,7 @@ Partial Public Class ListNavigator
         End If
     End Sub
 
-    Private Sub LinkButton1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub LinkButton1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles LinkButton1.Click
         Me.Page.ClientScript.RegisterClientScriptBlock(GetType(ListNavigator), "Open Timer Window", "<script language=Javascript> window.open('ActivityCodes.aspx','_blank','status=1,top=20,left=70,toolbar=0,height=400,scrollbars=1,resizable=1,width =710');</script>")
     End Sub
 

@@ -20,7 +20,7 @@
 <asp:CheckBox id="ichkTax3FieldforTE" runat="server" />
 <asp:CheckBox id="ichkTax2FieldforTE" runat="server" />
 <asp:CheckBox id="chkAutoFillSimpleTE" runat="server" />
-<asp:DropDownList id="ddAutoFillSimpleTECount" runat="server" />
+<asp:DropDownList id="ddAutoFillSimpleTECount" runat="server"><asp:ListItem Value="5">5</asp:ListItem><asp:ListItem Value="10">10</asp:ListItem><asp:ListItem Value="15">15</asp:ListItem><asp:ListItem Value="20">20</asp:ListItem><asp:ListItem Value="25">25</asp:ListItem><asp:ListItem Value="30">30</asp:ListItem></asp:DropDownList>
 <asp:Panel id="pnlMiddle" runat="server"></asp:Panel>
 <asp:Panel id="Panel1" runat="server"></asp:Panel>
 </form></body></html>

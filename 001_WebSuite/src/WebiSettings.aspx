@@ -19,7 +19,7 @@
 <asp:TextBox id="itxtMaxRecords" runat="server" />
 <asp:TextBox id="itxtDateEntOlder" runat="server" />
 <asp:CheckBox id="chkAutoFillSimpleTE" runat="server" />
-<asp:DropDownList id="ddAutoFillSimpleTECount" runat="server" />
+<asp:DropDownList id="ddAutoFillSimpleTECount" runat="server"><asp:ListItem Value="5">5</asp:ListItem><asp:ListItem Value="10">10</asp:ListItem><asp:ListItem Value="15">15</asp:ListItem><asp:ListItem Value="20">20</asp:ListItem><asp:ListItem Value="25">25</asp:ListItem><asp:ListItem Value="30">30</asp:ListItem></asp:DropDownList>
 <asp:CheckBox id="chkDntDelInv" runat="server" />
 <asp:Label id="Label1" runat="server" />
 <asp:DropDownList id="ddAvailableFields" runat="server" AutoPostBack="true" />

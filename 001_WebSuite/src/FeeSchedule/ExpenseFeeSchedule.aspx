@@ -2,7 +2,7 @@
 <html>
 <head><title>ExpenseFeeSchedule</title></head>
 <body><form id="Form1" runat="server">
-<asp:DropDownList id="ddStatus" runat="server" />
+<asp:DropDownList id="ddStatus" runat="server"><asp:ListItem Value="Active">Active</asp:ListItem><asp:ListItem Value="Inactive">Inactive</asp:ListItem></asp:DropDownList>
 <asp:Label id="lblstatus" runat="server" />
 <asp:DropDownList id="ddScheduleID" runat="server" AutoPostBack="true" />
 <asp:TextBox id="txtDescription" runat="server" />

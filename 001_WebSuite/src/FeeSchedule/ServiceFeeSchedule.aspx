@@ -3,7 +3,7 @@
 <head><title>ServiceFeeSchedule</title></head>
 <body><form id="Form1" runat="server">
 <asp:DropDownList id="FSID" runat="server" AutoPostBack="true" />
-<asp:DropDownList id="SFSStatus" runat="server" />
+<asp:DropDownList id="SFSStatus" runat="server"><asp:ListItem Value="Active">Active</asp:ListItem><asp:ListItem Value="Inactive">Inactive</asp:ListItem></asp:DropDownList>
 <asp:TextBox id="TxtSFSName" runat="server" />
 <asp:Label id="lblScheduleID" runat="server" />
 <asp:Label id="lblScheduleDesc" runat="server" />
@@ -78,5 +78,5 @@
 <asp:ImageButton id="cmdAssign" runat="server" AlternateText="cmdAssign" />
 <asp:Panel id="CommandPanel" runat="server"></asp:Panel>
 <asp:TextBox id="TxtFSAssigned" runat="server" />
-<asp:ListBox id="LstReports" runat="server" AutoPostBack="true" />
+<asp:ListBox id="LstReports" runat="server" AutoPostBack="true"><asp:ListItem Value="Service Fee Schedule Report">Service Fee Schedule Report</asp:ListItem><asp:ListItem Value="Service Fee Schedule with cost">Service Fee Schedule with cost</asp:ListItem></asp:ListBox>
 </form></body></html>

@@ -4,7 +4,7 @@
 <body><form id="Form1" runat="server">
 <asp:Label id="lblAction" runat="server" />
 <asp:Label id="lblViewBy" runat="server" />
-<asp:DropDownList id="cmbViewBy" runat="server" AutoPostBack="true" />
+<asp:DropDownList id="cmbViewBy" runat="server" AutoPostBack="true"><asp:ListItem Value="All">All</asp:ListItem><asp:ListItem Value="User">User</asp:ListItem><asp:ListItem Value="Module">Module</asp:ListItem><asp:ListItem Value="Action">Action</asp:ListItem></asp:DropDownList>
 <asp:DropDownList id="cmbAction" runat="server" AutoPostBack="true" />
 <asp:DropDownList id="cmbPeriod" runat="server" AutoPostBack="true" />
 <asp:Label id="Label6" runat="server" />
