@@ -1,6 +1,6 @@
 <%@ Page Language="C#" AutoEventWireup="false" Inherits="WebSuite.Groups" %>
 <html>
-<head id="Head1" runat="server"><title id="Title" runat="server"></title></head>
+<head id="Head1" runat="server"><title></title></head>
 <body><form id="Form1" runat="server">
 <asp:DataGrid id="gridGrps" runat="server" AutoGenerateColumns="false" AllowPaging="true" AllowSorting="true"><Columns>
 <asp:ButtonColumn CommandName="Select" Text="Select" />
