@@ -340,14 +340,14 @@ CREATE TABLE BillingScheduleDetail (
 );
 CREATE TABLE AccountList (
   AccountID TEXT PRIMARY KEY,
-  AccountDesc TEXT,
-  AccountName TEXT,
   AccountTypeID INTEGER,
-  IsInactive INTEGER,
-  LastUpdated DATETIME,
+  AccountName TEXT,
+  ParentAccountID TEXT,
+  AccountDesc TEXT,
   OpenBalance DOUBLE,
   OpenBalanceDate DATETIME,
-  ParentAccountID TEXT
+  IsInactive INTEGER,
+  LastUpdated DATETIME
 );
 CREATE TABLE AccountTypeList (
   AccountTypeID INTEGER PRIMARY KEY,
@@ -719,7 +719,8 @@ CREATE TABLE Activity (
   OTBR DOUBLE,
   Tax1_Rate DOUBLE,
   Tax2_Rate DOUBLE,
-  Tax3_Rate DOUBLE
+  Tax3_Rate DOUBLE,
+  LastUpdated DATETIME
 );
 CREATE TABLE Expense (
   ExpID TEXT PRIMARY KEY,
@@ -738,7 +739,8 @@ CREATE TABLE Expense (
   Reimbursable INTEGER,
   Tax1_Rate DOUBLE,
   Tax2_Rate DOUBLE,
-  Tax3_Rate DOUBLE
+  Tax3_Rate DOUBLE,
+  LastUpdated DATETIME
 );
 CREATE TABLE ActivityGroup (
   AGID TEXT PRIMARY KEY,
