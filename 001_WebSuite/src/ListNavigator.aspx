@@ -1,6 +1,6 @@
 <%@ Page Language="C#" AutoEventWireup="false" Inherits="WebSuite.ListNavigator" %>
 <html>
-<head><title>ListNavigator</title></head>
+<head><title>ListNavigator</title><script type="text/javascript" src="Script/General.js"></script></head>
 <body><form id="Form1" runat="server">
 <asp:Panel id="pnlBody1" runat="server"></asp:Panel>
 <asp:Label id="lblEC" runat="server" />

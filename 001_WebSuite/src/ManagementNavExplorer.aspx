@@ -1,6 +1,6 @@
 <%@ Page Language="C#" AutoEventWireup="false" Inherits="WebSuite.ManagementNavExp_ManagementNavExp" %>
 <html>
-<head><title>ManagementNavExp_ManagementNavExp</title></head>
+<head><title>ManagementNavExp_ManagementNavExp</title><script type="text/javascript" src="Script/General.js"></script></head>
 <body><form id="ManagementNavExp" runat="server">
 <asp:Label id="lblCompany" runat="server" />
 <asp:Label id="lblVersion" runat="server" />
@@ -31,4 +31,5 @@
 <asp:Panel id="pnliFrame" runat="server"></asp:Panel>
 <span id="objiframe" runat="server"></span>
 <asp:Panel id="PnlMain" runat="server"></asp:Panel>
+<iframe id="ifrmExplorer"></iframe>
 </form></body></html>

@@ -1,6 +1,6 @@
 <%@ Page Language="C#" AutoEventWireup="false" Inherits="WebSuite.ManagementNavigator" %>
 <html>
-<head><title>ManagementNavigator</title></head>
+<head><title>ManagementNavigator</title><script type="text/javascript" src="Script/General.js"></script></head>
 <body><form id="ManagementNav" runat="server">
 <asp:Panel id="pnlBody1" runat="server"></asp:Panel>
 <asp:ImageButton id="ImgLogOut" runat="server" AlternateText="ImgLogOut" />

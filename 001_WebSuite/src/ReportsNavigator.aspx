@@ -1,6 +1,6 @@
 <%@ Page Language="C#" AutoEventWireup="false" Inherits="WebSuite.ReportsNavigator" %>
 <html>
-<head><title>ReportsNavigator</title></head>
+<head><title>ReportsNavigator</title><script type="text/javascript" src="Script/General.js"></script></head>
 <body><form id="Form1" runat="server">
 <asp:Panel id="pnlBody1" runat="server"></asp:Panel>
 <asp:LinkButton id="LinkWorkInHand" runat="server" Text="LinkWorkInHand" />

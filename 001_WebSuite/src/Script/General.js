@@ -20,3 +20,18 @@ function setBackgroungImage(id, img) {
 }
 function btn_onmouseover(btn, img) { btn.src = img; }
 function btn_onmouseout(btn, img) { btn.src = img; }
+function OpenTabbedPage(url, name, panel) {
+    var w = window.open(url + '?tabname=' + panel, name, 'status=1,toolbar=0,scrollbars=1,resizable=1');
+    if (w) w.focus();
+    return false;
+}
+function OpenPageFixed(url, name, width, height, scroll) {
+    var w = window.open(url, name, 'status=1,toolbar=0,resizable=0,scrollbars=' + scroll + ',width=' + width + ',height=' + height);
+    if (w) w.focus();
+    return false;
+}
+function showManagementExpPages(link, url) {
+    var f = document.getElementById('ifrmExplorer');
+    if (f) f.src = url; else window.location = url;
+    return false;
+}
