@@ -339,25 +339,15 @@ CREATE TABLE BillingScheduleDetail (
   TransactionID GUID
 );
 CREATE TABLE AccountList (
-<<<<<<< HEAD
-  AccountID TEXT PRIMARY KEY,
-=======
   AccountID TEXT COLLATE NOCASE PRIMARY KEY,
-  AccountDesc TEXT COLLATE NOCASE,
-  AccountName TEXT COLLATE NOCASE,
->>>>>>> main
   AccountTypeID INTEGER,
-  AccountName TEXT,
-  ParentAccountID TEXT,
-  AccountDesc TEXT,
+  AccountName TEXT COLLATE NOCASE,
+  ParentAccountID TEXT COLLATE NOCASE,
+  AccountDesc TEXT COLLATE NOCASE,
   OpenBalance DOUBLE,
   OpenBalanceDate DATETIME,
-<<<<<<< HEAD
   IsInactive INTEGER,
   LastUpdated DATETIME
-=======
-  ParentAccountID TEXT COLLATE NOCASE
->>>>>>> main
 );
 CREATE TABLE AccountTypeList (
   AccountTypeID INTEGER PRIMARY KEY,
