@@ -17,7 +17,7 @@
 <asp:ImageButton id="ibtnReturn" runat="server" AlternateText="ibtnReturn" />
 <asp:ImageButton id="ibtnRefresh" runat="server" AlternateText="ibtnRefresh" />
 <asp:Label id="lblRows" runat="server" />
-<asp:DropDownList id="ddRows" runat="server" AutoPostBack="true" />
+<asp:DropDownList id="ddRows" runat="server" AutoPostBack="true"><asp:ListItem Value="10">10</asp:ListItem><asp:ListItem Value="20">20</asp:ListItem><asp:ListItem Value="50">50</asp:ListItem><asp:ListItem Value="100">100</asp:ListItem></asp:DropDownList>
 <asp:CheckBox id="ichkOnlyWebUsers" runat="server" />
 <asp:Panel id="pnlTop" runat="server"></asp:Panel>
 <asp:TextBox id="itxtNoOfAvailableLicense" runat="server" />

@@ -155,7 +155,13 @@ Namespace Global.System.Data.OleDb
         Private Shared ReadOnly StoredDate As New Global.System.Text.RegularExpressions.Regex("^\d{4}-\d{2}-\d{2} \d{2}:\d{2}:\d{2}(\.\d{1,7})?$")
 
         Public Overrides Function GetValue(ByVal ordinal As Integer) As Object
-            Dim v As Object = _r.GetValue(ordinal)
+            Dim v As Object
+            Try
+                v = _r.GetValue(ordinal)
+            Catch ex As FormatException
+                ' A date column holding a date the code wrote as US text (LastUpdated='12/14/2026 10:22:28 PM') reads as Jet reads it.
+                Return Date.Parse(_r.GetString(ordinal), Global.System.Globalization.CultureInfo.GetCultureInfo("en-US"))
+            End Try
             If TypeOf v Is String AndAlso StoredDate.IsMatch(CStr(v)) AndAlso _r.GetDataTypeName(ordinal) = "" Then
                 Return Date.Parse(CStr(v), Global.System.Globalization.CultureInfo.InvariantCulture)
             End If

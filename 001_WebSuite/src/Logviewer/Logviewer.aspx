@@ -6,7 +6,7 @@
 <asp:Label id="lblViewBy" runat="server" />
 <asp:DropDownList id="cmbViewBy" runat="server" AutoPostBack="true"><asp:ListItem Value="All">All</asp:ListItem><asp:ListItem Value="User">User</asp:ListItem><asp:ListItem Value="Module">Module</asp:ListItem><asp:ListItem Value="Action">Action</asp:ListItem></asp:DropDownList>
 <asp:DropDownList id="cmbAction" runat="server" AutoPostBack="true" />
-<asp:DropDownList id="cmbPeriod" runat="server" AutoPostBack="true" />
+<asp:DropDownList id="cmbPeriod" runat="server" AutoPostBack="true"><asp:ListItem Value="Day">Day</asp:ListItem><asp:ListItem Value="Week">Week</asp:ListItem><asp:ListItem Value="Month">Month</asp:ListItem><asp:ListItem Value="Year">Year</asp:ListItem><asp:ListItem Value="Custom">Custom</asp:ListItem></asp:DropDownList>
 <asp:Label id="Label6" runat="server" />
 <asp:DropDownList id="ddToYear" runat="server" />
 <asp:DropDownList id="ddToDay" runat="server" />
@@ -31,7 +31,7 @@
 <asp:ImageButton id="cmdPrint" runat="server" AlternateText="cmdPrint" />
 <asp:LinkButton id="lnkHelp" runat="server" Text="lnkHelp" />
 <asp:Label id="lblRows" runat="server" />
-<asp:DropDownList id="ddRows" runat="server" AutoPostBack="true" />
+<asp:DropDownList id="ddRows" runat="server" AutoPostBack="true"><asp:ListItem Value="10">10</asp:ListItem><asp:ListItem Value="20">20</asp:ListItem><asp:ListItem Value="50">50</asp:ListItem><asp:ListItem Value="100">100</asp:ListItem></asp:DropDownList>
 <asp:LinkButton id="lnkDelete" runat="server" Text="lnkDelete" />
 <asp:ImageButton id="cmdDelete" runat="server" AlternateText="cmdDelete" />
 <asp:Panel id="pnlTB" runat="server"></asp:Panel>

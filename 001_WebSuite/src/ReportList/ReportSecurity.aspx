@@ -17,7 +17,7 @@
 <asp:LinkButton id="lnkHelp" runat="server" Text="lnkHelp" />
 <asp:ImageButton id="cmdHelp" runat="server" AlternateText="cmdHelp" />
 <asp:Label id="lblRows" runat="server" />
-<asp:DropDownList id="ddRows" runat="server" AutoPostBack="true" />
+<asp:DropDownList id="ddRows" runat="server" AutoPostBack="true"><asp:ListItem Value="10">10</asp:ListItem><asp:ListItem Value="20">20</asp:ListItem><asp:ListItem Value="50">50</asp:ListItem><asp:ListItem Value="100">100</asp:ListItem></asp:DropDownList>
 <asp:ImageButton id="cmdSave" runat="server" AlternateText="cmdSave" />
 <asp:LinkButton id="lnkSave" runat="server" Text="lnkSave" />
 <asp:Label id="lblEmployee" runat="server" />

@@ -4,14 +4,14 @@
 <body><form id="form1" runat="server">
 <asp:TreeView id="tv" runat="server" />
 <asp:Panel id="Panel1" runat="server"></asp:Panel>
-<asp:DropDownList id="cmbDate1" runat="server" AutoPostBack="true" />
+<asp:DropDownList id="cmbDate1" runat="server" AutoPostBack="true"><asp:ListItem Value="All Dates">All Dates</asp:ListItem><asp:ListItem Value="Today">Today</asp:ListItem><asp:ListItem Value="This Week to Date">This Week to Date</asp:ListItem><asp:ListItem Value="This Month to Date">This Month to Date</asp:ListItem><asp:ListItem Value="This Quarter to Date">This Quarter to Date</asp:ListItem><asp:ListItem Value="This Year to Date">This Year to Date</asp:ListItem><asp:ListItem Value="Last Week">Last Week</asp:ListItem><asp:ListItem Value="Last Month">Last Month</asp:ListItem><asp:ListItem Value="Last Quarter">Last Quarter</asp:ListItem><asp:ListItem Value="Last Year">Last Year</asp:ListItem></asp:DropDownList>
 <asp:DropDownList id="cmbField1" runat="server" />
 <asp:TextBox id="dateFrom1" runat="server" />
 <asp:TextBox id="dateTo1" runat="server" />
 <asp:CheckBox id="chk1" runat="server" />
 <asp:RadioButton id="opt1a" runat="server" />
 <asp:RadioButton id="opt1o" runat="server" />
-<asp:DropDownList id="cmbDate2" runat="server" AutoPostBack="true" />
+<asp:DropDownList id="cmbDate2" runat="server" AutoPostBack="true"><asp:ListItem Value="All Dates">All Dates</asp:ListItem><asp:ListItem Value="Today">Today</asp:ListItem><asp:ListItem Value="This Week to Date">This Week to Date</asp:ListItem><asp:ListItem Value="This Month to Date">This Month to Date</asp:ListItem><asp:ListItem Value="This Quarter to Date">This Quarter to Date</asp:ListItem><asp:ListItem Value="This Year to Date">This Year to Date</asp:ListItem><asp:ListItem Value="Last Week">Last Week</asp:ListItem><asp:ListItem Value="Last Month">Last Month</asp:ListItem><asp:ListItem Value="Last Quarter">Last Quarter</asp:ListItem><asp:ListItem Value="Last Year">Last Year</asp:ListItem></asp:DropDownList>
 <asp:DropDownList id="cmbField2" runat="server" />
 <asp:TextBox id="dateFrom2" runat="server" />
 <asp:TextBox id="dateTo2" runat="server" />
