@@ -44,13 +44,13 @@ CREATE TABLE WebUsers (
   Misc1 TEXT COLLATE NOCASE
 );
 CREATE TABLE SecurityTable (
-  ModuleID INTEGER,
+  ModuleID INTEGER DEFAULT 0,
   EmployeeID TEXT COLLATE NOCASE,
   Settings TEXT COLLATE NOCASE,
   PRIMARY KEY (ModuleID, EmployeeID)
 );
 CREATE TABLE EmpSecurityTemplate (
-  ModuleID INTEGER,
+  ModuleID INTEGER DEFAULT 0,
   SettingName TEXT COLLATE NOCASE,
   Settings TEXT COLLATE NOCASE,
   PRIMARY KEY (ModuleID, SettingName)
@@ -58,7 +58,7 @@ CREATE TABLE EmpSecurityTemplate (
 CREATE TABLE BQLicense (
   ProductCode TEXT COLLATE NOCASE,
   LicKey TEXT COLLATE NOCASE,
-  NumofUsers INTEGER
+  NumofUsers INTEGER DEFAULT 0
 );
 CREATE TABLE CustomLabel (
   CustomLabelID GUID PRIMARY KEY,
@@ -77,81 +77,81 @@ CREATE TABLE TimeEntry (
   ApprovalStatus TEXT COLLATE NOCASE,
   ApprovedBy TEXT COLLATE NOCASE,
   EmployeeID TEXT COLLATE NOCASE,
-  IsSub INTEGER,
+  IsSub INTEGER DEFAULT 0,
   LastUpdated DATETIME,
   ProjectID TEXT COLLATE NOCASE,
   ProjectName TEXT COLLATE NOCASE,
-  ShowMemoOnInvoice INTEGER,
-  ShowMemoOnJournal INTEGER,
-  StartTime DATETIME,
-  StopTime DATETIME,
-  TEBill INTEGER,
+  ShowMemoOnInvoice INTEGER DEFAULT 0,
+  ShowMemoOnJournal INTEGER DEFAULT 0,
+  StartTime INTEGER,
+  StopTime INTEGER,
+  TEBill INTEGER DEFAULT 0,
   TEBillRate DOUBLE,
   TEBillStatus TEXT COLLATE NOCASE,
-  TECompTime INTEGER,
+  TECompTime INTEGER DEFAULT 0,
   TECostRate DOUBLE,
   TEDate DATETIME,
   TEDescription TEXT COLLATE NOCASE,
-  TEFlag1 INTEGER,
-  TEFlag2 INTEGER,
-  TEFlag3 INTEGER,
+  TEFlag1 INTEGER DEFAULT 0,
+  TEFlag2 INTEGER DEFAULT 0,
+  TEFlag3 INTEGER DEFAULT 0,
   TEHours DOUBLE,
   TEMemo TEXT COLLATE NOCASE,
-  TEMemoExists INTEGER,
-  TEOT INTEGER,
+  TEMemoExists INTEGER DEFAULT 0,
+  TEOT INTEGER DEFAULT 0,
   TEOther1 TEXT COLLATE NOCASE,
-  TEPosted INTEGER,
+  TEPosted INTEGER DEFAULT 0,
   TETax1 DOUBLE,
   TETax2 DOUBLE,
   TETax3 DOUBLE,
-  TETaxFlag INTEGER,
-  TEXtraWork INTEGER,
+  TETaxFlag INTEGER DEFAULT 0,
+  TEXtraWork INTEGER DEFAULT 0,
   TransactionID GUID,
   VendorBillID GUID,
   WUD DOUBLE
 );
 CREATE TABLE ExpenseLog (
   ELID GUID PRIMARY KEY,
-  LastUpdated DATETIME,
-  ELDate DATETIME,
   EmployeeID TEXT COLLATE NOCASE,
   ProjectID TEXT COLLATE NOCASE,
   ExpID TEXT COLLATE NOCASE,
   ELDescription TEXT COLLATE NOCASE,
-  ApprovedBy TEXT COLLATE NOCASE,
-  ELBilled TEXT COLLATE NOCASE,
-  ELMemo TEXT COLLATE NOCASE,
-  ELMemoFlag INTEGER,
-  ELUnits DOUBLE,
   ELCost DOUBLE,
+  ELUnits DOUBLE,
   ELMarkUp DOUBLE,
   ELChgAmt DOUBLE,
+  ELMemo TEXT COLLATE NOCASE,
+  LastUpdated DATETIME,
+  ELDate DATETIME,
+  ApprovedBy TEXT COLLATE NOCASE,
+  ELBilled TEXT COLLATE NOCASE,
+  ELMemoFlag INTEGER DEFAULT 0,
   ELTax1 DOUBLE,
   ELTax2 DOUBLE,
   ELTax3 DOUBLE,
-  ELTaxFlag INTEGER,
-  ELBillable INTEGER,
+  ELTaxFlag INTEGER DEFAULT 0,
+  ELBillable INTEGER DEFAULT 0,
   ApprovalStatus TEXT COLLATE NOCASE,
-  Reimbursable INTEGER,
-  ELPaid INTEGER,
-  ELPosted INTEGER,
-  ELFlag1 INTEGER,
-  ELFlag2 INTEGER,
-  ELFlag3 INTEGER,
-  IsProduct INTEGER,
-  isSub INTEGER,
-  ShowMemoOnInvoice INTEGER,
-  ShowMemoOnJournal INTEGER,
+  Reimbursable INTEGER DEFAULT 0,
+  ELPaid INTEGER DEFAULT 0,
+  ELPosted INTEGER DEFAULT 0,
+  ELFlag1 INTEGER DEFAULT 0,
+  ELFlag2 INTEGER DEFAULT 0,
+  ELFlag3 INTEGER DEFAULT 0,
+  IsProduct INTEGER DEFAULT 0,
+  isSub INTEGER DEFAULT 0,
+  ShowMemoOnInvoice INTEGER DEFAULT 0,
+  ShowMemoOnJournal INTEGER DEFAULT 0,
   TransactionID GUID,
   TransNumOld TEXT COLLATE NOCASE,
   WUD DOUBLE
 );
 CREATE TABLE EmployeeProjectData (
-  ID GUID PRIMARY KEY,
+  ID TEXT COLLATE NOCASE,
   EmployeeID TEXT COLLATE NOCASE,
-  IsExpense INTEGER,
+  IsExpense INTEGER DEFAULT 0,
   LastUpdated DATETIME,
-  LineID GUID,
+  LineID GUID PRIMARY KEY,
   ProjectID TEXT COLLATE NOCASE,
   Units DOUBLE
 );
@@ -191,7 +191,7 @@ CREATE TABLE TransactionTable (
   InvoiceDate DATETIME,
   InvRetainerAmtApplied DOUBLE,
   InvSendStatementFlag TEXT COLLATE NOCASE,
-  isDraft INTEGER,
+  isDraft INTEGER DEFAULT 0,
   LastUpdated DATETIME,
   LateFeeAmt DOUBLE,
   LateFeeDate DATETIME,
@@ -212,17 +212,17 @@ CREATE TABLE TransactionTable (
   TransactionInvDateTo DATETIME,
   TransactionInvDiscount DOUBLE,
   TransactionInvNum TEXT COLLATE NOCASE,
-  TransactionInvPPNum INTEGER,
+  TransactionInvPPNum INTEGER DEFAULT 0,
   TransactionInvSendBillFlag TEXT COLLATE NOCASE,
-  TransactionJointInv INTEGER,
-  TransactionManInv INTEGER,
+  TransactionJointInv INTEGER DEFAULT 0,
+  TransactionManInv INTEGER DEFAULT 0,
   TransactionManInvMiscAmt DOUBLE,
   TransactionManInvPaidToday DOUBLE,
   TransactionMemo TEXT COLLATE NOCASE,
   TransactionMemo2 TEXT COLLATE NOCASE,
   TransactionPayAmtApplied DOUBLE,
   TransactionPayLateFeeRecd DOUBLE,
-  UsedWUD INTEGER,
+  UsedWUD INTEGER DEFAULT 0,
   VendorExpenseAmt DOUBLE,
   VendorExpenseTaxAmt DOUBLE,
   VendorServiceAmt DOUBLE,
@@ -262,7 +262,7 @@ CREATE TABLE TransactionArchive (
   InvoiceDate DATETIME,
   InvRetainerAmtApplied DOUBLE,
   InvSendStatementFlag TEXT COLLATE NOCASE,
-  isDraft INTEGER,
+  isDraft INTEGER DEFAULT 0,
   LastUpdated DATETIME,
   LateFeeAmt DOUBLE,
   LateFeeDate DATETIME,
@@ -283,17 +283,17 @@ CREATE TABLE TransactionArchive (
   TransactionInvDateTo DATETIME,
   TransactionInvDiscount DOUBLE,
   TransactionInvNum TEXT COLLATE NOCASE,
-  TransactionInvPPNum INTEGER,
+  TransactionInvPPNum INTEGER DEFAULT 0,
   TransactionInvSendBillFlag TEXT COLLATE NOCASE,
-  TransactionJointInv INTEGER,
-  TransactionManInv INTEGER,
+  TransactionJointInv INTEGER DEFAULT 0,
+  TransactionManInv INTEGER DEFAULT 0,
   TransactionManInvMiscAmt DOUBLE,
   TransactionManInvPaidToday DOUBLE,
   TransactionMemo TEXT COLLATE NOCASE,
   TransactionMemo2 TEXT COLLATE NOCASE,
   TransactionPayAmtApplied DOUBLE,
   TransactionPayLateFeeRecd DOUBLE,
-  UsedWUD INTEGER,
+  UsedWUD INTEGER DEFAULT 0,
   VendorExpenseAmt DOUBLE,
   VendorExpenseTaxAmt DOUBLE,
   VendorServiceAmt DOUBLE,
@@ -309,19 +309,19 @@ CREATE TABLE Payment (
   PayMemo TEXT COLLATE NOCASE,
   PayMethod TEXT COLLATE NOCASE,
   PayRef TEXT COLLATE NOCASE,
-  PayRetainer INTEGER
+  PayRetainer INTEGER DEFAULT 0
 );
 CREATE TABLE ManInvDetail (
   ManInvDetailID GUID PRIMARY KEY,
-  ExpFlag INTEGER,
+  ExpFlag INTEGER DEFAULT 0,
   ManInvDetailAmt DOUBLE,
   ManInvDetailDesc TEXT COLLATE NOCASE,
   ManInvDetailTaxAmt DOUBLE,
   ManInvDetailTaxPerc DOUBLE,
   ManInvDetailTot DOUBLE,
   ManInvItemID TEXT COLLATE NOCASE,
-  ManInvItemType INTEGER,
-  ManInvLineNum INTEGER,
+  ManInvItemType INTEGER DEFAULT 0,
+  ManInvLineNum INTEGER DEFAULT 0,
   PercentComplete DOUBLE,
   TransactionID GUID
 );
@@ -330,20 +330,28 @@ CREATE TABLE BillingScheduleDetail (
   BSDAmount DOUBLE,
   BSDBillNum TEXT COLLATE NOCASE,
   BSDDate DATETIME,
-  BSDInclExp INTEGER,
+  BSDInclExp INTEGER DEFAULT 0,
   BSDNotes TEXT COLLATE NOCASE,
   BSDRetainerAppliedAmt DOUBLE,
   BSDStatus TEXT COLLATE NOCASE,
-  BSShowNotesonInv INTEGER,
+  BSShowNotesonInv INTEGER DEFAULT 0,
   ProjectID TEXT COLLATE NOCASE,
   TransactionID GUID
 );
 CREATE TABLE AccountList (
   AccountID TEXT COLLATE NOCASE PRIMARY KEY,
+<<<<<<< HEAD
   AccountTypeID INTEGER,
   AccountName TEXT COLLATE NOCASE,
   ParentAccountID TEXT COLLATE NOCASE,
   AccountDesc TEXT COLLATE NOCASE,
+=======
+  AccountDesc TEXT COLLATE NOCASE,
+  AccountName TEXT COLLATE NOCASE,
+  AccountTypeID INTEGER DEFAULT 0,
+  IsInactive INTEGER DEFAULT 0,
+  LastUpdated DATETIME,
+>>>>>>> main
   OpenBalance DOUBLE,
   OpenBalanceDate DATETIME,
   IsInactive INTEGER,
@@ -357,10 +365,10 @@ CREATE TABLE AccountTypeList (
 -- Projects, budgets and estimates
 CREATE TABLE Project (
   ProjectID TEXT COLLATE NOCASE PRIMARY KEY,
-  ACRateSwitch INTEGER,
-  AlwaysInBR INTEGER,
-  AutoApproveEL INTEGER,
-  AutoApproveTE INTEGER,
+  ACRateSwitch INTEGER DEFAULT 0,
+  AlwaysInBR INTEGER DEFAULT 0,
+  AutoApproveEL INTEGER DEFAULT 0,
+  AutoApproveTE INTEGER DEFAULT 0,
   BillSchedID TEXT COLLATE NOCASE,
   BudgetID TEXT COLLATE NOCASE,
   calc_RetainerPaid DOUBLE,
@@ -385,26 +393,26 @@ CREATE TABLE Project (
   ContractExpAmount DOUBLE,
   ContractLaborAmount DOUBLE,
   CurrencyID GUID,
-  DelayFSTriggerType INTEGER,
+  DelayFSTriggerType INTEGER DEFAULT 0,
   DelayFSTriggerValue DOUBLE,
   DueDate DATETIME,
-  Email_Invoice INTEGER,
+  Email_Invoice INTEGER DEFAULT 0,
   EmployeeID TEXT COLLATE NOCASE,
   EstimateID TEXT COLLATE NOCASE,
   FSExpID TEXT COLLATE NOCASE,
   FSID TEXT COLLATE NOCASE,
   FSID2 TEXT COLLATE NOCASE,
-  Joint_Invoice INTEGER,
+  Joint_Invoice INTEGER DEFAULT 0,
   LastUpdated DATETIME,
   MainExpenseTax DOUBLE,
   MainServiceTax DOUBLE,
   MessageOnInvoice TEXT COLLATE NOCASE,
-  NoTax INTEGER,
+  NoTax INTEGER DEFAULT 0,
   ParentProjectID TEXT COLLATE NOCASE,
   PercentComplete DOUBLE,
   PhaseDescription TEXT COLLATE NOCASE,
   PhasePercent DOUBLE,
-  PreventTEEL INTEGER,
+  PreventTEEL INTEGER DEFAULT 0,
   ProfileCode TEXT COLLATE NOCASE,
   ProjectBillSchedFreq TEXT COLLATE NOCASE,
   ProjectBillSchedRecurrAmt DOUBLE,
@@ -419,8 +427,8 @@ CREATE TABLE Project (
   ProjectInvoiceFile TEXT COLLATE NOCASE,
   ProjectInvoiceType TEXT COLLATE NOCASE,
   ProjectIRate DOUBLE,
-  ProjectIRateDays INTEGER,
-  ProjectIsPhase INTEGER,
+  ProjectIRateDays INTEGER DEFAULT 0,
+  ProjectIsPhase INTEGER DEFAULT 0,
   ProjectJointInvFile TEXT COLLATE NOCASE,
   ProjectJointInvType TEXT COLLATE NOCASE,
   ProjectMemo TEXT COLLATE NOCASE,
@@ -445,25 +453,25 @@ CREATE TABLE Project (
   ProjectStreet TEXT COLLATE NOCASE,
   ProjectStreet2 TEXT COLLATE NOCASE,
   ProjectZip TEXT COLLATE NOCASE,
-  SelectionFlag INTEGER,
-  SendInvToContact INTEGER,
-  SeparatePhaseInvoice INTEGER,
-  SkipELEval INTEGER,
-  SkipTEEVal INTEGER,
+  SelectionFlag INTEGER DEFAULT 0,
+  SendInvToContact INTEGER DEFAULT 0,
+  SeparatePhaseInvoice INTEGER DEFAULT 0,
+  SkipELEval INTEGER DEFAULT 0,
+  SkipTEEVal INTEGER DEFAULT 0,
   Status TEXT COLLATE NOCASE,
-  StopatCtrlExp INTEGER,
-  StopatCtrlHrs INTEGER,
-  StopatLimit INTEGER,
+  StopatCtrlExp INTEGER DEFAULT 0,
+  StopatCtrlHrs INTEGER DEFAULT 0,
+  StopatLimit INTEGER DEFAULT 0,
   TermID GUID,
-  Use_ACfromBudgetOnly INTEGER,
-  Use_ECfromBudgetOnly INTEGER,
-  Use_EmpfromBudgetOnly INTEGER,
-  UseProjectMemoOnInv INTEGER
+  Use_ACfromBudgetOnly INTEGER DEFAULT 0,
+  Use_ECfromBudgetOnly INTEGER DEFAULT 0,
+  Use_EmpfromBudgetOnly INTEGER DEFAULT 0,
+  UseProjectMemoOnInv INTEGER DEFAULT 0
 );
 CREATE TABLE ProjectControl (
   ProjectControlID GUID PRIMARY KEY,
   ProjectID TEXT COLLATE NOCASE,
-  ControlType INTEGER,
+  ControlType INTEGER DEFAULT 0,
   ControlID TEXT COLLATE NOCASE,
   LastUpdated DATETIME
 );
@@ -474,21 +482,21 @@ CREATE TABLE ProjectJournal (
   EmployeeID TEXT COLLATE NOCASE,
   Notes TEXT COLLATE NOCASE,
   Status TEXT COLLATE NOCASE,
-  jTYPE INTEGER,
+  jTYPE INTEGER DEFAULT 0,
   LinkID TEXT COLLATE NOCASE,
   LastUpdated DATETIME,
-  ManInv INTEGER
+  ManInv INTEGER DEFAULT 0
 );
 CREATE TABLE Budget (
   BudgetID TEXT COLLATE NOCASE PRIMARY KEY,
   BudgetGroupDesc TEXT COLLATE NOCASE,
   Status TEXT COLLATE NOCASE,
-  IsEstimate INTEGER,
+  IsEstimate INTEGER DEFAULT 0,
   BudgetMiscAmt DOUBLE,
   EmployeeID TEXT COLLATE NOCASE,
   FSExpID TEXT COLLATE NOCASE,
   FSID TEXT COLLATE NOCASE,
-  IsLocked INTEGER
+  IsLocked INTEGER DEFAULT 0
 );
 CREATE TABLE BudgetActivity (
   BAID GUID PRIMARY KEY,
@@ -530,8 +538,8 @@ CREATE TABLE Client (
   EmployeeID TEXT COLLATE NOCASE,
   MainExpenseTax DOUBLE,
   MainServiceTax DOUBLE,
-  Joint_Invoice INTEGER,
-  Email_Invoice INTEGER,
+  Joint_Invoice INTEGER DEFAULT 0,
+  Email_Invoice INTEGER DEFAULT 0,
   Status TEXT COLLATE NOCASE,
   ClientCity TEXT COLLATE NOCASE,
   ClientCountry TEXT COLLATE NOCASE,
@@ -560,7 +568,7 @@ CREATE TABLE Client (
   CurrencyID GUID,
   MessageOnInvoice TEXT COLLATE NOCASE,
   MobileNumber TEXT COLLATE NOCASE,
-  NoTax INTEGER,
+  NoTax INTEGER DEFAULT 0,
   TermID GUID
 );
 CREATE TABLE ClientContact (
@@ -574,7 +582,7 @@ CREATE TABLE ClientContact (
   CliConHFax TEXT COLLATE NOCASE,
   CliConHPhone TEXT COLLATE NOCASE,
   CliConLName TEXT COLLATE NOCASE,
-  CliConMain INTEGER,
+  CliConMain INTEGER DEFAULT 0,
   CliConMemo TEXT COLLATE NOCASE,
   CliConMI TEXT COLLATE NOCASE,
   CliConMobile TEXT COLLATE NOCASE,
@@ -587,15 +595,16 @@ CREATE TABLE ClientContact (
   CliConWFax TEXT COLLATE NOCASE,
   CliConWPhone TEXT COLLATE NOCASE,
   CliConZip TEXT COLLATE NOCASE,
-  ClientID TEXT COLLATE NOCASE
+  ClientID TEXT COLLATE NOCASE,
+  LastUpdated DATETIME
 );
 CREATE TABLE Employee (
   EmployeeID TEXT COLLATE NOCASE PRIMARY KEY,
-  AutoOTCheck INTEGER,
-  BQUser INTEGER,
-  CompTimeFreq INTEGER,
+  AutoOTCheck INTEGER DEFAULT 0,
+  BQUser INTEGER DEFAULT 0,
+  CompTimeFreq INTEGER DEFAULT 0,
   CompTimeHours DOUBLE,
-  EmpAutoDeposit INTEGER,
+  EmpAutoDeposit INTEGER DEFAULT 0,
   EmpBankAcct TEXT COLLATE NOCASE,
   EmpBankRtng TEXT COLLATE NOCASE,
   EmpBillRate DOUBLE,
@@ -622,7 +631,7 @@ CREATE TABLE Employee (
   EmpHol DOUBLE,
   EmpHPhone TEXT COLLATE NOCASE,
   EmpLName TEXT COLLATE NOCASE,
-  EmpLoadReminder INTEGER,
+  EmpLoadReminder INTEGER DEFAULT 0,
   EmpManager TEXT COLLATE NOCASE,
   EmpMedAmt DOUBLE,
   EmpMedPerc DOUBLE,
@@ -647,8 +656,8 @@ CREATE TABLE Employee (
   EmpPensionPerc DOUBLE,
   EmpReminderDate DATETIME,
   EmpReminderMessage TEXT COLLATE NOCASE,
-  EmpReminderOnOff INTEGER,
-  EmpRole INTEGER,
+  EmpReminderOnOff INTEGER DEFAULT 0,
+  EmpRole INTEGER DEFAULT 0,
   EmpSalt TEXT COLLATE NOCASE,
   EmpSick DOUBLE,
   EmpSSN TEXT COLLATE NOCASE,
@@ -661,23 +670,23 @@ CREATE TABLE Employee (
   EmpVisPerc DOUBLE,
   EmpZip TEXT COLLATE NOCASE,
   EPDateLastRaise DATETIME,
-  EPDeferred INTEGER,
+  EPDeferred INTEGER DEFAULT 0,
   EPFedAllow DOUBLE,
   EPFedExtra DOUBLE,
   EPFedStatus TEXT COLLATE NOCASE,
-  EPFedTax INTEGER,
-  EPFuta INTEGER,
+  EPFedTax INTEGER DEFAULT 0,
+  EPFuta INTEGER DEFAULT 0,
   EPLocalAllow TEXT COLLATE NOCASE,
   EPLocalStatus TEXT COLLATE NOCASE,
   EPLocalW2ID TEXT COLLATE NOCASE,
-  EPMCare INTEGER,
+  EPMCare INTEGER DEFAULT 0,
   EPPayItemsStateDI TEXT COLLATE NOCASE,
   EPPayItemsSUI TEXT COLLATE NOCASE,
   EPPayItemsWH TEXT COLLATE NOCASE,
   EPPayPeriod TEXT COLLATE NOCASE,
-  EPPension INTEGER,
+  EPPension INTEGER DEFAULT 0,
   EPSalary DOUBLE,
-  EPSSec INTEGER,
+  EPSSec INTEGER DEFAULT 0,
   EPStateAllow DOUBLE,
   EPStateDI TEXT COLLATE NOCASE,
   EPStateExtra DOUBLE,
@@ -686,18 +695,18 @@ CREATE TABLE Employee (
   EPStatesUI TEXT COLLATE NOCASE,
   EPStatesWH TEXT COLLATE NOCASE,
   EPStateW2ID TEXT COLLATE NOCASE,
-  IsSub INTEGER,
+  IsSub INTEGER DEFAULT 0,
   MobileNumber TEXT COLLATE NOCASE,
   OverheadFactor DOUBLE,
   StandardDayHours TEXT COLLATE NOCASE,
   StandardHours TEXT COLLATE NOCASE,
   Status TEXT COLLATE NOCASE,
-  SubmitTo INTEGER
+  SubmitTo INTEGER DEFAULT 0
 );
 CREATE TABLE EmployeeControl (
   EmployeeControlID GUID PRIMARY KEY,
   EmployeeID TEXT COLLATE NOCASE,
-  ControlType INTEGER,
+  ControlType INTEGER DEFAULT 0,
   ControlID TEXT COLLATE NOCASE,
   LastUpdated DATETIME
 );
@@ -708,8 +717,8 @@ CREATE TABLE Activity (
   ActivityCode TEXT COLLATE NOCASE,
   ActivitySub TEXT COLLATE NOCASE,
   ActivityDescription TEXT COLLATE NOCASE,
-  ActivityBillable INTEGER,
-  IsInActive INTEGER,
+  ActivityBillable INTEGER DEFAULT 0,
+  IsInActive INTEGER DEFAULT 0,
   AC_BillRate DOUBLE,
   AC_CostRate DOUBLE,
   AC_Memo TEXT COLLATE NOCASE,
@@ -725,7 +734,7 @@ CREATE TABLE Activity (
 CREATE TABLE Expense (
   ExpID TEXT COLLATE NOCASE PRIMARY KEY,
   Exp_Memo TEXT COLLATE NOCASE,
-  ExpBillable INTEGER,
+  ExpBillable INTEGER DEFAULT 0,
   ExpCode TEXT COLLATE NOCASE,
   ExpCost DOUBLE,
   ExpDescription TEXT COLLATE NOCASE,
@@ -734,9 +743,9 @@ CREATE TABLE Expense (
   ExpSub TEXT COLLATE NOCASE,
   ExpType TEXT COLLATE NOCASE,
   IncomeAccountID TEXT COLLATE NOCASE,
-  IsInActive INTEGER,
-  IsProduct INTEGER,
-  Reimbursable INTEGER,
+  IsInActive INTEGER DEFAULT 0,
+  IsProduct INTEGER DEFAULT 0,
+  Reimbursable INTEGER DEFAULT 0,
   Tax1_Rate DOUBLE,
   Tax2_Rate DOUBLE,
   Tax3_Rate DOUBLE,
@@ -745,8 +754,8 @@ CREATE TABLE Expense (
 CREATE TABLE ActivityGroup (
   AGID TEXT COLLATE NOCASE PRIMARY KEY,
   AGDesc TEXT COLLATE NOCASE,
-  IncludesAll INTEGER,
-  IsInActive INTEGER,
+  IncludesAll INTEGER DEFAULT 0,
+  IsInActive INTEGER DEFAULT 0,
   LastUpdated DATETIME
 );
 CREATE TABLE ActivityGroupDetail (
@@ -758,8 +767,8 @@ CREATE TABLE ActivityGroupDetail (
 CREATE TABLE ExpenseGroup (
   XGID TEXT COLLATE NOCASE PRIMARY KEY,
   XGName TEXT COLLATE NOCASE,
-  IncludesAll INTEGER,
-  IsInActive INTEGER,
+  IncludesAll INTEGER DEFAULT 0,
+  IsInActive INTEGER DEFAULT 0,
   LastUpdated DATETIME
 );
 CREATE TABLE ExpenseGroupDetail (
@@ -771,9 +780,9 @@ CREATE TABLE ExpenseGroupDetail (
 CREATE TABLE EmployeeGroup (
   EGID TEXT COLLATE NOCASE PRIMARY KEY,
   EGName TEXT COLLATE NOCASE,
-  IsVendorGroup INTEGER,
-  IncludesAll INTEGER,
-  IsInActive INTEGER,
+  IsVendorGroup INTEGER DEFAULT 0,
+  IncludesAll INTEGER DEFAULT 0,
+  IsInActive INTEGER DEFAULT 0,
   LastUpdated DATETIME
 );
 CREATE TABLE EmployeeGroupDetail (
@@ -785,8 +794,8 @@ CREATE TABLE EmployeeGroupDetail (
 CREATE TABLE ClientGroup (
   CGID TEXT COLLATE NOCASE PRIMARY KEY,
   CGName TEXT COLLATE NOCASE,
-  IncludesAll INTEGER,
-  IsInActive INTEGER,
+  IncludesAll INTEGER DEFAULT 0,
+  IsInActive INTEGER DEFAULT 0,
   LastUpdated DATETIME
 );
 CREATE TABLE ClientGroupDetail (
@@ -798,8 +807,8 @@ CREATE TABLE ClientGroupDetail (
 CREATE TABLE ProjectGroup (
   PGID TEXT COLLATE NOCASE PRIMARY KEY,
   PGName TEXT COLLATE NOCASE,
-  IncludesAll INTEGER,
-  IsInActive INTEGER,
+  IncludesAll INTEGER DEFAULT 0,
+  IsInActive INTEGER DEFAULT 0,
   LastUpdated DATETIME
 );
 CREATE TABLE ProjectGroupDetail (
@@ -844,7 +853,7 @@ CREATE TABLE FeeScheduleDetailExp (
   FSExpID TEXT COLLATE NOCASE,
   FSExpMarkup DOUBLE,
   LastUpdated DATETIME,
-  Reimbursable INTEGER,
+  Reimbursable INTEGER DEFAULT 0,
   Tax1_Rate DOUBLE,
   Tax2_Rate DOUBLE,
   Tax3_Rate DOUBLE,
@@ -852,7 +861,7 @@ CREATE TABLE FeeScheduleDetailExp (
 );
 CREATE TABLE TermsTable (
   TermID GUID PRIMARY KEY,
-  GraceDays INTEGER,
+  GraceDays INTEGER DEFAULT 0,
   Name TEXT COLLATE NOCASE
 );
 CREATE TABLE CurrencyMultiplier (
@@ -867,7 +876,7 @@ CREATE TABLE CurrencyMultiplier (
 -- Reports and logs
 CREATE TABLE ReportList (
   ReportID GUID PRIMARY KEY,
-  isSystemReport INTEGER,
+  isSystemReport INTEGER DEFAULT 0,
   LastUpdated DATETIME,
   ReportFileName TEXT COLLATE NOCASE,
   ReportGroup TEXT COLLATE NOCASE,
@@ -895,6 +904,7 @@ INSERT INTO BQSTable (ParamName, ParamValue) VALUES
   ('ACTIVITY_COMP', 'GEN:COMP'), ('ACTIVITY_HOL', 'GEN:HOL'), ('ACTIVITY_SICK', 'GEN:SICK'), ('ACTIVITY_VAC', 'GEN:VAC');
 INSERT INTO ActivityGroup (AGID, AGDesc, IncludesAll, IsInActive) VALUES ('ALL', 'All Activities', -1, 0);
 INSERT INTO ClientGroup (CGID, CGName, IncludesAll, IsInActive) VALUES ('ALL', 'All Clients', -1, 0);
+INSERT INTO ProjectGroup (PGID, PGName, IncludesAll, IsInActive) VALUES ('ALL', 'All Projects', -1, 0);
 INSERT INTO EmpSecurityTemplate (ModuleID, SettingName, Settings) VALUES
   (0, 'Default', '|1|1|1|0|1|1|1|0|1|1|1|1|1|1|1|1|1|1|0|0|0|1|0|1|0|0|0|1|1|1|0|0|0|1|1|1|1|1|1|1|1|1|1|1|'),
   (1, 'Default', '1|1|1|1|1|1|1|1|1|1|1|1|'),
