@@ -340,21 +340,13 @@ CREATE TABLE BillingScheduleDetail (
 );
 CREATE TABLE AccountList (
   AccountID TEXT COLLATE NOCASE PRIMARY KEY,
-<<<<<<< HEAD
-  AccountTypeID INTEGER,
+  AccountTypeID INTEGER DEFAULT 0,
   AccountName TEXT COLLATE NOCASE,
   ParentAccountID TEXT COLLATE NOCASE,
   AccountDesc TEXT COLLATE NOCASE,
-=======
-  AccountDesc TEXT COLLATE NOCASE,
-  AccountName TEXT COLLATE NOCASE,
-  AccountTypeID INTEGER DEFAULT 0,
-  IsInactive INTEGER DEFAULT 0,
-  LastUpdated DATETIME,
->>>>>>> main
   OpenBalance DOUBLE,
   OpenBalanceDate DATETIME,
-  IsInactive INTEGER,
+  IsInactive INTEGER DEFAULT 0,
   LastUpdated DATETIME
 );
 CREATE TABLE AccountTypeList (

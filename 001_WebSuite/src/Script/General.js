@@ -20,7 +20,6 @@ function setBackgroungImage(id, img) {
 }
 function btn_onmouseover(btn, img) { btn.src = img; }
 function btn_onmouseout(btn, img) { btn.src = img; }
-<<<<<<< HEAD
 function OpenTabbedPage(url, name, panel) {
     var w = window.open(url + '?tabname=' + panel, name, 'status=1,toolbar=0,scrollbars=1,resizable=1');
     if (w) w.focus();
@@ -36,6 +35,4 @@ function showManagementExpPages(link, url) {
     if (f) f.src = url; else window.location = url;
     return false;
 }
-=======
 function popitup(url) { var w = window.open(url, 'popitup', 'status=0,scrollbars=1,resizable=1,width=470,height=580'); if (w) w.focus(); return false; }
->>>>>>> main
