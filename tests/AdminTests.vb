@@ -128,6 +128,19 @@ Public Class AdminTests
     End Sub
 
     <Fact>
+    Public Sub An_account_added_to_the_chart_of_accounts_is_offered_to_activity_codes_and_may_not_repeat()
+        Dim b As Browser = LoggedIn()
+        b.Get("ChartofAccounts/ChartofAccounts.aspx")
+        b.Post(Nothing, "LnkNew")
+        b.Post(F("DDAcctype", "10", "txtaccno", "4000", "txtaccname", "Fees", "cmbMonth", "1", "cmbDay", "1", "cmbYear", "2026"), "lnkSave")
+        b.Post(Nothing, "LnkNew")
+        b.Post(F("DDAcctype", "10", "txtaccno", "4000", "txtaccname", "Again"), "lnkSave")
+        Assert.Contains("Account No. already exists.", Alerts(b))
+        b.Get("Activity/ActivityCodes.aspx")
+        Assert.Contains("<option value=""4000"">Fees || Income</option>", b.Html)
+    End Sub
+
+    <Fact>
     Public Sub Global_settings_are_saved_and_shown_again_and_refuse_an_invoice_number_without_braces()
         Dim b As Browser = LoggedIn()
         b.Get("GlobalSettings.aspx")

@@ -47,8 +47,8 @@
 <asp:Label id="lblMemo" runat="server" />
 <asp:Label id="Label2" runat="server" />
 <asp:Label id="Label8" runat="server" />
-<asp:DropDownList id="DDExpnseAccntID" runat="server" />
-<asp:DropDownList id="DDIncAccntID" runat="server" />
+<asp:DropDownList id="DDExpnseAccntID" runat="server" DataValueField="ID" DataTextField="ActName" />
+<asp:DropDownList id="DDIncAccntID" runat="server" DataValueField="ID" DataTextField="ActName" />
 <asp:Label id="Label9" runat="server" />
 <asp:DropDownList id="ddExpenseType" runat="server"><asp:ListItem Value="0">Other Charge Item</asp:ListItem><asp:ListItem Value="1">Inventory</asp:ListItem><asp:ListItem Value="2">Non-Inventory</asp:ListItem></asp:DropDownList>
 <asp:Panel id="pnlOther" runat="server"></asp:Panel>

@@ -46,8 +46,8 @@
 <asp:CheckBox id="chkinactive" runat="server" />
 <asp:Label id="Label3" runat="server" />
 <asp:Label id="Label4" runat="server" />
-<asp:DropDownList id="DDIncAccntID" runat="server" />
-<asp:DropDownList id="DDExpnseAccntID" runat="server" />
+<asp:DropDownList id="DDIncAccntID" runat="server" DataValueField="ID" DataTextField="ActName" />
+<asp:DropDownList id="DDExpnseAccntID" runat="server" DataValueField="ID" DataTextField="ActName" />
 <asp:Panel id="pnlCtrls" runat="server"></asp:Panel>
 <asp:LinkButton id="lnkClose" runat="server" Text="lnkClose" />
 <asp:LinkButton id="lnkCancel" runat="server" Text="lnkCancel" />

@@ -992,3 +992,8 @@ INSERT INTO EmpSecurityTemplate (ModuleID, SettingName, Settings) VALUES
   (44, 'Full Access', '1|1|1|1|1|1|1|'),
   (45, 'Full Access', '1|1|1|1|1|'),
   (46, 'Full Access', '1|1|1|1|1|1|');
+-- The account types ChartOfAccounts offers (its sub-account list takes type 0)
+INSERT INTO AccountTypeList (AccountTypeID, AccountTypeName) VALUES
+  (0, 'Bank'), (1, 'Accounts Receivable'), (2, 'Other Current Asset'), (3, 'Fixed Asset'), (4, 'Other Asset'),
+  (5, 'Accounts Payable'), (6, 'Credit Card'), (7, 'Other Current Liability'), (8, 'Long Term Liability'),
+  (9, 'Equity'), (10, 'Income'), (11, 'Cost of Goods Sold'), (12, 'Expense'), (13, 'Other Income'), (14, 'Other Expense');
