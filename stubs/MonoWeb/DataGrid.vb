@@ -1,22 +1,10 @@
 ' Works around a fault of Mono's System.Web DataGrid (Mono 6.8): SaveViewState keeps the grid's own style
 ' (CssClass, set by gp_SetCSSGrid) in slot 9 of its state, where LoadViewState expects the auto-generated
 ' columns, so the next postback throws InvalidCastException. This grid keeps that style apart and restores
-' it itself. Mono also names the grid's inner table only when asked, so its rows are numbered one lower
-' than the code's "grid$ctl02$..." paths (first item ctl02, as .NET numbers them); the rows are named
-' here as .NET names them. web.config maps every asp:DataGrid to it.
+' it itself. web.config maps every asp:DataGrid to it.
 Namespace Global.WebSuite.MonoWeb
     Public Class DataGrid
         Inherits System.Web.UI.WebControls.DataGrid
-
-        Protected Overrides Sub CreateControlHierarchy(ByVal useDataSource As Boolean)
-            MyBase.CreateControlHierarchy(useDataSource)
-            If Controls.Count = 0 Then Return
-            Dim n As Integer = 1
-            For Each row As Control In Controls(0).Controls
-                row.ID = "ctl" & n.ToString("00")
-                n += 1
-            Next
-        End Sub
 
         Protected Overrides Function SaveViewState() As Object
             Dim state As Object() = TryCast(MyBase.SaveViewState(), Object())

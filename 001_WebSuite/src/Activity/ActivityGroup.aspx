@@ -3,7 +3,7 @@
 <head><title>ActivityGroup</title></head>
 <body><form id="Form1" runat="server">
 <asp:Label id="lblNoGroup" runat="server" />
-<asp:DataGrid id="gridActGrp" runat="server" AutoGenerateColumns="false"><Columns>
+<asp:DataGrid id="gridActGrp" runat="server" AutoGenerateColumns="false" AllowPaging="true" PageSize="1000"><PagerStyle Visible="false" /><Columns>
 <asp:TemplateColumn><ItemTemplate> <asp:CheckBox id="chkSel" runat="server" />
 </ItemTemplate></asp:TemplateColumn><asp:BoundColumn DataField="AGID" HeaderText="AGID" SortExpression="AGID" />
 <asp:BoundColumn DataField="AGDesc" HeaderText="AGDesc" SortExpression="AGDesc" />
