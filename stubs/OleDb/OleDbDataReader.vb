@@ -160,8 +160,8 @@ Namespace Global.System.Data.OleDb
             Try
                 v = _r.GetValue(ordinal)
             Catch ex As FormatException
-                ' A date column given a date as text ('12/14/2026 10:24:02 PM'): Jet stores it as a date.
-                Return Date.Parse(_r.GetString(ordinal), Global.System.Globalization.CultureInfo.InvariantCulture)
+                ' A date column holding a date the code wrote as US text (LastUpdated='12/14/2026 10:22:28 PM') reads as Jet reads it.
+                Return Date.Parse(_r.GetString(ordinal), Global.System.Globalization.CultureInfo.GetCultureInfo("en-US"))
             End Try
             If TypeOf v Is String AndAlso StoredDate.IsMatch(CStr(v)) AndAlso _r.GetDataTypeName(ordinal) = "" Then
                 Return Date.Parse(CStr(v), Global.System.Globalization.CultureInfo.InvariantCulture)

@@ -340,14 +340,14 @@ CREATE TABLE BillingScheduleDetail (
 );
 CREATE TABLE AccountList (
   AccountID TEXT COLLATE NOCASE PRIMARY KEY,
-  AccountDesc TEXT COLLATE NOCASE,
-  AccountName TEXT COLLATE NOCASE,
   AccountTypeID INTEGER DEFAULT 0,
-  IsInactive INTEGER DEFAULT 0,
-  LastUpdated DATETIME,
+  AccountName TEXT COLLATE NOCASE,
+  ParentAccountID TEXT COLLATE NOCASE,
+  AccountDesc TEXT COLLATE NOCASE,
   OpenBalance DOUBLE,
   OpenBalanceDate DATETIME,
-  ParentAccountID TEXT COLLATE NOCASE
+  IsInactive INTEGER DEFAULT 0,
+  LastUpdated DATETIME
 );
 CREATE TABLE AccountTypeList (
   AccountTypeID INTEGER PRIMARY KEY,
@@ -720,7 +720,8 @@ CREATE TABLE Activity (
   OTBR DOUBLE,
   Tax1_Rate DOUBLE,
   Tax2_Rate DOUBLE,
-  Tax3_Rate DOUBLE
+  Tax3_Rate DOUBLE,
+  LastUpdated DATETIME
 );
 CREATE TABLE Expense (
   ExpID TEXT COLLATE NOCASE PRIMARY KEY,
@@ -739,7 +740,8 @@ CREATE TABLE Expense (
   Reimbursable INTEGER DEFAULT 0,
   Tax1_Rate DOUBLE,
   Tax2_Rate DOUBLE,
-  Tax3_Rate DOUBLE
+  Tax3_Rate DOUBLE,
+  LastUpdated DATETIME
 );
 CREATE TABLE ActivityGroup (
   AGID TEXT COLLATE NOCASE PRIMARY KEY,
@@ -990,3 +992,8 @@ INSERT INTO EmpSecurityTemplate (ModuleID, SettingName, Settings) VALUES
   (44, 'Full Access', '1|1|1|1|1|1|1|'),
   (45, 'Full Access', '1|1|1|1|1|'),
   (46, 'Full Access', '1|1|1|1|1|1|');
+-- The account types ChartOfAccounts offers (its sub-account list takes type 0)
+INSERT INTO AccountTypeList (AccountTypeID, AccountTypeName) VALUES
+  (0, 'Bank'), (1, 'Accounts Receivable'), (2, 'Other Current Asset'), (3, 'Fixed Asset'), (4, 'Other Asset'),
+  (5, 'Accounts Payable'), (6, 'Credit Card'), (7, 'Other Current Liability'), (8, 'Long Term Liability'),
+  (9, 'Equity'), (10, 'Income'), (11, 'Cost of Goods Sold'), (12, 'Expense'), (13, 'Other Income'), (14, 'Other Expense');
