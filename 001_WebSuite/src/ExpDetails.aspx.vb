@@ -166,14 +166,12 @@ Partial Class ExpDetails
     End Sub
     Private Function ff_GetTemplateCellValue(ByVal rowID As Integer, ByVal controlName As String)
         Dim controlIDpostfix As String
-        ' The offset of 2 maps grid row 0 to "gridED$ctl02$...", and the "0" pad keeps two digits
-        ' below 10: row 7 gives ctl09, row 8 gives ctl10.
         If rowID + 2 <= 9 Then
             controlIDpostfix = "0" & CType(rowID + 2, String)
         Else
             controlIDpostfix = CType(rowID + 2, String)
         End If
-        Dim cb As CheckBox = CType(FindControl("gridED$ctl" & controlIDpostfix & "$" & controlName), CheckBox)
+        Dim cb As CheckBox = CType(gridED.Items(rowID).FindControl(controlName), CheckBox)
         Dim returnValue As Boolean
 
         ' A row whose checkbox is not found reads as unchecked, so it is saved as "L".

@@ -180,21 +180,18 @@ Public Class TEDetails
     End Sub
 
     ''' <summary>
-    ''' Reads a checkbox from a grid row by building its unique ID, for example row 0 gives
-    ''' gridTD$ctl02$chkExclude. If no such control is found it returns False.
+    ''' Reads a checkbox from grid row rowID. If no such control is found it returns False.
     ''' </summary>
     Private Function ff_GetTemplateCellValue(ByVal rowID As Integer, ByVal controlName As String)
         Dim strCtlLineID As String
         Dim chkExclude As CheckBox
         Dim blReturn As Boolean
-        ' The control index is the row index plus 2, padded to two digits: row 0 gives "02" and
-        ' row 12 gives "14".
         If rowID <= 9 Then
             strCtlLineID = "0" + CType(rowID + 2, String)
         Else
             strCtlLineID = CType(rowID + 2, String)
         End If
-        chkExclude = CType(Me.FindControl("gridTD" + "$ctl" + CType(strCtlLineID, String) + "$" + CType(controlName, String)), CheckBox)
+        chkExclude = CType(gridTD.Items(rowID).FindControl(controlName), CheckBox)
         If Not chkExclude Is Nothing Then
             blReturn = chkExclude.Checked
         End If
