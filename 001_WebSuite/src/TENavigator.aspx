@@ -3,7 +3,7 @@
 <head><title></title></head>
 <body>
 <form id="Form1" runat="server">
-<script type="text/javascript" src="Script/TimeExpense.js"></script>
+<script type="text/javascript" src="Script/General.js"></script>
 <asp:Panel ID="pnlBody1" runat="server"></asp:Panel>
 <asp:ImageButton ID="btntcAJAX" runat="server" AlternateText="tcAJAX" />
 <asp:ImageButton ID="imgEL" runat="server" AlternateText="EL" />

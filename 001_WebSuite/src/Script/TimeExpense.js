@@ -1,6 +1,5 @@
 // Client functions the time and expense pages call (plain versions).
 function showTEPages(id, url) { var f = document.getElementById('objiframe'); if (f) f.src = url; return false; }
-function OpenTabbedPage(url, name, tab) { window.location = url + '?tabname=' + tab; }
 function OpenPage(url, name) { window.open(url, name); }
 function PrintTEReport(view, page) { window.open('wbfrmPrintTC2.aspx', 'PrintTC'); return false; }
 function PrintELReport(kind) { window.open(kind == 'EL2' ? 'wbfrmPrintEL2.aspx' : 'wbfrmPrintEL.aspx', 'PrintEL'); return false; }
