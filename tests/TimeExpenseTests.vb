@@ -27,7 +27,7 @@ Public Class TimeExpenseSite
         Insert("Expense", "ExpID", "X1", "ExpDescription", "Mileage", "ExpCost", 0.5, "ExpBillable", -1, "Reimbursable", -1)
     End Sub
 
-    Private Sub Insert(ByVal table As String, ParamArray pairs() As Object)
+    Public Sub Insert(ByVal table As String, ParamArray pairs() As Object)
         Dim values As New Dictionary(Of String, Object)
         Using cn As New SqliteConnection("Data Source=" & DataFile)
             cn.Open()
@@ -109,8 +109,8 @@ Public Class TimeExpenseTests
         Return Regex.Match(GridRow(b, grid, text).Value, "__doPostBack\(&#39;(" & grid & "\$ctl\d+\$ctl00)&#39;").Groups(1).Value
     End Function
 
-    Private Shared Function CheckBox(ByVal b As Browser, ByVal grid As String, ByVal text As String) As String
-        Return Regex.Match(GridRow(b, grid, text).Value, "name=""(" & grid & "\$ctl\d+\$chkSelected)""").Groups(1).Value
+    Private Shared Function CheckBox(ByVal b As Browser, ByVal grid As String, ByVal text As String, Optional ByVal control As String = "chkSelected") As String
+        Return Regex.Match(GridRow(b, grid, text).Value, "name=""(" & grid & "\$ctl\d+\$" & control & ")""").Groups(1).Value
     End Function
 
     ''' <summary>Saves one entry on a timecard page (TC1_AJAX, TC1 or TC2): New, fill, Save.</summary>
@@ -256,5 +256,48 @@ Public Class TimeExpenseTests
         b.Post(Nothing, "lnkSubmit")
         Assert.Contains("None of the time records have been selected.", Alerts(b))
         Assert.Empty(Entries("No activity"))
+    End Sub
+    <Fact>
+    Public Sub Entry_details_opened_from_the_manual_invoice_exclude_or_mark_entries_billed()
+        _site.Insert("Project", "ProjectID", "PD", "ClientID", "C1", "ProjectName", "Detail Project", "ProjectStatus", "Active", "ProjectConType", "T&E")
+        For Each d As String In {"Kept", "Left out", "Billed by hand"}
+            _site.Insert("TimeEntry", "TEID", Guid.NewGuid().ToString(), "EmployeeID", "E1", "ProjectID", "PD", "ActivityID", "DES", "TEDate", Today, "TEHours", 1, "TEBillRate", 100, "WUD", 1, "TEBillStatus", "L", "TEBill", -1, "TEPosted", -1, "TEDescription", d)
+            _site.Insert("ExpenseLog", "ELID", Guid.NewGuid().ToString(), "EmployeeID", "E1", "ProjectID", "PD", "ExpID", "X1", "ELDate", Today, "ELUnits", 1, "ELBilled", "L", "ELPosted", -1, "ELDescription", d)
+        Next
+        Dim b As Browser = LoggedIn()
+        b.Get("Billing/ManualInvoice.aspx")
+        b.Post(Nothing, "lnkNew")
+        b.Post(F("txtProjectID", "PD"), "txtProjectID")
+        b.Post(Nothing, "lnkTD")
+        Assert.EndsWith("/Billing/TEDetails.aspx", New Uri(b.Url).AbsolutePath)
+        b.Post(F(CheckBox(b, "gridTD", "Left out", "chkExclude"), "on", CheckBox(b, "gridTD", "Billed by hand", "chkMarkBilled"), "on"), "lnkSave")
+        Assert.Equal({"Billed by hand|P|-1", "Kept|L|-1", "Left out|N|-1"}, _site.Rows("SELECT TEDescription, TEBillStatus, TEBill FROM TimeEntry WHERE ProjectID='PD' ORDER BY TEDescription"))
+
+        b.Post(Nothing, "LinkReturn")
+        Assert.EndsWith("/Billing/ManualInvoice.aspx", New Uri(b.Url).AbsolutePath)
+        b.Post(F("txtProjectID", "PD"), "txtProjectID")
+        b.Post(Nothing, "lnkExpDetails")
+        b.Post(F(CheckBox(b, "gridED", "Left out", "chkExclude"), "on", CheckBox(b, "gridED", "Billed by hand", "chkMarkBilled"), "on"), "lnkSave")
+        Assert.Equal({"Billed by hand|P", "Kept|L", "Left out|N"}, _site.Rows("SELECT ELDescription, ELBilled FROM ExpenseLog WHERE ProjectID='PD' ORDER BY ELDescription"))
+    End Sub
+
+    <Fact>
+    Public Sub The_navigator_lists_submitted_time_and_its_tab_page_opens_the_timecard_on_it()
+        _site.Insert("TimeEntry", "TEID", Guid.NewGuid().ToString(), "EmployeeID", "E3", "ProjectID", "P1", "ActivityID", "DES", "TEDate", Today, "TEHours", 1, "ApprovalStatus", 1, "ApprovedBy", "SUPERVISOR", "TEDescription", "Waiting")
+        Dim b As Browser = LoggedIn()
+        b.Get("TENavigator.aspx")
+        Dim script As String = Regex.Match(b.Html, "<script[^>]*src=""([^""]*)""").Groups(1).Value
+        Dim item As Match = Regex.Match(b.Html, "<option value=""(E3;[^""]*)"">Kim Week - 1 Time Entries.<")
+        Assert.True(item.Success)
+        b.Post(F("TEList", item.Groups(1).Value), "lnkShowTEs")
+        Assert.Contains("<script language=Javascript>OpenTabbedPage('TimeExpense/TimeandExpense.aspx','SheetView','pnlTabSheetView')</script>", b.Html)
+        Dim functions As String = _site.Browser().Get(script)
+        Assert.Contains("function OpenTabbedPage(", functions)
+        Assert.Contains("function OpenCustomizedPage(", functions)
+        b.Get("TimeExpense/TimeandExpense.aspx?tabname=pnlTabSheetView")
+        Assert.Contains("showTEPages('lnkSheetView','TC1_AJAX.aspx');", b.Html)
+        b.Get("TimeExpense/TC1_AJAX.aspx")
+        Assert.Equal("E3", b.FormFields()("txtEmpProj"))
+        Assert.NotNull(GridRow(b, "gridTE", "Waiting"))
     End Sub
 End Class
