@@ -257,12 +257,13 @@ Public Class TimeExpenseTests
         Assert.Contains("None of the time records have been selected.", Alerts(b))
         Assert.Empty(Entries("No activity"))
     End Sub
+    ''' <summary>The entries this test and the next insert are dated a month back, out of the reviewer's default range (from today).</summary>
     <Fact>
     Public Sub Entry_details_opened_from_the_manual_invoice_exclude_or_mark_entries_billed()
         _site.Insert("Project", "ProjectID", "PD", "ClientID", "C1", "ProjectName", "Detail Project", "ProjectStatus", "Active", "ProjectConType", "T&E")
         For Each d As String In {"Kept", "Left out", "Billed by hand"}
-            _site.Insert("TimeEntry", "TEID", Guid.NewGuid().ToString(), "EmployeeID", "E1", "ProjectID", "PD", "ActivityID", "DES", "TEDate", Today, "TEHours", 1, "TEBillRate", 100, "WUD", 1, "TEBillStatus", "L", "TEBill", -1, "TEPosted", -1, "TEDescription", d)
-            _site.Insert("ExpenseLog", "ELID", Guid.NewGuid().ToString(), "EmployeeID", "E1", "ProjectID", "PD", "ExpID", "X1", "ELDate", Today, "ELUnits", 1, "ELBilled", "L", "ELPosted", -1, "ELDescription", d)
+            _site.Insert("TimeEntry", "TEID", Guid.NewGuid().ToString(), "EmployeeID", "E1", "ProjectID", "PD", "ActivityID", "DES", "TEDate", Today.AddDays(-30), "TEHours", 1, "TEBillRate", 100, "WUD", 1, "TEBillStatus", "L", "TEBill", -1, "TEPosted", -1, "TEDescription", d)
+            _site.Insert("ExpenseLog", "ELID", Guid.NewGuid().ToString(), "EmployeeID", "E1", "ProjectID", "PD", "ExpID", "X1", "ELDate", Today.AddDays(-30), "ELUnits", 1, "ELBilled", "L", "ELPosted", -1, "ELDescription", d)
         Next
         Dim b As Browser = LoggedIn()
         b.Get("Billing/ManualInvoice.aspx")
@@ -283,7 +284,7 @@ Public Class TimeExpenseTests
 
     <Fact>
     Public Sub The_navigator_lists_submitted_time_and_its_tab_page_opens_the_timecard_on_it()
-        _site.Insert("TimeEntry", "TEID", Guid.NewGuid().ToString(), "EmployeeID", "E3", "ProjectID", "P1", "ActivityID", "DES", "TEDate", Today, "TEHours", 1, "ApprovalStatus", 1, "ApprovedBy", "SUPERVISOR", "TEDescription", "Waiting")
+        _site.Insert("TimeEntry", "TEID", Guid.NewGuid().ToString(), "EmployeeID", "E3", "ProjectID", "P1", "ActivityID", "DES", "TEDate", Today.AddDays(-30), "TEHours", 1, "ApprovalStatus", 1, "ApprovedBy", "SUPERVISOR", "TEDescription", "Waiting")
         Dim b As Browser = LoggedIn()
         b.Get("TENavigator.aspx")
         Dim script As String = Regex.Match(b.Html, "<script[^>]*src=""([^""]*)""").Groups(1).Value
