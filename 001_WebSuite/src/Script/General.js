@@ -36,3 +36,8 @@ function showManagementExpPages(link, url) {
     return false;
 }
 function popitup(url) { var w = window.open(url, 'popitup', 'status=0,scrollbars=1,resizable=1,width=470,height=580'); if (w) w.focus(); return false; }
+function showListExplorerPages(link, url) {
+    var f = document.getElementById('objiframe');
+    if (f) f.src = url; else window.location = url;
+    return false;
+}
