@@ -177,6 +177,7 @@ Public Class ServiceFeeSchedule : Inherits System.Web.UI.Page
                 SFSGrid.DataSource = SFS_DetailTable
                 SFSGrid.DataBind()
                 Session("ShowNewInfo") = False
+                Assignvals()
                 fp_CheckifSFSAssigned()
                 fp_AddNewMode()
             End If
@@ -664,7 +665,7 @@ Public Class ServiceFeeSchedule : Inherits System.Web.UI.Page
                 sSQL = sSQL & "Status=? "
                 sValue = SFSStatus.SelectedItem.Text.Trim
             End If
-            sSQL = sSQL & "WHERE FSID=  '" & FSID & " ';"
+            sSQL = sSQL & "WHERE FSID=  '" & FSID & "';"
             Dim updatecmd As New OleDbCommand(sSQL.ToString, Session("cnGlobal"))
             updatecmd.Parameters.AddWithValue("@p0", sValue)
             updatecmd.ExecuteNonQuery()

@@ -1,6 +1,6 @@
 <%@ Page Language="C#" AutoEventWireup="false" Inherits="WebSuite.ExpenseFeeSchedule" %>
 <html>
-<head><title>ExpenseFeeSchedule</title></head>
+<head><title>ExpenseFeeSchedule</title><script type="text/javascript" src="../Script/Budget.js"></script></head>
 <body><form id="Form1" runat="server">
 <asp:DropDownList id="ddStatus" runat="server"><asp:ListItem Value="Active">Active</asp:ListItem><asp:ListItem Value="Inactive">Inactive</asp:ListItem></asp:DropDownList>
 <asp:Label id="lblstatus" runat="server" />

@@ -1,6 +1,6 @@
 <%@ Page Language="C#" AutoEventWireup="false" Inherits="WebSuite.ServiceFeeSchedule" %>
 <html>
-<head><title>ServiceFeeSchedule</title></head>
+<head><title>ServiceFeeSchedule</title><script type="text/javascript" src="../Script/Budget.js"></script></head>
 <body><form id="Form1" runat="server">
 <asp:DropDownList id="FSID" runat="server" AutoPostBack="true" />
 <asp:DropDownList id="SFSStatus" runat="server"><asp:ListItem Value="Active">Active</asp:ListItem><asp:ListItem Value="Inactive">Inactive</asp:ListItem></asp:DropDownList>

@@ -1,3 +1,3 @@
-// Budget and estimate pages: the new-budget/new-estimate popups call this on their opener after saving,
-// so the opener posts back and picks up the new ID.
+// Budget, estimate and fee schedule pages: the new-budget/new-estimate/new-schedule popups call this on their
+// opener after saving, so the opener posts back and picks up the new ID.
 function RefreshOpener() { __doPostBack("", ""); }
