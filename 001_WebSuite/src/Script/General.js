@@ -36,3 +36,4 @@ function showManagementExpPages(link, url) {
     return false;
 }
 function popitup(url) { var w = window.open(url, 'popitup', 'status=0,scrollbars=1,resizable=1,width=470,height=580'); if (w) w.focus(); return false; }
+function showListExplorerPages(id, url) { var f = document.getElementById('objiframe'); if (f) f.src = url; return false; }

@@ -1,6 +1,6 @@
 <%@ Page Language="C#" AutoEventWireup="false" Inherits="WebSuite.TimeExpense_TimeExpense" %>
 <html>
-<head><title></title></head>
+<head><title></title><script type="text/javascript" src="Script/General.js"></script></head>
 <body>
 <form id="ListExplorer" runat="server">
 <asp:Label ID="lblCompany" runat="server" />
