@@ -65,7 +65,7 @@
 <asp:BoundColumn DataField="ExpID" HeaderText="ExpID" SortExpression="ExpID" />
 <asp:BoundColumn DataField="XGID" HeaderText="XGID" SortExpression="XGID" />
 <asp:BoundColumn DataField="ExpCost" HeaderText="ExpCost" SortExpression="ExpCost" />
-<asp:BoundColumn DataField="ExpMarkup" HeaderText="ExpMarkup" SortExpression="ExpMarkup" />
+<asp:BoundColumn DataField="Amount" HeaderText="Amount" SortExpression="Amount" />
 <asp:BoundColumn DataField="FSExpMarkup" HeaderText="FSExpMarkup" SortExpression="FSExpMarkup" />
 <asp:BoundColumn DataField="Reimbursable" HeaderText="Reimbursable" SortExpression="Reimbursable" />
 <asp:TemplateColumn />
