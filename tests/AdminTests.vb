@@ -125,6 +125,9 @@ Public Class AdminTests
         ClickImage(b, "cmdSave", "txtEmp", "SUPERVISOR", "txtExp", "MIL:01", "txtcost", "0.6", "txtMarkup", "15", "txttax1", "0", "txttax2", "0", "txttax3", "0")
         Assert.Contains("<td>MIL:01</td>", b.Html)
         Assert.Contains("<td>0.6</td>", b.Html)
+        SelectRow(b, "grdExpenseFeeSchedule", "MIL:01")
+        b.Post(F("txtcost", "0.7"), "lnkUpdate")
+        Assert.Contains("<td>0.7</td>", b.Html)
     End Sub
 
     <Fact>
@@ -138,6 +141,146 @@ Public Class AdminTests
         Assert.Contains("Account No. already exists.", Alerts(b))
         b.Get("Activity/ActivityCodes.aspx")
         Assert.Contains("<option value=""4000"">Fees || Income</option>", b.Html)
+    End Sub
+
+    <Fact>
+    Public Sub An_account_is_renamed_and_deleted_but_not_while_it_has_sub_accounts()
+        Dim b As Browser = LoggedIn()
+        b.Get("ChartofAccounts/ChartofAccounts.aspx")
+        b.Post(F("DDAcctype", "10", "txtaccno", "4000", "txtaccname", "Fees"), "lnkSave")
+        b.Post(F("DDAcctype", "0"), "DDAcctype")
+        b.Post(F("DDAcctype", "10"), "DDAcctype")
+        b.Post(F("txtaccno", "4100", "txtaccname", "Design fees", "DDSubAcctOf", "4000"), "lnkSave")
+        SelectNode(b, "4000 (")
+        b.Post(F("txtaccname", "Fee income"), "lnkUpdate")
+        Assert.Contains(">4000 ( Fee income ) <", b.Html)
+        SelectNode(b, "4000 (")
+        b.Post(Nothing, "lnkDelete")
+        Assert.Contains("Cannot delete Account because Of Assocaited sub-accounts.", Alerts(b))
+        SelectNode(b, "4100 (")
+        b.Post(Nothing, "lnkDelete")
+        Assert.DoesNotContain("Design fees", b.Html)
+        Assert.Contains("Fee income", b.Html)
+    End Sub
+
+    ''' <summary>Selects the chart of accounts tree node whose text starts so (its select postback).</summary>
+    Private Shared Sub SelectNode(ByVal b As Browser, ByVal text As String)
+        Dim m As Match = Regex.Match(b.Html, "__doPostBack\(&#39;TreeView1&#39;,&#39;([^&]*)&#39;\)[^>]*>" & Regex.Escape(text))
+        Assert.True(m.Success, "no node " & text)
+        b.Post(F("__EVENTARGUMENT", m.Groups(1).Value), "TreeView1")
+    End Sub
+
+    <Fact>
+    Public Sub A_group_is_renamed_and_deleted_but_the_group_ALL_cannot_be_selected()
+        Dim b As Browser = LoggedIn()
+        b.Get("Groups.aspx?VWBY=Client")
+        b.Post(Nothing, "lnkNew")
+        ClickImage(b, "cmdSave", "txtGrpID", "KEY", "txtGrpName", "Key clients")
+        SelectRow(b, "gridGrps", "KEY")
+        b.Post(F("txtGrpName", "Key accounts"), "lnkUpdate")
+        Assert.Contains("<td>Key accounts</td>", b.Html)
+        SelectRow(b, "gridGrps", "KEY")
+        b.Post(Nothing, "lnkDelete")
+        Assert.DoesNotContain("<td>KEY</td>", b.Html)
+        b.Get("Groups.aspx?VWBY=Activity")
+        Assert.Contains("<td class=""aspNetDisabled"">ALL</td>", b.Html)
+    End Sub
+
+    <Fact>
+    Public Sub An_expense_code_is_added_changed_deleted_and_needs_code_and_description()
+        Dim b As Browser = LoggedIn()
+        b.Get("ExpenseCode.aspx")
+        b.Post(Nothing, "lnkNew")
+        ClickImage(b, "cmdSave", "txtExpCode", "", "txtExpDesc", "")
+        Assert.Contains("Expense Code & Expense Description are required field", Alerts(b))
+        ClickImage(b, "cmdSave", "txtExpCode", "MIL", "txtExpSub", "01", "txtExpDesc", "Mileage", "txtExpCost", "0.5", "txtExpMark", "10", "ddExpenseType", "0")
+        SelectRow(b, "gridExp", "MIL:01")
+        ClickImage(b, "cmdUpdate", "txtExpDesc", "Mileage paid")
+        Assert.Contains("<td>Mileage paid</td>", b.Html)
+        SelectRow(b, "gridExp", "MIL:01")
+        ClickImage(b, "cmdDelete")
+        Assert.DoesNotContain("<td>MIL:01</td>", b.Html)
+    End Sub
+
+    <Fact>
+    Public Sub An_expense_code_joins_an_expense_group()
+        Dim b As Browser = LoggedIn()
+        b.Get("Groups.aspx?VWBY=Expense")
+        b.Post(Nothing, "lnkNew")
+        ClickImage(b, "cmdSave", "txtGrpID", "TRAVEL", "txtGrpName", "Travel")
+        b.Get("ExpenseCode.aspx")
+        b.Post(Nothing, "lnkNew")
+        ClickImage(b, "cmdSave", "txtExpCode", "MIL", "txtExpSub", "01", "txtExpDesc", "Mileage", "txtExpCost", "0.5", "txtExpMark", "10", "ddExpenseType", "0")
+        SelectRow(b, "gridExp", "MIL:01")
+        b.Get("ExpenseGroup.aspx")
+        ClickImage(b, "cmdSave", "gridGroup$ctl02$chkSel", "on")
+        b.Get("ExpenseGroup.aspx")
+        Assert.Matches("name=""gridGroup\$ctl02\$chkSel"" checked=""checked""", b.Html)
+    End Sub
+
+    ''' <summary>
+    ''' Creates a service fee schedule in the window the page opens for it, then posts the page back as
+    ''' that window's call to RefreshOpener does.
+    ''' </summary>
+    Private Shared Sub NewServiceFeeSchedule(ByVal b As Browser, ByVal id As String, ByVal name As String)
+        Dim page As String = b.Html, url As String = b.Url
+        Assert.Contains("FeeSchedule/AddNewSFS.aspx", page)
+        b.Get("FeeSchedule/AddNewSFS.aspx")
+        ClickImage(b, "img_Nsave", "txtNewScheduleID", id, "txtNewScheduleDesc", name)
+        Assert.Contains("window.opener.RefreshOpener()", b.Html)
+        b.Html = page
+        b.Url = url
+        b.Post(Nothing)
+    End Sub
+
+    <Fact>
+    Public Sub A_service_fee_schedule_is_created_renamed_and_given_an_entry_that_is_changed()
+        Dim b As Browser = LoggedIn()
+        b.Get("Groups.aspx?VWBY=Employee")
+        b.Post(Nothing, "lnkNew")
+        ClickImage(b, "cmdSave", "txtGrpID", "STAFF", "txtGrpName", "Staff")
+        b.Get("FeeSchedule/ServiceFeeSchedule.aspx")
+        Assert.Equal("There are no existing Service Fee Schedule records in your datafile", b.Text("lblWarning"))
+        NewServiceFeeSchedule(b, "SFS1", "Standard rates")
+        NewServiceFeeSchedule(b, "SFS2", "Senior rates")
+        Assert.Equal("SFS2", b.FormFields()("FSID"))
+        b.Post(F("TxtSFSName", "Senior staff rates", "SFSStatus", "Inactive"))
+        b.Post(F("cboNewEmpGID", "STAFF", "txtActivity", "GEN:COMP", "txtNewBillRate", "150"), "LnkSave")
+        SelectRow(b, "SFSGrid", "STAFF")
+        b.Post(F("txtNewBillRate", "175"), "lnkUpdate")
+        Assert.Contains("<td>175</td>", b.Html)
+        ClickImage(b, "cmdClose")
+        b.Get("FeeSchedule/ServiceFeeSchedule.aspx")
+        Assert.Equal("Standard rates", b.FormFields()("TxtSFSName"))
+        b.Post(F("FSID", "SFS2"), "FSID")
+        Assert.Equal("Senior staff rates", b.FormFields()("TxtSFSName"))
+        Assert.Equal("Inactive", b.FormFields()("SFSStatus"))
+        Assert.Contains("<td>175</td>", b.Html)
+    End Sub
+
+    <Fact>
+    Public Sub A_service_fee_schedule_ID_may_not_repeat()
+        Dim b As Browser = LoggedIn()
+        b.Get("FeeSchedule/ServiceFeeSchedule.aspx")
+        NewServiceFeeSchedule(b, "SFS1", "Standard rates")
+        b.Get("FeeSchedule/AddNewSFS.aspx")
+        ClickImage(b, "img_Nsave", "txtNewScheduleID", "SFS1", "txtNewScheduleDesc", "Again")
+        Assert.Contains("Duplicate Schedule ID.", Alerts(b))
+    End Sub
+
+    <Fact>
+    Public Sub Every_link_of_the_lists_navigator_opens_its_list_in_the_list_explorer()
+        Dim b As Browser = LoggedIn()
+        b.Get("ListNavigator.aspx")
+        Dim links As String() = Regex.Matches(b.Html, "OpenTabbedPage\(&#39;([^&]*)&#39;,&#39;[^&]*&#39;,&#39;([^&]*)&#39;\)").Cast(Of Match)().Select(Function(m) m.Groups(1).Value & "?tabname=" & m.Groups(2).Value).Distinct().ToArray()
+        Assert.Equal(8, links.Length)
+        For Each link As String In links
+            Dim list As Match = Regex.Match(b.Get(link), "showListExplorerPages\('[^']*','([^']*)'\);</script>")
+            Assert.True(list.Success, link)
+            Dim html As String = b.Get(list.Groups(1).Value)
+            Assert.DoesNotContain("exceptionMessage", html)
+            Assert.DoesNotContain("Session has been expired", html)
+        Next
     End Sub
 
     <Fact>
