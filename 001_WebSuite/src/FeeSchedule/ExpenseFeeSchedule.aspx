@@ -1,6 +1,6 @@
 <%@ Page Language="C#" AutoEventWireup="false" Inherits="WebSuite.ExpenseFeeSchedule" %>
 <html>
-<head><title>ExpenseFeeSchedule</title></head>
+<head><title>ExpenseFeeSchedule</title><script type="text/javascript" src="../Script/Budget.js"></script></head>
 <body><form id="Form1" runat="server">
 <asp:DropDownList id="ddStatus" runat="server"><asp:ListItem Value="Active">Active</asp:ListItem><asp:ListItem Value="Inactive">Inactive</asp:ListItem></asp:DropDownList>
 <asp:Label id="lblstatus" runat="server" />
@@ -65,7 +65,7 @@
 <asp:BoundColumn DataField="ExpID" HeaderText="ExpID" SortExpression="ExpID" />
 <asp:BoundColumn DataField="XGID" HeaderText="XGID" SortExpression="XGID" />
 <asp:BoundColumn DataField="ExpCost" HeaderText="ExpCost" SortExpression="ExpCost" />
-<asp:BoundColumn DataField="ExpMarkup" HeaderText="ExpMarkup" SortExpression="ExpMarkup" />
+<asp:BoundColumn DataField="Amount" HeaderText="Amount" SortExpression="Amount" />
 <asp:BoundColumn DataField="FSExpMarkup" HeaderText="FSExpMarkup" SortExpression="FSExpMarkup" />
 <asp:BoundColumn DataField="Reimbursable" HeaderText="Reimbursable" SortExpression="Reimbursable" />
 <asp:TemplateColumn />
