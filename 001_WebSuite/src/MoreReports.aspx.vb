@@ -117,7 +117,7 @@ Partial Public Class MoreReports
 
 
             Dim rptDirectories As String()
-            rptDirectories = Directory.GetDirectories(strReportDir)
+            rptDirectories = Directory.GetDirectories(strReportDir).Select(Function(d) d.Replace("/", "\")).ToArray() ' Mono answers with "/" paths; the names below are cut at "\"
 
             For Each dir As String In rptDirectories
 

@@ -290,7 +290,7 @@ Public Class ReportsNavigator
 
         Dim mshowSelect As Boolean = True
         ' ReportName is relative to the Reports folder of this application.
-        Dim SRptFullName As String = Server.MapPath("Reports\" + ReportName)
+        Dim SRptFullName As String = Server.MapPath("Reports\" + ReportName).Replace("/", "\") ' Mono maps to "/" paths; gp_PrintReportNET takes a path without "\" for a bare file name
         'Get the filter String
         If pFilterString <> "" Then mFullString = pFilterString
 
