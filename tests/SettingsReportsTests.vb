@@ -1,0 +1,155 @@
+''' <summary>Settings, users, the event log, management navigators and reports (issue 9).</summary>
+Public Class SettingsReportsTests
+    Implements IClassFixture(Of Site)
+
+    Private ReadOnly _site As Site
+
+    Public Sub New(ByVal site As Site)
+        _site = site
+    End Sub
+
+    Private Shared Function F(ParamArray kv() As String) As Dictionary(Of String, String)
+        Dim d As New Dictionary(Of String, String)
+        For i As Integer = 0 To kv.Length - 2 Step 2
+            d(kv(i)) = kv(i + 1)
+        Next
+        Return d
+    End Function
+
+    ''' <summary>A new data file of its own, logged in as supervisor.</summary>
+    Private Function LoggedIn() As Browser
+        Dim b As Browser = _site.Browser()
+        b.Get("")
+        b.Get("Admin/frmStartupOptions.aspx?ReturnURL=" & _site.BaseUrl & "default.aspx&ReturnPath=" & _site.Root & "&OpenAs=NEW")
+        b.Click("cmdOK")
+        Dim name As String = Guid.NewGuid().ToString("N")
+        b.Click("cmdOK", F("txtCompanyName", "Settings Co", "txtDatabaseName", (_site.Root & "/data/" & name & "/" & name & ".mdb").Replace("/", "\")))
+        b.Click("cmdOK", F("txtID", "supervisor", "txtPW", "supervisor"))
+        Assert.EndsWith("/wbFrmMain.aspx", New Uri(b.Url).AbsolutePath)
+        Return b
+    End Function
+
+    ''' <summary>A report file in the site's Reports folder (the renderer stand-in does not read it).</summary>
+    Private Sub ReportFile(ByVal group As String, ByVal file As String)
+        Directory.CreateDirectory(Path.Combine(_site.Root, "Reports", group))
+        IO.File.WriteAllText(Path.Combine(_site.Root, "Reports", group, file), "")
+    End Sub
+
+    Private Shared Function ViewerTable(ByVal b As Browser) As String
+        b.Get("WebiReports/Report_View.aspx")
+        Return WebUtility.HtmlDecode(Regex.Match(b.Html, "<table border=""1"">.*?</table>", RegexOptions.Singleline).Value)
+    End Function
+
+    <Fact>
+    Public Sub The_log_viewer_lists_the_login_and_filters_it_by_module()
+        Dim ini As String = Path.Combine(_site.Root, "Setting", "BQWEBIS2008.ini")
+        If Not IO.File.ReadAllText(ini).Contains("LogEvents=1") Then IO.File.AppendAllText(ini, "LogEvents=1" & vbCrLf)
+        Dim b As Browser = LoggedIn()
+        b.Get("Logviewer/Logviewer.aspx")
+        Assert.Matches("<td>SUPERVISOR</td><td>Login</td><td>Logged In</td>", b.Html)
+        b.Post(F("cmbViewBy", "2"), "cmbViewBy")
+        b.Post(F("cmbAction", "Security"), "cmbAction")
+        Assert.DoesNotContain("<td>Logged In</td>", b.Html)
+        b.Post(F("cmbAction", "Login"), "cmbAction")
+        Assert.Contains("<td>Logged In</td>", b.Html)
+        ' A day other than today lists nothing of today's log.
+        b.Post(F("ddFromDay", If(Today.Day = 1, "2", "1")))
+        Assert.DoesNotContain("<td>Logged In</td>", b.Html)
+    End Sub
+
+    <Fact>
+    Public Sub A_custom_label_renames_the_navigators_at_once_and_at_the_next_login_until_it_is_reset()
+        Dim b As Browser = LoggedIn()
+        b.Get("CustomLabel/CustomLabel.aspx")
+        Dim node As Dictionary(Of String, String) = F("hidoprstatus", "0", "lblTableName", "Project", "lblFieldName", "Caption")
+        b.Post(New Dictionary(Of String, String)(node) From {{"txtcaption", "Job"}, {"cmbDataType", "String"}}, "lnkUpdate")
+        Assert.Equal("Data Updated Successfully", b.Text("lblMsg"))
+        b.Get("SettingsNavigator.aspx")
+        Assert.Equal("Job", b.Text("lnkProjectFilter"))
+        Dim again As Browser = _site.Browser()
+        again.Get("default.aspx")
+        again.Click("cmdOK", F("txtID", "supervisor", "txtPW", "supervisor"))
+        again.Get("ReportsNavigator.aspx")
+        Assert.Equal("Job Reports", again.Text("LinkProject"))
+        b.Get("CustomLabel/CustomLabel.aspx")
+        b.Post(node, "lnkDelete")
+        b.Get("SettingsNavigator.aspx")
+        Assert.Equal("Project", b.Text("lnkProjectFilter"))
+    End Sub
+
+    <Fact>
+    Public Sub A_user_preference_saved_shows_start_and_stop_times_on_the_timecard()
+        Dim b As Browser = LoggedIn()
+        b.Get("TimeExpense/TC1_AJAX.aspx")
+        Assert.DoesNotContain("ddStartTime", b.Html)
+        b.Get("UserPreference.aspx")
+        b.Post(F("chkStartStopTime", "on"), "lnkSave")
+        b.Get("TimeExpense/TC1_AJAX.aspx")
+        Assert.Contains("ddStartTime", b.Html)
+    End Sub
+
+    <Fact>
+    Public Sub Web_and_company_settings_are_saved_and_shown_again()
+        Dim b As Browser = LoggedIn()
+        b.Get("WebiSettings.aspx")
+        b.Post(F("itxtMaxRecords", "250"), "lnkSave")
+        b.Get("WebiSettings.aspx")
+        Assert.Equal("250", b.FormFields()("itxtMaxRecords"))
+        b.Get("frmComp.aspx")
+        b.Post(F("txtCity", "Oslo"), "lnkSave")
+        b.Get("frmComp.aspx")
+        Assert.Equal("Oslo", b.FormFields()("txtCity"))
+    End Sub
+
+    <Fact>
+    Public Sub An_employee_is_made_a_web_user_and_removed_again()
+        Dim b As Browser = LoggedIn()
+        b.Get("Employee/Employee.aspx")
+        b.Post(F("txtEmpID", "E100", "txtEmpFName", "Bob", "txtEmpLName", "Stone", "txtEmpBR", "100", "txtEmpCR", "50"), "lnkSave")
+        b.Get("UserManagement.aspx")
+        Dim box As String = Regex.Match(b.Html, "name=""(igridWebUsers\$ctl\d+\$chkUser)""").Groups(1).Value
+        b.Post(F(box, "on"), "ilnkbtnSave")
+        b.Get("UserManagement.aspx")
+        Assert.True(b.FormFields().ContainsKey(box))
+        b.Post(F(box, ""), "ilnkbtnSave")
+        b.Get("UserManagement.aspx")
+        Assert.False(b.FormFields().ContainsKey(box))
+    End Sub
+
+    <Fact>
+    Public Sub The_management_explorer_opens_the_page_of_its_tab()
+        Dim b As Browser = LoggedIn()
+        b.Get("ManagementNavExplorer.aspx?tabname=pnlTabSFS")
+        Dim page As String = Regex.Match(b.Html, "showManagementExpPages\('lnkSFS','([^']*)'\);</script>").Groups(1).Value
+        Assert.Equal("FeeSchedule/ServiceFeeSchedule.aspx", page)
+        b.Get(page)
+        Assert.Contains("id=""FSID""", b.Html)
+    End Sub
+
+    <Fact>
+    Public Sub A_report_chosen_in_the_report_selection_is_viewed_with_the_users_query()
+        ReportFile("Project", "Project List.rpt")
+        Dim b As Browser = LoggedIn()
+        b.Get("WebiReports/MoreReports.aspx")
+        Dim group As String = Regex.Match(b.Html, "sel\|(0_\d+)&#39;\)""[^>]*>Project<").Groups(1).Value
+        b.Post(F("__EVENTARGUMENT", "ec|" & group), "tv")
+        Dim report As String = Regex.Match(b.Html, "sel\|(" & group & "_\d+)&#39;\)""[^>]*>Project List.rpt<").Groups(1).Value
+        b.Post(F("__EVENTARGUMENT", "sel|" & report), "tv")
+        Assert.Equal("\Project\Project List.rpt", b.Text("lblReportName"))
+        b.Post(F("txtQuery", "{Project.ProjectID} = 'P1'"), "lnkViewReport")
+        Assert.Contains("window.open('Report_View.aspx'", b.Html)
+        Dim table As String = ViewerTable(b)
+        Assert.Contains("Reports\Project\Project List.rpt</td>", table)
+        Assert.Contains("<th>Selection formula</th><td>({Project.ProjectID} = 'P1')</td>", table)
+    End Sub
+
+    <Fact>
+    Public Sub A_reports_navigator_link_opens_its_report_in_the_viewer()
+        ReportFile("Project", "Project Manager Billing Analysis.rpt")
+        Dim b As Browser = LoggedIn()
+        b.Get("ReportsNavigator.aspx")
+        b.Post(Nothing, "LinkPMBilling")
+        Assert.Contains("window.open('WebiReports/Report_View.aspx'", b.Html)
+        Assert.Contains("Reports\Project\Project Manager Billing Analysis.rpt</td>", ViewerTable(b))
+    End Sub
+End Class
