@@ -64,6 +64,8 @@ Public Class SettingsReportsTests
         Dim node As Dictionary(Of String, String) = F("hidoprstatus", "0", "lblTableName", "Project", "lblFieldName", "Caption")
         b.Post(New Dictionary(Of String, String)(node) From {{"txtcaption", "Job"}, {"cmbDataType", "String"}}, "lnkUpdate")
         Assert.Equal("Data Updated Successfully", b.Text("lblMsg"))
+        ' The tree's Project > Caption node now fills the editor with the stored label.
+        Assert.Contains("fillCustomLabels(&#39;Job||||String&#39;,&#39;Project||Caption&#39;", b.Html)
         b.Get("SettingsNavigator.aspx")
         Assert.Equal("Job", b.Text("lnkProjectFilter"))
         Dim again As Browser = _site.Browser()
