@@ -154,4 +154,20 @@ Public Class SettingsReportsTests
         Assert.Contains("window.open('WebiReports/Report_View.aspx'", b.Html)
         Assert.Contains("Reports\Project\Project Manager Billing Analysis.rpt</td>", ViewerTable(b))
     End Sub
+    <Fact>
+    Public Sub Report_security_denies_an_employee_a_listed_report_and_allows_it_again()
+        Dim b As Browser = LoggedIn()
+        b.Get("ReportList/ReportList.aspx")
+        b.Post(Nothing, "lnkNew")
+        b.Post(F("txtReportName", "Service Fee Schedule Report", "txtReportFile", "Service Fee Schedule.rpt", "txtGroupName", "Management"), "lnkSave")
+        b.Get("ReportList/ReportSecurity.aspx?VWBY=E100")
+        Dim box As String = Regex.Match(b.Html, "name=""(gridReportSecurity\$ctl\d+\$ChkAsn)"" checked=""checked""").Groups(1).Value
+        Assert.NotEqual("", box)
+        b.Post(F(box, ""), "lnkSave")
+        b.Get("ReportList/ReportSecurity.aspx?VWBY=E100")
+        Assert.False(b.FormFields().ContainsKey(box))
+        b.Post(F(box, "on"), "lnkSave")
+        b.Get("ReportList/ReportSecurity.aspx?VWBY=E100")
+        Assert.True(b.FormFields().ContainsKey(box))
+    End Sub
 End Class
