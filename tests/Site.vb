@@ -59,7 +59,7 @@ Public Class Site
     End Sub
 
     Public Shared Function RepoRoot() As String
-        Dim dir As String = AppDomain.CurrentDomain.BaseDirectory
+        Dim dir As String = Path.GetDirectoryName(GetType(Site).Assembly.Location)
         Do Until File.Exists(Path.Combine(dir, "start.sh"))
             dir = Path.GetDirectoryName(dir.TrimEnd("/"c))
         Loop

@@ -8,7 +8,7 @@ dotnet build "$here/tests/WebSuite.Tests.vbproj" -nologo -v q || exit 1
 packages=$(dotnet nuget locals global-packages -l | sed 's/^global-packages: //')
 out=$(mktemp)
 MONO_IOMAP=all mono "$packages/xunit.runner.console/2.9.3/tools/net472/xunit.console.exe" \
-    "$here/tests/bin/Debug/net48/WebSuite.Tests.dll" -noshadow -parallel none "$@" 2>&1 | tee "$out"
+    "$here/tests/bin/Debug/net48/WebSuite.Tests.dll" -noshadow -noappdomain -parallel none "$@" 2>&1 | tee "$out"
 total=$(grep -oE "Total: [0-9]+" "$out" | tail -1 | grep -oE "[0-9]+")
 failed=$(grep -oE "Failed: [0-9]+" "$out" | tail -1 | grep -oE "[0-9]+")
 errors=$(grep -oE "Errors: [0-9]+" "$out" | tail -1 | grep -oE "[0-9]+")
