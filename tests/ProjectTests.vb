@@ -18,8 +18,9 @@ Public Class ProjectTests
         b.Get("")
         If b.Url.IndexOf("frmStartupOptions", StringComparison.OrdinalIgnoreCase) >= 0 Then
             b.Click("cmdOK", Fields("radCompanyFileOptions", "1"))
-            _dataFile = "proj" & Guid.NewGuid().ToString("N").Substring(0, 8)
-            b.Click("cmdOK", Fields("txtCompanyName", _dataFile, "txtDatabaseName", _dataFile))
+            Dim name As String = "proj" & Guid.NewGuid().ToString("N").Substring(0, 8)
+            _dataFile = _site.Root & "/data/" & name & "/" & name & ".mdb"
+            b.Click("cmdOK", Fields("txtCompanyName", name, "txtDatabaseName", _dataFile.Replace("/", "\")))
             b.Get("")
         End If
         b.Click("cmdOK", Fields("txtID", "supervisor", "txtPW", "supervisor", "chkDisclaimer", "on"))
@@ -287,5 +288,123 @@ Public Class ProjectTests
         b.Post(Nothing, "lnkProjectControl2")
         Assert.Contains("ProjectControl2.aspx", b.Url)
         Assert.Equal("P760:01", b.FormFields()("txtProject"))
+    End Sub
+
+    Private Shared Sub NewEmployee(ByVal b As Browser, ByVal id As String)
+        b.Get("Employee/Employee.aspx")
+        b.Post(Fields("txtEmpID", id, "txtEmpFName", "Ann", "txtEmpLName", "Lee", "txtEmpBR", "100", "txtEmpCR", "50"), "lnkSave")
+    End Sub
+
+    ''' <summary>ProjectControl2 opened from project control for this project.</summary>
+    Private Shared Sub OpenProjectControl2(ByVal b As Browser, ByVal project As String)
+        b.Get("Project/ProjectControl.aspx")
+        b.Post(Fields("cmbID", project), "cmbID")
+        b.Post(Nothing, "lnkProjectControl2")
+    End Sub
+
+    <Fact>
+    Public Sub ProjectControl2_adds_updates_and_deletes_a_control_line()
+        Dim b As Browser = LoggedIn()
+        NewProject(b, "P770", "Lines")
+        NewEmployee(b, "E770")
+        OpenProjectControl2(b, "P770:01")
+        ClickImage(b, "btnSave", Fields("txtEmployee", "E770", "txtActivity", "GEN:HOL", "txtControlHours", "5"))
+        Assert.Contains("Data saved successfully.", Alerts(b))
+
+        b.Post(Nothing, SelectTarget(b, "gridEmpControlData", "GEN:HOL"))
+        Assert.Equal("E770", b.FormFields()("txtEmployee"))
+        ClickImage(b, "cmdUpdate", Fields("txtControlHours", "8"))
+        Assert.Contains("Data Updated successfully.", Alerts(b))
+        Assert.Matches(">GEN:HOL</td><td>8</td>", b.Html)
+
+        b.Post(Nothing, SelectTarget(b, "gridEmpControlData", "GEN:HOL"))
+        ClickImage(b, "cmddelete")
+        Assert.Contains("Data deleted successfully.", Alerts(b))
+        Assert.Null(SelectTarget(b, "gridEmpControlData", "GEN:HOL"))
+
+        ClickImage(b, "btnClose")
+        Assert.Contains("/Project/projectcontrol.aspx", b.Url, StringComparison.OrdinalIgnoreCase)
+    End Sub
+
+    <Fact>
+    Public Sub ProjectControl2_refuses_a_line_twice_or_without_an_employee()
+        Dim b As Browser = LoggedIn()
+        NewProject(b, "P780", "Twice")
+        NewEmployee(b, "E780")
+        OpenProjectControl2(b, "P780:01")
+        b.Post(Fields("txtEmployee", "E780", "txtActivity", "GEN:HOL", "txtControlHours", "5"), "lnkSave")
+        b.Post(Nothing, "lnkNew")
+        b.Post(Fields("txtEmployee", "E780", "txtActivity", "GEN:HOL", "txtControlHours", "6"), "lnkSave")
+        Assert.Contains("would create duplicate entries", Alerts(b))
+        b.Post(Nothing, "lnkNew")
+        b.Post(Fields("txtEmployee", "", "txtActivity", "GEN:SICK", "txtControlHours", "6"), "lnkSave")
+        Assert.Contains("Please enter all the required fields", Alerts(b))
+        Assert.Null(SelectTarget(b, "gridEmpControlData", "GEN:SICK"))
+    End Sub
+
+    <Fact>
+    Public Sub ProjectControl2_opens_an_expense_line_as_an_expense()
+        Dim b As Browser = LoggedIn()
+        NewProject(b, "P790", "Costs")
+        NewEmployee(b, "E790")
+        OpenProjectControl2(b, "P790:01")
+        b.Post(Fields("txtEmployee", "E790", "txtActivity", "GEN:HOL", "txtControlHours", "5"), "lnkSave")
+        b.Post(Nothing, "lnkNew")
+        b.Post(Fields("txtEmployee", "E790", "txtExpense", "MILES", "txtControlUnits", "2"), "lnkSave")
+        b.Post(Nothing, SelectTarget(b, "gridEmpControlData", "MILES"))
+        Assert.Equal("MILES", b.FormFields()("txtExpense"))
+        Assert.Equal("2", b.FormFields()("txtControlUnits"))
+        Assert.Equal("", b.FormFields()("txtActivity"))
+    End Sub
+
+    ''' <summary>The Assign page's row (its tr) for this project.</summary>
+    Private Shared Function AssignRow(ByVal b As Browser, ByVal project As String) As String
+        Return Regex.Match(b.Html, "<tr[^>]*>(?:(?!</tr>).)*" & project & "(?:(?!</tr>).)*</tr>", RegexOptions.Singleline).Value
+    End Function
+
+    <Fact>
+    Public Sub A_fee_schedule_stays_assigned_when_another_project_is_assigned()
+        Dim b As Browser = LoggedIn()
+        NewProject(b, "P810", "First")
+        NewProject(b, "P811", "Second")
+        b.Get("Project/Assign.aspx?VWBY=SFS&SchdlID=FS810")
+        ClickImage(b, "cmdSaveFS", Fields(Regex.Match(AssignRow(b, "P810:01"), "name=""([^""]*ChkAsn)""").Groups(1).Value, "on"))
+        b.Get("Project/Assign.aspx?VWBY=SFS&SchdlID=FS810")
+        Assert.Matches("<input[^>]*ChkAsn[^>]*checked", AssignRow(b, "P810:01"))
+        ClickImage(b, "cmdSaveFS", Fields(Regex.Match(AssignRow(b, "P811:01"), "name=""([^""]*ChkAsn)""").Groups(1).Value, "on"))
+        b.Get("Project/Assign.aspx?VWBY=SFS&SchdlID=FS810")
+        Assert.Contains(">FS810<", AssignRow(b, "P810:01"))
+        Assert.Contains(">FS810<", AssignRow(b, "P811:01"))
+    End Sub
+
+    Private Shared Function SecuritySettings(ByVal employee As String) As String
+        Using cn As New Mono.Data.Sqlite.SqliteConnection("Data Source=" & _dataFile)
+            cn.Open()
+            Using cmd As New Mono.Data.Sqlite.SqliteCommand("SELECT Settings FROM SecurityTable WHERE ModuleID=0 AND EmployeeID='" & employee & "'", cn)
+                Return CStr(cmd.ExecuteScalar())
+            End Using
+        End Using
+    End Function
+
+    <Fact>
+    Public Sub CopyTo_copies_security_settings_but_keeps_the_target_employees_own_first_field()
+        Dim b As Browser = LoggedIn()
+        NewEmployee(b, "E820")
+        Dim before As String = SecuritySettings("E820")
+        Dim own As String = before.Substring(0, before.IndexOf("|"))
+        Dim source As String = SecuritySettings("SUPERVISOR")
+        Dim copied As String = own & source.Substring(source.IndexOf("|"))
+        Assert.NotEqual(copied, before)
+        b.Get("Security/CopyTo.aspx")
+        ClickImage(b, "cmbSave", Fields("txtEmpClone", "SUPERVISOR", "txtCloneID", "E820"))
+        Assert.Equal(copied, SecuritySettings("E820"))
+    End Sub
+
+    <Fact>
+    Public Sub CopyTo_refuses_copying_an_employee_onto_itself()
+        Dim b As Browser = LoggedIn()
+        b.Get("Security/CopyTo.aspx")
+        ClickImage(b, "cmbSave", Fields("txtEmpClone", "SUPERVISOR", "txtCloneID", "SUPERVISOR"))
+        Assert.Contains("Please enter valid EmployeeID.", Alerts(b))
     End Sub
 End Class
