@@ -164,12 +164,18 @@ Public Class ProjectTests
         b.Get("Project/Project.aspx")
         ClickImage(b, "cmdNew")
         ClickImage(b, "cmdSave", Fields("txtCode", "P800", "txtPhase", "01", "txtName", "Grouped", "txtClientAjax", "C1", "txtMangr", "supervisor", "cmbContractType", "Hourly"))
-        b.Post(Nothing, SelectTarget(b, "gridProject", "P800:01"))
+        SelectProject(b, "P800:01")
         b.Get("Project/ProjectGroup.aspx")
         Dim allRow As Match = Regex.Match(b.Html, "<tr[^>]*>(?:(?!</tr>).)*>ALL<(?:(?!</tr>).)*</tr>", RegexOptions.Singleline)
         Assert.True(allRow.Success)
         Assert.Matches("<input[^>]*chkSel[^>]*checked", allRow.Value)
     End Sub
+    ''' <summary>Finds a project on the project page (the list shows one page of projects) and selects it.</summary>
+    Private Shared Sub SelectProject(ByVal b As Browser, ByVal id As String)
+        b.Click("cmdFind", Fields("txtFind", id))
+        b.Post(Nothing, SelectTarget(b, "gridProject", id))
+    End Sub
+
     Private Shared Sub NewProject(ByVal b As Browser, ByVal code As String, ByVal name As String)
         NewClient(b)
         b.Get("Project/Project.aspx")
@@ -181,10 +187,10 @@ Public Class ProjectTests
     Public Sub A_project_is_edited_and_deleted()
         Dim b As Browser = LoggedIn()
         NewProject(b, "P710", "Old name")
-        b.Post(Nothing, SelectTarget(b, "gridProject", "P710:01"))
+        SelectProject(b, "P710:01")
         ClickImage(b, "cmdUpdate", Fields("txtName", "New name"))
         b.Get("Project/Project.aspx")
-        b.Post(Nothing, SelectTarget(b, "gridProject", "P710:01"))
+        SelectProject(b, "P710:01")
         Assert.Equal("New name", b.FormFields()("txtName"))
         ClickImage(b, "cmdDelete")
         b.Get("Project/Project.aspx")
@@ -195,7 +201,7 @@ Public Class ProjectTests
     Public Sub A_project_is_cloned_under_a_new_unique_code()
         Dim b As Browser = LoggedIn()
         NewProject(b, "P720", "Original")
-        b.Post(Nothing, SelectTarget(b, "gridProject", "P720:01"))
+        SelectProject(b, "P720:01")
         b.Get("Project/ProjectClone.aspx")
         ClickImage(b, "cmdSave", Fields("txtCloneCode", "", "txtClonePhase", "01"))
         Assert.Contains("cannot be left blank", Alerts(b))
@@ -236,7 +242,7 @@ Public Class ProjectTests
         Assert.NotEqual("", box)
         ClickImage(b, "cmdSaveFS", Fields(box, "on"))
         b.Get("Project/Project.aspx")
-        b.Post(Nothing, SelectTarget(b, "gridProject", "P740:01"))
+        SelectProject(b, "P740:01")
         Assert.Equal("BASGN", b.FormFields()("cmbBudget"))
     End Sub
 
@@ -406,5 +412,21 @@ Public Class ProjectTests
         b.Get("Security/CopyTo.aspx")
         ClickImage(b, "cmbSave", Fields("txtEmpClone", "SUPERVISOR", "txtCloneID", "SUPERVISOR"))
         Assert.Contains("Please enter valid EmployeeID.", Alerts(b))
+    End Sub
+
+    <Fact>
+    Public Sub Project_history_lists_the_projects_invoices_and_their_total()
+        Dim b As Browser = LoggedIn()
+        NewProject(b, "P830", "Billed")
+        Using cn As New Mono.Data.Sqlite.SqliteConnection("Data Source=" & _dataFile)
+            cn.Open()
+            Using cmd As New Mono.Data.Sqlite.SqliteCommand("INSERT INTO TransactionTable (TransactionID, ProjectID, InvoiceDate, TransactionInvNum, TransactionInvBillAmt) VALUES ('" & Guid.NewGuid().ToString() & "', 'P830:01', '12/01/2026', 'INV830', 500)", cn)
+                cmd.ExecuteNonQuery()
+            End Using
+        End Using
+        SelectProject(b, "P830:01")
+        b.Get("Project/ProjectHistory.aspx")
+        Assert.Contains(">INV830<", b.Html)
+        Assert.Equal("Total: $500.00", b.Text("lblTotAmt"))
     End Sub
 End Class
