@@ -429,4 +429,23 @@ Public Class ProjectTests
         Assert.Contains(">INV830<", b.Html)
         Assert.Equal("Total: $500.00", b.Text("lblTotAmt"))
     End Sub
+
+    <Fact>
+    Public Sub An_estimate_gets_a_line_that_is_edited_and_is_deleted_with_it()
+        Dim b As Browser = LoggedIn()
+        b.Get("Estimate/NewEstimate.aspx")
+        ClickImage(b, "cmdNewOk", Fields("txtID", "EJOB", "txtDesc", "estimate"))
+        b.Get("Estimate/Estimate.aspx")
+        b.Post(Fields("ddEstimateId", "EJOB"), "ddEstimateId")
+        b.Post(Fields("txtact", "DESIGN"), "txtact")
+        ClickImage(b, "cmdSave", Fields("txtHrs", "4", "txtRate", "25"))
+        Assert.Equal("$100.00", b.FormFields()("txtLabTotal"))
+
+        b.Post(Nothing, SelectTarget(b, "gridService", "DESIGN"))
+        ClickImage(b, "cmdUpdate", Fields("txtHrs", "6"))
+        Assert.Equal("$150.00", b.FormFields()("txtLabTotal"))
+
+        ClickImage(b, "cmdDeletEstimate")
+        Assert.DoesNotContain("EJOB", Regex.Match(b.Html, "<select[^>]*ddEstimateId.*?</select>", RegexOptions.Singleline).Value)
+    End Sub
 End Class
