@@ -323,7 +323,8 @@ CREATE TABLE ManInvDetail (
   ManInvItemType INTEGER DEFAULT 0,
   ManInvLineNum INTEGER DEFAULT 0,
   PercentComplete DOUBLE,
-  TransactionID GUID
+  TransactionID GUID,
+  LastUpdated DATETIME
 );
 CREATE TABLE BillingScheduleDetail (
   BSDCounter GUID PRIMARY KEY,
