@@ -42,8 +42,7 @@ Public Class BillingTests
         Assert.Equal("150", Scalar("SELECT TransactionInvBillAmt FROM TransactionTable WHERE ProjectID='PBR' AND PayID IS NULL").ToString())
         Assert.Equal("P", Scalar("SELECT TEBillStatus FROM TimeEntry WHERE ProjectID='PBR'").ToString())
 
-        b.Get("Billing/InvReview.aspx")
-        b.Post(Nothing, "lnkRefresh")
+        InvoiceReviewOf(b, "PBR")
         Assert.Matches(">PBR</td><td>[^<]*</td><td>150<", b.Html)
     End Sub
 
@@ -85,8 +84,7 @@ Public Class BillingTests
         Dim payId As String = Guid.NewGuid().ToString()
         Exec("INSERT INTO Payment (PayID, PayDate, PayMethod, PayAmt, PayRetainer, ClientID) VALUES ('" & payId & "',?,'1',20,0,'CRV')", Today)
         Exec("INSERT INTO TransactionTable (TransactionID, TransactionInvNum, ProjectID, ClientID, PayID, TransactionPayAmtApplied, TransactionJointInv, TransactionManInv) VALUES ('" & Guid.NewGuid().ToString() & "','7003','PRV','CRV','" & payId & "',20,0,0)")
-        b.Get("Billing/InvReview.aspx")
-        b.Post(Nothing, "lnkRefresh")
+        InvoiceReviewOf(b, "PRV")
         b.Post(Nothing, SelectTarget(b.Html, "gridIR", ">PRV<"))
         b.Post(Nothing, "lnkReverse")
         Assert.Contains("Invoice #:7003 can not be reversed until you delete the payments associated with this invoice.", Alerts(b.Html))
@@ -125,6 +123,171 @@ Public Class BillingTests
         Assert.True(b.FormFields().ContainsKey("Hidden1"), "the process confirm has no Hidden1 field to fill")
         b.Post(New Dictionary(Of String, String) From {{"Hidden1", "false"}}, "lnkProcess")
         Assert.Equal("400", Scalar("SELECT TransactionInvBillAmt FROM TransactionTable WHERE ProjectID='PMI' AND TransactionManInv=-1").ToString())
+        Assert.Equal("Survey", Scalar("SELECT ManInvDetailDesc FROM ManInvDetail INNER JOIN TransactionTable ON ManInvDetail.TransactionID = TransactionTable.TransactionID WHERE ProjectID='PMI'").ToString())
+    End Sub
+
+    <Fact>
+    Public Sub A_discount_entered_in_bill_review_lowers_the_invoiced_amount()
+        Dim b As Browser = LoggedIn()
+        SeedProject("CDS", "PDS")
+        SeedTime("PDS", 4, 100)
+        b.Get("Billing/BReview.aspx")
+        b.Post(New Dictionary(Of String, String) From {{"txtFrom", "CDS"}, {"txtTo", "CDS"}}, "lnkRefresh")
+        b.Post(Nothing, SelectTarget(b.Html, "gridBR", ">PDS<"))
+        Assert.Equal("400", b.FormFields()("txtNetBill"))
+        b.Post(New Dictionary(Of String, String) From {{"txtDiscount", "50"}, {"txtNetBill", "350"}}, "lnkProcess")
+        Assert.Contains("Selected Bill was Successfully Processed.", Alerts(b.Html))
+        Assert.Equal("350", Scalar("SELECT TransactionInvBillAmt FROM TransactionTable WHERE ProjectID='PDS'").ToString())
+        Assert.Equal("50", Scalar("SELECT TransactionInvDiscount FROM TransactionTable WHERE ProjectID='PDS'").ToString())
+    End Sub
+
+    <Fact>
+    Public Sub Bill_review_generates_no_bills_without_a_from_and_to()
+        Dim b As Browser = LoggedIn()
+        b.Get("Billing/BReview.aspx")
+        b.Post(New Dictionary(Of String, String) From {{"txtFrom", "CX"}, {"txtTo", ""}}, "lnkRefresh")
+        Assert.Contains("You must enter FROM & TO before generating bills.", WebUtility.HtmlDecode(Alerts(b.Html)))
+    End Sub
+
+    <Fact>
+    Public Sub A_joint_invoice_bills_the_clients_ticked_projects_under_one_number()
+        Dim b As Browser = LoggedIn()
+        SeedProject("CJI", "PJ1")
+        SeedProject("", "PJ2", "CJI")
+        SeedTime("PJ1", 3, 50)
+        SeedTime("PJ2", 2, 10)
+        b.Get("Billing/BReview.aspx")
+        b.Post(New Dictionary(Of String, String) From {{"chkJointInvoice", "on"}}, "chkJointInvoice")
+        b.Post(New Dictionary(Of String, String) From {{"txtFrom", "CJI"}}, "lnkRefresh")
+        Dim fields As New Dictionary(Of String, String)
+        For Each m As Match In Regex.Matches(b.Html, "name=""(gridBR\$ctl\d+\$)chkJoint""")
+            fields(m.Groups(1).Value & "chkJoint") = "on"
+            fields(m.Groups(1).Value & "txtJInvNo") = "9001"
+        Next
+        Assert.Equal(4, fields.Count)
+        b.Post(fields, "lnkProcess")
+        Assert.Contains("Joint Invoice was Successfully Processed.", Alerts(b.Html))
+        Assert.Equal("2", Scalar("SELECT COUNT(*) FROM TransactionTable WHERE TransactionInvNum='9001' AND TransactionJointInv=-1").ToString())
+        Assert.Equal("170", Scalar("SELECT SUM(TransactionInvBillAmt) FROM TransactionTable WHERE TransactionInvNum='9001'").ToString())
+    End Sub
+
+    <Fact>
+    Public Sub Invoice_review_filters_by_project_and_by_invoice_number()
+        Dim b As Browser = LoggedIn()
+        SeedProject("CF1", "PF1")
+        SeedProject("CF2", "PF2")
+        SeedInvoice("PF1", "CF1", "7101", 100)
+        SeedInvoice("PF2", "CF2", "7102", 200)
+        b.Get("Billing/InvReview.aspx")
+        b.Post(New Dictionary(Of String, String) From {{"chkProj", "on"}, {"txtProj", "PF2"}}, "lnkRefresh")
+        Assert.Contains(">PF2<", b.Html)
+        Assert.DoesNotContain(">PF1<", b.Html)
+        b.Post(New Dictionary(Of String, String) From {{"chkProj", ""}, {"txtProj", ""}, {"chkInv", "on"}, {"txtInvNo", "7101"}, {"lbInvNo", "7101"}}, "lnkRefresh")
+        Assert.Contains(">PF1<", b.Html)
+        Assert.DoesNotContain(">PF2<", b.Html)
+    End Sub
+
+    <Fact>
+    Public Sub An_invoice_memo_written_from_invoice_review_is_saved()
+        Dim b As Browser = LoggedIn()
+        SeedProject("CME", "PME")
+        SeedInvoice("PME", "CME", "7201", 100)
+        InvoiceReviewOf(b, "PME")
+        b.Post(Nothing, SelectTarget(b.Html, "gridIR", ">PME<"))
+        b.Post(Nothing, "lnkMemo")
+        Assert.Contains("ShowMemo();", b.Html)
+        b.Get("Billing/IRMemo.aspx")
+        b.Post(New Dictionary(Of String, String) From {{"txtMemo", "Thank you"}, {"txtMemo2", "Net 30"}}, "lnkSave")
+        Assert.Equal("Thank you|Net 30", Scalar("SELECT TransactionMemo || '|' || TransactionMemo2 FROM TransactionTable WHERE TransactionInvNum='7201'").ToString())
+    End Sub
+
+    <Fact>
+    Public Sub Reversing_an_invoice_deletes_it_and_frees_its_time_for_billing()
+        Dim b As Browser = LoggedIn()
+        SeedProject("CRS", "PRS")
+        Dim transId As String = SeedInvoice("PRS", "CRS", "7301", 150)
+        SeedTime("PRS", 3, 50, "B", transId)
+        InvoiceReviewOf(b, "PRS")
+        b.Post(Nothing, SelectTarget(b.Html, "gridIR", ">PRS<"))
+        b.Post(Nothing, "lnkReverse")
+        Assert.Contains("Selected Invoice(s) were Reversed Successfully!", Alerts(b.Html))
+        Assert.Equal("0", Scalar("SELECT COUNT(*) FROM TransactionTable WHERE TransactionInvNum='7301'").ToString())
+        Assert.Equal("N", Scalar("SELECT TEBillStatus FROM TimeEntry WHERE ProjectID='PRS'").ToString())
+    End Sub
+
+    <Fact>
+    Public Sub A_saved_manual_invoice_is_opened_edited_and_saved_again()
+        Dim b As Browser = LoggedIn()
+        SeedProject("CME2", "PMEA")
+        SeedManualInvoice("PMEA", "CME2", "7401", "Old A", 100)
+        SeedManualInvoice("PMEA", "CME2", "7402", "Old B", 200)
+        b.Get("Billing/ManualInvoice.aspx")
+        Dim id As String = Scalar("SELECT TransactionID FROM TransactionTable WHERE TransactionInvNum='7402'").ToString()
+        b.Post(New Dictionary(Of String, String) From {{"ddInvNum", id}}, "ddInvNum")
+        Assert.Equal("7402", b.FormFields()("txtInv"))
+        Dim edit As String = SelectTarget(b.Html, "grdManualInv", "Old B", "Edit")
+        b.Post(Nothing, edit)
+        Dim row As String = RowPrefix(b.Html, "grdManualInv", "txtEditAmount")
+        b.Post(New Dictionary(Of String, String) From {{row & "txtEditDescription", "New B"}, {row & "txtEditAmount", "250"}}, SelectTarget(b.Html, "grdManualInv", "", "Update"))
+        b.Post(New Dictionary(Of String, String) From {{"Hidden1", "false"}}, "lnkProcess")
+        Assert.Equal("250", Scalar("SELECT TransactionInvBillAmt FROM TransactionTable WHERE TransactionInvNum='7402'").ToString())
+        Assert.Equal("New B", Scalar("SELECT ManInvDetailDesc FROM ManInvDetail INNER JOIN TransactionTable ON ManInvDetail.TransactionID = TransactionTable.TransactionID WHERE TransactionInvNum='7402'").ToString())
+    End Sub
+
+    <Fact>
+    Public Sub A_payment_beyond_the_invoices_becomes_a_retainer_that_pays_a_later_invoice()
+        Dim b As Browser = LoggedIn()
+        SeedProject("CUR", "PUR")
+        SeedInvoice("PUR", "CUR", "7501", 300)
+        b.Get("Payments/Payment.aspx")
+        b.Post(New Dictionary(Of String, String) From {{"txtInv_ClientID", "CUR"}, {"txtProjectID", "PUR"}}, "lnkRefresh")
+        Dim row As String = RowPrefix(b.Html, "grdApplyPayments", "chkSelInv")
+        b.Post(New Dictionary(Of String, String) From {{"txtAmount", "400"}, {row & "chkSelInv", "on"}, {row & "txtAmntApp", "300"}, {"txtrem", "100"}}, "lnkSave")
+        Assert.Equal("100", Scalar("SELECT PayAmt FROM Payment WHERE PayRetainer=-1 AND ClientID='CUR'").ToString())
+
+        SeedInvoice("PUR", "CUR", "7502", 80)
+        b.Post(New Dictionary(Of String, String) From {{"txtInv_ClientID", "CUR"}, {"txtProjectID", "PUR"}}, "lnkRefresh")
+        Assert.Equal("$100.00", b.FormFields()("txtProjectRetainerAvailable"))
+        row = Regex.Matches(b.Html, "name=""(grdApplyPayments\$ctl\d+\$)chkSelInv""").Cast(Of Match)().Last().Groups(1).Value
+        b.Post(New Dictionary(Of String, String) From {{"txtAmount", "80"}, {"ddPayMethod", "10"}, {row & "chkSelInv", "on"}, {row & "txtAmntApp", "80"}, {"txtrem", "0"}}, "lnkSave")
+        Assert.Equal("80", Scalar("SELECT InvRetainerAmtApplied FROM TransactionTable WHERE TransactionInvNum='7502' AND PayID IS NOT NULL").ToString())
+        Assert.Equal("20", b.FormFields()("txtProjectRetainerAvailable"))
+    End Sub
+
+    <Fact>
+    Public Sub Deleting_a_payment_restores_the_invoice_balance()
+        Dim b As Browser = LoggedIn()
+        SeedProject("CDP", "PDP")
+        SeedInvoice("PDP", "CDP", "7601", 300)
+        b.Get("Payments/Payment.aspx")
+        b.Post(New Dictionary(Of String, String) From {{"txtInv_ClientID", "CDP"}}, "lnkRefresh")
+        Dim row As String = RowPrefix(b.Html, "grdApplyPayments", "chkSelInv")
+        b.Post(New Dictionary(Of String, String) From {{"txtAmount", "100"}, {row & "chkSelInv", "on"}, {row & "txtAmntApp", "100"}, {"txtrem", "0"}, {"txtReference", "CHK D"}}, "lnkSave")
+        b.Post(Nothing, SelectTarget(b.Html, "gridPreviousPayments", ">7601<"))
+        b.Post(Nothing, "lnkDelete")
+        Assert.Contains("Payment deleted successfully.", Alerts(b.Html))
+        Assert.Equal("0", Scalar("SELECT COUNT(*) FROM Payment WHERE PayRef='CHK D'").ToString())
+        b.Post(New Dictionary(Of String, String) From {{"txtInv_ClientID", "CDP"}}, "lnkRefresh")
+        Assert.Matches(">7601</td><td>[^<]*</td><td>300</td><td>0</td><td>300<", b.Html)
+    End Sub
+
+    <Fact>
+    Public Sub The_billing_navigator_opens_the_billing_tabs_and_lists_open_invoices_for_review()
+        Dim b As Browser = LoggedIn()
+        SeedProject("CNV", "PNV")
+        SeedInvoice("PNV", "CNV", "7701", 300)
+        b.Get("BillingNavigator.aspx")
+        Assert.Contains("OpenTabbedPage(&#39;Billing/Billing.aspx&#39;,&#39;InvReview&#39;,&#39;pnlTabIR&#39;)", b.Html)
+        Assert.Matches("> You have \d+ open Invoices - \$[\d,.]+<", b.Html)
+        b.Post(New Dictionary(Of String, String) From {{"lbInvoices", "OPEN"}}, "lnkShowInvoices")
+        Assert.Contains("OpenPage('Billing/InvReview.aspx','InvReview')", b.Html)
+        b.Get("Billing/InvReview.aspx")
+        b.Post(New Dictionary(Of String, String) From {{"ddRows", "100"}}, "ddRows")
+        Assert.Matches(">PNV</td><td>[^<]*</td><td>300<", b.Html)
+        b.Get("Billing/Billing.aspx?tabname=pnlTabIR")
+        Assert.Contains("showBillingPages('lnkIR','InvReview.aspx')", b.Html)
+        b.Get("Billing/Billing.aspx?tabname=pnlTabPayment")
+        Assert.Contains("showBillingPages('lnkPayment','../Payments/Payment.aspx')", b.Html)
     End Sub
 
     ' --- helpers ---
@@ -162,16 +325,38 @@ Public Class BillingTests
         End Using
     End Function
 
-    Private Sub SeedProject(ByVal client As String, ByVal project As String)
-        Exec("INSERT INTO Client (ClientID, ClientCompany, Status) VALUES (?, 'Client ' || ?, -1)", client, client)
+    ''' <summary>A client (unless blank) and a T&E project of the given (or that) client.</summary>
+    Private Sub SeedProject(ByVal client As String, ByVal project As String, Optional ByVal ofClient As String = "")
+        If client <> "" Then Exec("INSERT INTO Client (ClientID, ClientCompany, Status) VALUES (?, 'Client ' || ?, -1)", client, client)
+        If ofClient <> "" Then client = ofClient
         Exec("INSERT INTO Project (ProjectID, ProjectName, ClientID, ProjectConType, ProjectConAmt, ProjectConRetainer, ProjectIsPhase, EmployeeID, Status, ProjectStatus, AlwaysInBR, ProjectIRate, ProjectIRateDays, MainServiceTax, MainExpenseTax) " &
              "VALUES (?, 'Project ' || ?, ?, 'T&E', 0, 0, 0, 'SUPERVISOR', -1, 'Active', 0, 0, 0, 0, 0)", project, project, client)
         Exec("INSERT OR IGNORE INTO Activity (ActivityID, ActivityDescription) VALUES ('A1', 'Design')")
     End Sub
 
-    Private Sub SeedInvoice(ByVal project As String, ByVal client As String, ByVal invNum As String, ByVal amount As Double)
+    Private Function SeedInvoice(ByVal project As String, ByVal client As String, ByVal invNum As String, ByVal amount As Double, Optional ByVal manual As Integer = 0) As String
+        Dim id As String = Guid.NewGuid().ToString()
         Exec("INSERT INTO TransactionTable (TransactionID, TransactionInvNum, ProjectID, ClientID, InvoiceDate, TransactionDate, TransactionInvBillAmt, TransactionInvSendBillFlag, TransactionJointInv, TransactionManInv, CurrentMultiplier, EmployeeID) " &
-             "VALUES ('" & Guid.NewGuid().ToString() & "', ?, ?, ?, ?, ?, ?, 'L', 0, 0, 1, 'SUPERVISOR')", invNum, project, client, Today, Today, amount)
+             "VALUES ('" & id & "', ?, ?, ?, ?, ?, ?, 'L', 0, ?, 1, 'SUPERVISOR')", invNum, project, client, Today, Today, amount, manual)
+        Return id
+    End Function
+
+    Private Sub SeedManualInvoice(ByVal project As String, ByVal client As String, ByVal invNum As String, ByVal line As String, ByVal amount As Double)
+        Dim id As String = SeedInvoice(project, client, invNum, amount, -1)
+        Exec("INSERT INTO ManInvDetail (ManInvDetailID, TransactionID, ManInvDetailDesc, ManInvDetailAmt, ManInvDetailTaxPerc, ManInvDetailTaxAmt, ManInvDetailTot, ExpFlag, ManInvItemType, ManInvLineNum) " &
+             "VALUES ('" & Guid.NewGuid().ToString() & "', '" & id & "', ?, ?, 0, 0, ?, 0, 1, 0)", line, amount, amount)
+    End Sub
+
+    ''' <summary>A posted, billable time entry of today by the supervisor.</summary>
+    Private Sub SeedTime(ByVal project As String, ByVal hours As Double, ByVal rate As Double, Optional ByVal status As String = "L", Optional ByVal transId As String = Nothing)
+        Exec("INSERT INTO TimeEntry (TEID, EmployeeID, ProjectID, ActivityID, TEDate, TEHours, TEBillRate, WUD, TETax1, TETax2, TETax3, TEBillStatus, TEBill, TEPosted, TEXtraWork, TEDescription, TransactionID) " &
+             "VALUES ('" & Guid.NewGuid().ToString() & "','SUPERVISOR',?,'A1',?,?,?,1,0,0,0,?,-1,-1,0,'work',?)", project, Today, hours, rate, status, If(transId, CObj(DBNull.Value)))
+    End Sub
+
+    ''' <summary>Invoice review listing the invoices of one project (its project filter).</summary>
+    Private Shared Sub InvoiceReviewOf(ByVal b As Browser, ByVal project As String)
+        b.Get("Billing/InvReview.aspx")
+        b.Post(New Dictionary(Of String, String) From {{"chkProj", "on"}, {"txtProj", project}}, "lnkRefresh")
     End Sub
 
     Private Shared Function Alerts(ByVal html As String) As String
@@ -180,7 +365,7 @@ Public Class BillingTests
 
     ''' <summary>The postback target of a grid row's link (Select by default) in the row holding the given text.</summary>
     Private Shared Function SelectTarget(ByVal html As String, ByVal grid As String, Optional ByVal rowText As String = "", Optional ByVal linkText As String = "Select") As String
-        For Each tr As Match In Regex.Matches(html, "<tr>(.*?)</tr>", RegexOptions.Singleline)
+        For Each tr As Match In Regex.Matches(html, "<tr[^>]*>(.*?)</tr>", RegexOptions.Singleline)
             If rowText <> "" AndAlso Not tr.Value.Contains(rowText) Then Continue For
             Dim m As Match = Regex.Match(tr.Value, "__doPostBack\(&#39;(" & grid & "\$ctl\d+\$ctl\d+)&#39;,&#39;&#39;\)"">" & linkText & "<")
             If m.Success Then Return m.Groups(1).Value

@@ -1,5 +1,5 @@
 <%@ Page Language="C#" AutoEventWireup="false" Inherits="WebSuite.ao" %>
-<html><head runat="server"><title></title><script type="text/javascript" src="Script/Billing.js"></script></head><body>
+<html><head runat="server"><title></title><script type="text/javascript" src="Script/General.js"></script><script type="text/javascript" src="Script/Billing.js"></script></head><body>
 <form id="BillingNavigator" runat="server">
 <asp:Panel ID="pnlBody1" runat="server"></asp:Panel>
 <asp:ImageButton ID="imgBR" runat="server" />

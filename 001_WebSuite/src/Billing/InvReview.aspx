@@ -15,7 +15,7 @@
 <asp:LinkButton ID="lnkHelp" runat="server" Text="lnkHelp" />
 <asp:LinkButton ID="lnkMarkPrinted" runat="server" Text="lnkMarkPrinted" />
 <asp:ImageButton ID="cmdReverse" runat="server" />
-<asp:LinkButton ID="lnkReverse" runat="server" Text="lnkReverse" />
+<asp:LinkButton ID="lnkReverse" runat="server" Text="Reverse" />
 <asp:CheckBox ID="chkFilters" runat="server" AutoPostBack="true" />
 <asp:ImageButton ID="cmdRefresh" runat="server" />
 <asp:LinkButton ID="lnkRefresh" runat="server" Text="lnkRefresh" />
