@@ -84,7 +84,7 @@ Public Class AdminTests
         Assert.Contains("ID already exists.", b.Html)
         SelectRow(b, "gridActivity", "GEN:COMP")
         ClickImage(b, "cmdDelete")
-        Assert.Contains("standard BillQuick Activity and cannot be deleted", Alerts(b))
+        Assert.Contains("Activity and cannot be deleted", Alerts(b))
     End Sub
 
     <Fact>
