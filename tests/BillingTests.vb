@@ -1,288 +1,258 @@
-Imports Mono.Data.Sqlite
-
-''' <summary>The site with its own new JET data file, under the site's scratch root.</summary>
-Public Class BillingSite
-    Inherits Site
-
-    Public ReadOnly DataFile As String
-
-    Public Sub New()
-        Dim name As String = Guid.NewGuid().ToString("N")
-        DataFile = Root & "/data/" & name & "/" & name & ".mdb"
-        Dim b As Browser = Browser()
-        b.Get("")
-        b.Get("Admin/frmStartupOptions.aspx?ReturnURL=" & BaseUrl & "default.aspx&ReturnPath=" & Root & "&OpenAs=NEW")
-        b.Click("cmdOK")
-        b.Click("cmdOK", New Dictionary(Of String, String) From {{"txtCompanyName", "Billing Co"}, {"txtDatabaseName", DataFile.Replace("/", "\")}})
-    End Sub
-End Class
-
 ''' <summary>Billing pages (issue 5): bill review, write-up, invoice review and memo, manual invoices, payments.</summary>
 Public Class BillingTests
-    Implements IClassFixture(Of BillingSite)
+    Implements IClassFixture(Of SiteWithDataFile)
 
-    Private ReadOnly _site As BillingSite
+    Private ReadOnly _site As SiteWithDataFile
 
-    Public Sub New(ByVal site As BillingSite)
+    Public Sub New(ByVal site As SiteWithDataFile)
         _site = site
     End Sub
 
     <Fact>
     Public Sub Processing_a_reviewed_bill_makes_an_invoice_that_invoice_review_lists()
-        Dim b As Browser = LoggedIn()
+        Dim b As Browser = _site.LoggedIn()
         SeedProject("CBR", "PBR")
-        Exec("INSERT INTO TimeEntry (TEID, EmployeeID, ProjectID, ActivityID, TEDate, TEHours, TEBillRate, WUD, TETax1, TETax2, TETax3, TEBillStatus, TEBill, TEPosted, TEXtraWork, TEDescription) " &
+        _site.Execute("INSERT INTO TimeEntry (TEID, EmployeeID, ProjectID, ActivityID, TEDate, TEHours, TEBillRate, WUD, TETax1, TETax2, TETax3, TEBillStatus, TEBill, TEPosted, TEXtraWork, TEDescription) " &
              "VALUES ('" & Guid.NewGuid().ToString() & "','SUPERVISOR','PBR','A1',?,3,50,1,0,0,0,'L',-1,-1,0,'design')", Today)
         b.Get("Billing/BReview.aspx")
-        b.Post(New Dictionary(Of String, String) From {{"txtFrom", "CBR"}, {"txtTo", "CBR"}}, "lnkRefresh")
+        b.Post(Fields("txtFrom", "CBR", "txtTo", "CBR"), "lnkRefresh")
         Assert.Contains(">PBR<", b.Html)
-        b.Post(Nothing, SelectTarget(b.Html, "gridBR"))
+        b.SelectRow("gridBR")
         b.Post(Nothing, "lnkProcess")
-        Assert.Contains("Selected Bill was Successfully Processed.", Alerts(b.Html))
-        Assert.Equal("150", Scalar("SELECT TransactionInvBillAmt FROM TransactionTable WHERE ProjectID='PBR' AND PayID IS NULL").ToString())
-        Assert.Equal("P", Scalar("SELECT TEBillStatus FROM TimeEntry WHERE ProjectID='PBR'").ToString())
+        Assert.Contains("Selected Bill was Successfully Processed.", b.Alerts())
+        Assert.Equal("150", _site.Scalar("SELECT TransactionInvBillAmt FROM TransactionTable WHERE ProjectID='PBR' AND PayID IS NULL").ToString())
+        Assert.Equal("P", _site.Scalar("SELECT TEBillStatus FROM TimeEntry WHERE ProjectID='PBR'").ToString())
 
         InvoiceReviewOf(b, "PBR")
         Assert.Matches(">PBR</td><td>[^<]*</td><td>150<", b.Html)
     End Sub
 
     <Fact>
-    Public Sub A_payment_applied_to_an_invoice_lowers_its_balance()
-        Dim b As Browser = LoggedIn()
+    Public Sub A_payment_applied_to_an_invoice_lowers_its_balance_and_deleting_it_restores_the_balance()
+        Dim b As Browser = _site.LoggedIn()
         SeedProject("CPY", "PPY")
         SeedInvoice("PPY", "CPY", "7001", 300)
         b.Get("Payments/Payment.aspx")
-        b.Post(New Dictionary(Of String, String) From {{"txtInv_ClientID", "CPY"}}, "lnkRefresh")
+        b.Post(Fields("txtInv_ClientID", "CPY"), "lnkRefresh")
         Dim row As String = RowPrefix(b.Html, "grdApplyPayments", "chkSelInv")
-        b.Post(New Dictionary(Of String, String) From {{"txtAmount", "100"}, {row & "chkSelInv", "on"}, {row & "txtAmntApp", "100"}, {"txtrem", "0"}, {"txtReference", "CHK 9"}}, "lnkSave")
-        Assert.Equal("100", Scalar("SELECT PayAmt FROM Payment WHERE PayRef='CHK 9'").ToString())
+        b.Post(Fields("txtAmount", "100", row & "chkSelInv", "on", row & "txtAmntApp", "100", "txtrem", "0", "txtReference", "CHK 9"), "lnkSave")
+        Assert.Equal("100", _site.Scalar("SELECT PayAmt FROM Payment WHERE PayRef='CHK 9'").ToString())
         Assert.Matches(">7001</td><td>[^<]*</td><td>300</td><td>100</td><td>200<", b.Html)
+        b.SelectRow("gridPreviousPayments", "7001")
+        b.Post(Nothing, "lnkDelete")
+        Assert.Contains("Payment deleted successfully.", b.Alerts())
+        Assert.Equal("0", _site.Scalar("SELECT COUNT(*) FROM Payment WHERE PayRef='CHK 9'").ToString())
+        b.Post(Fields("txtInv_ClientID", "CPY"), "lnkRefresh")
+        Assert.Matches(">7001</td><td>[^<]*</td><td>300</td><td>0</td><td>300<", b.Html)
     End Sub
 
     <Fact>
     Public Sub A_retainer_applied_beyond_what_was_paid_is_cut_to_the_available_amount()
-        Dim b As Browser = LoggedIn()
+        Dim b As Browser = _site.LoggedIn()
         SeedProject("CRT", "PRT")
         SeedInvoice("PRT", "CRT", "7002", 300)
         b.Get("Payments/Payment.aspx")
-        b.Post(New Dictionary(Of String, String) From {{"txtAmount", "50"}, {"chkApplyRet", "on"}, {"txtInv_ClientID", "CRT"}, {"txtProjectID", "PRT"}}, "lnkSave")
-        Assert.Contains("Retainer recorded successfully.", Alerts(b.Html))
+        b.Post(Fields("txtAmount", "50", "chkApplyRet", "on", "txtInv_ClientID", "CRT", "txtProjectID", "PRT"), "lnkSave")
+        Assert.Contains("Retainer recorded successfully.", b.Alerts())
 
-        b.Post(New Dictionary(Of String, String) From {{"txtInv_ClientID", "CRT"}, {"txtProjectID", "PRT"}}, "lnkRefresh")
+        b.Post(Fields("txtInv_ClientID", "CRT", "txtProjectID", "PRT"), "lnkRefresh")
         Dim row As String = RowPrefix(b.Html, "grdApplyPayments", "chkSelInv")
-        b.Post(New Dictionary(Of String, String) From {{"txtAmount", "80"}, {"ddPayMethod", "10"}, {row & "chkSelInv", "on"}, {row & "txtAmntApp", "80"}, {"txtrem", "0"}}, "lnkSave")
-        Assert.Contains("The retainer Amount available for this Project is 50 .You are trying to apply a retainer amount of 80.", Alerts(b.Html))
+        b.Post(Fields("txtAmount", "80", "ddPayMethod", "10", row & "chkSelInv", "on", row & "txtAmntApp", "80", "txtrem", "0"), "lnkSave")
+        Assert.Contains("The retainer Amount available for this Project is 50 .You are trying to apply a retainer amount of 80.", b.Alerts())
         Assert.Equal("50", b.FormFields()("txtAmount"))
-        Assert.Equal("0", Scalar("SELECT COUNT(*) FROM Payment WHERE PayMethod='A'").ToString())
+        Assert.Equal("0", _site.Scalar("SELECT COUNT(*) FROM Payment WHERE PayMethod='A'").ToString())
     End Sub
 
     <Fact>
     Public Sub An_invoice_with_payments_cannot_be_reversed()
-        Dim b As Browser = LoggedIn()
+        Dim b As Browser = _site.LoggedIn()
         SeedProject("CRV", "PRV")
         SeedInvoice("PRV", "CRV", "7003", 120)
         Dim payId As String = Guid.NewGuid().ToString()
-        Exec("INSERT INTO Payment (PayID, PayDate, PayMethod, PayAmt, PayRetainer, ClientID) VALUES ('" & payId & "',?,'1',20,0,'CRV')", Today)
-        Exec("INSERT INTO TransactionTable (TransactionID, TransactionInvNum, ProjectID, ClientID, PayID, TransactionPayAmtApplied, TransactionJointInv, TransactionManInv) VALUES ('" & Guid.NewGuid().ToString() & "','7003','PRV','CRV','" & payId & "',20,0,0)")
+        _site.Execute("INSERT INTO Payment (PayID, PayDate, PayMethod, PayAmt, PayRetainer, ClientID) VALUES ('" & payId & "',?,'1',20,0,'CRV')", Today)
+        _site.Execute("INSERT INTO TransactionTable (TransactionID, TransactionInvNum, ProjectID, ClientID, PayID, TransactionPayAmtApplied, TransactionJointInv, TransactionManInv) VALUES ('" & Guid.NewGuid().ToString() & "','7003','PRV','CRV','" & payId & "',20,0,0)")
         InvoiceReviewOf(b, "PRV")
-        b.Post(Nothing, SelectTarget(b.Html, "gridIR", ">PRV<"))
+        b.SelectRow("gridIR", "PRV")
         b.Post(Nothing, "lnkReverse")
-        Assert.Contains("Invoice #:7003 can not be reversed until you delete the payments associated with this invoice.", Alerts(b.Html))
-        Assert.Equal("2", Scalar("SELECT COUNT(*) FROM TransactionTable WHERE TransactionInvNum='7003'").ToString())
+        Assert.Contains("Invoice #:7003 can not be reversed until you delete the payments associated with this invoice.", b.Alerts())
+        Assert.Equal("2", _site.Scalar("SELECT COUNT(*) FROM TransactionTable WHERE TransactionInvNum='7003'").ToString())
     End Sub
 
     <Fact>
     Public Sub The_write_up_page_refuses_an_amount_that_is_no_number()
-        Dim b As Browser = LoggedIn()
+        Dim b As Browser = _site.LoggedIn()
         SeedProject("CWU", "PWU")
-        Exec("INSERT INTO TimeEntry (TEID, EmployeeID, ProjectID, ActivityID, TEDate, TEHours, TEBillRate, WUD, TETax1, TETax2, TETax3, TEBillStatus, TEBill, TEPosted, TEXtraWork, TEDescription) " &
+        _site.Execute("INSERT INTO TimeEntry (TEID, EmployeeID, ProjectID, ActivityID, TEDate, TEHours, TEBillRate, WUD, TETax1, TETax2, TETax3, TEBillStatus, TEBill, TEPosted, TEXtraWork, TEDescription) " &
              "VALUES ('" & Guid.NewGuid().ToString() & "','SUPERVISOR','PWU','A1',?,2,40,1,0,0,0,'L',-1,-1,0,'draft')", Today)
         b.Get("Billing/BReview.aspx")
-        b.Post(New Dictionary(Of String, String) From {{"txtFrom", "CWU"}, {"txtTo", "CWU"}}, "lnkRefresh")
-        b.Post(Nothing, SelectTarget(b.Html, "gridBR"))
+        b.Post(Fields("txtFrom", "CWU", "txtTo", "CWU"), "lnkRefresh")
+        b.SelectRow("gridBR")
         b.Post(Nothing, "lnkWriteUp")
         Assert.EndsWith("/Billing/WriteUpPage.aspx", New Uri(b.Url).AbsolutePath)
         Dim row As String = RowPrefix(b.Html, "gridTE", "chkSelect")
-        b.Post(New Dictionary(Of String, String) From {{"txtWUDPercentage", "ten"}, {row & "chkSelect", "on"}}, "lnkUpdate")
-        Assert.Contains("Write-Up / Write Down Amount is incorrect", Alerts(b.Html))
-        b.Post(New Dictionary(Of String, String) From {{"txtWUDPercentage", "10"}, {row & "chkSelect", "on"}}, "lnkUpdate")
-        Assert.Equal(1.1, CDbl(Scalar("SELECT WUD FROM TimeEntry WHERE ProjectID='PWU'")), 3)
+        b.Post(Fields("txtWUDPercentage", "ten", row & "chkSelect", "on"), "lnkUpdate")
+        Assert.Contains("Write-Up / Write Down Amount is incorrect", b.Alerts())
+        b.Post(Fields("txtWUDPercentage", "10", row & "chkSelect", "on"), "lnkUpdate")
+        Assert.Equal(1.1, CDbl(_site.Scalar("SELECT WUD FROM TimeEntry WHERE ProjectID='PWU'")), 3)
     End Sub
 
     <Fact>
     Public Sub A_manual_invoice_is_saved_with_its_lines_total()
-        Dim b As Browser = LoggedIn()
+        Dim b As Browser = _site.LoggedIn()
         SeedProject("CMI", "PMI")
         b.Get("Billing/ManualInvoice.aspx")
         b.Post(Nothing, "lnkNew")
-        b.Post(New Dictionary(Of String, String) From {{"txtProjectID", "PMI"}}, "txtProjectID")
-        Dim edit As String = SelectTarget(b.Html, "grdManualInv", "", "Edit")
+        b.Post(Fields("txtProjectID", "PMI"), "txtProjectID")
+        Dim edit As String = b.SelectTarget("grdManualInv", "", "Edit")
         b.Post(Nothing, edit)
         Dim row As String = RowPrefix(b.Html, "grdManualInv", "txtEditAmount")
-        b.Post(New Dictionary(Of String, String) From {{row & "txtEditDescription", "Survey"}, {row & "txtEditAmount", "400"}, {row & "txtEditTaxPerc", "0"}}, edit)
+        b.Post(Fields(row & "txtEditDescription", "Survey", row & "txtEditAmount", "400", row & "txtEditTaxPerc", "0"), edit)
         Assert.True(b.FormFields().ContainsKey("Hidden1"), "the process confirm has no Hidden1 field to fill")
-        b.Post(New Dictionary(Of String, String) From {{"Hidden1", "false"}}, "lnkProcess")
-        Assert.Equal("400", Scalar("SELECT TransactionInvBillAmt FROM TransactionTable WHERE ProjectID='PMI' AND TransactionManInv=-1").ToString())
-        Assert.Equal("Survey", Scalar("SELECT ManInvDetailDesc FROM ManInvDetail INNER JOIN TransactionTable ON ManInvDetail.TransactionID = TransactionTable.TransactionID WHERE ProjectID='PMI'").ToString())
+        b.Post(Fields("Hidden1", "false"), "lnkProcess")
+        Assert.Equal("400", _site.Scalar("SELECT TransactionInvBillAmt FROM TransactionTable WHERE ProjectID='PMI' AND TransactionManInv=-1").ToString())
+        Assert.Equal("Survey", _site.Scalar("SELECT ManInvDetailDesc FROM ManInvDetail INNER JOIN TransactionTable ON ManInvDetail.TransactionID = TransactionTable.TransactionID WHERE ProjectID='PMI'").ToString())
     End Sub
 
     <Fact>
     Public Sub A_discount_entered_in_bill_review_lowers_the_invoiced_amount()
-        Dim b As Browser = LoggedIn()
+        Dim b As Browser = _site.LoggedIn()
         SeedProject("CDS", "PDS")
         SeedTime("PDS", 4, 100)
         b.Get("Billing/BReview.aspx")
-        b.Post(New Dictionary(Of String, String) From {{"txtFrom", "CDS"}, {"txtTo", "CDS"}}, "lnkRefresh")
-        b.Post(Nothing, SelectTarget(b.Html, "gridBR", ">PDS<"))
+        b.Post(Fields("txtFrom", "CDS", "txtTo", "CDS"), "lnkRefresh")
+        b.SelectRow("gridBR", "PDS")
         Assert.Equal("400", b.FormFields()("txtNetBill"))
-        b.Post(New Dictionary(Of String, String) From {{"txtDiscount", "50"}, {"txtNetBill", "350"}}, "lnkProcess")
-        Assert.Contains("Selected Bill was Successfully Processed.", Alerts(b.Html))
-        Assert.Equal("350", Scalar("SELECT TransactionInvBillAmt FROM TransactionTable WHERE ProjectID='PDS'").ToString())
-        Assert.Equal("50", Scalar("SELECT TransactionInvDiscount FROM TransactionTable WHERE ProjectID='PDS'").ToString())
+        b.Post(Fields("txtDiscount", "50", "txtNetBill", "350"), "lnkProcess")
+        Assert.Contains("Selected Bill was Successfully Processed.", b.Alerts())
+        Assert.Equal("350", _site.Scalar("SELECT TransactionInvBillAmt FROM TransactionTable WHERE ProjectID='PDS'").ToString())
+        Assert.Equal("50", _site.Scalar("SELECT TransactionInvDiscount FROM TransactionTable WHERE ProjectID='PDS'").ToString())
     End Sub
 
     <Fact>
     Public Sub Bill_review_generates_no_bills_without_a_from_and_to()
-        Dim b As Browser = LoggedIn()
+        Dim b As Browser = _site.LoggedIn()
         b.Get("Billing/BReview.aspx")
-        b.Post(New Dictionary(Of String, String) From {{"txtFrom", "CX"}, {"txtTo", ""}}, "lnkRefresh")
-        Assert.Contains("You must enter FROM & TO before generating bills.", WebUtility.HtmlDecode(Alerts(b.Html)))
+        b.Post(Fields("txtFrom", "CX", "txtTo", ""), "lnkRefresh")
+        Assert.Contains("You must enter FROM & TO before generating bills.", WebUtility.HtmlDecode(b.Alerts()))
     End Sub
 
     <Fact>
     Public Sub A_joint_invoice_bills_the_clients_ticked_projects_under_one_number()
-        Dim b As Browser = LoggedIn()
+        Dim b As Browser = _site.LoggedIn()
         SeedProject("CJI", "PJ1")
         SeedProject("", "PJ2", "CJI")
         SeedTime("PJ1", 3, 50)
         SeedTime("PJ2", 2, 10)
         b.Get("Billing/BReview.aspx")
-        b.Post(New Dictionary(Of String, String) From {{"chkJointInvoice", "on"}}, "chkJointInvoice")
-        b.Post(New Dictionary(Of String, String) From {{"txtFrom", "CJI"}}, "lnkRefresh")
-        Dim fields As New Dictionary(Of String, String)
+        b.Post(Fields("chkJointInvoice", "on"), "chkJointInvoice")
+        b.Post(Fields("txtFrom", "CJI"), "lnkRefresh")
+        Dim boxes As New Dictionary(Of String, String)
         For Each m As Match In Regex.Matches(b.Html, "name=""(gridBR\$ctl\d+\$)chkJoint""")
-            fields(m.Groups(1).Value & "chkJoint") = "on"
-            fields(m.Groups(1).Value & "txtJInvNo") = "9001"
+            boxes(m.Groups(1).Value & "chkJoint") = "on"
+            boxes(m.Groups(1).Value & "txtJInvNo") = "9001"
         Next
-        Assert.Equal(4, fields.Count)
-        b.Post(fields, "lnkProcess")
-        Assert.Contains("Joint Invoice was Successfully Processed.", Alerts(b.Html))
-        Assert.Equal("2", Scalar("SELECT COUNT(*) FROM TransactionTable WHERE TransactionInvNum='9001' AND TransactionJointInv=-1").ToString())
-        Assert.Equal("170", Scalar("SELECT SUM(TransactionInvBillAmt) FROM TransactionTable WHERE TransactionInvNum='9001'").ToString())
+        Assert.Equal(4, boxes.Count)
+        b.Post(boxes, "lnkProcess")
+        Assert.Contains("Joint Invoice was Successfully Processed.", b.Alerts())
+        Assert.Equal("2", _site.Scalar("SELECT COUNT(*) FROM TransactionTable WHERE TransactionInvNum='9001' AND TransactionJointInv=-1").ToString())
+        Assert.Equal("170", _site.Scalar("SELECT SUM(TransactionInvBillAmt) FROM TransactionTable WHERE TransactionInvNum='9001'").ToString())
     End Sub
 
     <Fact>
     Public Sub Invoice_review_filters_by_project_and_by_invoice_number()
-        Dim b As Browser = LoggedIn()
+        Dim b As Browser = _site.LoggedIn()
         SeedProject("CF1", "PF1")
         SeedProject("CF2", "PF2")
         SeedInvoice("PF1", "CF1", "7101", 100)
         SeedInvoice("PF2", "CF2", "7102", 200)
         b.Get("Billing/InvReview.aspx")
-        b.Post(New Dictionary(Of String, String) From {{"chkProj", "on"}, {"txtProj", "PF2"}}, "lnkRefresh")
+        b.Post(Fields("chkProj", "on", "txtProj", "PF2"), "lnkRefresh")
         Assert.Contains(">PF2<", b.Html)
         Assert.DoesNotContain(">PF1<", b.Html)
-        b.Post(New Dictionary(Of String, String) From {{"chkProj", ""}, {"txtProj", ""}, {"chkInv", "on"}, {"txtInvNo", "7101"}, {"lbInvNo", "7101"}}, "lnkRefresh")
+        b.Post(Fields("chkProj", "", "txtProj", "", "chkInv", "on", "txtInvNo", "7101", "lbInvNo", "7101"), "lnkRefresh")
         Assert.Contains(">PF1<", b.Html)
         Assert.DoesNotContain(">PF2<", b.Html)
     End Sub
 
     <Fact>
     Public Sub An_invoice_memo_written_from_invoice_review_is_saved()
-        Dim b As Browser = LoggedIn()
+        Dim b As Browser = _site.LoggedIn()
         SeedProject("CME", "PME")
         SeedInvoice("PME", "CME", "7201", 100)
         InvoiceReviewOf(b, "PME")
-        b.Post(Nothing, SelectTarget(b.Html, "gridIR", ">PME<"))
+        b.SelectRow("gridIR", "PME")
         b.Post(Nothing, "lnkMemo")
         Assert.Contains("ShowMemo();", b.Html)
         b.Get("Billing/IRMemo.aspx")
-        b.Post(New Dictionary(Of String, String) From {{"txtMemo", "Thank you"}, {"txtMemo2", "Net 30"}}, "lnkSave")
-        Assert.Equal("Thank you|Net 30", Scalar("SELECT TransactionMemo || '|' || TransactionMemo2 FROM TransactionTable WHERE TransactionInvNum='7201'").ToString())
+        b.Post(Fields("txtMemo", "Thank you", "txtMemo2", "Net 30"), "lnkSave")
+        Assert.Equal("Thank you|Net 30", _site.Scalar("SELECT TransactionMemo || '|' || TransactionMemo2 FROM TransactionTable WHERE TransactionInvNum='7201'").ToString())
     End Sub
 
     <Fact>
     Public Sub Reversing_an_invoice_deletes_it_and_frees_its_time_for_billing()
-        Dim b As Browser = LoggedIn()
+        Dim b As Browser = _site.LoggedIn()
         SeedProject("CRS", "PRS")
         Dim transId As String = SeedInvoice("PRS", "CRS", "7301", 150)
         SeedTime("PRS", 3, 50, "B", transId)
         InvoiceReviewOf(b, "PRS")
-        b.Post(Nothing, SelectTarget(b.Html, "gridIR", ">PRS<"))
+        b.SelectRow("gridIR", "PRS")
         b.Post(Nothing, "lnkReverse")
-        Assert.Contains("Selected Invoice(s) were Reversed Successfully!", Alerts(b.Html))
-        Assert.Equal("0", Scalar("SELECT COUNT(*) FROM TransactionTable WHERE TransactionInvNum='7301'").ToString())
-        Assert.Equal("N", Scalar("SELECT TEBillStatus FROM TimeEntry WHERE ProjectID='PRS'").ToString())
+        Assert.Contains("Selected Invoice(s) were Reversed Successfully!", b.Alerts())
+        Assert.Equal("0", _site.Scalar("SELECT COUNT(*) FROM TransactionTable WHERE TransactionInvNum='7301'").ToString())
+        Assert.Equal("N", _site.Scalar("SELECT TEBillStatus FROM TimeEntry WHERE ProjectID='PRS'").ToString())
     End Sub
 
     <Fact>
     Public Sub A_saved_manual_invoice_is_opened_edited_and_saved_again()
-        Dim b As Browser = LoggedIn()
+        Dim b As Browser = _site.LoggedIn()
         SeedProject("CME2", "PMEA")
         SeedManualInvoice("PMEA", "CME2", "7401", "Old A", 100)
         SeedManualInvoice("PMEA", "CME2", "7402", "Old B", 200)
         b.Get("Billing/ManualInvoice.aspx")
-        Dim id As String = Scalar("SELECT TransactionID FROM TransactionTable WHERE TransactionInvNum='7402'").ToString()
-        b.Post(New Dictionary(Of String, String) From {{"ddInvNum", id}}, "ddInvNum")
+        Dim id As String = _site.Scalar("SELECT TransactionID FROM TransactionTable WHERE TransactionInvNum='7402'").ToString()
+        b.Post(Fields("ddInvNum", id), "ddInvNum")
         Assert.Equal("7402", b.FormFields()("txtInv"))
-        Dim edit As String = SelectTarget(b.Html, "grdManualInv", "Old B", "Edit")
+        Dim edit As String = b.SelectTarget("grdManualInv", "Old B", "Edit")
         b.Post(Nothing, edit)
         Dim row As String = RowPrefix(b.Html, "grdManualInv", "txtEditAmount")
-        b.Post(New Dictionary(Of String, String) From {{row & "txtEditDescription", "New B"}, {row & "txtEditAmount", "250"}}, SelectTarget(b.Html, "grdManualInv", "", "Update"))
-        b.Post(New Dictionary(Of String, String) From {{"Hidden1", "false"}}, "lnkProcess")
-        Assert.Equal("250", Scalar("SELECT TransactionInvBillAmt FROM TransactionTable WHERE TransactionInvNum='7402'").ToString())
-        Assert.Equal("New B", Scalar("SELECT ManInvDetailDesc FROM ManInvDetail INNER JOIN TransactionTable ON ManInvDetail.TransactionID = TransactionTable.TransactionID WHERE TransactionInvNum='7402'").ToString())
+        b.Post(Fields(row & "txtEditDescription", "New B", row & "txtEditAmount", "250"), b.SelectTarget("grdManualInv", "", "Update"))
+        b.Post(Fields("Hidden1", "false"), "lnkProcess")
+        Assert.Equal("250", _site.Scalar("SELECT TransactionInvBillAmt FROM TransactionTable WHERE TransactionInvNum='7402'").ToString())
+        Assert.Equal("New B", _site.Scalar("SELECT ManInvDetailDesc FROM ManInvDetail INNER JOIN TransactionTable ON ManInvDetail.TransactionID = TransactionTable.TransactionID WHERE TransactionInvNum='7402'").ToString())
     End Sub
 
     <Fact>
     Public Sub A_payment_beyond_the_invoices_becomes_a_retainer_that_pays_a_later_invoice()
-        Dim b As Browser = LoggedIn()
+        Dim b As Browser = _site.LoggedIn()
         SeedProject("CUR", "PUR")
         SeedInvoice("PUR", "CUR", "7501", 300)
         b.Get("Payments/Payment.aspx")
-        b.Post(New Dictionary(Of String, String) From {{"txtInv_ClientID", "CUR"}, {"txtProjectID", "PUR"}}, "lnkRefresh")
+        b.Post(Fields("txtInv_ClientID", "CUR", "txtProjectID", "PUR"), "lnkRefresh")
         Dim row As String = RowPrefix(b.Html, "grdApplyPayments", "chkSelInv")
-        b.Post(New Dictionary(Of String, String) From {{"txtAmount", "400"}, {row & "chkSelInv", "on"}, {row & "txtAmntApp", "300"}, {"txtrem", "100"}}, "lnkSave")
-        Assert.Equal("100", Scalar("SELECT PayAmt FROM Payment WHERE PayRetainer=-1 AND ClientID='CUR'").ToString())
+        b.Post(Fields("txtAmount", "400", row & "chkSelInv", "on", row & "txtAmntApp", "300", "txtrem", "100"), "lnkSave")
+        Assert.Equal("100", _site.Scalar("SELECT PayAmt FROM Payment WHERE PayRetainer=-1 AND ClientID='CUR'").ToString())
 
         SeedInvoice("PUR", "CUR", "7502", 80)
-        b.Post(New Dictionary(Of String, String) From {{"txtInv_ClientID", "CUR"}, {"txtProjectID", "PUR"}}, "lnkRefresh")
+        b.Post(Fields("txtInv_ClientID", "CUR", "txtProjectID", "PUR"), "lnkRefresh")
         Assert.Equal("$100.00", b.FormFields()("txtProjectRetainerAvailable"))
         row = Regex.Matches(b.Html, "name=""(grdApplyPayments\$ctl\d+\$)chkSelInv""").Cast(Of Match)().Last().Groups(1).Value
-        b.Post(New Dictionary(Of String, String) From {{"txtAmount", "80"}, {"ddPayMethod", "10"}, {row & "chkSelInv", "on"}, {row & "txtAmntApp", "80"}, {"txtrem", "0"}}, "lnkSave")
-        Assert.Equal("80", Scalar("SELECT InvRetainerAmtApplied FROM TransactionTable WHERE TransactionInvNum='7502' AND PayID IS NOT NULL").ToString())
+        b.Post(Fields("txtAmount", "80", "ddPayMethod", "10", row & "chkSelInv", "on", row & "txtAmntApp", "80", "txtrem", "0"), "lnkSave")
+        Assert.Equal("80", _site.Scalar("SELECT InvRetainerAmtApplied FROM TransactionTable WHERE TransactionInvNum='7502' AND PayID IS NOT NULL").ToString())
         Assert.Equal("20", b.FormFields()("txtProjectRetainerAvailable"))
     End Sub
 
     <Fact>
-    Public Sub Deleting_a_payment_restores_the_invoice_balance()
-        Dim b As Browser = LoggedIn()
-        SeedProject("CDP", "PDP")
-        SeedInvoice("PDP", "CDP", "7601", 300)
-        b.Get("Payments/Payment.aspx")
-        b.Post(New Dictionary(Of String, String) From {{"txtInv_ClientID", "CDP"}}, "lnkRefresh")
-        Dim row As String = RowPrefix(b.Html, "grdApplyPayments", "chkSelInv")
-        b.Post(New Dictionary(Of String, String) From {{"txtAmount", "100"}, {row & "chkSelInv", "on"}, {row & "txtAmntApp", "100"}, {"txtrem", "0"}, {"txtReference", "CHK D"}}, "lnkSave")
-        b.Post(Nothing, SelectTarget(b.Html, "gridPreviousPayments", ">7601<"))
-        b.Post(Nothing, "lnkDelete")
-        Assert.Contains("Payment deleted successfully.", Alerts(b.Html))
-        Assert.Equal("0", Scalar("SELECT COUNT(*) FROM Payment WHERE PayRef='CHK D'").ToString())
-        b.Post(New Dictionary(Of String, String) From {{"txtInv_ClientID", "CDP"}}, "lnkRefresh")
-        Assert.Matches(">7601</td><td>[^<]*</td><td>300</td><td>0</td><td>300<", b.Html)
-    End Sub
-
-    <Fact>
     Public Sub The_billing_navigator_opens_the_billing_tabs_and_lists_open_invoices_for_review()
-        Dim b As Browser = LoggedIn()
+        Dim b As Browser = _site.LoggedIn()
         SeedProject("CNV", "PNV")
         SeedInvoice("PNV", "CNV", "7701", 300)
         b.Get("BillingNavigator.aspx")
         Assert.Contains("OpenTabbedPage(&#39;Billing/Billing.aspx&#39;,&#39;InvReview&#39;,&#39;pnlTabIR&#39;)", b.Html)
         Assert.Matches("> You have \d+ open Invoices - \$[\d,.]+<", b.Html)
-        b.Post(New Dictionary(Of String, String) From {{"lbInvoices", "OPEN"}}, "lnkShowInvoices")
+        b.Post(Fields("lbInvoices", "OPEN"), "lnkShowInvoices")
         Assert.Contains("OpenPage('Billing/InvReview.aspx','InvReview')", b.Html)
         b.Get("Billing/InvReview.aspx")
-        b.Post(New Dictionary(Of String, String) From {{"ddRows", "100"}}, "ddRows")
+        b.Post(Fields("ddRows", "100"), "ddRows")
         Assert.Matches(">PNV</td><td>[^<]*</td><td>300<", b.Html)
         b.Get("Billing/Billing.aspx?tabname=pnlTabIR")
         Assert.Contains("showBillingPages('lnkIR','InvReview.aspx')", b.Html)
@@ -292,86 +262,39 @@ Public Class BillingTests
 
     ' --- helpers ---
 
-    Private Function LoggedIn() As Browser
-        Dim b As Browser = _site.Browser()
-        b.Get("default.aspx")
-        b.Click("cmdOK", New Dictionary(Of String, String) From {{"txtID", "supervisor"}, {"txtPW", "supervisor"}})
-        Assert.EndsWith("/wbFrmMain.aspx", New Uri(b.Url).AbsolutePath)
-        Return b
-    End Function
-
-    Private Function DataFile() As String
-        Return _site.DataFile
-    End Function
-
-    Private Function Exec(ByVal sql As String, ParamArray args() As Object) As Integer
-        Using cn As New SqliteConnection("Data Source=" & DataFile() & ";Default Timeout=30")
-            cn.Open()
-            Using cmd As New SqliteCommand(sql, cn)
-                For Each a As Object In args
-                    cmd.Parameters.Add(New SqliteParameter With {.Value = a})
-                Next
-                Return cmd.ExecuteNonQuery()
-            End Using
-        End Using
-    End Function
-
-    Private Function Scalar(ByVal sql As String) As Object
-        Using cn As New SqliteConnection("Data Source=" & DataFile() & ";Default Timeout=30")
-            cn.Open()
-            Using cmd As New SqliteCommand(sql, cn)
-                Return cmd.ExecuteScalar()
-            End Using
-        End Using
-    End Function
-
     ''' <summary>A client (unless blank) and a T&E project of the given (or that) client.</summary>
     Private Sub SeedProject(ByVal client As String, ByVal project As String, Optional ByVal ofClient As String = "")
-        If client <> "" Then Exec("INSERT INTO Client (ClientID, ClientCompany, Status) VALUES (?, 'Client ' || ?, -1)", client, client)
+        If client <> "" Then _site.Execute("INSERT INTO Client (ClientID, ClientCompany, Status) VALUES (?, 'Client ' || ?, -1)", client, client)
         If ofClient <> "" Then client = ofClient
-        Exec("INSERT INTO Project (ProjectID, ProjectName, ClientID, ProjectConType, ProjectConAmt, ProjectConRetainer, ProjectIsPhase, EmployeeID, Status, ProjectStatus, AlwaysInBR, ProjectIRate, ProjectIRateDays, MainServiceTax, MainExpenseTax) " &
+        _site.Execute("INSERT INTO Project (ProjectID, ProjectName, ClientID, ProjectConType, ProjectConAmt, ProjectConRetainer, ProjectIsPhase, EmployeeID, Status, ProjectStatus, AlwaysInBR, ProjectIRate, ProjectIRateDays, MainServiceTax, MainExpenseTax) " &
              "VALUES (?, 'Project ' || ?, ?, 'T&E', 0, 0, 0, 'SUPERVISOR', -1, 'Active', 0, 0, 0, 0, 0)", project, project, client)
-        Exec("INSERT OR IGNORE INTO Activity (ActivityID, ActivityDescription) VALUES ('A1', 'Design')")
+        _site.Execute("INSERT OR IGNORE INTO Activity (ActivityID, ActivityDescription) VALUES ('A1', 'Design')")
     End Sub
 
     Private Function SeedInvoice(ByVal project As String, ByVal client As String, ByVal invNum As String, ByVal amount As Double, Optional ByVal manual As Integer = 0) As String
         Dim id As String = Guid.NewGuid().ToString()
-        Exec("INSERT INTO TransactionTable (TransactionID, TransactionInvNum, ProjectID, ClientID, InvoiceDate, TransactionDate, TransactionInvBillAmt, TransactionInvSendBillFlag, TransactionJointInv, TransactionManInv, CurrentMultiplier, EmployeeID) " &
+        _site.Execute("INSERT INTO TransactionTable (TransactionID, TransactionInvNum, ProjectID, ClientID, InvoiceDate, TransactionDate, TransactionInvBillAmt, TransactionInvSendBillFlag, TransactionJointInv, TransactionManInv, CurrentMultiplier, EmployeeID) " &
              "VALUES ('" & id & "', ?, ?, ?, ?, ?, ?, 'L', 0, ?, 1, 'SUPERVISOR')", invNum, project, client, Today, Today, amount, manual)
         Return id
     End Function
 
     Private Sub SeedManualInvoice(ByVal project As String, ByVal client As String, ByVal invNum As String, ByVal line As String, ByVal amount As Double)
         Dim id As String = SeedInvoice(project, client, invNum, amount, -1)
-        Exec("INSERT INTO ManInvDetail (ManInvDetailID, TransactionID, ManInvDetailDesc, ManInvDetailAmt, ManInvDetailTaxPerc, ManInvDetailTaxAmt, ManInvDetailTot, ExpFlag, ManInvItemType, ManInvLineNum) " &
+        _site.Execute("INSERT INTO ManInvDetail (ManInvDetailID, TransactionID, ManInvDetailDesc, ManInvDetailAmt, ManInvDetailTaxPerc, ManInvDetailTaxAmt, ManInvDetailTot, ExpFlag, ManInvItemType, ManInvLineNum) " &
              "VALUES ('" & Guid.NewGuid().ToString() & "', '" & id & "', ?, ?, 0, 0, ?, 0, 1, 0)", line, amount, amount)
     End Sub
 
     ''' <summary>A posted, billable time entry of today by the supervisor.</summary>
     Private Sub SeedTime(ByVal project As String, ByVal hours As Double, ByVal rate As Double, Optional ByVal status As String = "L", Optional ByVal transId As String = Nothing)
-        Exec("INSERT INTO TimeEntry (TEID, EmployeeID, ProjectID, ActivityID, TEDate, TEHours, TEBillRate, WUD, TETax1, TETax2, TETax3, TEBillStatus, TEBill, TEPosted, TEXtraWork, TEDescription, TransactionID) " &
+        _site.Execute("INSERT INTO TimeEntry (TEID, EmployeeID, ProjectID, ActivityID, TEDate, TEHours, TEBillRate, WUD, TETax1, TETax2, TETax3, TEBillStatus, TEBill, TEPosted, TEXtraWork, TEDescription, TransactionID) " &
              "VALUES ('" & Guid.NewGuid().ToString() & "','SUPERVISOR',?,'A1',?,?,?,1,0,0,0,?,-1,-1,0,'work',?)", project, Today, hours, rate, status, If(transId, CObj(DBNull.Value)))
     End Sub
 
     ''' <summary>Invoice review listing the invoices of one project (its project filter).</summary>
     Private Shared Sub InvoiceReviewOf(ByVal b As Browser, ByVal project As String)
         b.Get("Billing/InvReview.aspx")
-        b.Post(New Dictionary(Of String, String) From {{"chkProj", "on"}, {"txtProj", project}}, "lnkRefresh")
+        b.Post(Fields("chkProj", "on", "txtProj", project), "lnkRefresh")
     End Sub
-
-    Private Shared Function Alerts(ByVal html As String) As String
-        Return String.Join("|", Regex.Matches(html, "alert\('([^']*)'").Cast(Of Match)().Select(Function(m) m.Groups(1).Value))
-    End Function
-
-    ''' <summary>The postback target of a grid row's link (Select by default) in the row holding the given text.</summary>
-    Private Shared Function SelectTarget(ByVal html As String, ByVal grid As String, Optional ByVal rowText As String = "", Optional ByVal linkText As String = "Select") As String
-        For Each tr As Match In Regex.Matches(html, "<tr[^>]*>(.*?)</tr>", RegexOptions.Singleline)
-            If rowText <> "" AndAlso Not tr.Value.Contains(rowText) Then Continue For
-            Dim m As Match = Regex.Match(tr.Value, "__doPostBack\(&#39;(" & grid & "\$ctl\d+\$ctl\d+)&#39;,&#39;&#39;\)"">" & linkText & "<")
-            If m.Success Then Return m.Groups(1).Value
-        Next
-        Throw New Xunit.Sdk.XunitException("No " & linkText & " link in " & grid)
-    End Function
 
     ''' <summary>The name prefix (grid$ctlNN$) of the first grid row holding the named control.</summary>
     Private Shared Function RowPrefix(ByVal html As String, ByVal grid As String, ByVal control As String) As String

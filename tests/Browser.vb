@@ -46,6 +46,59 @@ Public Class Browser
         Return Post(all)
     End Function
 
+    ''' <summary>Clicks an image button: posts the form with its x and y and the given fields changed.</summary>
+    Public Function ClickImage(ByVal name As String, Optional ByVal fields As Dictionary(Of String, String) = Nothing) As String
+        Dim all As New Dictionary(Of String, String)
+        If fields IsNot Nothing Then all = New Dictionary(Of String, String)(fields)
+        all(name & ".x") = "1"
+        all(name & ".y") = "1"
+        Return Post(all)
+    End Function
+
+    ''' <summary>The messages of the page's alert() calls, joined by |.</summary>
+    Public Function Alerts() As String
+        Return String.Join("|", Regex.Matches(Html, "alert\s*\('([^']*)'").Cast(Of Match)().Select(Function(m) m.Groups(1).Value))
+    End Function
+
+    ''' <summary>
+    ''' The rows (tr) holding controls of the grid whose cells show the text (any such row when the
+    ''' text is empty).
+    ''' </summary>
+    Private Function GridRows(ByVal grid As String, ByVal text As String) As IEnumerable(Of String)
+        Return Regex.Matches(Html, "<tr[^>]*>(.*?)</tr>", RegexOptions.Singleline).Cast(Of Match)().Select(Function(row) row.Value).
+            Where(Function(row) row.Contains(grid & "$ctl") AndAlso (text = "" OrElse row.Contains(">" & text & "<")))
+    End Function
+
+    ''' <summary>The first row (tr) of the grid that shows the text, or Nothing.</summary>
+    Public Function GridRow(ByVal grid As String, ByVal text As String) As String
+        Return GridRows(grid, text).FirstOrDefault()
+    End Function
+
+    ''' <summary>The postback target of the link (Select unless named) in the grid row showing the text, or Nothing.</summary>
+    Public Function SelectTarget(ByVal grid As String, Optional ByVal text As String = "", Optional ByVal linkText As String = "Select") As String
+        For Each row As String In GridRows(grid, text)
+            Dim m As Match = Regex.Match(row, "__doPostBack\((?:&#39;|')(" & grid & "\$ctl\d+\$ctl\d+)(?:&#39;|')[^>]*>" & linkText & "<")
+            If m.Success Then Return m.Groups(1).Value
+        Next
+        Return Nothing
+    End Function
+
+    ''' <summary>Selects the grid row that shows the text (posts its Select link).</summary>
+    Public Function SelectRow(ByVal grid As String, Optional ByVal text As String = "") As String
+        Dim target As String = SelectTarget(grid, text)
+        If target Is Nothing Then Throw New Xunit.Sdk.XunitException("no row showing " & text & " in " & grid)
+        Return Post(Nothing, target)
+    End Function
+
+    ''' <summary>The field name of the check box (box is its id) in the grid row that shows the text, or Nothing.</summary>
+    Public Function CheckBoxName(ByVal grid As String, ByVal box As String, ByVal text As String) As String
+        For Each row As String In GridRows(grid, text)
+            Dim m As Match = Regex.Match(row, "name=""(" & grid & "\$ctl\d+\$" & box & ")""")
+            If m.Success Then Return m.Groups(1).Value
+        Next
+        Return Nothing
+    End Function
+
     ''' <summary>The form's fields as the page now holds them: inputs (checked boxes only), selects, text areas.</summary>
     Public Function FormFields() As Dictionary(Of String, String)
         Dim result As New Dictionary(Of String, String)
@@ -115,3 +168,14 @@ Public Class Browser
         Return Html
     End Function
 End Class
+
+''' <summary>Builds the fields to post: Fields("txtID", "supervisor", "txtPW", "secret") pairs each name with the value after it.</summary>
+Public Module PostedFields
+    Public Function Fields(ParamArray namesAndValues() As String) As Dictionary(Of String, String)
+        Dim result As New Dictionary(Of String, String)
+        For i As Integer = 0 To namesAndValues.Length - 2 Step 2
+            result(namesAndValues(i)) = namesAndValues(i + 1)
+        Next
+        Return result
+    End Function
+End Module

@@ -3,80 +3,34 @@
 ''' a new data file, the supervisor's login, then the pages.
 ''' </summary>
 Public Class ProjectTests
-    Implements IClassFixture(Of Site)
+    Implements IClassFixture(Of SiteWithDataFile)
 
-    Private ReadOnly _site As Site
-    Private Shared _dataFile As String
+    Private ReadOnly _site As SiteWithDataFile
 
-    Public Sub New(ByVal site As Site)
+    Public Sub New(ByVal site As SiteWithDataFile)
         _site = site
     End Sub
-
-    ''' <summary>A browser logged in as the supervisor; the first call goes through the first run.</summary>
-    Private Function LoggedIn() As Browser
-        Dim b As Browser = _site.Browser()
-        b.Get("")
-        If b.Url.IndexOf("frmStartupOptions", StringComparison.OrdinalIgnoreCase) >= 0 Then
-            b.Click("cmdOK", Fields("radCompanyFileOptions", "1"))
-            Dim name As String = "proj" & Guid.NewGuid().ToString("N").Substring(0, 8)
-            _dataFile = _site.Root & "/data/" & name & "/" & name & ".mdb"
-            b.Click("cmdOK", Fields("txtCompanyName", name, "txtDatabaseName", _dataFile.Replace("/", "\")))
-            b.Get("")
-        End If
-        b.Click("cmdOK", Fields("txtID", "supervisor", "txtPW", "supervisor", "chkDisclaimer", "on"))
-        Return b
-    End Function
-
-    Private Shared Function Fields(ByVal ParamArray kv() As String) As Dictionary(Of String, String)
-        Dim d As New Dictionary(Of String, String)
-        For i As Integer = 0 To kv.Length - 1 Step 2
-            d(kv(i)) = kv(i + 1)
-        Next
-        Return d
-    End Function
-
-    ''' <summary>Clicks an image button (the page reads its .x/.y coordinates).</summary>
-    Private Shared Sub ClickImage(ByVal b As Browser, ByVal name As String, Optional ByVal more As Dictionary(Of String, String) = Nothing)
-        Dim f As New Dictionary(Of String, String)
-        If more IsNot Nothing Then f = New Dictionary(Of String, String)(more)
-        f(name & ".x") = "1"
-        f(name & ".y") = "1"
-        b.Post(f)
-    End Sub
-
-    Private Shared Function Alerts(ByVal b As Browser) As String
-        Return String.Join("|", Regex.Matches(b.Html, "alert\('([^']*)'").Cast(Of Match)().Select(Function(m) m.Groups(1).Value))
-    End Function
-
-    ''' <summary>The event target of a grid's Select link in the row that shows this text.</summary>
-    Private Shared Function SelectTarget(ByVal b As Browser, ByVal grid As String, ByVal rowText As String) As String
-        For Each row As Match In Regex.Matches(b.Html, "<tr[^>]*>(.*?)</tr>", RegexOptions.Singleline)
-            Dim m As Match = Regex.Match(row.Groups(1).Value, "__doPostBack\((?:&#39;|')(" & grid & "\$ctl\d+\$ctl\d+)(?:&#39;|')[^>]*>Select<")
-            If m.Success AndAlso row.Groups(1).Value.Contains(rowText) Then Return m.Groups(1).Value
-        Next
-        Return Nothing
-    End Function
 
     ''' <summary>Adds client C1 through the project page's new-client shortcut (once; a repeat is refused).</summary>
     Private Shared Sub NewClient(ByVal b As Browser)
         b.Get("Project/ProjectAddNewClient.aspx")
-        ClickImage(b, "cmdOk", Fields("txtCliID", "C1", "txtCliCom", "Client One", "txtMangr", "supervisor"))
+        b.ClickImage("cmdOk", Fields("txtCliID", "C1", "txtCliCom", "Client One", "txtMangr", "supervisor"))
     End Sub
 
     Private Shared Sub NewBudget(ByVal b As Browser, ByVal id As String)
         b.Get("Budget/NewBudget.aspx")
-        ClickImage(b, "cmdNewOk", Fields("txtNewID", id, "txtNewDesc", id & " plan"))
+        b.ClickImage("cmdNewOk", Fields("txtNewID", id, "txtNewDesc", id & " plan"))
     End Sub
 
     Private Shared Sub AddActivityLine(ByVal b As Browser, ByVal hours As String, ByVal rate As String)
         b.Post(Fields("txtEmp", "supervisor"), "txtEmp")
         b.Post(Fields("txtact", "DESIGN"), "txtact")
-        ClickImage(b, "cmdSave", Fields("txtHrs", hours, "txtRate", rate))
+        b.ClickImage("cmdSave", Fields("txtHrs", hours, "txtRate", rate))
     End Sub
 
     <Fact>
     Public Sub A_budget_gets_lines_that_are_edited_totalled_and_deleted()
-        Dim b As Browser = LoggedIn()
+        Dim b As Browser = _site.LoggedIn()
         NewBudget(b, "BJOB")
         b.Get("Budget/Budget.aspx")
         b.Post(Fields("ddBudgetId", "BJOB"), "ddBudgetId")
@@ -84,51 +38,51 @@ Public Class ProjectTests
         Assert.Equal("$1,000.00", b.FormFields()("txtLabTotal"))
         Assert.Contains("value=""$1,000.00""", b.Html)
 
-        b.Post(Nothing, SelectTarget(b, "gridService", "DESIGN"))
+        b.SelectRow("gridService", "DESIGN")
         Assert.Equal("10", b.FormFields()("txtHrs"))
-        ClickImage(b, "cmdUpdate", Fields("txtHrs", "12"))
+        b.ClickImage("cmdUpdate", Fields("txtHrs", "12"))
         Assert.Equal("$1,200.00", b.FormFields()("txtTotal"))
 
-        b.Post(Nothing, SelectTarget(b, "gridService", "DESIGN"))
-        ClickImage(b, "cmdDelete")
+        b.SelectRow("gridService", "DESIGN")
+        b.ClickImage("cmdDelete")
         Assert.Equal("$0.00", b.FormFields()("txtLabTotal"))
 
-        ClickImage(b, "cmdDeleteBudget")
+        b.ClickImage("cmdDeleteBudget")
         Assert.DoesNotContain("BJOB", b.Html)
     End Sub
 
     <Fact>
     Public Sub A_budget_id_is_taken_only_once()
-        Dim b As Browser = LoggedIn()
+        Dim b As Browser = _site.LoggedIn()
         NewBudget(b, "BDUP")
         NewBudget(b, "BDUP")
-        Assert.Contains("duplicate", Alerts(b))
+        Assert.Contains("duplicate", b.Alerts())
     End Sub
 
     <Fact>
     Public Sub A_budget_line_needs_an_employee_or_group()
-        Dim b As Browser = LoggedIn()
+        Dim b As Browser = _site.LoggedIn()
         NewBudget(b, "BEMP")
         b.Get("Budget/Budget.aspx")
         b.Post(Fields("ddBudgetId", "BEMP"), "ddBudgetId")
-        ClickImage(b, "cmdSave", Fields("txtact", "DESIGN", "txtHrs", "1", "txtRate", "1"))
-        Assert.Contains("You must enter a value for either", Alerts(b))
+        b.ClickImage("cmdSave", Fields("txtact", "DESIGN", "txtHrs", "1", "txtRate", "1"))
+        Assert.Contains("You must enter a value for either", b.Alerts())
         Assert.Equal("$0.00", b.FormFields()("txtLabTotal"))
     End Sub
 
     <Fact>
     Public Sub A_budget_converts_to_an_estimate_with_its_lines()
-        Dim b As Browser = LoggedIn()
+        Dim b As Browser = _site.LoggedIn()
         NewBudget(b, "BCONV")
         b.Get("Budget/Budget.aspx")
         b.Post(Fields("ddBudgetId", "BCONV"), "ddBudgetId")
         AddActivityLine(b, "3", "50")
         b.Get("Budget/ConvertBudgettoEstimate.aspx?Budgetid=BCONV")
-        ClickImage(b, "cmdEstimateOk", Fields("txtEstimateID", "ECONV", "txtEstimateDesc", "from budget"))
-        Assert.Contains("Record Added Successfully", Alerts(b))
+        b.ClickImage("cmdEstimateOk", Fields("txtEstimateID", "ECONV", "txtEstimateDesc", "from budget"))
+        Assert.Contains("Record Added Successfully", b.Alerts())
         b.Get("Budget/ConvertBudgettoEstimate.aspx?Budgetid=BCONV")
-        ClickImage(b, "cmdEstimateOk", Fields("txtEstimateID", "ECONV", "txtEstimateDesc", "again"))
-        Assert.Contains("duplicate", Alerts(b))
+        b.ClickImage("cmdEstimateOk", Fields("txtEstimateID", "ECONV", "txtEstimateDesc", "again"))
+        Assert.Contains("duplicate", b.Alerts())
 
         b.Get("Estimate/Estimate.aspx")
         b.Post(Fields("ddEstimateId", "ECONV"), "ddEstimateId")
@@ -138,32 +92,32 @@ Public Class ProjectTests
 
     <Fact>
     Public Sub A_project_is_added_listed_and_refused_twice_or_incomplete()
-        Dim b As Browser = LoggedIn()
+        Dim b As Browser = _site.LoggedIn()
         NewClient(b)
         b.Get("Project/Project.aspx")
-        ClickImage(b, "cmdNew")
+        b.ClickImage("cmdNew")
         Dim entry As Dictionary(Of String, String) = Fields("txtCode", "P700", "txtPhase", "01", "txtName", "Tower", "txtClientAjax", "C1", "txtMangr", "supervisor", "cmbContractType", "Hourly")
-        ClickImage(b, "cmdSave", entry)
-        Assert.NotNull(SelectTarget(b, "gridProject", "P700:01"))
+        b.ClickImage("cmdSave", entry)
+        Assert.NotNull(b.SelectTarget("gridProject", "P700:01"))
 
-        ClickImage(b, "cmdNew")
-        ClickImage(b, "cmdSave", entry)
-        Assert.Contains("duplicate", Alerts(b))
+        b.ClickImage("cmdNew")
+        b.ClickImage("cmdSave", entry)
+        Assert.Contains("duplicate", b.Alerts())
 
-        ClickImage(b, "cmdNew")
+        b.ClickImage("cmdNew")
         entry("txtCode") = "P701"
         entry("txtName") = ""
-        ClickImage(b, "cmdSave", entry)
-        Assert.Contains("The following fields are required", Alerts(b))
+        b.ClickImage("cmdSave", entry)
+        Assert.Contains("The following fields are required", b.Alerts())
     End Sub
 
     <Fact>
     Public Sub A_new_project_shows_in_the_all_projects_group()
-        Dim b As Browser = LoggedIn()
+        Dim b As Browser = _site.LoggedIn()
         NewClient(b)
         b.Get("Project/Project.aspx")
-        ClickImage(b, "cmdNew")
-        ClickImage(b, "cmdSave", Fields("txtCode", "P800", "txtPhase", "01", "txtName", "Grouped", "txtClientAjax", "C1", "txtMangr", "supervisor", "cmbContractType", "Hourly"))
+        b.ClickImage("cmdNew")
+        b.ClickImage("cmdSave", Fields("txtCode", "P800", "txtPhase", "01", "txtName", "Grouped", "txtClientAjax", "C1", "txtMangr", "supervisor", "cmbContractType", "Hourly"))
         SelectProject(b, "P800:01")
         b.Get("Project/ProjectGroup.aspx")
         Dim allRow As Match = Regex.Match(b.Html, "<tr[^>]*>(?:(?!</tr>).)*>ALL<(?:(?!</tr>).)*</tr>", RegexOptions.Singleline)
@@ -173,74 +127,72 @@ Public Class ProjectTests
     ''' <summary>Finds a project on the project page (the list shows one page of projects) and selects it.</summary>
     Private Shared Sub SelectProject(ByVal b As Browser, ByVal id As String)
         b.Click("cmdFind", Fields("txtFind", id))
-        b.Post(Nothing, SelectTarget(b, "gridProject", id))
+        b.SelectRow("gridProject", id)
     End Sub
 
     Private Shared Sub NewProject(ByVal b As Browser, ByVal code As String, ByVal name As String)
         NewClient(b)
         b.Get("Project/Project.aspx")
-        ClickImage(b, "cmdNew")
-        ClickImage(b, "cmdSave", Fields("txtCode", code, "txtPhase", "01", "txtName", name, "txtClientAjax", "C1", "txtMangr", "supervisor", "cmbContractType", "Hourly"))
+        b.ClickImage("cmdNew")
+        b.ClickImage("cmdSave", Fields("txtCode", code, "txtPhase", "01", "txtName", name, "txtClientAjax", "C1", "txtMangr", "supervisor", "cmbContractType", "Hourly"))
     End Sub
 
     <Fact>
     Public Sub A_project_is_edited_and_deleted()
-        Dim b As Browser = LoggedIn()
+        Dim b As Browser = _site.LoggedIn()
         NewProject(b, "P710", "Old name")
         SelectProject(b, "P710:01")
-        ClickImage(b, "cmdUpdate", Fields("txtName", "New name"))
+        b.ClickImage("cmdUpdate", Fields("txtName", "New name"))
         b.Get("Project/Project.aspx")
         SelectProject(b, "P710:01")
         Assert.Equal("New name", b.FormFields()("txtName"))
-        ClickImage(b, "cmdDelete")
+        b.ClickImage("cmdDelete")
         b.Get("Project/Project.aspx")
-        Assert.Null(SelectTarget(b, "gridProject", "P710:01"))
+        Assert.Null(b.SelectTarget("gridProject", "P710:01"))
     End Sub
 
     <Fact>
     Public Sub A_project_is_cloned_under_a_new_unique_code()
-        Dim b As Browser = LoggedIn()
+        Dim b As Browser = _site.LoggedIn()
         NewProject(b, "P720", "Original")
         SelectProject(b, "P720:01")
         b.Get("Project/ProjectClone.aspx")
-        ClickImage(b, "cmdSave", Fields("txtCloneCode", "", "txtClonePhase", "01"))
-        Assert.Contains("cannot be left blank", Alerts(b))
-        ClickImage(b, "cmdSave", Fields("txtCloneCode", "P720", "txtClonePhase", "01"))
-        Assert.Contains("duplicate", Alerts(b))
-        ClickImage(b, "cmdSave", Fields("txtCloneCode", "P721", "txtClonePhase", "01", "txtCloneDescrpt", "Copy"))
+        b.ClickImage("cmdSave", Fields("txtCloneCode", "", "txtClonePhase", "01"))
+        Assert.Contains("cannot be left blank", b.Alerts())
+        b.ClickImage("cmdSave", Fields("txtCloneCode", "P720", "txtClonePhase", "01"))
+        Assert.Contains("duplicate", b.Alerts())
+        b.ClickImage("cmdSave", Fields("txtCloneCode", "P721", "txtClonePhase", "01", "txtCloneDescrpt", "Copy"))
         b.Get("Project/Project.aspx")
-        Assert.NotNull(SelectTarget(b, "gridProject", "P721:01"))
+        Assert.NotNull(b.SelectTarget("gridProject", "P721:01"))
     End Sub
 
     <Fact>
     Public Sub A_journal_note_is_added_to_a_project_and_deleted()
-        Dim b As Browser = LoggedIn()
+        Dim b As Browser = _site.LoggedIn()
         NewProject(b, "P730", "Journaled")
         b.Get("Project/ProjectJournal.aspx")
         b.Post(Fields("txtProjectID", "P730:01"), "txtProjectID")
-        ClickImage(b, "cmdNew")
-        ClickImage(b, "cmdSave", Fields("txtNewJournalNote", "Called the client"))
+        b.ClickImage("cmdNew")
+        b.ClickImage("cmdSave", Fields("txtNewJournalNote", "Called the client"))
         b.Get("Project/ProjectJournal.aspx")
         b.Post(Fields("txtProjectID", "P730:01"), "txtProjectID")
-        Dim row As String = SelectTarget(b, "grdProjectJournal", "Called the client")
-        Assert.NotNull(row)
-        b.Post(Nothing, row)
-        ClickImage(b, "cmdDelete")
+        b.SelectRow("grdProjectJournal", "Called the client")
+        b.ClickImage("cmdDelete")
         b.Get("Project/ProjectJournal.aspx")
         b.Post(Fields("txtProjectID", "P730:01"), "txtProjectID")
-        Assert.Null(SelectTarget(b, "grdProjectJournal", "Called the client"))
+        Assert.Null(b.SelectTarget("grdProjectJournal", "Called the client"))
     End Sub
 
     <Fact>
     Public Sub A_budget_is_assigned_to_a_project()
-        Dim b As Browser = LoggedIn()
+        Dim b As Browser = _site.LoggedIn()
         NewProject(b, "P740", "Budgeted")
         NewBudget(b, "BASGN")
         b.Get("Project/Assign.aspx?VWBY=Budget&SchdlID=BASGN")
         Dim row As Match = Regex.Match(b.Html, "<tr[^>]*>(?:(?!</tr>).)*P740:01(?:(?!</tr>).)*</tr>", RegexOptions.Singleline)
         Dim box As String = Regex.Match(row.Value, "name=""(gridAssignFS\$ctl\d+\$ChkAsn)""").Groups(1).Value
         Assert.NotEqual("", box)
-        ClickImage(b, "cmdSaveFS", Fields(box, "on"))
+        b.ClickImage("cmdSaveFS", Fields(box, "on"))
         b.Get("Project/Project.aspx")
         SelectProject(b, "P740:01")
         Assert.Equal("BASGN", b.FormFields()("cmbBudget"))
@@ -248,13 +200,13 @@ Public Class ProjectTests
 
     <Fact>
     Public Sub An_estimate_converts_to_a_budget_once()
-        Dim b As Browser = LoggedIn()
+        Dim b As Browser = _site.LoggedIn()
         b.Get("Estimate/NewEstimate.aspx")
-        ClickImage(b, "cmdNewOk", Fields("txtID", "EEST", "txtDesc", "estimate"))
+        b.ClickImage("cmdNewOk", Fields("txtID", "EEST", "txtDesc", "estimate"))
         b.Get("Estimate/ConvertEstimateToBudget.aspx?Estimateid=EEST")
-        ClickImage(b, "cmdNewOk", Fields("txtBudgetID", "BFROME", "txtBudgetDesc", "from estimate"))
-        ClickImage(b, "cmdNewOk", Fields("txtBudgetID", "BFROME", "txtBudgetDesc", "again"))
-        Assert.Contains("already exists", Alerts(b))
+        b.ClickImage("cmdNewOk", Fields("txtBudgetID", "BFROME", "txtBudgetDesc", "from estimate"))
+        b.ClickImage("cmdNewOk", Fields("txtBudgetID", "BFROME", "txtBudgetDesc", "again"))
+        Assert.Contains("already exists", b.Alerts())
         b.Get("Budget/Budget.aspx")
         Assert.Contains("BFROME", b.Html)
     End Sub
@@ -270,7 +222,7 @@ Public Class ProjectTests
 
     <Fact>
     Public Sub Project_control_saves_the_employee_and_activity_assigned_to_a_project()
-        Dim b As Browser = LoggedIn()
+        Dim b As Browser = _site.LoggedIn()
         NewProject(b, "P750", "Controlled")
         b.Get("Employee/Employee.aspx")
         b.Post(Fields("txtEmpID", "E750", "txtEmpFName", "Ann", "txtEmpLName", "Lee", "txtEmpBR", "100", "txtEmpCR", "50"), "lnkSave")
@@ -278,22 +230,11 @@ Public Class ProjectTests
         b.Post(Fields("cmbID", "P750:01"), "cmbID")
         Dim emp As String = Regex.Match(AssignedBox(b, "gridItems", "E750"), "name=""([^""]*)""").Groups(1).Value
         Dim act As String = Regex.Match(AssignedBox(b, "gridActivity", "GEN:HOL"), "name=""([^""]*)""").Groups(1).Value
-        ClickImage(b, "cmdSave", Fields(emp, "on", act, "on"))
-        ClickImage(b, "cmdSave")
+        b.ClickImage("cmdSave", Fields(emp, "on", act, "on"))
+        b.ClickImage("cmdSave")
         Assert.Contains("checked", AssignedBox(b, "gridItems", "E750"))
         Assert.Contains("checked", AssignedBox(b, "gridActivity", "GEN:HOL"))
         Assert.DoesNotContain("checked", AssignedBox(b, "gridActivity", "GEN:SICK"))
-    End Sub
-
-    <Fact>
-    Public Sub Project_control_leads_on_to_ProjectControl2_with_the_chosen_project()
-        Dim b As Browser = LoggedIn()
-        NewProject(b, "P760", "Hours")
-        b.Get("Project/ProjectControl.aspx")
-        b.Post(Fields("cmbID", "P760:01"), "cmbID")
-        b.Post(Nothing, "lnkProjectControl2")
-        Assert.Contains("ProjectControl2.aspx", b.Url)
-        Assert.Equal("P760:01", b.FormFields()("txtProject"))
     End Sub
 
     Private Shared Sub NewEmployee(ByVal b As Browser, ByVal id As String)
@@ -310,54 +251,56 @@ Public Class ProjectTests
 
     <Fact>
     Public Sub ProjectControl2_adds_updates_and_deletes_a_control_line()
-        Dim b As Browser = LoggedIn()
+        Dim b As Browser = _site.LoggedIn()
         NewProject(b, "P770", "Lines")
         NewEmployee(b, "E770")
         OpenProjectControl2(b, "P770:01")
-        ClickImage(b, "btnSave", Fields("txtEmployee", "E770", "txtActivity", "GEN:HOL", "txtControlHours", "5"))
-        Assert.Contains("Data saved successfully.", Alerts(b))
+        Assert.Contains("ProjectControl2.aspx", b.Url)
+        Assert.Equal("P770:01", b.FormFields()("txtProject"))
+        b.ClickImage("btnSave", Fields("txtEmployee", "E770", "txtActivity", "GEN:HOL", "txtControlHours", "5"))
+        Assert.Contains("Data saved successfully.", b.Alerts())
 
-        b.Post(Nothing, SelectTarget(b, "gridEmpControlData", "GEN:HOL"))
+        b.SelectRow("gridEmpControlData", "GEN:HOL")
         Assert.Equal("E770", b.FormFields()("txtEmployee"))
-        ClickImage(b, "cmdUpdate", Fields("txtControlHours", "8"))
-        Assert.Contains("Data Updated successfully.", Alerts(b))
+        b.ClickImage("cmdUpdate", Fields("txtControlHours", "8"))
+        Assert.Contains("Data Updated successfully.", b.Alerts())
         Assert.Matches(">GEN:HOL</td><td>8</td>", b.Html)
 
-        b.Post(Nothing, SelectTarget(b, "gridEmpControlData", "GEN:HOL"))
-        ClickImage(b, "cmddelete")
-        Assert.Contains("Data deleted successfully.", Alerts(b))
-        Assert.Null(SelectTarget(b, "gridEmpControlData", "GEN:HOL"))
+        b.SelectRow("gridEmpControlData", "GEN:HOL")
+        b.ClickImage("cmddelete")
+        Assert.Contains("Data deleted successfully.", b.Alerts())
+        Assert.Null(b.SelectTarget("gridEmpControlData", "GEN:HOL"))
 
-        ClickImage(b, "btnClose")
+        b.ClickImage("btnClose")
         Assert.Contains("/Project/projectcontrol.aspx", b.Url, StringComparison.OrdinalIgnoreCase)
     End Sub
 
     <Fact>
     Public Sub ProjectControl2_refuses_a_line_twice_or_without_an_employee()
-        Dim b As Browser = LoggedIn()
+        Dim b As Browser = _site.LoggedIn()
         NewProject(b, "P780", "Twice")
         NewEmployee(b, "E780")
         OpenProjectControl2(b, "P780:01")
         b.Post(Fields("txtEmployee", "E780", "txtActivity", "GEN:HOL", "txtControlHours", "5"), "lnkSave")
         b.Post(Nothing, "lnkNew")
         b.Post(Fields("txtEmployee", "E780", "txtActivity", "GEN:HOL", "txtControlHours", "6"), "lnkSave")
-        Assert.Contains("would create duplicate entries", Alerts(b))
+        Assert.Contains("would create duplicate entries", b.Alerts())
         b.Post(Nothing, "lnkNew")
         b.Post(Fields("txtEmployee", "", "txtActivity", "GEN:SICK", "txtControlHours", "6"), "lnkSave")
-        Assert.Contains("Please enter all the required fields", Alerts(b))
-        Assert.Null(SelectTarget(b, "gridEmpControlData", "GEN:SICK"))
+        Assert.Contains("Please enter all the required fields", b.Alerts())
+        Assert.Null(b.SelectTarget("gridEmpControlData", "GEN:SICK"))
     End Sub
 
     <Fact>
     Public Sub ProjectControl2_opens_an_expense_line_as_an_expense()
-        Dim b As Browser = LoggedIn()
+        Dim b As Browser = _site.LoggedIn()
         NewProject(b, "P790", "Costs")
         NewEmployee(b, "E790")
         OpenProjectControl2(b, "P790:01")
         b.Post(Fields("txtEmployee", "E790", "txtActivity", "GEN:HOL", "txtControlHours", "5"), "lnkSave")
         b.Post(Nothing, "lnkNew")
         b.Post(Fields("txtEmployee", "E790", "txtExpense", "MILES", "txtControlUnits", "2"), "lnkSave")
-        b.Post(Nothing, SelectTarget(b, "gridEmpControlData", "MILES"))
+        b.SelectRow("gridEmpControlData", "MILES")
         Assert.Equal("MILES", b.FormFields()("txtExpense"))
         Assert.Equal("2", b.FormFields()("txtControlUnits"))
         Assert.Equal("", b.FormFields()("txtActivity"))
@@ -370,31 +313,26 @@ Public Class ProjectTests
 
     <Fact>
     Public Sub A_fee_schedule_stays_assigned_when_another_project_is_assigned()
-        Dim b As Browser = LoggedIn()
+        Dim b As Browser = _site.LoggedIn()
         NewProject(b, "P810", "First")
         NewProject(b, "P811", "Second")
         b.Get("Project/Assign.aspx?VWBY=SFS&SchdlID=FS810")
-        ClickImage(b, "cmdSaveFS", Fields(Regex.Match(AssignRow(b, "P810:01"), "name=""([^""]*ChkAsn)""").Groups(1).Value, "on"))
+        b.ClickImage("cmdSaveFS", Fields(Regex.Match(AssignRow(b, "P810:01"), "name=""([^""]*ChkAsn)""").Groups(1).Value, "on"))
         b.Get("Project/Assign.aspx?VWBY=SFS&SchdlID=FS810")
         Assert.Matches("<input[^>]*ChkAsn[^>]*checked", AssignRow(b, "P810:01"))
-        ClickImage(b, "cmdSaveFS", Fields(Regex.Match(AssignRow(b, "P811:01"), "name=""([^""]*ChkAsn)""").Groups(1).Value, "on"))
+        b.ClickImage("cmdSaveFS", Fields(Regex.Match(AssignRow(b, "P811:01"), "name=""([^""]*ChkAsn)""").Groups(1).Value, "on"))
         b.Get("Project/Assign.aspx?VWBY=SFS&SchdlID=FS810")
         Assert.Contains(">FS810<", AssignRow(b, "P810:01"))
         Assert.Contains(">FS810<", AssignRow(b, "P811:01"))
     End Sub
 
-    Private Shared Function SecuritySettings(ByVal employee As String) As String
-        Using cn As New Mono.Data.Sqlite.SqliteConnection("Data Source=" & _dataFile)
-            cn.Open()
-            Using cmd As New Mono.Data.Sqlite.SqliteCommand("SELECT Settings FROM SecurityTable WHERE ModuleID=0 AND EmployeeID='" & employee & "'", cn)
-                Return CStr(cmd.ExecuteScalar())
-            End Using
-        End Using
+    Private Function SecuritySettings(ByVal employee As String) As String
+        Return CStr(_site.Scalar("SELECT Settings FROM SecurityTable WHERE ModuleID=0 AND EmployeeID='" & employee & "'"))
     End Function
 
     <Fact>
     Public Sub CopyTo_copies_security_settings_but_keeps_the_target_employees_own_first_field()
-        Dim b As Browser = LoggedIn()
+        Dim b As Browser = _site.LoggedIn()
         NewEmployee(b, "E820")
         Dim before As String = SecuritySettings("E820")
         Dim own As String = before.Substring(0, before.IndexOf("|"))
@@ -402,28 +340,23 @@ Public Class ProjectTests
         Dim copied As String = own & source.Substring(source.IndexOf("|"))
         Assert.NotEqual(copied, before)
         b.Get("Security/CopyTo.aspx")
-        ClickImage(b, "cmbSave", Fields("txtEmpClone", "SUPERVISOR", "txtCloneID", "E820"))
+        b.ClickImage("cmbSave", Fields("txtEmpClone", "SUPERVISOR", "txtCloneID", "E820"))
         Assert.Equal(copied, SecuritySettings("E820"))
     End Sub
 
     <Fact>
     Public Sub CopyTo_refuses_copying_an_employee_onto_itself()
-        Dim b As Browser = LoggedIn()
+        Dim b As Browser = _site.LoggedIn()
         b.Get("Security/CopyTo.aspx")
-        ClickImage(b, "cmbSave", Fields("txtEmpClone", "SUPERVISOR", "txtCloneID", "SUPERVISOR"))
-        Assert.Contains("Please enter valid EmployeeID.", Alerts(b))
+        b.ClickImage("cmbSave", Fields("txtEmpClone", "SUPERVISOR", "txtCloneID", "SUPERVISOR"))
+        Assert.Contains("Please enter valid EmployeeID.", b.Alerts())
     End Sub
 
     <Fact>
     Public Sub Project_history_lists_the_projects_invoices_and_their_total()
-        Dim b As Browser = LoggedIn()
+        Dim b As Browser = _site.LoggedIn()
         NewProject(b, "P830", "Billed")
-        Using cn As New Mono.Data.Sqlite.SqliteConnection("Data Source=" & _dataFile)
-            cn.Open()
-            Using cmd As New Mono.Data.Sqlite.SqliteCommand("INSERT INTO TransactionTable (TransactionID, ProjectID, InvoiceDate, TransactionInvNum, TransactionInvBillAmt) VALUES ('" & Guid.NewGuid().ToString() & "', 'P830:01', '12/01/2026', 'INV830', 500)", cn)
-                cmd.ExecuteNonQuery()
-            End Using
-        End Using
+        _site.Execute("INSERT INTO TransactionTable (TransactionID, ProjectID, InvoiceDate, TransactionInvNum, TransactionInvBillAmt) VALUES ('" & Guid.NewGuid().ToString() & "', 'P830:01', '12/01/2026', 'INV830', 500)")
         SelectProject(b, "P830:01")
         b.Get("Project/ProjectHistory.aspx")
         Assert.Contains(">INV830<", b.Html)
@@ -432,20 +365,20 @@ Public Class ProjectTests
 
     <Fact>
     Public Sub An_estimate_gets_a_line_that_is_edited_and_is_deleted_with_it()
-        Dim b As Browser = LoggedIn()
+        Dim b As Browser = _site.LoggedIn()
         b.Get("Estimate/NewEstimate.aspx")
-        ClickImage(b, "cmdNewOk", Fields("txtID", "EJOB", "txtDesc", "estimate"))
+        b.ClickImage("cmdNewOk", Fields("txtID", "EJOB", "txtDesc", "estimate"))
         b.Get("Estimate/Estimate.aspx")
         b.Post(Fields("ddEstimateId", "EJOB"), "ddEstimateId")
         b.Post(Fields("txtact", "DESIGN"), "txtact")
-        ClickImage(b, "cmdSave", Fields("txtHrs", "4", "txtRate", "25"))
+        b.ClickImage("cmdSave", Fields("txtHrs", "4", "txtRate", "25"))
         Assert.Equal("$100.00", b.FormFields()("txtLabTotal"))
 
-        b.Post(Nothing, SelectTarget(b, "gridService", "DESIGN"))
-        ClickImage(b, "cmdUpdate", Fields("txtHrs", "6"))
+        b.SelectRow("gridService", "DESIGN")
+        b.ClickImage("cmdUpdate", Fields("txtHrs", "6"))
         Assert.Equal("$150.00", b.FormFields()("txtLabTotal"))
 
-        ClickImage(b, "cmdDeletEstimate")
+        b.ClickImage("cmdDeletEstimate")
         Assert.DoesNotContain("EJOB", Regex.Match(b.Html, "<select[^>]*ddEstimateId.*?</select>", RegexOptions.Singleline).Value)
     End Sub
 End Class

@@ -8,27 +8,6 @@ Public Class SettingsReportsTests
         _site = site
     End Sub
 
-    Private Shared Function F(ParamArray kv() As String) As Dictionary(Of String, String)
-        Dim d As New Dictionary(Of String, String)
-        For i As Integer = 0 To kv.Length - 2 Step 2
-            d(kv(i)) = kv(i + 1)
-        Next
-        Return d
-    End Function
-
-    ''' <summary>A new data file of its own, logged in as supervisor.</summary>
-    Private Function LoggedIn() As Browser
-        Dim b As Browser = _site.Browser()
-        b.Get("")
-        b.Get("Admin/frmStartupOptions.aspx?ReturnURL=" & _site.BaseUrl & "default.aspx&ReturnPath=" & _site.Root & "&OpenAs=NEW")
-        b.Click("cmdOK")
-        Dim name As String = Guid.NewGuid().ToString("N")
-        b.Click("cmdOK", F("txtCompanyName", "Settings Co", "txtDatabaseName", (_site.Root & "/data/" & name & "/" & name & ".mdb").Replace("/", "\")))
-        b.Click("cmdOK", F("txtID", "supervisor", "txtPW", "supervisor"))
-        Assert.EndsWith("/wbFrmMain.aspx", New Uri(b.Url).AbsolutePath)
-        Return b
-    End Function
-
     ''' <summary>A report file in the site's Reports folder (the renderer stand-in does not read it).</summary>
     Private Sub ReportFile(ByVal group As String, ByVal file As String)
         Directory.CreateDirectory(Path.Combine(_site.Root, "Reports", group))
@@ -44,33 +23,31 @@ Public Class SettingsReportsTests
     Public Sub The_log_viewer_lists_the_login_and_filters_it_by_module()
         Dim ini As String = Path.Combine(_site.Root, "Setting", "BQWEBIS2008.ini")
         If Not IO.File.ReadAllText(ini).Contains("LogEvents=1") Then IO.File.AppendAllText(ini, "LogEvents=1" & vbCrLf)
-        Dim b As Browser = LoggedIn()
+        Dim b As Browser = _site.LoggedInToNewDataFile()
         b.Get("Logviewer/Logviewer.aspx")
         Assert.Matches("<td>SUPERVISOR</td><td>Login</td><td>Logged In</td>", b.Html)
-        b.Post(F("cmbViewBy", "2"), "cmbViewBy")
-        b.Post(F("cmbAction", "Security"), "cmbAction")
+        b.Post(Fields("cmbViewBy", "2"), "cmbViewBy")
+        b.Post(Fields("cmbAction", "Security"), "cmbAction")
         Assert.DoesNotContain("<td>Logged In</td>", b.Html)
-        b.Post(F("cmbAction", "Login"), "cmbAction")
+        b.Post(Fields("cmbAction", "Login"), "cmbAction")
         Assert.Contains("<td>Logged In</td>", b.Html)
         ' A day other than today lists nothing of today's log.
-        b.Post(F("ddFromDay", If(Today.Day = 1, "2", "1")))
+        b.Post(Fields("ddFromDay", If(Today.Day = 1, "2", "1")))
         Assert.DoesNotContain("<td>Logged In</td>", b.Html)
     End Sub
 
     <Fact>
     Public Sub A_custom_label_renames_the_navigators_at_once_and_at_the_next_login_until_it_is_reset()
-        Dim b As Browser = LoggedIn()
+        Dim b As Browser = _site.LoggedInToNewDataFile()
         b.Get("CustomLabel/CustomLabel.aspx")
-        Dim node As Dictionary(Of String, String) = F("hidoprstatus", "0", "lblTableName", "Project", "lblFieldName", "Caption")
+        Dim node As Dictionary(Of String, String) = Fields("hidoprstatus", "0", "lblTableName", "Project", "lblFieldName", "Caption")
         b.Post(New Dictionary(Of String, String)(node) From {{"txtcaption", "Job"}, {"cmbDataType", "String"}}, "lnkUpdate")
         Assert.Equal("Data Updated Successfully", b.Text("lblMsg"))
         ' The tree's Project > Caption node now fills the editor with the stored label.
         Assert.Contains("fillCustomLabels(&#39;Job||||String&#39;,&#39;Project||Caption&#39;", b.Html)
         b.Get("SettingsNavigator.aspx")
         Assert.Equal("Job", b.Text("lnkProjectFilter"))
-        Dim again As Browser = _site.Browser()
-        again.Get("default.aspx")
-        again.Click("cmdOK", F("txtID", "supervisor", "txtPW", "supervisor"))
+        Dim again As Browser = _site.LoggedIn()
         again.Get("ReportsNavigator.aspx")
         Assert.Equal("Job Reports", again.Text("LinkProject"))
         b.Get("CustomLabel/CustomLabel.aspx")
@@ -81,46 +58,46 @@ Public Class SettingsReportsTests
 
     <Fact>
     Public Sub A_user_preference_saved_shows_start_and_stop_times_on_the_timecard()
-        Dim b As Browser = LoggedIn()
+        Dim b As Browser = _site.LoggedInToNewDataFile()
         b.Get("TimeExpense/TC1_AJAX.aspx")
         Assert.DoesNotContain("ddStartTime", b.Html)
         b.Get("UserPreference.aspx")
-        b.Post(F("chkStartStopTime", "on"), "lnkSave")
+        b.Post(Fields("chkStartStopTime", "on"), "lnkSave")
         b.Get("TimeExpense/TC1_AJAX.aspx")
         Assert.Contains("ddStartTime", b.Html)
     End Sub
 
     <Fact>
     Public Sub Web_and_company_settings_are_saved_and_shown_again()
-        Dim b As Browser = LoggedIn()
+        Dim b As Browser = _site.LoggedInToNewDataFile()
         b.Get("WebiSettings.aspx")
-        b.Post(F("itxtMaxRecords", "250"), "lnkSave")
+        b.Post(Fields("itxtMaxRecords", "250"), "lnkSave")
         b.Get("WebiSettings.aspx")
         Assert.Equal("250", b.FormFields()("itxtMaxRecords"))
         b.Get("frmComp.aspx")
-        b.Post(F("txtCity", "Oslo"), "lnkSave")
+        b.Post(Fields("txtCity", "Oslo"), "lnkSave")
         b.Get("frmComp.aspx")
         Assert.Equal("Oslo", b.FormFields()("txtCity"))
     End Sub
 
     <Fact>
     Public Sub An_employee_is_made_a_web_user_and_removed_again()
-        Dim b As Browser = LoggedIn()
+        Dim b As Browser = _site.LoggedInToNewDataFile()
         b.Get("Employee/Employee.aspx")
-        b.Post(F("txtEmpID", "E100", "txtEmpFName", "Bob", "txtEmpLName", "Stone", "txtEmpBR", "100", "txtEmpCR", "50"), "lnkSave")
+        b.Post(Fields("txtEmpID", "E100", "txtEmpFName", "Bob", "txtEmpLName", "Stone", "txtEmpBR", "100", "txtEmpCR", "50"), "lnkSave")
         b.Get("UserManagement.aspx")
         Dim box As String = Regex.Match(b.Html, "name=""(igridWebUsers\$ctl\d+\$chkUser)""").Groups(1).Value
-        b.Post(F(box, "on"), "ilnkbtnSave")
+        b.Post(Fields(box, "on"), "ilnkbtnSave")
         b.Get("UserManagement.aspx")
         Assert.True(b.FormFields().ContainsKey(box))
-        b.Post(F(box, ""), "ilnkbtnSave")
+        b.Post(Fields(box, ""), "ilnkbtnSave")
         b.Get("UserManagement.aspx")
         Assert.False(b.FormFields().ContainsKey(box))
     End Sub
 
     <Fact>
     Public Sub The_management_explorer_opens_the_page_of_its_tab()
-        Dim b As Browser = LoggedIn()
+        Dim b As Browser = _site.LoggedInToNewDataFile()
         b.Get("ManagementNavExplorer.aspx?tabname=pnlTabSFS")
         Dim page As String = Regex.Match(b.Html, "showManagementExpPages\('lnkSFS','([^']*)'\);</script>").Groups(1).Value
         Assert.Equal("FeeSchedule/ServiceFeeSchedule.aspx", page)
@@ -131,14 +108,14 @@ Public Class SettingsReportsTests
     <Fact>
     Public Sub A_report_chosen_in_the_report_selection_is_viewed_with_the_users_query()
         ReportFile("Project", "Project List.rpt")
-        Dim b As Browser = LoggedIn()
+        Dim b As Browser = _site.LoggedInToNewDataFile()
         b.Get("WebiReports/MoreReports.aspx")
         Dim group As String = Regex.Match(b.Html, "sel\|(0_\d+)&#39;\)""[^>]*>Project<").Groups(1).Value
-        b.Post(F("__EVENTARGUMENT", "ec|" & group), "tv")
+        b.Post(Fields("__EVENTARGUMENT", "ec|" & group), "tv")
         Dim report As String = Regex.Match(b.Html, "sel\|(" & group & "_\d+)&#39;\)""[^>]*>Project List.rpt<").Groups(1).Value
-        b.Post(F("__EVENTARGUMENT", "sel|" & report), "tv")
+        b.Post(Fields("__EVENTARGUMENT", "sel|" & report), "tv")
         Assert.Equal("\Project\Project List.rpt", b.Text("lblReportName"))
-        b.Post(F("txtQuery", "{Project.ProjectID} = 'P1'"), "lnkViewReport")
+        b.Post(Fields("txtQuery", "{Project.ProjectID} = 'P1'"), "lnkViewReport")
         Assert.Contains("window.open('Report_View.aspx'", b.Html)
         Dim table As String = ViewerTable(b)
         Assert.Contains("Reports\Project\Project List.rpt</td>", table)
@@ -148,7 +125,7 @@ Public Class SettingsReportsTests
     <Fact>
     Public Sub A_reports_navigator_link_opens_its_report_in_the_viewer()
         ReportFile("Project", "Project Manager Billing Analysis.rpt")
-        Dim b As Browser = LoggedIn()
+        Dim b As Browser = _site.LoggedInToNewDataFile()
         b.Get("ReportsNavigator.aspx")
         b.Post(Nothing, "LinkPMBilling")
         Assert.Contains("window.open('WebiReports/Report_View.aspx'", b.Html)
@@ -156,18 +133,62 @@ Public Class SettingsReportsTests
     End Sub
     <Fact>
     Public Sub Report_security_denies_an_employee_a_listed_report_and_allows_it_again()
-        Dim b As Browser = LoggedIn()
+        Dim b As Browser = _site.LoggedInToNewDataFile()
         b.Get("ReportList/ReportList.aspx")
         b.Post(Nothing, "lnkNew")
-        b.Post(F("txtReportName", "Service Fee Schedule Report", "txtReportFile", "Service Fee Schedule.rpt", "txtGroupName", "Management"), "lnkSave")
+        b.Post(Fields("txtReportName", "Service Fee Schedule Report", "txtReportFile", "Service Fee Schedule.rpt", "txtGroupName", "Management"), "lnkSave")
         b.Get("ReportList/ReportSecurity.aspx?VWBY=E100")
         Dim box As String = Regex.Match(b.Html, "name=""(gridReportSecurity\$ctl\d+\$ChkAsn)"" checked=""checked""").Groups(1).Value
         Assert.NotEqual("", box)
-        b.Post(F(box, ""), "lnkSave")
+        b.Post(Fields(box, ""), "lnkSave")
         b.Get("ReportList/ReportSecurity.aspx?VWBY=E100")
         Assert.False(b.FormFields().ContainsKey(box))
-        b.Post(F(box, "on"), "lnkSave")
+        b.Post(Fields(box, "on"), "lnkSave")
         b.Get("ReportList/ReportSecurity.aspx?VWBY=E100")
         Assert.True(b.FormFields().ContainsKey(box))
+    End Sub
+
+    <Fact>
+    Public Sub Global_settings_are_saved_and_shown_again_and_refuse_an_invoice_number_without_braces()
+        Dim b As Browser = _site.LoggedInToNewDataFile()
+        b.Get("GlobalSettings.aspx")
+        b.Post(Fields("itxtLastPrintInvoice", "INV-1001"), "lnkSave")
+        Assert.Contains("Please enclose the numerical part in curly brackets.", b.Alerts())
+        b.Post(Fields("itxtLastPrintInvoice", "{1001}", "itxtDateEntOlder", "30"), "lnkSave")
+        b.Get("GlobalSettings.aspx")
+        Assert.Equal("30", b.FormFields()("itxtDateEntOlder"))
+    End Sub
+
+    <Fact>
+    Public Sub A_report_listed_in_the_report_list_opens_in_the_viewer_from_its_page()
+        Dim b As Browser = _site.LoggedInToNewDataFile()
+        b.Get("ReportList/ReportList.aspx")
+        b.Post(Nothing, "lnkNew")
+        b.Post(Fields("txtReportName", "X", "txtReportFile", ""), "lnkSave")
+        Assert.Contains("ReportFile Name is a required field", b.Alerts())
+        b.Post(Fields("txtReportName", "Service Fee Schedule Report", "txtReportFile", "Service Fee Schedule.rpt", "txtGroupName", "Management"), "lnkSave")
+        Assert.Contains("<td>Service Fee Schedule Report</td>", b.Html)
+        b.Get("ManagementNavigator.aspx")
+        b.Post(Nothing, "lnkrptSFS")
+        Assert.Contains("WebiReports/Report_View.aspx", b.Html)
+        b.Get("WebiReports/Report_View.aspx")
+        Assert.Contains("<th>Report</th>", b.Html)
+        Assert.Contains("Reports\Service Fee Schedule.rpt", b.Html)
+    End Sub
+
+    <Fact>
+    Public Sub Global_settings_refuse_a_request_without_a_login()
+        Dim b As Browser = _site.Browser()
+        Dim html As String = b.Get("GlobalSettings.aspx")
+        Assert.Contains("Session has been expired", html)
+        Assert.DoesNotContain("lnkSave", html)
+    End Sub
+
+    <Fact>
+    Public Sub The_report_viewer_shows_the_error_screen_when_the_report_cannot_be_opened()
+        Dim b As Browser = _site.Browser()
+        Dim html As String = b.Get("WebiReports/Report_View.aspx")
+        Assert.Contains("Page Error", html)
+        Assert.DoesNotContain("<th>Selection formula</th>", html)
     End Sub
 End Class
