@@ -191,4 +191,32 @@ Public Class SettingsReportsTests
         Assert.Contains("Page Error", html)
         Assert.DoesNotContain("<th>Selection formula</th>", html)
     End Sub
+    <Fact>
+    Public Sub A_flag_ticked_off_in_the_security_editor_disables_its_navigator_at_the_employees_next_login()
+        Dim b As Browser = _site.LoggedInToNewDataFile()
+        b.Get("Employee/Employee.aspx")
+        b.Post(Fields("txtEmpID", "E200", "txtEmpFName", "Ann", "txtEmpLName", "Lee", "txtEmpBR", "100", "txtEmpCR", "50"), "lnkSave")
+        b.Get("UserManagement.aspx")
+        b.Post(Fields(Regex.Match(b.Html, "name=""(igridWebUsers\$ctl\d+\$chkUser)""").Groups(1).Value, "on"), "ilnkbtnSave")
+        Dim general As String = "SELECT Settings FROM SecurityTable WHERE ModuleID=0 AND EmployeeID='E200'"
+        Dim password As String = CStr(_site.Scalar(general)).Split("|"c)(0)
+        b.Get("Security/FrmSecurity.aspx")
+        b.Post(Fields("ddlEmployee", "SUPERVISOR"), "ddlEmployee")
+        b.Click("cmdSave", Fields("rptModules$ctl00$chkFlags$0", "on"))
+        b.Post(Fields("ddlEmployee", "E200"), "ddlEmployee")
+        Assert.DoesNotContain(password, b.Html)
+        b.Click("cmdSave", Fields("rptModules$ctl00$chkFlags$6", ""))
+        ' The client flag (ToolbarButtons.CLIENT) is off; the password field is kept as stored.
+        Assert.Matches("^" & password & "\|(\d\|){6}0\|", CStr(_site.Scalar(general)))
+        b.Get("NSS.aspx")
+        Assert.EndsWith("E200", b.Text("lbl_three"))
+        Dim employee As Browser = _site.Browser()
+        employee.Get("default.aspx")
+        employee.Click("cmdOK", Fields("txtID", "E200", "txtPW", "E200"))
+        Assert.Contains("Security ON", employee.Html)
+        employee.Get("ListNavigator.aspx")
+        Assert.Matches("id=""imgClient""[^>]*aspNetDisabled", employee.Html)
+        Assert.DoesNotMatch("id=""imgEmployee""[^>]*aspNetDisabled", employee.Html)
+    End Sub
+
 End Class

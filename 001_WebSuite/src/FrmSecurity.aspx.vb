@@ -72,7 +72,7 @@ Partial Public Class FrmSecurity
             If moduleID = 0 Then s = CStr(rows(0)("Settings")).Substring(0, CStr(rows(0)("Settings")).IndexOf("|") + 1)
             ' Mono's CheckBoxList does not take the posted ticks back, so they are read from the form.
             For i As Integer = 0 To chk.Items.Count - 1
-                s &= If(Request.Form(chk.UniqueID & "$" & i) Is Nothing, "0", "1") & "|"
+                s &= If(String.IsNullOrEmpty(Request.Form(chk.UniqueID & "$" & i)), "0", "1") & "|"
             Next
             mdlGProc.gf_setSecuritySettings(moduleID, Session("SUser") & "", s, strErrMsg)
         Next
