@@ -1,5 +1,3 @@
-Imports System.Data.OleDb
-
 ''' <summary>
 ''' The new service fee schedule window that ServiceFeeSchedule opens (FeeSchedule/AddNewSFS.aspx): it adds
 ''' the schedule and hands its ID back through Session("NewSFSID") and Session("ShowNewInfo").

@@ -1,5 +1,3 @@
-Imports System.Data.OleDb
-
 ' The lists, the budget details, the grids and the handlers that the other Budget parts call and
 ' that no part held, written from their callers after the matching Estimate methods.
 Partial Public Class Budget

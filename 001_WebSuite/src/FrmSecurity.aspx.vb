@@ -1,5 +1,3 @@
-Imports System.Data.OleDb
-
 ''' <summary>
 ''' The employee security editor the settings navigator opens (Security/FrmSecurity.aspx): choose an
 ''' employee (Session("SUser"), as NSS reads it), tick each stored module's flags and save them.

@@ -3,7 +3,6 @@
 ' (report file, formula texts, selection formula, logon and export options) and writes that out as a
 ' plain HTML table (viewer or Export to a disk file). .rpt files are not read: a report has no tables,
 ' sections or formula fields of its own, and Load of a missing file does not fail.
-Imports System.Collections.ObjectModel
 
 Namespace Global.CrystalDecisions.Shared
     Public Enum ReportObjectKind
@@ -35,7 +34,7 @@ Namespace Global.CrystalDecisions.Shared
     End Class
 
     Public Class TableLogOnInfos
-        Inherits Collection(Of TableLogOnInfo)
+        Inherits ObjectModel.Collection(Of TableLogOnInfo)
     End Class
 
     Public Class ExportOptions
@@ -104,7 +103,7 @@ Namespace Global.CrystalDecisions.CrystalReports.Engine
     End Class
 
     Public Class Tables
-        Inherits Collection(Of Table)
+        Inherits ObjectModel.Collection(Of Table)
     End Class
 
     Public Class Table
@@ -123,7 +122,7 @@ Namespace Global.CrystalDecisions.CrystalReports.Engine
 
     ' A formula named by the code is kept (added on first use), since the report file is not read.
     Public Class FormulaFieldDefinitions
-        Inherits Collection(Of FormulaFieldDefinition)
+        Inherits ObjectModel.Collection(Of FormulaFieldDefinition)
 
         Default Public Overloads ReadOnly Property Item(ByVal name As String) As FormulaFieldDefinition
             Get
@@ -147,7 +146,7 @@ Namespace Global.CrystalDecisions.CrystalReports.Engine
     End Class
 
     Public Class Sections
-        Inherits Collection(Of Section)
+        Inherits ObjectModel.Collection(Of Section)
     End Class
 
     Public Class Section
@@ -155,7 +154,7 @@ Namespace Global.CrystalDecisions.CrystalReports.Engine
     End Class
 
     Public Class ReportObjects
-        Inherits Collection(Of ReportObject)
+        Inherits ObjectModel.Collection(Of ReportObject)
     End Class
 
     Public Class ReportObject

@@ -1,6 +1,5 @@
 ' Stand-in for the outside report server client (CrystalDecisions.ReportAppServer.*), which can't be had
 ' here. Only the members the code calls: connection infos with their property bags, kept as handed over.
-Imports System.Collections.ObjectModel
 
 Namespace Global.CrystalDecisions.ReportAppServer.ClientDoc
     Public Class ISCDReportClientDocument
@@ -102,7 +101,7 @@ Namespace Global.CrystalDecisions.ReportAppServer.DataDefModel
     End Class
 
     Public Class ConnectionInfos
-        Inherits Collection(Of ConnectionInfo)
+        Inherits ObjectModel.Collection(Of ConnectionInfo)
     End Class
 
     Public Class Field
@@ -110,7 +109,7 @@ Namespace Global.CrystalDecisions.ReportAppServer.DataDefModel
     End Class
 
     Public Class Fields
-        Inherits Collection(Of Field)
+        Inherits ObjectModel.Collection(Of Field)
 
         ' Index of the field with that name, or -1.
         Public Function Find(ByVal name As String, ByVal displayType As CrFieldDisplayNameTypeEnum, ByVal locale As CeLocale) As Integer
@@ -127,7 +126,7 @@ Namespace Global.CrystalDecisions.ReportAppServer.DataDefModel
     End Class
 
     Public Class Tables
-        Inherits Collection(Of Table)
+        Inherits ObjectModel.Collection(Of Table)
 
         ' Index of the table with that alias, or -1.
         Public Function FindByAlias(ByVal name As String) As Integer

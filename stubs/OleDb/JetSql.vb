@@ -7,9 +7,6 @@
 '   {guid {...}} and GUID text -> lowercase GUID text; UPDATE .. SET T.c = -> SET c =; UNION (SELECT ..) ->
 '   UNION SELECT ..; DELETE T.c FROM -> DELETE FROM.
 ' IIf, Coalesce, Abs, CASE, CAST and the aggregates are SQLite's own.
-Imports System.Globalization
-Imports System.Text.RegularExpressions
-Imports Mono.Data.Sqlite
 
 Namespace Global.System.Data.OleDb
 
@@ -96,9 +93,9 @@ Namespace Global.System.Data.OleDb
                     i = e + 1
                     list.Add(Tok("S"c, "'" & GuidText(inner) & "'"))
                 ElseIf c = "#"c AndAlso s.IndexOf("#"c, i + 1) > i AndAlso
-                       Date.TryParse(s.Substring(i + 1, s.IndexOf("#"c, i + 1) - i - 1), CultureInfo.InvariantCulture, DateTimeStyles.None, d) Then
+                       Date.TryParse(s.Substring(i + 1, s.IndexOf("#"c, i + 1) - i - 1), Globalization.CultureInfo.InvariantCulture, Globalization.DateTimeStyles.None, d) Then
                     i = s.IndexOf("#"c, i + 1) + 1
-                    list.Add(Tok("S"c, "'" & d.ToString("yyyy-MM-dd HH:mm:ss", CultureInfo.InvariantCulture) & "'"))
+                    list.Add(Tok("S"c, "'" & d.ToString("yyyy-MM-dd HH:mm:ss", Globalization.CultureInfo.InvariantCulture) & "'"))
                 ElseIf Char.IsDigit(c) OrElse (c = "."c AndAlso i + 1 < s.Length AndAlso Char.IsDigit(s(i + 1))) Then
                     While i < s.Length AndAlso (Char.IsLetterOrDigit(s(i)) OrElse s(i) = "."c)
                         i += 1
@@ -340,17 +337,17 @@ Namespace Global.System.Data.OleDb
             If sa AndAlso sb Then Return CStr(a) & CStr(b)
             If TypeOf a Is Long AndAlso TypeOf b Is Long Then Return CLng(a) + CLng(b)
             Dim da, db As Double
-            If (sa AndAlso Not Double.TryParse(CStr(a), NumberStyles.Float, CultureInfo.InvariantCulture, da)) OrElse
-               (sb AndAlso Not Double.TryParse(CStr(b), NumberStyles.Float, CultureInfo.InvariantCulture, db)) Then
+            If (sa AndAlso Not Double.TryParse(CStr(a), Globalization.NumberStyles.Float, Globalization.CultureInfo.InvariantCulture, da)) OrElse
+               (sb AndAlso Not Double.TryParse(CStr(b), Globalization.NumberStyles.Float, Globalization.CultureInfo.InvariantCulture, db)) Then
                 Dim d As Date
                 Dim text As String = If(sa, CStr(a), CStr(b))
-                If Date.TryParse(text, CultureInfo.InvariantCulture, DateTimeStyles.None, d) Then
-                    Return d.AddDays(Convert.ToDouble(If(sa, b, a), CultureInfo.InvariantCulture)).ToString("yyyy-MM-dd HH:mm:ss", CultureInfo.InvariantCulture)
+                If Date.TryParse(text, Globalization.CultureInfo.InvariantCulture, Globalization.DateTimeStyles.None, d) Then
+                    Return d.AddDays(Convert.ToDouble(If(sa, b, a), Globalization.CultureInfo.InvariantCulture)).ToString("yyyy-MM-dd HH:mm:ss", Globalization.CultureInfo.InvariantCulture)
                 End If
-                Return Convert.ToString(a, CultureInfo.InvariantCulture) & Convert.ToString(b, CultureInfo.InvariantCulture)
+                Return Convert.ToString(a, Globalization.CultureInfo.InvariantCulture) & Convert.ToString(b, Globalization.CultureInfo.InvariantCulture)
             End If
-            If Not sa Then da = Convert.ToDouble(a, CultureInfo.InvariantCulture)
-            If Not sb Then db = Convert.ToDouble(b, CultureInfo.InvariantCulture)
+            If Not sa Then da = Convert.ToDouble(a, Globalization.CultureInfo.InvariantCulture)
+            If Not sb Then db = Convert.ToDouble(b, Globalization.CultureInfo.InvariantCulture)
             Return da + db
         End Function
     End Class
@@ -365,7 +362,7 @@ Namespace Global.System.Data.OleDb
             For Each a As Object In args
                 If a IsNot Nothing AndAlso Not IsDBNull(a) Then
                     any = True
-                    sb.Append(Convert.ToString(a, CultureInfo.InvariantCulture))
+                    sb.Append(Convert.ToString(a, Globalization.CultureInfo.InvariantCulture))
                 End If
             Next
             Return If(any, CObj(sb.ToString()), DBNull.Value)

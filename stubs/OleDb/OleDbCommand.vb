@@ -1,8 +1,6 @@
 ' Stand-in for System.Data.OleDb.OleDbCommand (Mono has no OleDb; see OleDbConnection.vb). Each run
 ' translates the Jet/SQL Server text to SQLite (JetSql.vb) and hands it to a Mono.Data.Sqlite command,
 ' binding the parameters by position to the ? placeholders as OleDb does.
-Imports System.Data.Common
-Imports Mono.Data.Sqlite
 
 Namespace Global.System.Data.OleDb
 

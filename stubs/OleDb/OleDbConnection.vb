@@ -4,9 +4,6 @@
 ' name kept; backslashes become slashes, a drive prefix is dropped); a missing file fails as in Jet.
 ' SQLOLEDB string (Data Source=<server>;Initial Catalog=<catalog>): the file <catalog>.sqlite in the folder
 ' that the appSettings key "SqlDataFolder" names, else App_Data under the web root.
-Imports System.Data.Common
-Imports System.IO
-Imports Mono.Data.Sqlite
 
 Namespace Global.System.Data.OleDb
 
@@ -54,20 +51,20 @@ Namespace Global.System.Data.OleDb
             End If
             Dim folder As String = Global.System.Configuration.ConfigurationManager.AppSettings("SqlDataFolder")
             If String.IsNullOrEmpty(folder) Then
-                folder = Path.Combine(If(Global.System.Web.HttpRuntime.AppDomainAppPath, AppDomain.CurrentDomain.BaseDirectory), "App_Data")
+                folder = IO.Path.Combine(If(Global.System.Web.HttpRuntime.AppDomainAppPath, AppDomain.CurrentDomain.BaseDirectory), "App_Data")
             End If
             Dim catalog As String = If(b.ContainsKey("Initial Catalog"), CStr(b("Initial Catalog")), "")
-            Return Path.Combine(folder.Replace("\"c, "/"c), catalog & ".sqlite")
+            Return IO.Path.Combine(folder.Replace("\"c, "/"c), catalog & ".sqlite")
         End Function
 
         Public Overrides Sub Open()
             If State = ConnectionState.Open Then Throw New InvalidOperationException("The connection is already open.")
             Dim path As String = DataFilePath(_connectionString, IsJet)
             If IsJet Then
-                If path = "" OrElse Not File.Exists(path) Then
+                If path = "" OrElse Not IO.File.Exists(path) Then
                     Throw New OleDbException("Could not find file '" & path & "'.", "Microsoft JET Database Engine")
                 End If
-            ElseIf Not File.Exists(path) Then
+            ElseIf Not IO.File.Exists(path) Then
                 Dim b As New DbConnectionStringBuilder()
                 b.ConnectionString = _connectionString
                 Throw New OleDbException("Cannot open database """ & CStr(b("Initial Catalog")) & """ requested by the login. The login failed.", "Microsoft OLE DB Provider for SQL Server")

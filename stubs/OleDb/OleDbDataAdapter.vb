@@ -1,7 +1,6 @@
 ' Stand-in for System.Data.OleDb.OleDbDataAdapter and OleDbCommandBuilder (Mono has no OleDb; see
 ' OleDbConnection.vb). Fill, FillSchema and Update come from the System.Data.Common bases and run the
 ' stand-in OleDbCommand; the builder writes its commands with ? placeholders as OleDb does.
-Imports System.Data.Common
 
 Namespace Global.System.Data.OleDb
 

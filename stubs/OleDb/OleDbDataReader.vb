@@ -2,8 +2,6 @@
 ' call on to the Mono.Data.Sqlite reader, and frees the SQLite command when closed. A computed column
 ' (no declared type, e.g. Max(TEDate)) that holds a stored date's text gives a Date, as Jet does; so does a
 ' date column that was given a date as text in another form.
-Imports System.Data.Common
-Imports Mono.Data.Sqlite
 
 Namespace Global.System.Data.OleDb
 

@@ -1,5 +1,3 @@
-Imports System.Data.OleDb
-
 Namespace BQWebSuite_ProjectControl
     ''' <summary>
     ''' The fields and properties that BL_ProjectControl and DL_ProjectControl share: the project and
