@@ -107,4 +107,15 @@ Public Class StartTests
         _site.LogIn(b, "new1")
         Assert.EndsWith("/wbFrmMain.aspx", New Uri(b.Url).AbsolutePath)
     End Sub
+
+    <Fact>
+    Public Sub The_browse_window_of_the_data_file_page_lists_a_data_file_and_hands_back_its_path()
+        _site.NewDataFile("Browse Co")
+        Dim file As String = _site.DataFile.Replace("/", "\")
+        Dim b As Browser = _site.StartupOptions("OPEN")
+        b.Click("cmdOK")
+        Dim url As String = Regex.Match(WebUtility.HtmlDecode(b.Html), "window.open\('([^']*)'").Groups(1).Value
+        b.Get("Admin/" & url & "&Dir=" & Uri.EscapeDataString(file.Substring(0, file.LastIndexOf("\"))))
+        Assert.Contains(".value='" & file.Replace("\", "\\") & "';window.close();", WebUtility.HtmlDecode(b.Html))
+    End Sub
 End Class
