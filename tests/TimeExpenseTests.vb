@@ -211,4 +211,14 @@ Public Class TimeExpenseTests
         Assert.Equal("E3", b.FormFields()("txtEmpProj"))
         Assert.NotNull(b.GridRow("gridTE", "Waiting"))
     End Sub
+    <Fact>
+    Public Sub The_list_picker_lists_what_the_caller_asks_for_and_hands_the_ID_to_its_box()
+        Dim b As Browser = _site.LoggedIn()
+        ' Estimate's activity list button (txtBx=3): activities, each linked to fill txtact.
+        b.Get("TimeExpense/frmList.aspx?txtBx=3&ReqObj=&CRul=True&reqtextbxName=txtact&flts=True&SkipEmployeeControl=")
+        Assert.Contains("<a href=""javascript:PickListItem(&#39;DES&#39;)"">DES</a></td><td>Design</td>", b.Html)
+        Assert.DoesNotContain("Mileage", b.Html)
+        Dim functions As String = _site.Browser().Get("Script/TimeExpense.js")
+        Assert.Contains("function PickListItem(id)", functions)
+    End Sub
 End Class

@@ -7,3 +7,7 @@ function selectAllChk(hdr, name, grid) {
     var on = document.getElementById(hdr).checked, a = document.getElementById(grid).getElementsByTagName('input');
     for (var i = 0; i < a.length; i++) if (a[i].id.indexOf(name) >= 0) a[i].checked = on;
 }
+function PickListItem(id) {
+    var m = /[?&]reqtextbxName=([^&]*)/i.exec(location.search), b = window.opener.document.getElementById(decodeURIComponent(m[1]));
+    b.value = id; window.close();
+}
