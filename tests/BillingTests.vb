@@ -260,6 +260,27 @@ Public Class BillingTests
         Assert.Contains("showBillingPages('lnkPayment','../Payments/Payment.aspx')", b.Html)
     End Sub
 
+    <Fact>
+    Public Sub A_column_unticked_in_the_column_chooser_is_hidden_in_bill_review()
+        Dim b As Browser = _site.LoggedIn()
+        SeedProject("CCC", "PCC")
+        SeedTime("PCC", 2, 40)
+        b.Get("Billing/BReview.aspx")
+        b.Post(Fields("txtFrom", "CCC", "txtTo", "CCC"), "lnkRefresh")
+        Assert.Contains(">Description<", b.Html)
+        b.Post(Nothing, "LnkColChooser")
+        Assert.Contains("window.open('../ColumnChooser.aspx'", b.Html)
+        b.Get("ColumnChooser.aspx")
+        Assert.Matches("<input[^>]*disabled[^>]*>\s*<label[^>]*>Bill<", b.Html)
+        b.Click("cmdSave", Fields("chkColumns$6", ""))
+        Assert.Contains("window.close()", b.Html)
+        b.Get("Billing/BReview.aspx")
+        b.Post(Fields("txtFrom", "CCC", "txtTo", "CCC"), "lnkRefresh")
+        Assert.Contains(">PCC<", b.Html)
+        Assert.DoesNotContain(">Description<", b.Html)
+        Assert.Contains(">Contract<", b.Html)
+    End Sub
+
     ' --- helpers ---
 
     ''' <summary>A client (unless blank) and a T&E project of the given (or that) client.</summary>

@@ -132,6 +132,22 @@ Public Class SettingsReportsTests
         Assert.Contains("Reports\Project\Project Manager Billing Analysis.rpt</td>", ViewerTable(b))
     End Sub
     <Fact>
+    Public Sub A_report_file_browsed_from_the_report_list_fills_its_file_box_with_the_name_under_Reports()
+        ReportFile("Billing", "Browsed.rpt")
+        Dim b As Browser = _site.LoggedInToNewDataFile()
+        b.Get("ReportList/ReportList.aspx")
+        Dim box As String = Regex.Match(b.Html, "window.open\(&#39;Resources.aspx\?reqtextbxName=(\w+)&#39;").Groups(1).Value
+        Assert.Contains("id=""" & box & """", b.Html)
+        b.Get("ReportList/Resources.aspx?reqtextbxName=" & box)
+        Dim chosen As String = Regex.Match(b.Html, "getElementById\(&#39;" & box & "&#39;\).value=&#39;([^&]*)&#39;;window.close\(\);"">[^<]*Browsed.rpt<").Groups(1).Value.Replace("\\", "\")
+        Assert.Equal("Billing\Browsed.rpt", chosen)
+        b.Get("ReportList/ReportList.aspx")
+        b.Post(Nothing, "lnkNew")
+        b.Post(Fields("txtReportName", "Browsed Report", box, chosen, "txtGroupName", "Billing"), "lnkSave")
+        Assert.Equal("Billing\Browsed.rpt", _site.Scalar("SELECT ReportFileName FROM ReportList WHERE ReportName='Browsed Report'"))
+    End Sub
+
+    <Fact>
     Public Sub Report_security_denies_an_employee_a_listed_report_and_allows_it_again()
         Dim b As Browser = _site.LoggedInToNewDataFile()
         b.Get("ReportList/ReportList.aspx")

@@ -57,7 +57,7 @@ Public Class ReportList
         txtDecPlaces.Value = Session("No_Decimals")
         If Not Page.IsPostBack Then
             ' The popup gets the name of the Textbox1 box in its query string.
-            cmdBrowse.Attributes.Add("onclick", "javascript:var Nwnd= window.open('Resources.aspx?reqtextbxName=TextBox1','TestRepFile','status=0,top=20,left=70,toolbar=0,width=720,height=580,scrollbars=1,resizable=0');Nwnd.focus();")
+            cmdBrowse.Attributes.Add("onclick", "javascript:var Nwnd= window.open('Resources.aspx?reqtextbxName=Textbox1','TestRepFile','status=0,top=20,left=70,toolbar=0,width=720,height=580,scrollbars=1,resizable=0');Nwnd.focus();")
             ' On focus, every "::" in the box becomes a space.
             Textbox1.Attributes.Add("onfocus", "javascript:var regEx = new RegExp ('::', 'gi');this.value=this.value.replace(regEx,' ');")
             fp_ControlAttributes()

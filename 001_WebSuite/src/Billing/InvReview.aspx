@@ -84,7 +84,7 @@
 <asp:Image ID="lstclient" runat="server" />
 <asp:Image ID="lstemp" runat="server" />
 <asp:Panel ID="pnlMain" runat="server"></asp:Panel>
-<asp:DataGrid ID="gridIR" runat="server" AutoGenerateColumns="false" AllowSorting="true" AllowPaging="true" PagerStyle-Position="TopAndBottom">
+<asp:DataGrid ID="gridIR" runat="server" style="top:106px;left:8px" AutoGenerateColumns="false" AllowSorting="true" AllowPaging="true" PagerStyle-Position="TopAndBottom">
 <Columns>
 <asp:BoundColumn DataField="Row" HeaderText="Row" SortExpression="Row" />
 <asp:ButtonColumn CommandName="Select" Text="Select" HeaderText="Select" />

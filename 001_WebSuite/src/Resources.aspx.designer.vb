@@ -1,0 +1,11 @@
+Partial Public Class Resources
+
+    '''<summary>
+    '''phList control.
+    '''</summary>
+    '''<remarks>
+    '''Auto-generated field.
+    '''To modify move field declaration from designer file to code-behind file.
+    '''</remarks>
+    Protected WithEvents phList As Global.System.Web.UI.WebControls.PlaceHolder
+End Class
