@@ -273,12 +273,17 @@ Public Class BillingTests
         b.Get("ColumnChooser.aspx")
         Assert.Matches("<input[^>]*disabled[^>]*>\s*<label[^>]*>Bill<", b.Html)
         b.Click("cmdSave", Fields("chkColumns$6", ""))
-        Assert.Contains("window.close()", b.Html)
-        b.Get("Billing/BReview.aspx")
-        b.Post(Fields("txtFrom", "CCC", "txtTo", "CCC"), "lnkRefresh")
-        Assert.Contains(">PCC<", b.Html)
-        Assert.DoesNotContain(">Description<", b.Html)
-        Assert.Contains(">Contract<", b.Html)
+        Try
+            Assert.Contains("window.close()", b.Html)
+            b.Get("Billing/BReview.aspx")
+            b.Post(Fields("txtFrom", "CCC", "txtTo", "CCC"), "lnkRefresh")
+            Assert.Contains(">PCC<", b.Html)
+            Assert.DoesNotContain(">Description<", b.Html)
+            Assert.Contains(">Contract<", b.Html)
+        Finally
+            'the saved columns (joint columns hidden) would hold for the other bill review tests
+            _site.Execute("DELETE FROM BQSTable WHERE ParamName = 'DRARARA_SUPERVISOR_CCGRIDBRBR'")
+        End Try
     End Sub
 
     ' --- helpers ---
