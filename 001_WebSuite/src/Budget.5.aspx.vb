@@ -144,7 +144,7 @@ Partial Public Class Budget
 
         fp_FillExpenseGrid()
 
-        Dim TT As Double = totalLab + totalMisc + totalExp
+        Dim TT As Double = totalLab + Val(mdlGProc.gf_ConvertNumToUSDecimal(txtMiscAmt.Text)) + totalExp
         txtTotal.Text = Format(TT, "currency")
 
         cmdSave.Enabled = False

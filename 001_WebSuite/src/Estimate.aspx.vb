@@ -1195,7 +1195,7 @@ Public Class Estimate
         fp_FillExpenseGrid()
 
         Dim total As Double
-        total = (totalLab + totalMisc + totalExp)
+        total = (totalLab + Val(gf_ConvertNumToUSDecimal(txtMiscAmt.Text)) + totalExp)
         txtTotal.Text = Format(total, "currency")
 
         cmdSave.Enabled = False
