@@ -114,7 +114,7 @@ Public Class ProjectTests
     End Sub
 
     <Fact>
-    Public Sub A_new_project_shows_in_the_all_projects_group()
+    Public Sub A_new_project_shows_in_the_all_projects_group_and_the_group_window_names_it()
         Dim b As Browser = _site.LoggedIn()
         NewClient(b)
         b.Get("Project/Project.aspx")
@@ -122,6 +122,8 @@ Public Class ProjectTests
         b.ClickImage("cmdSave", Fields("txtCode", "P800", "txtPhase", "01", "txtName", "Grouped", "txtClientAjax", "C1", "txtMangr", "supervisor", "cmbContractType", "Hourly"))
         SelectProject(b, "P800:01")
         b.Get("Project/ProjectGroup.aspx")
+        Assert.Equal("Grouped", b.Text("lblProjName"))
+        Assert.Equal("supervisor", b.Text("lblProjMan"))
         Dim allRow As Match = Regex.Match(b.Html, "<tr[^>]*>(?:(?!</tr>).)*>ALL<(?:(?!</tr>).)*</tr>", RegexOptions.Singleline)
         Assert.True(allRow.Success)
         Assert.Matches("<input[^>]*chkSel[^>]*checked", allRow.Value)

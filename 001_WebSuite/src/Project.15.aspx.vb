@@ -32,6 +32,7 @@ Partial Public Class Project
         Dim lsProjCurrID As Guid
 
         Session("ProjectID") = lblID.Text
+        Session("ProjectName") = txtName.Text : Session("PMGR") = txtMangr.Text
 
         If Session("pClientID").ToString = txtClientAjax.Text.Trim Then
             cmdUpdate.Attributes.Remove("onclick")

@@ -338,6 +338,7 @@ Partial Public Class Project
         ' lblID.Text is copied into the session here, so whatever fills lblID must run before
         ' this line.
         Session("ProjectID") = lblID.Text
+        Session("ProjectName") = txtName.Text : Session("PMGR") = txtMangr.Text
         txtTemp.Text = Session("pClientID")
 
         Try
