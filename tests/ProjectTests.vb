@@ -310,6 +310,33 @@ Public Class ProjectTests
         Assert.Equal("", b.FormFields()("txtActivity"))
     End Sub
 
+    <Fact>
+    Public Sub ProjectControl2_with_security_on_opens_for_the_supervisor_and_refuses_an_employee_without_the_view_right()
+        Dim b As Browser = _site.LoggedInToNewDataFile()
+        Try
+            NewProject(b, "P840", "Secured")
+            NewEmployee(b, "E840")
+            b.Get("UserManagement.aspx")
+            b.Post(Fields(b.CheckBoxName("igridWebUsers", "chkUser", "E840"), "on"), "ilnkbtnSave")
+            b.Get("Security/FrmSecurity.aspx")
+            b.Post(Fields("ddlEmployee", "SUPERVISOR"), "ddlEmployee")
+            b.Click("cmdSave", Fields("rptModules$ctl00$chkFlags$0", "on"))
+            b.Post(Fields("ddlEmployee", "E840"), "ddlEmployee")
+            b.Click("cmdSave", Fields("rptModules$ctl02$chkFlags$0", ""))
+            b = _site.LoggedIn()
+            OpenProjectControl2(b, "P840:01")
+            Assert.Equal("P840:01", b.FormFields()("txtProject"))
+
+            Dim employee As Browser = _site.Browser()
+            employee.Get("default.aspx")
+            employee.Click("cmdOK", Fields("txtID", "E840", "txtPW", "E840"))
+            OpenProjectControl2(employee, "P840:01")
+            Assert.Matches("<left><font face=Arial><b>You don't have \w+ Permissions to access this page", employee.Html)
+        Finally
+            _site.NewDataFile()
+        End Try
+    End Sub
+
     ''' <summary>The Assign page's row (its tr) for this project.</summary>
     Private Shared Function AssignRow(ByVal b As Browser, ByVal project As String) As String
         Return Regex.Match(b.Html, "<tr[^>]*>(?:(?!</tr>).)*" & project & "(?:(?!</tr>).)*</tr>", RegexOptions.Singleline).Value

@@ -96,6 +96,7 @@ Partial Class Project_ProjectControl2
         End If
         mdlGProc.gp_AddGlobalClientVar(Me.Page)
         If Not Page.IsPostBack Then
+            fp_GetPCSecurity(Session("gs_UserID").ToUpper)
             fp_FillDataTable()
             ControlAttributes()
             mdlGProc.gp_SetCSSGrid(gridEmpControlData)
@@ -122,6 +123,22 @@ Partial Class Project_ProjectControl2
             End If
 
         End If
+    End Sub
+
+    ''' <summary>
+    ''' Session("PCSecurity"): the view, modify/delete and add rights that PreRender reads, as the payment
+    ''' page sets its own: all for the supervisor or with security off, else the employee's project
+    ''' control flags (an empty flag counts as 1).
+    ''' </summary>
+    Private Sub fp_GetPCSecurity(ByVal UID As String)
+        Dim kj() As Byte = {1, 1, 1}
+        If UID <> "SUPERVISOR" AndAlso Session("gb_SecurityOn") = True Then
+            Dim flags() As String = Split(gf_GetSecuritySettings(ToolbarButtons.PROJECTCONTROL, UID, Session("cnGlobal"), True), "|")
+            For k As Integer = 0 To Math.Min(2, flags.Length - 1)
+                If flags(k) = "0" Then kj(k) = 0
+            Next
+        End If
+        Session("PCSecurity") = kj
     End Sub
 
     Private Sub ControlAttributes()
