@@ -301,9 +301,10 @@ Public Class ProjectTests
         NewProject(b, "P790", "Costs")
         NewEmployee(b, "E790")
         OpenProjectControl2(b, "P790:01")
-        b.Post(Fields("txtEmployee", "E790", "txtActivity", "GEN:HOL", "txtControlHours", "5"), "lnkSave")
-        b.Post(Nothing, "lnkNew")
+        ' Stored out of ID order: the grid shows GEN:HOL first.
         b.Post(Fields("txtEmployee", "E790", "txtExpense", "MILES", "txtControlUnits", "2"), "lnkSave")
+        b.Post(Nothing, "lnkNew")
+        b.Post(Fields("txtEmployee", "E790", "txtActivity", "GEN:HOL", "txtControlHours", "5"), "lnkSave")
         b.SelectRow("gridEmpControlData", "MILES")
         Assert.Equal("MILES", b.FormFields()("txtExpense"))
         Assert.Equal("2", b.FormFields()("txtControlUnits"))
