@@ -3,19 +3,19 @@
 <head runat="server"><title></title></head>
 <body>
 <form id="Form1" runat="server">
-<asp:LinkButton ID="lnkEstimateCancel" runat="server" Text="lnkEstimateCancel" />
-<asp:ImageButton ID="cmdEstimateCancel" runat="server" AlternateText="cmdEstimateCancel" />
-<asp:LinkButton ID="lnkEstimateOk" runat="server" Text="lnkEstimateOk" />
-<asp:ImageButton ID="cmdEstimateOk" runat="server" AlternateText="cmdEstimateOk" />
-<asp:LinkButton ID="lnkEstimateHelp" runat="server" Text="lnkEstimateHelp" />
-<asp:ImageButton ID="cmdEstimateHelp" runat="server" AlternateText="cmdEstimateHelp" />
-<asp:TextBox ID="txtEstimateDesc" runat="server" />
+<asp:LinkButton ID="lnkEstimateCancel" runat="server" Text="Cancel" />
+<asp:ImageButton ID="cmdEstimateCancel" runat="server" AlternateText="Cancel" />
+<asp:LinkButton ID="lnkEstimateOk" runat="server" Text="OK" />
+<asp:ImageButton ID="cmdEstimateOk" runat="server" AlternateText="OK" />
+<asp:LinkButton ID="lnkEstimateHelp" runat="server" Text="Help" />
+<asp:ImageButton ID="cmdEstimateHelp" runat="server" AlternateText="Help" />
+Estimate description: <asp:TextBox ID="txtEstimateDesc" runat="server" />
 <asp:Label ID="lblEstimateDesc" runat="server" />
 <asp:Label ID="lblEstimateID" runat="server" />
-<asp:TextBox ID="txtEstimateID" runat="server" />
+Estimate ID: <asp:TextBox ID="txtEstimateID" runat="server" />
 <asp:Panel ID="pnlEstimate" runat="server" />
-<asp:TextBox ID="txtMarkupExp" runat="server" />
-<asp:TextBox ID="txtMarkupSer" runat="server" />
+Expense markup %: <asp:TextBox ID="txtMarkupExp" runat="server" />
+Service markup %: <asp:TextBox ID="txtMarkupSer" runat="server" />
 <asp:Label ID="Label1" runat="server" />
 <asp:Label ID="Label2" runat="server" />
 </form>

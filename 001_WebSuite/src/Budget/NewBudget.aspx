@@ -6,19 +6,19 @@
 <asp:Label ID="lblID2" runat="server" />
 <asp:Label ID="lblSchedDesc" runat="server" />
 <asp:CheckBox ID="chkBasedOn" runat="server" />
-<asp:TextBox ID="txtNewID" runat="server" />
-<asp:TextBox ID="txtNewDesc" runat="server" />
+Budget ID: <asp:TextBox ID="txtNewID" runat="server" />
+Description: <asp:TextBox ID="txtNewDesc" runat="server" />
 <asp:RequiredFieldValidator ID="RequiredFieldValidator1" runat="server" ControlToValidate="txtNewID" ErrorMessage="*" />
 <asp:DropDownList ID="ddBudgetBased" runat="server" />
 <asp:Panel ID="pnlNewScheduleID" runat="server" />
 <asp:Label ID="lblTitle" runat="server" />
 <asp:Panel ID="Panel1" runat="server" />
-<asp:ImageButton ID="cmdNewHelp" runat="server" AlternateText="cmdNewHelp" />
-<asp:ImageButton ID="cmdNewOk" runat="server" AlternateText="cmdNewOk" />
-<asp:ImageButton ID="cmdNewCancel" runat="server" AlternateText="cmdNewCancel" />
-<asp:LinkButton ID="lnkNewOk" runat="server" Text="lnkNewOk" />
-<asp:LinkButton ID="lnkNewCancel" runat="server" Text="lnkNewCancel" />
-<asp:LinkButton ID="lnkNewHelp" runat="server" Text="lnkNewHelp" />
+<asp:ImageButton ID="cmdNewHelp" runat="server" AlternateText="Help" />
+<asp:ImageButton ID="cmdNewOk" runat="server" AlternateText="OK" />
+<asp:ImageButton ID="cmdNewCancel" runat="server" AlternateText="Cancel" />
+<asp:LinkButton ID="lnkNewOk" runat="server" Text="OK" />
+<asp:LinkButton ID="lnkNewCancel" runat="server" Text="Cancel" />
+<asp:LinkButton ID="lnkNewHelp" runat="server" Text="Help" />
 <asp:Panel ID="Panel2" runat="server" />
 </form>
 </body>

@@ -3,19 +3,19 @@
 <head runat="server"><title></title></head>
 <body>
 <form id="Form1" runat="server">
-<asp:ImageButton ID="cmdNewHelp" runat="server" AlternateText="cmdNewHelp" />
-<asp:ImageButton ID="cmdNewOk" runat="server" AlternateText="cmdNewOk" />
-<asp:ImageButton ID="cmdNewCancel" runat="server" AlternateText="cmdNewCancel" />
-<asp:LinkButton ID="lnkNewOk" runat="server" Text="lnkNewOk" />
-<asp:LinkButton ID="lnkNewCancel" runat="server" Text="lnkNewCancel" />
-<asp:LinkButton ID="lnkNewHelp" runat="server" Text="lnkNewHelp" />
+<asp:ImageButton ID="cmdNewHelp" runat="server" AlternateText="Help" />
+<asp:ImageButton ID="cmdNewOk" runat="server" AlternateText="OK" />
+<asp:ImageButton ID="cmdNewCancel" runat="server" AlternateText="Cancel" />
+<asp:LinkButton ID="lnkNewOk" runat="server" Text="OK" />
+<asp:LinkButton ID="lnkNewCancel" runat="server" Text="Cancel" />
+<asp:LinkButton ID="lnkNewHelp" runat="server" Text="Help" />
 <asp:Panel ID="Panel2" runat="server" />
 <asp:Label ID="lblID2" runat="server" />
 <asp:Label ID="lblSchedDesc" runat="server" />
 <asp:CheckBox ID="chkBasedOn" runat="server" />
-<asp:TextBox ID="txtDesc" runat="server" />
+Description: <asp:TextBox ID="txtDesc" runat="server" />
 <asp:RequiredFieldValidator ID="RequiredFieldValidator1" runat="server" ControlToValidate="txtID" ErrorMessage="*" />
-<asp:TextBox ID="txtID" runat="server" />
+Estimate ID: <asp:TextBox ID="txtID" runat="server" />
 <asp:DropDownList ID="ddBasedOn" runat="server" />
 <asp:Panel ID="pnlNewScheduleID" runat="server" />
 <asp:Label ID="lblTitle" runat="server" />

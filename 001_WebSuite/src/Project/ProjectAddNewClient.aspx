@@ -8,18 +8,18 @@
 <asp:Label ID="Label27" runat="server" />
 <asp:Label ID="Label28" runat="server" />
 <asp:Label ID="Label29" runat="server" />
-<asp:ImageButton ID="cmdHelp" runat="server" AlternateText="cmdHelp" />
-<asp:ImageButton ID="cmdOk" runat="server" AlternateText="cmdOk" />
-<asp:ImageButton ID="cmdCancel" runat="server" AlternateText="cmdCancel" />
-<asp:TextBox ID="txtCliCom" runat="server" />
-<asp:TextBox ID="txtCliID" runat="server" />
-<asp:LinkButton ID="lnkHelp" runat="server" Text="lnkHelp" />
-<asp:LinkButton ID="lnkOk" runat="server" Text="lnkOk" />
-<asp:LinkButton ID="lnkCancel" runat="server" Text="lnkCancel" />
+<asp:ImageButton ID="cmdHelp" runat="server" AlternateText="Help" />
+<asp:ImageButton ID="cmdOk" runat="server" AlternateText="OK" />
+<asp:ImageButton ID="cmdCancel" runat="server" AlternateText="Cancel" />
+Company: <asp:TextBox ID="txtCliCom" runat="server" />
+Client ID: <asp:TextBox ID="txtCliID" runat="server" />
+<asp:LinkButton ID="lnkHelp" runat="server" Text="Help" />
+<asp:LinkButton ID="lnkOk" runat="server" Text="OK" />
+<asp:LinkButton ID="lnkCancel" runat="server" Text="Cancel" />
 <asp:Label ID="Label22" runat="server" />
-<asp:Image ID="imgList" runat="server" />
-<asp:TextBox ID="txtMangr" runat="server" />
-<asp:LinkButton ID="lnklistClient" runat="server" Text="lnklistClient" />
+<asp:Image ID="imgList" runat="server" AlternateText="Choose manager from list" />
+Manager: <asp:TextBox ID="txtMangr" runat="server" />
+<asp:LinkButton ID="lnklistClient" runat="server" Text="Manager List..." />
 </form>
 </body>
 </html>
