@@ -1,6 +1,6 @@
 <%@ Page Language="C#" AutoEventWireup="false" Inherits="WebSuite.Budget" %>
 <html>
-<head runat="server"><title></title><script type="text/javascript" src="../Script/Budget.js"></script></head>
+<head runat="server"><title></title><script type="text/javascript" src="../Script/General.js"></script><script type="text/javascript" src="../Script/Budget.js"></script></head>
 <body>
 <form id="Form1" runat="server">
 <input type="hidden" id="Hidden2" value="0" />
@@ -104,6 +104,7 @@ Hours: <asp:TextBox ID="txtHrs" runat="server" />
 <asp:Panel ID="pnlBottom" runat="server" />
 <asp:Image ID="imgBudget" runat="server" AlternateText="Budget" />
 <asp:HiddenField ID="txtDecPlaces" runat="server" />
+<select id="lstMatch" size="6" style="display:none"></select>
 </form>
 </body>
 </html>

@@ -1,6 +1,6 @@
 <%@ Page Language="C#" AutoEventWireup="false" Inherits="WebSuite.ConvertBudgettoEstimate" %>
 <html>
-<head runat="server"><title></title></head>
+<head runat="server"><title></title><script type="text/javascript" src="../Script/General.js"></script><script type="text/javascript" src="../Script/Budget.js"></script></head>
 <body>
 <form id="Form1" runat="server">
 <asp:LinkButton ID="lnkEstimateCancel" runat="server" Text="Cancel" />

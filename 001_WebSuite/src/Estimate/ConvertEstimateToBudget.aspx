@@ -1,6 +1,6 @@
 <%@ Page Language="C#" AutoEventWireup="false" Inherits="WebSuite.Estimate_ConvertEstimateToBudget" %>
 <html>
-<head runat="server"><title></title></head>
+<head runat="server"><title></title><script type="text/javascript" src="../Script/General.js"></script></head>
 <body>
 <form id="form1" runat="server">
 <asp:LinkButton ID="lnkCancel" runat="server" Text="Cancel" />

@@ -1,6 +1,6 @@
 <%@ Page Language="C#" AutoEventWireup="false" Inherits="WebSuite.Estimate" %>
 <html>
-<head runat="server"><title></title><script type="text/javascript" src="../Script/Budget.js"></script></head>
+<head runat="server"><title></title><script type="text/javascript" src="../Script/General.js"></script><script type="text/javascript" src="../Script/Budget.js"></script></head>
 <body>
 <form id="Form1" runat="server">
 <asp:LinkButton ID="lnkCancel" runat="server" Text="Cancel" />
@@ -98,6 +98,8 @@ Hours: <asp:TextBox ID="txtHrs" runat="server" />
 <asp:Image ID="lstact" runat="server" AlternateText="Choose activity from list" />
 <asp:Panel ID="Panel2" runat="server" />
 <asp:HiddenField ID="txtDecPlaces" runat="server" />
+<select id="lstMatch" size="6" style="display:none"></select>
+<input type="hidden" id="Hidden2" value="0" />
 </form>
 </body>
 </html>

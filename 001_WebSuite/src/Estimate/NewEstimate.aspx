@@ -1,6 +1,6 @@
 <%@ Page Language="C#" AutoEventWireup="false" Inherits="WebSuite.NewEstimate" %>
 <html>
-<head runat="server"><title></title></head>
+<head runat="server"><title></title><script type="text/javascript" src="../Script/General.js"></script></head>
 <body>
 <form id="Form1" runat="server">
 <asp:ImageButton ID="cmdNewHelp" runat="server" AlternateText="Help" />

@@ -1,6 +1,6 @@
 <%@ Page Language="C#" AutoEventWireup="false" Inherits="WebSuite.Project_Assign" %>
 <html>
-<head runat="server"><title></title></head>
+<head runat="server"><title></title><script type="text/javascript" src="../Script/General.js"></script></head>
 <body>
 <form id="Form1" runat="server">
 <asp:Label ID="lblViewBy" runat="server" />
@@ -23,6 +23,8 @@ Rows per page: <asp:DropDownList ID="ddRows" runat="server" AutoPostBack="true">
 Find: <asp:TextBox ID="txtFind" runat="server" />
 <asp:Label ID="Label1" runat="server" />
 <asp:Panel ID="pnlTB" runat="server" />
+<select id="lstMatch" size="6" style="display:none"></select>
+<input type="hidden" id="Hidden2" value="0" />
 </form>
 </body>
 </html>

@@ -1,6 +1,6 @@
 <%@ Page Language="C#" AutoEventWireup="false" Inherits="WebSuite.Project" %>
 <html>
-<head runat="server"><title></title></head>
+<head runat="server"><title></title><script type="text/javascript" src="../Script/General.js"></script><script type="text/javascript" src="../Script/Project.js"></script></head>
 <body>
 <form id="Form1" runat="server">
 <input type="hidden" id="Hidden2" value="0" />
@@ -43,6 +43,7 @@ Rows per page: <asp:DropDownList ID="ddRows" runat="server" AutoPostBack="true">
 <asp:CheckBox ID="chkFilters" runat="server" Text="Use my filters in lists" />
 <asp:CheckBox ID="chkShowActive" runat="server" Text="Show active only" AutoPostBack="true" />
 <asp:Panel ID="pnlBottom" runat="server" />
+<asp:Panel ID="Panel1" runat="server">
 <asp:Label ID="Label4" runat="server" />
 % complete: <asp:TextBox ID="txtProjPercentComplete" runat="server" />
 <asp:Label ID="lblProjSettelement" runat="server" />
@@ -111,7 +112,8 @@ Labor amount: <asp:TextBox ID="txtLaborAmt" runat="server" />
 <asp:Image ID="imgLstClient" runat="server" AlternateText="Choose client from list" />
 <asp:Label ID="lblProjState" runat="server" />
 <asp:TextBox ID="txtState" runat="server" />
-<asp:Panel ID="Panel1" runat="server" />
+</asp:Panel>
+<asp:Panel ID="Panel2" runat="server">
 <asp:Label ID="Label25" runat="server" />
 <asp:Label ID="lblTrigType" runat="server" />
 Terms: <asp:DropDownList ID="ddProjectTerm" runat="server" />
@@ -169,7 +171,8 @@ Invoice type: <asp:DropDownList ID="ddInvType" runat="server"><asp:ListItem Valu
 Joint invoice type: <asp:DropDownList ID="ddJointType" runat="server"><asp:ListItem Value=""></asp:ListItem></asp:DropDownList>
 Statement type: <asp:DropDownList ID="ddStatType" runat="server"><asp:ListItem Value=""></asp:ListItem></asp:DropDownList>
 Manual invoice type: <asp:DropDownList ID="ddMIType" runat="server"><asp:ListItem Value=""></asp:ListItem></asp:DropDownList>
-<asp:Panel ID="Panel2" runat="server" />
+</asp:Panel>
+<asp:Panel ID="Panel3" runat="server">
 <asp:Label ID="Label47" runat="server" />
 Total billed: <asp:TextBox ID="lblTotAmtBilled" runat="server" />
 <asp:Label ID="Label48" runat="server" />
@@ -226,7 +229,8 @@ Total owed: <asp:TextBox ID="lblTotalAmtOwed" runat="server" />
 <asp:LinkButton ID="Linkbutton1" runat="server" Text="Print account summary" />
 <asp:Label ID="Label74" runat="server" />
 Client retainer available: <asp:TextBox ID="lblCliRetainerAvl" runat="server" />
-<asp:Panel ID="Panel3" runat="server" />
+</asp:Panel>
+<asp:Panel ID="Panel4" runat="server">
 <asp:CheckBox ID="chkProjectMemo" runat="server" />
 <asp:CheckBox ID="chkAlwaysShowBR" runat="server" Text="Always show in billing review" />
 <asp:CheckBox ID="chkTaxExempted" runat="server" Text="Tax exempt" />
@@ -278,8 +282,9 @@ Main project: <asp:TextBox ID="txtProjPhase" runat="server" />
 <asp:LinkButton ID="lstProject" runat="server" Text="Project List..." />
 <asp:Label ID="Label15" runat="server" />
 Message on invoice: <asp:TextBox ID="txtMenoOnInvoice" runat="server" />
-<asp:Panel ID="Panel4" runat="server" />
+</asp:Panel>
 <asp:HiddenField ID="txtDecPlaces" runat="server" />
+<select id="lstMatch" size="6" style="display:none"></select>
 </form>
 </body>
 </html>

@@ -1,6 +1,6 @@
 <%@ Page Language="C#" AutoEventWireup="false" Inherits="WebSuite.ProjectAddNewClient" %>
 <html>
-<head runat="server"><title></title></head>
+<head runat="server"><title></title><script type="text/javascript" src="../Script/General.js"></script></head>
 <body>
 <form id="form1" runat="server">
 <asp:Panel ID="pnlAddNew" runat="server" />
@@ -20,6 +20,7 @@ Client ID: <asp:TextBox ID="txtCliID" runat="server" />
 <asp:Image ID="imgList" runat="server" AlternateText="Choose manager from list" />
 Manager: <asp:TextBox ID="txtMangr" runat="server" />
 <asp:LinkButton ID="lnklistClient" runat="server" Text="Manager List..." />
+<select id="lstMatch" size="6" style="display:none"></select>
 </form>
 </body>
 </html>

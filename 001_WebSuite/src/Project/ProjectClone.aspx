@@ -1,6 +1,6 @@
 <%@ Page Language="C#" AutoEventWireup="false" Inherits="WebSuite.ProjectClone" %>
 <html>
-<head runat="server"><title></title></head>
+<head runat="server"><title></title><script type="text/javascript" src="../Script/General.js"></script><script type="text/javascript" src="../Script/Project.js"></script></head>
 <body>
 <form id="Form1" runat="server">
 <asp:CheckBox ID="chkClonePhase" runat="server" />
@@ -21,6 +21,7 @@ Description: <asp:TextBox ID="txtCloneDescrpt" runat="server" />
 <asp:LinkButton ID="lnkSave" runat="server" Text="Save" />
 <asp:LinkButton ID="lnkCancel" runat="server" Text="Cancel" />
 <asp:Panel ID="pnlClone" runat="server" />
+<select id="lstMatch" size="6" style="display:none"></select>
 </form>
 </body>
 </html>

@@ -1,6 +1,6 @@
 <%@ Page Language="C#" AutoEventWireup="false" Inherits="WebSuite.ProjectControl2.Project_ProjectControl2" %>
 <html>
-<head runat="server"><title></title></head>
+<head runat="server"><title></title><script type="text/javascript" src="../Script/General.js"></script><script type="text/javascript" src="../Script/Project.js"></script></head>
 <body>
 <form id="form1" runat="server">
 <asp:Label ID="lblProjectID" runat="server" />
@@ -38,6 +38,7 @@ Control units: <asp:TextBox ID="txtControlUnits" runat="server" />
 <asp:Panel ID="paneltb" runat="server" />
 <asp:DataGrid ID="gridEmpControlData" runat="server" AutoGenerateColumns="false" AllowSorting="true" AllowPaging="true" PageSize="10"><Columns><asp:ButtonColumn CommandName="Select" Text="Select" /><asp:BoundColumn DataField="LineID" HeaderText="LineID" SortExpression="LineID" /><asp:BoundColumn DataField="EmployeeID" HeaderText="EmployeeID" SortExpression="EmployeeID" /><asp:BoundColumn DataField="ProjectID" HeaderText="ProjectID" SortExpression="ProjectID" /><asp:BoundColumn DataField="ID" HeaderText="ID" SortExpression="ID" /><asp:BoundColumn DataField="Units" HeaderText="Units" SortExpression="Units" /><asp:TemplateColumn HeaderText=""><ItemTemplate><asp:CheckBox ID="chkIsExpense" runat="server" Enabled="false" /></ItemTemplate></asp:TemplateColumn></Columns></asp:DataGrid>
 <asp:Label ID="l" runat="server" />
+<select id="lstMatch" size="6" style="display:none"></select>
 </form>
 </body>
 </html>

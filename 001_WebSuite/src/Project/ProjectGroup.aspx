@@ -1,6 +1,6 @@
 <%@ Page Language="C#" AutoEventWireup="false" Inherits="WebSuite.ProjectGroup" %>
 <html>
-<head runat="server"><title></title></head>
+<head runat="server"><title></title><script type="text/javascript" src="../Script/General.js"></script></head>
 <body>
 <form id="Form1" runat="server">
 <asp:Label ID="lblTitle" runat="server" />
@@ -28,6 +28,7 @@
 <asp:Label ID="lblProjManager" runat="server" />
 <asp:Label ID="lblProjMan" runat="server" />
 <asp:Panel ID="pnlClientGroup" runat="server" />
+<select id="lstMatch" size="6" style="display:none"></select>
 </form>
 </body>
 </html>

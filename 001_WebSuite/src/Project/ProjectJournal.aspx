@@ -1,6 +1,6 @@
 <%@ Page Language="C#" AutoEventWireup="false" Inherits="WebSuite.ProjectJournal" %>
 <html>
-<head runat="server" id="Head1"><title id="title1" runat="server"></title></head>
+<head runat="server" id="Head1"><title id="title1" runat="server"></title><script type="text/javascript" src="../Script/General.js"></script></head>
 <body>
 <form id="Form1" runat="server">
 <asp:Label ID="lblJournalType" runat="server" />
@@ -66,6 +66,8 @@ Note: <asp:TextBox ID="txtNewJournalNote" runat="server" />
 <asp:CheckBox ID="chkNewJournalActive" runat="server" Text="Active" AutoPostBack="true" />
 <asp:Panel ID="panel2" runat="server" />
 <asp:Panel ID="pnlNewProjJoornal" runat="server" />
+<select id="lstMatch" size="6" style="display:none"></select>
+<input type="hidden" id="Hidden2" value="0" />
 </form>
 </body>
 </html>

@@ -1,3 +1,29 @@
 // Budget, estimate and fee schedule pages: the new-budget/new-estimate/new-schedule popups call this on their
 // opener after saving, so the opener posts back and picks up the new ID.
 function RefreshOpener() { __doPostBack("", ""); }
+
+// Budget and estimate line boxes: a blank box becomes 0, as the server turns it before saving, and a number
+// is rounded to the page's decimal places (txtDecPlaces).
+function bgt_number(id) {
+    var box = typeof id == 'string' ? document.getElementById(id) : id;
+    if (!box) return;
+    var v = box.value.replace(/^\s+|\s+$/g, ''), places = document.getElementById('txtDecPlaces');
+    if (v == '') { box.value = '0'; return; }
+    if (!isNaN(v) && places && places.value != '' && !isNaN(places.value)) box.value = parseFloat(parseFloat(v).toFixed(parseInt(places.value, 10)));
+}
+// The activity line's hours and rate (the blurred box when the page hands it over).
+function amount(box) {
+    if (box) { bgt_number(box); return; }
+    bgt_number('txtHrs'); bgt_number('txtRate');
+}
+// The expense line's units, cost, markup and taxes.
+function totalcost() {
+    var ids = ['txtUnit', 'txtCost', 'txtMU', 'txtTax1', 'txtTax2', 'txtTax3'];
+    for (var i = 0; i < ids.length; i++) bgt_number(ids[i]);
+}
+
+// Converting a budget to an estimate: a markup box keeps only what the server's Val reads as a number.
+function validate(id) {
+    var box = document.getElementById(id);
+    if (box && /[^0-9.]/.test(box.value)) box.value = box.value.replace(/[^0-9.]/g, '');
+}
