@@ -5,10 +5,10 @@
 <form id="Form1" runat="server">
 <asp:Label ID="lblID2" runat="server" />
 <asp:Label ID="lblSchedDesc" runat="server" />
-<asp:CheckBox ID="chkBasedOn" runat="server" />
 Budget ID: <asp:TextBox ID="txtNewID" runat="server" />
 Description: <asp:TextBox ID="txtNewDesc" runat="server" />
 <asp:RequiredFieldValidator ID="RequiredFieldValidator1" runat="server" ControlToValidate="txtNewID" ErrorMessage="*" />
+<asp:CheckBox ID="chkBasedOn" runat="server" />
 <asp:DropDownList ID="ddBudgetBased" runat="server" />
 <asp:Panel ID="pnlNewScheduleID" runat="server" />
 <asp:Label ID="lblTitle" runat="server" />

@@ -12,10 +12,10 @@
 <asp:Panel ID="Panel2" runat="server" />
 <asp:Label ID="lblID2" runat="server" />
 <asp:Label ID="lblSchedDesc" runat="server" />
-<asp:CheckBox ID="chkBasedOn" runat="server" />
 Description: <asp:TextBox ID="txtDesc" runat="server" />
 <asp:RequiredFieldValidator ID="RequiredFieldValidator1" runat="server" ControlToValidate="txtID" ErrorMessage="*" />
 Estimate ID: <asp:TextBox ID="txtID" runat="server" />
+<asp:CheckBox ID="chkBasedOn" runat="server" />
 <asp:DropDownList ID="ddBasedOn" runat="server" />
 <asp:Panel ID="pnlNewScheduleID" runat="server" />
 <asp:Label ID="lblTitle" runat="server" />
