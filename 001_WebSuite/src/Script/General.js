@@ -62,3 +62,83 @@ function OpenPage(url, name) {
 // Popups (clone, new budget, new client...) call this on their opener after saving: the opener posts back and shows
 // what was added.
 function RefreshOpener() { document.forms[0].submit(); }
+// Key filters (onkeypress, "return X(event)"): a key whose character is not allowed is refused; control keys pass.
+function gf_KeyAllowed(e, re) {
+    var c = e.which || e.keyCode;
+    return c < 32 || e.ctrlKey || e.metaKey || re.test(String.fromCharCode(c));
+}
+// The literal characters of a custom mask (( ) - . :) may be typed into a masked box.
+function NumericOnly(e) { return gf_KeyAllowed(e, /[0-9.\-]/); }
+function AlphaNumericOnly(e) { return gf_KeyAllowed(e, /[A-Za-z0-9 ]/); }
+function NumericPhoneOnly(e) { return gf_KeyAllowed(e, /[0-9()\-.: ]/); }
+function AphabetsOnly(e) { return gf_KeyAllowed(e, /[A-Za-z()\-.: ]/); }
+function AlphaNumericPhoneOnly(e) { return gf_KeyAllowed(e, /[A-Za-z0-9()\-.: ]/); }
+function checkPhoneFax(e) { return gf_KeyAllowed(e, /[0-9()\-.+ ]/); }
+// Characters that break the code's SQL, lists and scripts: quotes, brackets and the list separator.
+function checkSpecialChar(box, e) { return gf_KeyAllowed(e, /[^'"\[\]|]/); }
+function RemoveInvalidChrs(box) { var v = box.value.replace(/['"\[\]|]/g, ''); if (v != box.value) box.value = v; }
+// A masked box (see gf_SetMaskAttributes) on leaving: the typed characters are laid into the mask, its literal
+// characters ( ) - . : copied, as gf_FormatPhoneNumber2 does on the server.
+function dFilter(e, box, mask, invalid) {
+    var s = box.value.replace(/[()\-.: ]/g, ''), r = '', j = 0;
+    if (s == '') return true;
+    for (var i = 0; i < mask.length && j < s.length; i++) r += '()-.:'.indexOf(mask.charAt(i)) >= 0 ? mask.charAt(i) : s.charAt(j++);
+    if (r.indexOf('(') >= 0 && r.indexOf(')') < 0) r += ')';
+    box.value = r;
+    return true;
+}
+function gf_IsNumber(v) { v = String(v).replace(/^\s+|\s+$/g, ''); return v == '' || !isNaN(Number(v)); }
+// Number boxes: what is not part of a number is dropped as it is typed (onkeyup); a blank or a number is kept on
+// leaving (onblur), anything else is refused.
+function ValidateForNumerical(id) {
+    var b = document.getElementById(id), v = b.value.replace(/[^0-9.\-]/g, '');
+    if (v != b.value) b.value = v;
+    return true;
+}
+function IsNumeric2(box) {
+    if (gf_IsNumber(box.value)) return true;
+    alert('Please enter a number.');
+    box.value = '';
+    return false;
+}
+// Rate boxes: Focused keeps the value a box had when it got the focus, RatesEdited puts it back if what was typed
+// is not a number.
+var gs_FocusedValue = '';
+function Focused(box) { gs_FocusedValue = box.value; }
+function RatesEdited(id) { var b = document.getElementById(id); if (b && !gf_IsNumber(b.value)) b.value = gs_FocusedValue; }
+// E-mail boxes: a filled box must hold an address; a double click (validateEmail(this,true)) or Enter
+// (OpenDefaultEmailClient) opens the mail program with it.
+function validateEmail(box, open) {
+    var v = box.value.replace(/^\s+|\s+$/g, '');
+    if (v == '') return true;
+    if (!/^[^@\s]+@[^@\s]+\.[^@\s]+$/.test(v)) { alert('Please enter a valid e-mail address.'); return false; }
+    if (open) window.location.href = 'mailto:' + v;
+    return true;
+}
+function OpenDefaultEmailClient(box, e) {
+    if ((e.which || e.keyCode) != 13) return true;
+    validateEmail(box, true);
+    return false;
+}
+// Clears the other of two alternative fields (a box or a list) when one is changed.
+function Clear(id) { var c = document.getElementById(id); if (!c) return; if (c.tagName == 'SELECT') c.selectedIndex = 0; else c.value = ''; }
+// Date lists (day, month, year dropdowns): validateDates2 keeps the day within the chosen month; ChangeDate2 sets
+// them to today, the day before or the day after ('today', 'previous', 'next').
+function gf_SelectNumber(l, n) {
+    for (var i = 0; i < l.options.length; i++) if (parseInt(l.options[i].value, 10) == n) { l.selectedIndex = i; return; }
+}
+function validateDates2(day, month, year) {
+    var d = document.getElementById(day), m = parseInt(document.getElementById(month).value, 10), y = parseInt(document.getElementById(year).value, 10);
+    if (isNaN(m) || isNaN(y) || isNaN(parseInt(d.value, 10))) return;
+    var last = new Date(y, m, 0).getDate();
+    if (parseInt(d.value, 10) > last) gf_SelectNumber(d, last);
+}
+function ChangeDate2(day, month, year, how) {
+    var d = document.getElementById(day), m = document.getElementById(month), y = document.getElementById(year), t = new Date();
+    if (how != 'today') {
+        t = new Date(parseInt(y.value, 10), parseInt(m.value, 10) - 1, parseInt(d.value, 10));
+        if (isNaN(t.getTime())) t = new Date();
+        t.setDate(t.getDate() + (how == 'next' ? 1 : -1));
+    }
+    gf_SelectNumber(y, t.getFullYear()); gf_SelectNumber(m, t.getMonth() + 1); gf_SelectNumber(d, t.getDate());
+}
