@@ -142,3 +142,38 @@ function ChangeDate2(day, month, year, how) {
     }
     gf_SelectNumber(y, t.getFullYear()); gf_SelectNumber(m, t.getMonth() + 1); gf_SelectNumber(d, t.getDate());
 }
+// Tabbed forms: each switch shows its panel and hides the page's other panels. Client passes its panels' IDs
+// (general, accounts, other); the others' panels, by page:
+var gs_TabPanels = {
+    project: { General: 'Panel1', Billing: 'Panel2', Account: 'Panel3', Options: 'Panel4' },
+    employee: { General: 'Panel2', RateAllowance: 'Panel3', Tax: 'Panel4', Detail: 'Panel5' },
+    vendor: { General: 'Panel2', RateAllowance: 'Panel3', Detail: 'Panel5' },
+    globalsettings: { TE: 'pnlTE', Activity: 'pnlActivity', Template: 'pnlTemplate', Options: 'pnlOptions', Misc: 'pnlMisc', More: 'pnlMore', Mail: 'pnlMail' }
+};
+function gf_ShowPanel(name, ids) {
+    var p = ids.length ? { General: ids[0], Account: ids[1], Other: ids[2] } : gs_TabPanels[location.pathname.replace(/^.*\/|\.aspx$/gi, '').toLowerCase()] || {};
+    for (var k in p) { var e = document.getElementById(p[k]); if (e) e.style.display = k == name ? '' : 'none'; }
+    return false;
+}
+function showGeneralPanel() { return gf_ShowPanel('General', arguments); }
+function showAccountPanel() { return gf_ShowPanel('Account', arguments); }
+function showOtherPanel() { return gf_ShowPanel('Other', arguments); }
+function showBillingPanel() { return gf_ShowPanel('Billing', arguments); }
+function showOptionsPanel() { return gf_ShowPanel('Options', arguments); }
+function showDetailPanel() { return gf_ShowPanel('Detail', arguments); }
+function showRateAllowancePanel() { return gf_ShowPanel('RateAllowance', arguments); }
+function showTaxPanel() { return gf_ShowPanel('Tax', arguments); }
+function showTEPanel() { return gf_ShowPanel('TE', arguments); }
+function showActivityPanel() { return gf_ShowPanel('Activity', arguments); }
+function showTemplatePanel() { return gf_ShowPanel('Template', arguments); }
+function showMisc() { return gf_ShowPanel('Misc', arguments); }
+function showMorePanel() { return gf_ShowPanel('More', arguments); }
+function showMailPanel() { return gf_ShowPanel('Mail', arguments); }
+// Find and results windows: a keyword row counts when its box holds a keyword; choosing a field searches that
+// field (Selected Field); Close closes the window; Print prints the results.
+function CheckMe() {
+    for (var i = 1; i <= 5; i++) { var t = document.getElementById('txt_keyword' + i), c = document.getElementById('ckb_' + i); if (t && c) c.checked = t.value.replace(/^\s+|\s+$/g, '') != ''; }
+}
+function CheckMe_ddl() { var o = document.getElementById('chk_optall_1'); if (o) o.checked = true; }
+function CloseMe() { window.close(); }
+function PrintMe() { window.print(); }
