@@ -38,7 +38,10 @@ function showManagementExpPages(link, url) {
 function popitup(url) { var w = window.open(url, 'popitup', 'status=0,scrollbars=1,resizable=1,width=470,height=580'); if (w) w.focus(); return false; }
 function showListExplorerPages(id, url) { var f = document.getElementById('objiframe'); if (f) f.src = url; return false; }
 // The site's root URL, from this script's own address (pages load it from the root or a subfolder).
-var gs_SiteRoot = (function () { var s = document.getElementsByTagName('script'); return s[s.length - 1].src.replace(/Script\/General\.js.*$/i, ''); })();
+var gs_SiteRoot = (function () {
+    var s = document.getElementsByTagName('script');
+    for (var i = 0; i < s.length; i++) if (/Script\/General\.js/i.test(s[i].src)) return s[i].src.replace(/Script\/General\.js.*$/i, '');
+})();
 // Logout links of the tab and explorer windows: the main page's Logout (wbFrmMain's lnkLogout) ends the session and
 // shows the login page; the link's own postback is not sent.
 function Logout() {
@@ -177,3 +180,91 @@ function CheckMe() {
 function CheckMe_ddl() { var o = document.getElementById('chk_optall_1'); if (o) o.checked = true; }
 function CloseMe() { window.close(); }
 function PrintMe() { window.print(); }
+// Type-ahead ID boxes. GetItems lists the entries of a Session list (filled by the page's code) that match the typed
+// text in the page's lstMatch list beside the box, through AJAXEngine/GetItems.aspx. The list is named by the call,
+// GetItems(box, event, 'SessionKey', matchAnywhere), or else found here by page and box; where the page has a view
+// list (cmbViewBy) the box's list follows the chosen view. The text matches the start of an entry, or any part of it
+// when the call says so or the page's "match by name" box (chkMatchByName) is ticked. Up/down keys move through the
+// list; leaving the box (hideListbox / gf_HideListBox) or clicking an entry puts the chosen entry's ID into the box.
+var gs_ItemLists = {
+    tc1_ajax: { txtEmpProj: ['TcSVEmployeeTableAJAX', 'TcSVProjectTableAJAX', 'TcSVVendorTableAJAX'], txtEmpProj2: ['TcSVProjectTableAJAX', 'TcSVEmpVenTableAJAX', 'TcSVProjectTableAJAX'], txtActivity: 'TcSVActivityTableAJAX' },
+    tc2: { txtEmpProj: ['TcWVEmployeeTableAJAX', 'TcWVProjectTableAJAX', 'TcWVVendorTableAJAX'], txtEmpProj2: ['TcWVProjectTableAJAX', 'TcWVEmpVenTableAJAX', 'TcWVProjectTableAJAX'], txtActivity: 'TcWVActivityTableAJAX' },
+    el1: { txtEmpProj: ['ExpEmployeeTableAJAX', 'ExpProjectTableAJAX', 'ExpVendorTableAJAX'], txtEmpProj2: ['ExpProjectTableAJAX', 'ExpEmpVenTableAJAX', 'ExpProjectTableAJAX'], txtExpense: 'ExpenseTableAJAX' },
+    simplete: { txtEmpProj: ['TcSTEmployeeTableAJAX', 'TcSTVendorTableAJAX'], txtProjectID: 'TcSTProjectTableAJAX', txtActivityID: 'TcSTActivityTableAJAX' },
+    breview: { txtFrom: 'BRTableAjax', txtTo: 'BRTableAjax' },
+    invreview: { txtProj: 'InvReviewProjectTableAJAX', txtPM: 'InvReviewEmployeeTableAJAX', txtClient: 'InvReviewClientTableAJAX', txtInvNo: 'InvReviewInvoiceTableAJAX' },
+    budget: { txtEmp: 'BudgEmployeeTableAJAX', txtCreatedby: 'BudgEmployeeTableAJAX' },
+    estimate: { txtact: 'EstActTableAJAX', txtExp: 'EstExpTableAJAX', txtcreatedby: 'EstEmployeeTableAJAX' },
+    expensefeeschedule: { txtEmp: 'FeeSchSEmpTable', txtExp: 'FeeSchExpTable' },
+    servicefeeschedule: { txtEmp: 'FeeSchSEmpTable', txtActivity: 'FeeSchActivityTable' },
+    assign: { txtAssignFS: 'AssignTableAjax' },
+    activitygroup: { txtcActivityIDGr: 'cActivityIDGroupTableAjax' },
+    client: { txtcProjectID: 'cProjectTableAjax', txtcClientManager: 'cEmployeeTableAjax' },
+    clientclone: { txtcClientID: 'cClientTableAjax' },
+    clientcontact: { txtcClientID: 'cClientTableAjax' },
+    clientcontactclone: { txtcClientConID: 'cClientConTableAjax' },
+    clientgroup: { txtcClientIDGr: 'cClientIDGroupTableAjax' },
+    employee: { txtMangr: 'EmpManagerData' },
+    employeeclone: { txtEmpClone: 'EmpCloneData' },
+    employeegroup: { txtEmpGrp: 'EmpGroupData' },
+    vendorclone: { txtEmpClone: 'VendCloneData' },
+    vendorgroup: { txtEmpGrp: 'VendGroupData' },
+    projectclone: { txtProjClone: 'ProjCloneData' },
+    projectgroup: { txtProjGrp: 'ProjGroupData' },
+    projectaddnewclient: { txtMangr: 'AddClientManagerData' }
+};
+gs_ItemLists.tc1 = gs_ItemLists.tc1_ajax;
+function gf_ItemKey(box, view) {
+    var p = gs_ItemLists[location.pathname.replace(/^.*\/|\.aspx$/gi, '').toLowerCase()] || {}, k = p[box.id.replace(/^.*_(?=txt)/, '')];
+    if (k && typeof k != 'string') { var v = document.getElementById(view); k = k[v ? Math.max(v.selectedIndex, 0) : 0]; }
+    return k;
+}
+function GetItems(box, a, b, c) {
+    if (box && box.value === undefined) return gf_KeyAllowed(box, /[()&?9\-.:]/); // GetItems(event): a mask box takes the mask characters
+    var e = typeof a == 'string' ? b : a, l = typeof a == 'string' ? document.getElementById(a) : null, key, any, k = e ? e.keyCode : 0;
+    if (!(l && l.tagName == 'SELECT' && l.size > 1)) l = document.getElementById('lstMatch');
+    if (!l) return;
+    if (typeof b == 'string') { key = b; any = c === true; }
+    else { key = gf_ItemKey(box, typeof a == 'string' ? a : ''); var m = document.getElementById('chkMatchByName'); any = c != 'false' && !!(m && m.checked); }
+    if (k == 38 || k == 40) { if (l.options.length) l.selectedIndex = Math.min(Math.max(l.selectedIndex + (k == 40 ? 1 : -1), 0), l.options.length - 1); return; }
+    if (k == 9 || k == 13 || k == 16) return;
+    if (k == 27 || box.value == '') { l.gs_Box = box; gf_PickItem(l, null); return; }
+    gf_ListItems(box, l, key, box.value, any);
+}
+function GetItemsClient(box, e) { return GetItems(box, e); }
+function GetProjectItems(box, e) { return GetItems(box, e); }
+// The list button beside a box (SetList(box, view, ...)): all entries of the box's list.
+function SetList(boxId, view) {
+    var b = document.getElementById(boxId), l = document.getElementById('lstMatch');
+    if (b && l) gf_ListItems(b, l, gf_ItemKey(b, view), '', false);
+}
+function gf_ListItems(box, l, key, text, any) {
+    l.gs_Box = box;
+    if (!key) return;
+    var x = new XMLHttpRequest();
+    l.gs_Query = text;
+    x.open('GET', gs_SiteRoot + 'AJAXEngine/GetItems.aspx?key=' + encodeURIComponent(key) + '&text=' + encodeURIComponent(text) + '&any=' + (any ? 1 : 0), true);
+    x.onload = function () {
+        if (l.gs_Query !== text || l.gs_Box !== box) return;
+        var a = x.status == 200 && x.responseText ? x.responseText.split('\n') : [], r = box.getBoundingClientRect();
+        l.options.length = 0;
+        for (var i = 0; i < a.length; i++) l.options[i] = new Option(a[i].replace(/\s*(;\.|\|\|)\s*/g, ' - ').replace(/( - )+$/, ''), a[i]);
+        if (!a.length) { l.style.display = 'none'; return; }
+        l.style.position = 'absolute'; l.style.left = (r.left + window.pageXOffset) + 'px'; l.style.top = (r.bottom + window.pageYOffset) + 'px';
+        l.style.display = ''; l.style.visibility = 'visible';
+        l.onmousedown = function (ev) { if (ev.target.tagName == 'OPTION') l.gs_Down = ev.target; };
+        l.onclick = function () { gf_PickItem(l, true); };
+    };
+    x.send();
+}
+// Puts the chosen entry's ID (the text before ";." or "|") into the box and hides the list.
+function gf_PickItem(l, clicked) {
+    var o = clicked === null ? null : l.gs_Down || l.options[l.selectedIndex], b = l.gs_Box;
+    if (o && b) {
+        var v = o.value.split(/;\.|\|/)[0].replace(/^\s+|\s+$/g, '');
+        if (b.value != v) { b.value = v; if (clicked && b.onchange) b.onchange(); }
+    }
+    l.gs_Down = null; l.gs_Query = null; l.options.length = 0; l.style.display = 'none';
+}
+function hideListbox(listId) { var l = document.getElementById(listId); if (l && l.gs_Box) gf_PickItem(l, false); }
+function gf_HideListBox(listId) { hideListbox(listId); }
