@@ -118,4 +118,15 @@ Public Class StartTests
         b.Get("Admin/" & url & "&Dir=" & Uri.EscapeDataString(file.Substring(0, file.LastIndexOf("\"))))
         Assert.Contains(".value='" & file.Replace("\", "\\") & "';window.close();", WebUtility.HtmlDecode(b.Html))
     End Sub
+
+    <Fact>
+    Public Sub The_type_ahead_lists_the_entries_of_a_timecard_list_that_start_with_the_typed_text_or_hold_it()
+        Dim b As Browser = _site.LoggedInToNewDataFile()
+        _site.Insert("Employee", "EmployeeID", "SMITH", "EmpFName", "Sam", "EmpLName", "Smith", "Status", "Active", "IsSub", 0)
+        _site.Insert("Employee", "EmployeeID", "STONE", "EmpFName", "Sue", "EmpLName", "Stone", "Status", "Active", "IsSub", 0)
+        b.Get("TimeExpense/TC1_AJAX.aspx")
+        Assert.Equal("SMITH;. Sam Smith;. EMP", b.Get("AJAXEngine/GetItems.aspx?key=TcSVEmployeeTableAJAX&text=sm&any=0"))
+        Assert.Equal("", b.Get("AJAXEngine/GetItems.aspx?key=TcSVEmployeeTableAJAX&text=sue&any=0"))
+        Assert.Equal("STONE;. Sue Stone;. EMP", b.Get("AJAXEngine/GetItems.aspx?key=TcSVEmployeeTableAJAX&text=sue&any=1"))
+    End Sub
 End Class
