@@ -38,7 +38,7 @@
 <asp:DropDownList ID="ddl_values" runat="server" /><br />
 <asp:Label ID="Label1" runat="server" /><br />
 <asp:Panel ID="Pnl_Right" runat="server"></asp:Panel>
-<asp:TextBox ID="TextBox1" runat="server" /><br />
+<asp:TextBox ID="TextBox1" runat="server" Text="Activity" /><br />
 <asp:ImageButton ID="cmdClear2" runat="server" AlternateText="Clear2" /><br />
 <asp:ImageButton ID="cmdFind" runat="server" AlternateText="Find" /><br />
 <asp:LinkButton ID="cmdClose" runat="server" Text="Close" /><br />

@@ -1,6 +1,6 @@
 <%@ Page Language="C#" AutoEventWireup="false" Inherits="WebSuite.frmComp" %>
 <html>
-<head><title>frmComp</title></head>
+<head><title>Company</title><script src="Script/General.js" type="text/javascript"></script></head>
 <body><form id="FormCompany" runat="server">
 <asp:LinkButton id="lnkHelp" runat="server" Text="lnkHelp" />
 <asp:ImageButton id="cmdClose" runat="server" AlternateText="cmdClose" />
