@@ -14,18 +14,18 @@
 <asp:Panel ID="pnlTabExpense" runat="server"></asp:Panel>
 <asp:Panel ID="pnlTabClientContact" runat="server"></asp:Panel>
 <asp:Panel ID="pnlTabClient" runat="server"></asp:Panel>
-<asp:LinkButton ID="LnkBtnCliContact" runat="server" Text="BtnCliContact" />
+<asp:LinkButton ID="LnkBtnCliContact" runat="server" />
 <asp:Panel ID="pnlTabProject" runat="server"></asp:Panel>
 <asp:Panel ID="pnlTabReports" runat="server"></asp:Panel>
 <asp:Panel ID="pnlTabChartofAccounts" runat="server"></asp:Panel>
-<asp:LinkButton ID="lnkEmployee" runat="server" Text="Employee" />
-<asp:LinkButton ID="lnkVendor" runat="server" Text="Vendor" />
-<asp:LinkButton ID="lnkActivity" runat="server" Text="Activity" />
-<asp:LinkButton ID="lnkExpense" runat="server" Text="Expense" />
-<asp:LinkButton ID="lnkClient" runat="server" Text="Client" />
-<asp:LinkButton ID="lnkProject" runat="server" Text="Project" />
+<asp:LinkButton ID="lnkEmployee" runat="server" />
+<asp:LinkButton ID="lnkVendor" runat="server" />
+<asp:LinkButton ID="lnkActivity" runat="server" />
+<asp:LinkButton ID="lnkExpense" runat="server" />
+<asp:LinkButton ID="lnkClient" runat="server" />
+<asp:LinkButton ID="lnkProject" runat="server" />
 <asp:LinkButton ID="lnkReports" runat="server" Text="Reports" />
-<asp:LinkButton ID="lnkChartofAccounts" runat="server" Text="ChartofAccounts" />
+<asp:LinkButton ID="lnkChartofAccounts" runat="server" Text="Chart of Accounts" />
 <asp:LinkButton ID="lnkLogout" runat="server" Text="Logout" />
 <asp:Panel ID="pnlLogOut" runat="server"></asp:Panel>
 <asp:Panel ID="pnlHdrMain" runat="server"></asp:Panel>

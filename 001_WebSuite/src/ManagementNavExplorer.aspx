@@ -16,16 +16,16 @@
 <asp:Panel id="pnlTabBudget" runat="server"></asp:Panel>
 <asp:Panel id="pnlTabEstimate" runat="server"></asp:Panel>
 <asp:Panel id="pnlTabSettings" runat="server"></asp:Panel>
-<asp:LinkButton id="lnkProject" runat="server" Text="lnkProject" />
-<asp:LinkButton id="lnkProjectControl" runat="server" Text="lnkProjectControl" />
-<asp:LinkButton id="lnkProjectJournal" runat="server" Text="lnkProjectJournal" />
-<asp:LinkButton id="lnkAssign" runat="server" Text="lnkAssign" />
-<asp:LinkButton id="lnkSFS" runat="server" Text="lnkSFS" />
-<asp:LinkButton id="lnkEFS" runat="server" Text="lnkEFS" />
-<asp:LinkButton id="lnkBudget" runat="server" Text="lnkBudget" />
-<asp:LinkButton id="lnkEstimate" runat="server" Text="lnkEstimate" />
-<asp:LinkButton id="lnkSettings" runat="server" Text="lnkSettings" />
-<asp:LinkButton id="lnkLogout" runat="server" Text="lnkLogout" />
+<asp:LinkButton id="lnkProject" runat="server" />
+<asp:LinkButton id="lnkProjectControl" runat="server" />
+<asp:LinkButton id="lnkProjectJournal" runat="server" />
+<asp:LinkButton id="lnkAssign" runat="server" Text="Assign" />
+<asp:LinkButton id="lnkSFS" runat="server" Text="Service Fee Schedule" />
+<asp:LinkButton id="lnkEFS" runat="server" Text="Expense Fee Schedule" />
+<asp:LinkButton id="lnkBudget" runat="server" />
+<asp:LinkButton id="lnkEstimate" runat="server" />
+<asp:LinkButton id="lnkSettings" runat="server" Text="Settings" />
+<asp:LinkButton id="lnkLogout" runat="server" Text="Logout" />
 <asp:Panel id="pnlLogOut" runat="server"></asp:Panel>
 <asp:Panel id="pnlHdrMain" runat="server"></asp:Panel>
 <asp:Panel id="pnliFrame" runat="server"></asp:Panel>

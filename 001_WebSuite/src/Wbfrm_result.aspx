@@ -5,12 +5,12 @@
 </head>
 <body>
 <form id="Form1" runat="server">
-<asp:LinkButton ID="cmdNewSearch" runat="server" Text="NewSearch" /><br />
+<asp:LinkButton ID="cmdNewSearch" runat="server" Text="New Search" /><br />
 <asp:LinkButton ID="cmdPrint" runat="server" Text="Print" /><br />
 <asp:ImageButton ID="btnPrint" runat="server" AlternateText="Print" /><br />
-<asp:ImageButton ID="btnFind" runat="server" AlternateText="Find" /><br />
+<asp:ImageButton ID="btnFind" runat="server" AlternateText="New search" /><br />
 <asp:Panel ID="pnl_result" runat="server"></asp:Panel>
-<asp:Label ID="lblSearchResults" runat="server" /><br />
+<asp:Label ID="lblSearchResults" runat="server" Text="Search Results" /><br />
 <asp:Panel ID="Panel3" runat="server"></asp:Panel>
 <asp:DataGrid ID="gridResults" runat="server" AllowPaging="True" PageSize="20"></asp:DataGrid>
 <asp:Label ID="lblMessage" runat="server" /><br />
