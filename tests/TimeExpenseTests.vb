@@ -66,6 +66,31 @@ Public Class TimeExpenseTests
     End Sub
 
     <Fact>
+    Public Sub The_weekly_view_and_the_simple_sheet_show_this_week_then_the_next()
+        _site.Insert("Project", "ProjectID", "PW", "ClientID", "C1", "ProjectName", "Week Project", "ProjectStatus", "Active", "ProjectConType", "Hourly")
+        For Each d As Integer In {0, 7}
+            _site.Insert("TimeEntry", "TEID", Guid.NewGuid().ToString(), "EmployeeID", "E1", "ProjectID", "PW", "ActivityID", "DES", "TEDate", Today.AddDays(d), "TEHours", 2 + d, "aHours", 2 + d, "TEBillRate", 100, "TECostRate", 40, "TETax1", 0, "TETax2", 0, "TETax3", 0, "WUD", 1, "TEDescription", "Week work")
+        Next
+        Dim b As Browser = _site.LoggedIn()
+        b.Get("TimeExpense/TC2.aspx")
+        b.Post(Fields("txtEmpProj", "E1"), "lnkRefresh")
+        Assert.Matches(">2</td>\s*</tr>", b.GridRow("gridTE", "PW"))
+        b.Post(Nothing, "lnkNext")
+        Assert.Matches(">9</td>\s*</tr>", b.GridRow("gridTE", "PW"))
+
+        b.Get("TimeExpense/SimpleTE.aspx")
+        b.ClickImage("cmdRefresh", Fields("txtEmpProj", "E1"))
+        Dim todaysHours As Func(Of String) = Function()
+                                                 Dim shown As Dictionary(Of String, String) = b.FormFields()
+                                                 Dim row As String = shown.First(Function(kv) kv.Key.EndsWith("$txtProjectID") AndAlso kv.Value = "PW").Key.Replace("$txtProjectID", "")
+                                                 Return shown(row & "$H" & CInt(Today.DayOfWeek))
+                                             End Function
+        Assert.Equal("2", todaysHours())
+        b.Post(Nothing, "lnkNext")
+        Assert.Equal("9", todaysHours())
+    End Sub
+
+    <Fact>
     Public Sub Time_is_entered_for_a_weekday_on_the_simple_sheet()
         Dim b As Browser = _site.LoggedIn()
         b.Get("TimeExpense/SimpleTE.aspx")
