@@ -132,6 +132,22 @@ Public Class TimeExpenseTests
     End Sub
 
     <Fact>
+    Public Sub The_printed_expense_lists_sort_by_the_column_clicked()
+        For Each units As Integer In {2, 1}
+            _site.Insert("ExpenseLog", "ELID", Guid.NewGuid().ToString(), "EmployeeID", "E2", "ProjectID", "P1", "ExpID", "X1", "ELDate", Today, "ELUnits", units, "ELCost", 1, "ELChgAmt", units, "ELDescription", "Print " & Chr(67 - units))
+        Next
+        Dim b As Browser = _site.LoggedIn()
+        b.Get("TimeExpense/EL1.aspx")
+        b.Post(Fields("txtEmpProj", "E2"), "lnkRefresh")
+        For Each page As String In {"wbfrmPrintEL.aspx", "wbfrmPrintEL2.aspx"}
+            b.Get("TimeExpense/" & page)
+            Assert.True(b.Html.IndexOf(">Print A<") < b.Html.IndexOf(">Print B<"))
+            b.Post(Nothing, b.SelectTarget("gridELPrint", "", If(page = "wbfrmPrintEL.aspx", "Units", "Amount")))
+            Assert.True(b.Html.IndexOf(">Print B<") < b.Html.IndexOf(">Print A<"))
+        Next
+    End Sub
+
+    <Fact>
     Public Sub Entries_are_submitted_then_approved_by_the_reviewer()
         Dim b As Browser = _site.LoggedIn()
         EnterTime(b, "TC1_AJAX.aspx", "E1", "2", "To approve")

@@ -17,7 +17,7 @@
 <asp:Label ID="lblPhone" runat="server" />
 <asp:Label ID="lblCity" runat="server" />
 <asp:Label ID="lblAddress" runat="server" />
-<asp:DataGrid ID="gridELPrint" runat="server" AutoGenerateColumns="true" AllowSorting="true" />
+<asp:DataGrid ID="gridELPrint" runat="server" AutoGenerateColumns="false" AllowSorting="true"><Columns><asp:BoundColumn DataField="ELDate" HeaderText="Date" SortExpression="ELDate" /><asp:BoundColumn DataField="ID" HeaderText="ID" SortExpression="ID" /><asp:BoundColumn DataField="ExpID" HeaderText="Expense ID" SortExpression="ExpID" /><asp:BoundColumn DataField="ELDescription" HeaderText="Description" SortExpression="ELDescription" /><asp:BoundColumn DataField="ELUnits" HeaderText="Units" SortExpression="ELUnits" /><asp:BoundColumn DataField="ELCost" HeaderText="Cost" SortExpression="ELCost" /><asp:BoundColumn DataField="ELReimbAmt" HeaderText="Reimbursable amount" SortExpression="ELReimbAmt" /><asp:BoundColumn DataField="ELMarkUp" HeaderText="Markup" SortExpression="ELMarkUp" /><asp:BoundColumn DataField="ELchgAmt" HeaderText="Amount" SortExpression="ELchgAmt" /></Columns></asp:DataGrid>
 <asp:Label ID="lblReportTitle" runat="server" />
 </form>
 </body>
