@@ -177,6 +177,17 @@ Public Class TimeExpenseTests
     End Sub
 
     <Fact>
+    Public Sub The_last_entries_opened_from_the_expense_log_list_expenses()
+        _site.Insert("ExpenseLog", "ELID", Guid.NewGuid().ToString(), "EmployeeID", "E3", "ProjectID", "P1", "ExpID", "X1", "ELDate", Today, "ELUnits", 1, "ELDescription", "Lately spent")
+        Dim b As Browser = _site.LoggedIn()
+        b.Get("TimeExpense/EL1.aspx")
+        b.Post(Fields("txtEmpProj", "E3"), "lnkRefresh")
+        b.Get("TimeExpense/LastFifty.aspx")
+        Assert.Contains("Latest Expense List:", b.Html)
+        Assert.Contains(">X1<", b.Html)
+    End Sub
+
+    <Fact>
     Public Sub Hours_past_the_employees_day_are_split_off_as_overtime_at_overtime_rates()
         Dim b As Browser = _site.LoggedIn()
         EnterTime(b, "TC1_AJAX.aspx", "E2", "10", "Long day")

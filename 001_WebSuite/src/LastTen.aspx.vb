@@ -48,7 +48,7 @@ Public Class LastTen
 
         ' UCase makes the match case-insensitive; any other return URL falls through to the time
         ' entries.
-        If UCase(Session("ReturnURL")) = "/TimeExpense/EL1.ASPX" Then
+        If UCase(Session("ReturnURL")) = "TIMEEXPENSE/EL1.ASPX" Then
             'expense log
 
             strSQL = "SELECT ExpenseLog.ProjectID, Max(Project.ProjectName) AS ProjectName "
@@ -104,7 +104,7 @@ Public Class LastTen
         Dim rsTemp As New DataTable
         Dim strSQL As String
 
-        If UCase(Session("ReturnURL")) = "TimeExpense/EL1.ASPX" Then
+        If UCase(Session("ReturnURL")) = "TIMEEXPENSE/EL1.ASPX" Then
             'expense log
 
             strSQL = "SELECT ExpenseLog.ExpID as ID, Max(ExpenseLog.ELDescription) AS Description "
