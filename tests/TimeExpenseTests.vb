@@ -102,13 +102,26 @@ Public Class TimeExpenseTests
     End Sub
 
     <Fact>
-    Public Sub The_mobile_pages_list_the_active_projects_and_activities()
+    Public Sub The_mobile_page_saves_the_employees_time_for_today_with_the_overtime_rule()
+        _site.Insert("Employee", "EmployeeID", "E4", "EmpFName", "Max", "EmpLName", "Field", "EmpBillRate", 100, "EmpCostRate", 40, "EmpOTBillRate", 150, "EmpOTCostRate", 60, "OverheadFactor", 1, "AutoOTCheck", -1, "StandardDayHours", "8")
         Dim b As Browser = _site.LoggedIn()
-        b.Get("mTimeEntry.aspx")
-        b.Click("Button1")
-        Assert.EndsWith("/mTE2.aspx", New Uri(b.Url).AbsolutePath)
-        Assert.Contains(">P1 | Project One<", b.Html)
-        Assert.Contains(">DES | Design<", b.Html)
+        b.Get("UserManagement.aspx")
+        b.Post(Fields(b.CheckBoxName("igridWebUsers", "chkUser", "E4"), "on"), "ilnkbtnSave")
+        Dim employee As Browser = _site.Browser()
+        employee.Get("default.aspx")
+        employee.Click("cmdOK", Fields("txtID", "E4", "txtPW", "E4"))
+        employee.Get("mTimeEntry.aspx")
+        employee.Click("Button1")
+        Assert.EndsWith("/mTE2.aspx", New Uri(employee.Url).AbsolutePath)
+        Dim entry As Dictionary(Of String, String) = Fields("ddProjID", "P1 | Project One", "ddActID", "DES | Design", "txtDesc", "Mobile day", "chkBillable", "on")
+        employee.Click("cmdSave", entry)
+        Assert.Equal("Hours field cannot be empty.", employee.Alerts())
+        entry("txtHours") = "10"
+        employee.Click("cmdSave", entry)
+        Assert.Equal({"8|0|0|100|40|0|0", "2|-1|0|150|60|0|0"}, Entries("Mobile day"))
+        Assert.Equal({"E4|P1|DES|" & Today.ToString("yyyy-MM-dd")}, _site.Rows("SELECT DISTINCT EmployeeID, ProjectID, ActivityID, date(TEDate) FROM TimeEntry WHERE TEDescription='Mobile day'"))
+        employee.Click("cmdCancel")
+        Assert.EndsWith("/mTimeEntry.aspx", New Uri(employee.Url).AbsolutePath)
     End Sub
 
     <Fact>

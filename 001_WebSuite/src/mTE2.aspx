@@ -14,6 +14,7 @@
 <asp:CheckBox ID="chkApprove" runat="server" />
 <asp:Label ID="Label4" runat="server" />
 <asp:TextBox ID="txtMemo" runat="server" TextMode="MultiLine" />
+<asp:TextBox ID="txtHours" runat="server" />
 <asp:Button ID="cmdCancel" runat="server" Text="Cancel" />
 <asp:Button ID="cmdSave" runat="server" Text="Save" />
 <asp:Panel ID="Panel2" runat="server"></asp:Panel>

@@ -100,6 +100,15 @@ Partial Public Class mTE2
     Protected WithEvents txtMemo As Global.System.Web.UI.WebControls.TextBox
 
     '''<summary>
+    '''txtHours control.
+    '''</summary>
+    '''<remarks>
+    '''Auto-generated field.
+    '''To modify move field declaration from designer file to code-behind file.
+    '''</remarks>
+    Protected WithEvents txtHours As Global.System.Web.UI.WebControls.TextBox
+
+    '''<summary>
     '''cmdCancel control.
     '''</summary>
     '''<remarks>

@@ -20,6 +20,8 @@ Partial Public Class mTE2
         Dim strSQL As String
         Dim cnGlobal As OleDbConnection
         Dim dt As DataTable
+        ' The lists are filled once; a postback keeps the chosen items for Save.
+        If IsPostBack Then Exit Sub
 
         ' fill project
         strSQL = "SELECT ProjectID + ' | ' + ProjectName AS ID FROM Project WHERE ProjectStatus='Active';"
@@ -51,6 +53,46 @@ Partial Public Class mTE2
     End Sub
 
     Protected Sub cmdSave_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmdSave.Click
+        If txtHours.Text.Trim = "" Then
+            Page.ClientScript.RegisterClientScriptBlock(GetType(mTE2), "Alert Message", "<script language=Javascript> alert('Hours field cannot be empty.'); </script>")
+            Exit Sub
+        End If
 
+        ' Written as SimpleTE writes an entry: TimeEntry applies the rates, overtime and comp time rules.
+        Dim objTimeEntry As GALNOREX_TimeEntry.TimeEntry
+        If Session("gs_DataProvider").ToString.ToUpper = "JET" Then
+            objTimeEntry = New GALNOREX_TimeEntry.TimeEntry(Session("cnGlobal"), BQENUMS.DORVEDOR_DataBaseType.MSAccess)
+        Else
+            objTimeEntry = New GALNOREX_TimeEntry.TimeEntry(Session("cnGlobal"), BQENUMS.DORVEDOR_DataBaseType.SQL)
+        End If
+        objTimeEntry.EmployeeTable = fp_GetRow("Employee", "EmployeeID", Session("gs_UserID"))
+        objTimeEntry.ProjectTable = fp_GetRow("Project", "ProjectID", Split(ddProjID.SelectedValue, " | ")(0))
+        objTimeEntry.ActivityTable = fp_GetRow("Activity", "ActivityID", Split(ddActID.SelectedValue, " | ")(0))
+        objTimeEntry.Description = txtDesc.Text
+        objTimeEntry.Memo = txtMemo.Text
+        objTimeEntry.Billable = CInt(chkBillable.Checked)
+        objTimeEntry.IsOverTime = chkOT.Checked
+        objTimeEntry.IsApproved = CInt(chkApprove.Checked)
+        objTimeEntry.ApprovedBy = UCase(Session("gs_UserID"))
+        objTimeEntry.aHours = gf_ConvertUSNumToGlobalDecimal(txtHours.Text)
+        objTimeEntry.TEHours = objTimeEntry.aHours
+        objTimeEntry.MinimumTimeIncrement = CDbl(gf_ConvertUSNumToGlobalDecimal(gf_GetSettings(Session("cnGlobal"), "FRMTIMECARD_TIMEINCR", "0.25", False, "")))
+        objTimeEntry.TEDate = Today
+
+        objTimeEntry.InsertTimeEntry()
+        Page.ClientScript.RegisterClientScriptBlock(GetType(mTE2), "Alert Message", "<script language=Javascript> alert('" & objTimeEntry.ReturnMessage & "'); </script>")
     End Sub
+
+    Protected Sub cmdCancel_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmdCancel.Click
+        Response.Redirect("mTimeEntry.aspx", True)
+    End Sub
+
+    ''' <summary>The rows of the table whose key column holds the value.</summary>
+    Private Function fp_GetRow(ByVal sTable As String, ByVal sKey As String, ByVal sValue As String) As DataTable
+        Dim da As New OleDbDataAdapter("SELECT * FROM " & sTable & " WHERE " & sKey & " = ?;", CType(Session("cnGlobal"), OleDbConnection))
+        da.SelectCommand.Parameters.AddWithValue(sKey, sValue)
+        Dim dt As New DataTable
+        da.Fill(dt)
+        Return dt
+    End Function
 End Class
