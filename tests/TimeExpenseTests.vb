@@ -33,6 +33,17 @@ Public Class TimeExpenseTests
         b.Post(Fields("txtEmpProj", emp, "txtEmpProj2", "P1", "txtActivity", "DES", "txtTEDescription", desc, "txtTEHours", hours, "txtaHours", hours), "lnkSave")
     End Sub
 
+    ''' <summary>Makes the employee a web user (as supervisor); a browser logged in as the employee (password: its ID).</summary>
+    Private Function LoggedInAs(ByVal employeeID As String) As Browser
+        Dim b As Browser = _site.LoggedIn()
+        b.Get("UserManagement.aspx")
+        b.Post(Fields(b.CheckBoxName("igridWebUsers", "chkUser", employeeID), "on"), "ilnkbtnSave")
+        Dim employee As Browser = _site.Browser()
+        employee.Get("default.aspx")
+        employee.Click("cmdOK", Fields("txtID", employeeID, "txtPW", employeeID))
+        Return employee
+    End Function
+
     Private Function Entries(ByVal desc As String) As List(Of String)
         Return _site.Rows("SELECT TEHours, TEOT, TECompTime, TEBillRate, TECostRate, ApprovalStatus, TEPosted FROM TimeEntry WHERE TEDescription='" & desc & "' ORDER BY TEHours DESC")
     End Function
@@ -104,12 +115,7 @@ Public Class TimeExpenseTests
     <Fact>
     Public Sub The_mobile_page_saves_the_employees_time_for_today_with_the_overtime_rule()
         _site.Insert("Employee", "EmployeeID", "E4", "EmpFName", "Max", "EmpLName", "Field", "EmpBillRate", 100, "EmpCostRate", 40, "EmpOTBillRate", 150, "EmpOTCostRate", 60, "OverheadFactor", 1, "AutoOTCheck", -1, "StandardDayHours", "8")
-        Dim b As Browser = _site.LoggedIn()
-        b.Get("UserManagement.aspx")
-        b.Post(Fields(b.CheckBoxName("igridWebUsers", "chkUser", "E4"), "on"), "ilnkbtnSave")
-        Dim employee As Browser = _site.Browser()
-        employee.Get("default.aspx")
-        employee.Click("cmdOK", Fields("txtID", "E4", "txtPW", "E4"))
+        Dim employee As Browser = LoggedInAs("E4")
         employee.Get("mTimeEntry.aspx")
         employee.Click("Button1")
         Assert.EndsWith("/mTE2.aspx", New Uri(employee.Url).AbsolutePath)
@@ -122,6 +128,37 @@ Public Class TimeExpenseTests
         Assert.Equal({"E4|P1|DES|" & Today.ToString("yyyy-MM-dd")}, _site.Rows("SELECT DISTINCT EmployeeID, ProjectID, ActivityID, date(TEDate) FROM TimeEntry WHERE TEDescription='Mobile day'"))
         employee.Click("cmdCancel")
         Assert.EndsWith("/mTimeEntry.aspx", New Uri(employee.Url).AbsolutePath)
+    End Sub
+
+    ''' <summary>Security is on for this test (module 23: may run the timer, not two at once) and off again after it.</summary>
+    <Fact>
+    Public Sub The_timer_saves_the_time_from_start_to_stop_and_no_second_timer_opens_until_it_is_closed()
+        _site.Insert("Employee", "EmployeeID", "E5", "EmpFName", "Tim", "EmpLName", "Er", "EmpBillRate", 100, "EmpCostRate", 40, "OverheadFactor", 1)
+        _site.Insert("SecurityTable", "ModuleID", 23, "EmployeeID", "E5", "Settings", "1|1|0|")
+        Dim general As String = "SELECT Settings FROM SecurityTable WHERE ModuleID=0 AND EmployeeID='SUPERVISOR'"
+        Dim securityOff As Object = _site.Scalar(general)
+        Dim b As Browser = _site.LoggedIn()
+        b.Get("Security/FrmSecurity.aspx")
+        b.Post(Fields("ddlEmployee", "SUPERVISOR"), "ddlEmployee")
+        b.Click("cmdSave", Fields("rptModules$ctl00$chkFlags$0", "on"))
+        Try
+            Dim employee As Browser = LoggedInAs("E5")
+            employee.Get("TimeExpense/WbfrmTimer.aspx")
+            employee.Click("cmdStart", Fields("cmbProject", "P1", "cmbActivity", "DES"))
+            employee.Click("cmdStop", Fields("hdnStartTime", CStr(DateTime.Now.AddHours(-2).Ticks)))
+            Assert.Equal({"2|P1|DES|0"}, _site.Rows("SELECT TEHours, ProjectID, ActivityID, TEOT FROM TimeEntry WHERE EmployeeID='E5'"))
+            employee.Get("TENavigator.aspx")
+            employee.ClickImage("imgTimer")
+            Assert.Equal("You are not allowed to run multiple Timers.", employee.Alerts())
+            employee.Get("TimeExpense/WbfrmTimer.aspx")
+            employee.Click("cmdClose")
+            Assert.Contains("window.close();", employee.Html)
+            employee.Get("TENavigator.aspx")
+            employee.ClickImage("imgTimer")
+            Assert.Contains("window.open('TimeExpense/WbfrmTimer.aspx'", employee.Html)
+        Finally
+            _site.Execute("UPDATE SecurityTable SET Settings=? WHERE ModuleID=0 AND EmployeeID='SUPERVISOR'", securityOff)
+        End Try
     End Sub
 
     <Fact>
