@@ -33,6 +33,17 @@ Public Class TimeExpenseTests
         b.Post(Fields("txtEmpProj", emp, "txtEmpProj2", "P1", "txtActivity", "DES", "txtTEDescription", desc, "txtTEHours", hours, "txtaHours", hours), "lnkSave")
     End Sub
 
+    ''' <summary>Makes the employee a web user (as supervisor); a browser logged in as the employee (password: its ID).</summary>
+    Private Function LoggedInAs(ByVal employeeID As String) As Browser
+        Dim b As Browser = _site.LoggedIn()
+        b.Get("UserManagement.aspx")
+        b.Post(Fields(b.CheckBoxName("igridWebUsers", "chkUser", employeeID), "on"), "ilnkbtnSave")
+        Dim employee As Browser = _site.Browser()
+        employee.Get("default.aspx")
+        employee.Click("cmdOK", Fields("txtID", employeeID, "txtPW", employeeID))
+        Return employee
+    End Function
+
     Private Function Entries(ByVal desc As String) As List(Of String)
         Return _site.Rows("SELECT TEHours, TEOT, TECompTime, TEBillRate, TECostRate, ApprovalStatus, TEPosted FROM TimeEntry WHERE TEDescription='" & desc & "' ORDER BY TEHours DESC")
     End Function
@@ -66,6 +77,31 @@ Public Class TimeExpenseTests
     End Sub
 
     <Fact>
+    Public Sub The_weekly_view_and_the_simple_sheet_show_this_week_then_the_next()
+        _site.Insert("Project", "ProjectID", "PW", "ClientID", "C1", "ProjectName", "Week Project", "ProjectStatus", "Active", "ProjectConType", "Hourly")
+        For Each d As Integer In {0, 7}
+            _site.Insert("TimeEntry", "TEID", Guid.NewGuid().ToString(), "EmployeeID", "E1", "ProjectID", "PW", "ActivityID", "DES", "TEDate", Today.AddDays(d), "TEHours", 2 + d, "aHours", 2 + d, "TEBillRate", 100, "TECostRate", 40, "TETax1", 0, "TETax2", 0, "TETax3", 0, "WUD", 1, "TEDescription", "Week work")
+        Next
+        Dim b As Browser = _site.LoggedIn()
+        b.Get("TimeExpense/TC2.aspx")
+        b.Post(Fields("txtEmpProj", "E1"), "lnkRefresh")
+        Assert.Matches(">2</td>\s*</tr>", b.GridRow("gridTE", "PW"))
+        b.Post(Nothing, "lnkNext")
+        Assert.Matches(">9</td>\s*</tr>", b.GridRow("gridTE", "PW"))
+
+        b.Get("TimeExpense/SimpleTE.aspx")
+        b.ClickImage("cmdRefresh", Fields("txtEmpProj", "E1"))
+        Dim todaysHours As Func(Of String) = Function()
+                                                 Dim shown As Dictionary(Of String, String) = b.FormFields()
+                                                 Dim row As String = shown.First(Function(kv) kv.Key.EndsWith("$txtProjectID") AndAlso kv.Value = "PW").Key.Replace("$txtProjectID", "")
+                                                 Return shown(row & "$H" & CInt(Today.DayOfWeek))
+                                             End Function
+        Assert.Equal("2", todaysHours())
+        b.Post(Nothing, "lnkNext")
+        Assert.Equal("9", todaysHours())
+    End Sub
+
+    <Fact>
     Public Sub Time_is_entered_for_a_weekday_on_the_simple_sheet()
         Dim b As Browser = _site.LoggedIn()
         b.Get("TimeExpense/SimpleTE.aspx")
@@ -77,13 +113,52 @@ Public Class TimeExpenseTests
     End Sub
 
     <Fact>
-    Public Sub The_mobile_pages_list_the_active_projects_and_activities()
+    Public Sub The_mobile_page_saves_the_employees_time_for_today_with_the_overtime_rule()
+        _site.Insert("Employee", "EmployeeID", "E4", "EmpFName", "Max", "EmpLName", "Field", "EmpBillRate", 100, "EmpCostRate", 40, "EmpOTBillRate", 150, "EmpOTCostRate", 60, "OverheadFactor", 1, "AutoOTCheck", -1, "StandardDayHours", "8")
+        Dim employee As Browser = LoggedInAs("E4")
+        employee.Get("mTimeEntry.aspx")
+        employee.Click("Button1")
+        Assert.EndsWith("/mTE2.aspx", New Uri(employee.Url).AbsolutePath)
+        Dim entry As Dictionary(Of String, String) = Fields("ddProjID", "P1 | Project One", "ddActID", "DES | Design", "txtDesc", "Mobile day", "chkBillable", "on")
+        employee.Click("cmdSave", entry)
+        Assert.Equal("Hours field cannot be empty.", employee.Alerts())
+        entry("txtHours") = "10"
+        employee.Click("cmdSave", entry)
+        Assert.Equal({"8|0|0|100|40|0|0", "2|-1|0|150|60|0|0"}, Entries("Mobile day"))
+        Assert.Equal({"E4|P1|DES|" & Today.ToString("yyyy-MM-dd")}, _site.Rows("SELECT DISTINCT EmployeeID, ProjectID, ActivityID, date(TEDate) FROM TimeEntry WHERE TEDescription='Mobile day'"))
+        employee.Click("cmdCancel")
+        Assert.EndsWith("/mTimeEntry.aspx", New Uri(employee.Url).AbsolutePath)
+    End Sub
+
+    ''' <summary>Security is on for this test (module 23: may run the timer, not two at once) and off again after it.</summary>
+    <Fact>
+    Public Sub The_timer_saves_the_time_from_start_to_stop_and_no_second_timer_opens_until_it_is_closed()
+        _site.Insert("Employee", "EmployeeID", "E5", "EmpFName", "Tim", "EmpLName", "Er", "EmpBillRate", 100, "EmpCostRate", 40, "OverheadFactor", 1)
+        _site.Insert("SecurityTable", "ModuleID", 23, "EmployeeID", "E5", "Settings", "1|1|0|")
+        Dim general As String = "SELECT Settings FROM SecurityTable WHERE ModuleID=0 AND EmployeeID='SUPERVISOR'"
+        Dim securityOff As Object = _site.Scalar(general)
         Dim b As Browser = _site.LoggedIn()
-        b.Get("mTimeEntry.aspx")
-        b.Click("Button1")
-        Assert.EndsWith("/mTE2.aspx", New Uri(b.Url).AbsolutePath)
-        Assert.Contains(">P1 | Project One<", b.Html)
-        Assert.Contains(">DES | Design<", b.Html)
+        b.Get("Security/FrmSecurity.aspx")
+        b.Post(Fields("ddlEmployee", "SUPERVISOR"), "ddlEmployee")
+        b.Click("cmdSave", Fields("rptModules$ctl00$chkFlags$0", "on"))
+        Try
+            Dim employee As Browser = LoggedInAs("E5")
+            employee.Get("TimeExpense/WbfrmTimer.aspx")
+            employee.Click("cmdStart", Fields("cmbProject", "P1", "cmbActivity", "DES"))
+            employee.Click("cmdStop", Fields("hdnStartTime", CStr(DateTime.Now.AddHours(-2).Ticks)))
+            Assert.Equal({"2|P1|DES|0"}, _site.Rows("SELECT TEHours, ProjectID, ActivityID, TEOT FROM TimeEntry WHERE EmployeeID='E5'"))
+            employee.Get("TENavigator.aspx")
+            employee.ClickImage("imgTimer")
+            Assert.Equal("You are not allowed to run multiple Timers.", employee.Alerts())
+            employee.Get("TimeExpense/WbfrmTimer.aspx")
+            employee.Click("cmdClose")
+            Assert.Contains("window.close();", employee.Html)
+            employee.Get("TENavigator.aspx")
+            employee.ClickImage("imgTimer")
+            Assert.Contains("window.open('TimeExpense/WbfrmTimer.aspx'", employee.Html)
+        Finally
+            _site.Execute("UPDATE SecurityTable SET Settings=? WHERE ModuleID=0 AND EmployeeID='SUPERVISOR'", securityOff)
+        End Try
     End Sub
 
     <Fact>
@@ -104,6 +179,22 @@ Public Class TimeExpenseTests
 
         b.Post(Nothing, "lnkDelete")
         Assert.Empty(_site.Rows("SELECT ELID FROM ExpenseLog WHERE ELDescription='Trip'"))
+    End Sub
+
+    <Fact>
+    Public Sub The_printed_expense_lists_sort_by_the_column_clicked()
+        For Each units As Integer In {2, 1}
+            _site.Insert("ExpenseLog", "ELID", Guid.NewGuid().ToString(), "EmployeeID", "E2", "ProjectID", "P1", "ExpID", "X1", "ELDate", Today, "ELUnits", units, "ELCost", 1, "ELChgAmt", units, "ELDescription", "Print " & Chr(67 - units))
+        Next
+        Dim b As Browser = _site.LoggedIn()
+        b.Get("TimeExpense/EL1.aspx")
+        b.Post(Fields("txtEmpProj", "E2"), "lnkRefresh")
+        For Each page As String In {"wbfrmPrintEL.aspx", "wbfrmPrintEL2.aspx"}
+            b.Get("TimeExpense/" & page)
+            Assert.True(b.Html.IndexOf(">Print A<") < b.Html.IndexOf(">Print B<"))
+            b.Post(Nothing, b.SelectTarget("gridELPrint", "", If(page = "wbfrmPrintEL.aspx", "Units", "Amount")))
+            Assert.True(b.Html.IndexOf(">Print B<") < b.Html.IndexOf(">Print A<"))
+        Next
     End Sub
 
     <Fact>
@@ -133,6 +224,17 @@ Public Class TimeExpenseTests
         Assert.Contains(">Printed work<", b.Html)
         b.Get("TimeExpense/wbfrmPrintEL.aspx")
         Assert.Contains("Expense Records", b.Html)
+    End Sub
+
+    <Fact>
+    Public Sub The_last_entries_opened_from_the_expense_log_list_expenses()
+        _site.Insert("ExpenseLog", "ELID", Guid.NewGuid().ToString(), "EmployeeID", "E3", "ProjectID", "P1", "ExpID", "X1", "ELDate", Today, "ELUnits", 1, "ELDescription", "Lately spent")
+        Dim b As Browser = _site.LoggedIn()
+        b.Get("TimeExpense/EL1.aspx")
+        b.Post(Fields("txtEmpProj", "E3"), "lnkRefresh")
+        b.Get("TimeExpense/LastFifty.aspx")
+        Assert.Contains("Latest Expense List:", b.Html)
+        Assert.Contains(">X1<", b.Html)
     End Sub
 
     <Fact>
