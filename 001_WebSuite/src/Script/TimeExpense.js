@@ -62,3 +62,61 @@ function isPaid() { var p = teEl('chkPaid'), r = teEl('chkReimb'); if (p.checked
 function isReimb() { var p = teEl('chkPaid'), r = teEl('chkReimb'); if (!r.checked && p) p.checked = false; }
 // The memo callback answers "true" when the expense code has a standard memo; the update's confirm reads Hidden1.
 function ReceiveServerData(arg, context) { teEl('Hidden1').value = arg; }
+
+// Submit form: the employee list serves "Submit to" only.
+function EnableRB() { teEl('cmbEmp').disabled = !teEl('rbSubmitTo').checked; }
+
+// Simple timesheet: txtHiddenIsDirty holds '1' while the sheet has unsaved changes.
+var steCell = null, steSaving = false;
+function teSetDirty(v) { if (teEl('txtHiddenIsDirty')) teEl('txtHiddenIsDirty').value = v; }
+// A sheet cell's boxes are found by name (gridTESimple$ctl02$H3); the rendered ids carry a row suffix.
+function teHoursBox(tr, i) {
+    var a = tr.getElementsByTagName('input');
+    for (var k = 0; k < a.length; k++) { var m = /\$H(\d)$/.exec(a[k].name); if (m && m[1] == i) return a[k]; }
+    return null;
+}
+function teMemoBox(h) { return document.getElementsByName(h.name.replace(/H(\d)$/, 'TEMemo$1'))[0]; }
+function teShowMemo(on) { if (teEl('pnlMemo')) teEl('pnlMemo').style.visibility = on ? 'visible' : 'hidden'; }
+function SimpleTEOnFocus(box) {
+    box.select();
+    if (!/\$H\d$/.test(box.name)) return;
+    steCell = box;
+    if (teEl('chkShowMemo') && teEl('chkShowMemo').checked) { teEl('txtMemo').value = teMemoBox(box).value; teShowMemo(true); }
+}
+function SimpleTEOnChange(box) {
+    teSetDirty('1');
+    // The server reloads the project's activities when a row's project box posts back with the project id.
+    if (/\$txtProjectID$/.test(box.name) && box.value != '') setTimeout(function () { __doPostBack(box.id, box.value); }, 200);
+}
+// Row totals (last column), day totals and the week total (footer), as the sheet shows them after a refresh.
+function SimpleTEOnBlur(box) {
+    var rows = teEl('gridTESimple').rows, week = 0, day = [0, 0, 0, 0, 0, 0, 0], foot = rows[rows.length - 1];
+    for (var r = 0; r < rows.length; r++) {
+        var sum = 0, any = false;
+        for (var i = 0; i < 7; i++) { var h = teHoursBox(rows[r], i); if (h) { any = true; var v = parseFloat(h.value) || 0; sum += v; day[i] += v; } }
+        if (any) { rows[r].cells[10].innerHTML = String(Math.round(sum * 100) / 100); week += sum; }
+    }
+    for (var d = 0; d < 7; d++) foot.cells[d + 3].innerHTML = String(Math.round(day[d] * 100) / 100);
+    foot.cells[10].innerHTML = week.toFixed(2);
+}
+// Up and down arrows move to the same day in the row above or below.
+function SimpleTEHrsOnKeyUp(box, e) {
+    if (e.keyCode != 38 && e.keyCode != 40) return;
+    var tr = box.parentNode; while (tr.tagName != 'TR') tr = tr.parentNode;
+    var to = teEl('gridTESimple').rows[tr.rowIndex + (e.keyCode == 40 ? 1 : -1)], h = to ? teHoursBox(to, /H(\d)$/.exec(box.name)[1]) : null;
+    if (h) h.focus();
+}
+function BQOnBlur(box) { checklength(box, 100); }
+// Leaving the sheet with unsaved changes asks to save them first; the server saves on the argument 'Save'.
+function BeforePostBack(btn) {
+    if (!teEl('txtHiddenIsDirty') || teEl('txtHiddenIsDirty').value != '1') return true;
+    teSetDirty('');
+    if (!confirm('Save the changes to this time sheet?')) return true;
+    __doPostBack(btn.name || btn.id, 'Save');
+    return false;
+}
+function chkOnClick(btn) { return BeforePostBack(btn); }
+function DisableSave() { if (steSaving) return false; steSaving = true; teSetDirty(''); return true; }
+function txtMemoOnFocus(box) { teShowMemo(true); }
+function txtMemoOnChange(box) { if (steCell) { teMemoBox(steCell).value = box.value; teSetDirty('1'); } }
+function txtMemoOnBlur(box) { teShowMemo(false); }
