@@ -1,9 +1,8 @@
 <%@ Page Language="C#" AutoEventWireup="false" Inherits="WebSuite.TENavigator" %>
 <html>
-<head><title></title></head>
+<head><title></title><script type="text/javascript" src="Script/General.js"></script></head>
 <body>
 <form id="Form1" runat="server">
-<script type="text/javascript" src="Script/General.js"></script>
 <asp:Panel ID="pnlBody1" runat="server"></asp:Panel>
 <asp:ImageButton ID="btntcAJAX" runat="server" AlternateText="tcAJAX" />
 <asp:ImageButton ID="imgEL" runat="server" AlternateText="EL" />

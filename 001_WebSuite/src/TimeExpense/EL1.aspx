@@ -1,9 +1,8 @@
 <%@ Page Language="C#" AutoEventWireup="false" Inherits="WebSuite.EL1" %>
 <html>
-<head runat="server"><title></title></head>
+<head runat="server"><title></title><script type="text/javascript" src="../Script/General.js"></script><script type="text/javascript" src="../Script/TimeExpense.js"></script></head>
 <body>
 <form id="Form1" runat="server">
-<script type="text/javascript" src="../Script/TimeExpense.js"></script>
 <asp:ImageButton ID="cmdDummy" runat="server" AlternateText="Dummy" />
 <asp:LinkButton ID="lnkPreviousDay2" runat="server" Text="PreviousDay2" />
 <asp:LinkButton ID="lnkNextDay2" runat="server" Text="NextDay2" />
@@ -102,6 +101,8 @@
 <asp:LinkButton ID="lnkTE" runat="server" Text="TE" />
 <asp:Panel ID="pnlCalendar" runat="server"></asp:Panel>
 <asp:HiddenField ID="txtDecPlaces" runat="server" />
+<select id="lstMatch" size="6" style="display:none"></select>
+<input type="hidden" id="Hidden1" name="Hidden1" value="0" />
 </form>
 </body>
 </html>

@@ -1,9 +1,8 @@
 <%@ Page Language="C#" AutoEventWireup="false" Inherits="WebSuite.TimeExpense_SimpleTE" %>
 <html>
-<head><title></title></head>
+<head><title></title><script type="text/javascript" src="../Script/General.js"></script><script type="text/javascript" src="../Script/TimeExpense.js"></script></head>
 <body>
 <form id="form1" runat="server">
-<script type="text/javascript" src="../Script/TimeExpense.js"></script>
 <asp:GridView ID="gridTESimple" runat="server" AutoGenerateColumns="false" ShowFooter="true"><Columns><asp:TemplateField><ItemTemplate><asp:TextBox ID="txtProjectID" runat="server" Text='<%# Eval("ProjectID") %>' /></ItemTemplate></asp:TemplateField><asp:TemplateField><ItemTemplate><asp:TextBox ID="txtActivityID" runat="server" Text='<%# Eval("ActivityID") %>' /></ItemTemplate></asp:TemplateField><asp:TemplateField HeaderText="Description"><ItemTemplate><asp:TextBox ID="txtTEDescription" runat="server" Text='<%# Eval("TEDescription") %>' /></ItemTemplate></asp:TemplateField><asp:TemplateField><ItemTemplate><asp:TextBox ID="H0" runat="server" Columns="4" Text='<%# Eval("H0") %>' /><asp:TextBox ID="TEMemo0" runat="server" Columns="4" Text='<%# Eval("TEMemo0") %>' /></ItemTemplate></asp:TemplateField><asp:TemplateField><ItemTemplate><asp:TextBox ID="H1" runat="server" Columns="4" Text='<%# Eval("H1") %>' /><asp:TextBox ID="TEMemo1" runat="server" Columns="4" Text='<%# Eval("TEMemo1") %>' /></ItemTemplate></asp:TemplateField><asp:TemplateField><ItemTemplate><asp:TextBox ID="H2" runat="server" Columns="4" Text='<%# Eval("H2") %>' /><asp:TextBox ID="TEMemo2" runat="server" Columns="4" Text='<%# Eval("TEMemo2") %>' /></ItemTemplate></asp:TemplateField><asp:TemplateField><ItemTemplate><asp:TextBox ID="H3" runat="server" Columns="4" Text='<%# Eval("H3") %>' /><asp:TextBox ID="TEMemo3" runat="server" Columns="4" Text='<%# Eval("TEMemo3") %>' /></ItemTemplate></asp:TemplateField><asp:TemplateField><ItemTemplate><asp:TextBox ID="H4" runat="server" Columns="4" Text='<%# Eval("H4") %>' /><asp:TextBox ID="TEMemo4" runat="server" Columns="4" Text='<%# Eval("TEMemo4") %>' /></ItemTemplate></asp:TemplateField><asp:TemplateField><ItemTemplate><asp:TextBox ID="H5" runat="server" Columns="4" Text='<%# Eval("H5") %>' /><asp:TextBox ID="TEMemo5" runat="server" Columns="4" Text='<%# Eval("TEMemo5") %>' /></ItemTemplate></asp:TemplateField><asp:TemplateField><ItemTemplate><asp:TextBox ID="H6" runat="server" Columns="4" Text='<%# Eval("H6") %>' /><asp:TextBox ID="TEMemo6" runat="server" Columns="4" Text='<%# Eval("TEMemo6") %>' /></ItemTemplate></asp:TemplateField><asp:BoundField DataField="RowTotal" HeaderText="Total" /></Columns></asp:GridView>
 <asp:ImageButton ID="cmdDummy" runat="server" AlternateText="Dummy" />
 <asp:ImageButton ID="cmdPrevious" runat="server" AlternateText="Previous" />
@@ -52,6 +51,7 @@
 <asp:Panel ID="pnlMemo" runat="server"></asp:Panel>
 <asp:HiddenField ID="txtDecPlaces" runat="server" />
 <asp:HiddenField ID="txtHiddenIsDirty" runat="server" />
+<select id="lstMatch" size="6" style="display:none"></select>
 </form>
 </body>
 </html>

@@ -1,6 +1,6 @@
 <%@ Page Language="C#" AutoEventWireup="false" Inherits="WebSuite.SubmitForm" %>
 <html>
-<head><title></title></head>
+<head><title></title><script type="text/javascript" src="../Script/TimeExpense.js"></script></head>
 <body>
 <form id="Form1" runat="server">
 <asp:RadioButton ID="rbReject" runat="server" GroupName="Action" Text="Reject" />

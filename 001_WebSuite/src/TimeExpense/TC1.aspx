@@ -1,9 +1,8 @@
 <%@ Page Language="C#" AutoEventWireup="false" Inherits="WebSuite.TC1_AJAX" %>
 <html>
-<head runat="server"><title></title></head>
+<head runat="server"><title></title><script type="text/javascript" src="../Script/General.js"></script><script type="text/javascript" src="../Script/TimeExpense.js"></script></head>
 <body>
 <form id="Form1" runat="server">
-<script type="text/javascript" src="../Script/TimeExpense.js"></script>
 <asp:Label ID="lblCompany" runat="server" />
 <asp:TextBox ID="txtMsg" runat="server" />
 <asp:LinkButton ID="lnkPrintTE" runat="server" Text="PrintTE" />
@@ -112,6 +111,7 @@
 <asp:LinkButton ID="lnkSave" runat="server" Text="Save" />
 <asp:ImageButton ID="cmdSave" runat="server" AlternateText="Save" />
 <asp:ImageButton ID="cmdUpdate" runat="server" AlternateText="Update" />
+<select id="lstMatch" size="6" style="display:none"></select>
 </form>
 </body>
 </html>

@@ -1,9 +1,8 @@
 <%@ Page Language="C#" AutoEventWireup="false" Inherits="WebSuite.TC2" %>
 <html>
-<head><title></title></head>
+<head><title></title><script type="text/javascript" src="../Script/General.js"></script><script type="text/javascript" src="../Script/TimeExpense.js"></script></head>
 <body>
 <form id="Form1" runat="server">
-<script type="text/javascript" src="../Script/TimeExpense.js"></script>
 <asp:TextBox ID="txtTETax2" runat="server" />
 <asp:TextBox ID="txtTETax3" runat="server" />
 <asp:TextBox ID="txtProjectName" runat="server" />
@@ -114,6 +113,7 @@
 <asp:Label ID="lblEmpProj2" runat="server" />
 <asp:Label ID="lblaHours" runat="server" />
 <asp:Label ID="lblTEHours" runat="server" />
+<select id="lstMatch" size="6" style="display:none"></select>
 </form>
 </body>
 </html>

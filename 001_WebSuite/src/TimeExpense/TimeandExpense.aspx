@@ -1,9 +1,8 @@
 <%@ Page Language="C#" AutoEventWireup="false" Inherits="WebSuite.TimeExpense_TimeandExpense" %>
 <html>
-<head><title></title></head>
+<head><title></title><script type="text/javascript" src="../Script/General.js"></script><script type="text/javascript" src="../Script/TimeExpense.js"></script></head>
 <body>
 <form id="TimeandExpense" runat="server">
-<script type="text/javascript" src="../Script/TimeExpense.js"></script>
 <asp:Panel ID="pnlHdrTop" runat="server"></asp:Panel>
 <asp:Panel ID="pnlHdrLogo" runat="server"></asp:Panel>
 <asp:Panel ID="pnlHdrBottom" runat="server"></asp:Panel>

@@ -1,9 +1,8 @@
 <%@ Page Language="C#" AutoEventWireup="false" Inherits="WebSuite.wbfrmPrintEL" %>
 <html>
-<head><title></title></head>
+<head><title></title><script type="text/javascript" src="../Script/TimeExpense.js"></script></head>
 <body>
 <form id="Form1" runat="server">
-<script type="text/javascript" src="../Script/TimeExpense.js"></script>
 <asp:Label ID="lblCoName" runat="server" />
 <asp:LinkButton ID="lnkShowMemos" runat="server" Text="ShowMemos" />
 <asp:Label ID="Label2" runat="server" />
