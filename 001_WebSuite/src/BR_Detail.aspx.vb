@@ -580,7 +580,7 @@ Partial Public Class WriteUpPage
                     Page.ClientScript.RegisterClientScriptBlock(GetType(WriteUpPage), "Alert Message", "<script language=Javascript> alert('You cannot Write down more than 100%'); </script>")
                     Return
                 End If
-                fltWUD = Convert.ToSingle(strRateValue)
+                fltWUD = 1 + Convert.ToSingle(strRateValue) / 100
 
             Else
                 Dim isValueSet As Boolean
