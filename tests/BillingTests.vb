@@ -263,13 +263,11 @@ Public Class BillingTests
     End Sub
 
     <Fact>
-    Public Sub A_column_unticked_in_the_column_chooser_is_hidden_in_bill_review()
+    Public Sub A_column_unticked_in_the_column_chooser_is_hidden_in_bill_review_until_ticked_again()
         Dim b As Browser = _site.LoggedIn()
         SeedProject("CCC", "PCC")
         SeedTime("PCC", 2, 40)
         b.Get("Billing/BReview.aspx")
-        b.Post(Fields("txtFrom", "CCC", "txtTo", "CCC"), "lnkRefresh")
-        Assert.Contains(">Description<", b.Html)
         b.Post(Nothing, "LnkColChooser")
         Assert.Contains("window.open('../ColumnChooser.aspx'", b.Html)
         b.Get("ColumnChooser.aspx")
@@ -282,6 +280,12 @@ Public Class BillingTests
             Assert.Contains(">PCC<", b.Html)
             Assert.DoesNotContain(">Description<", b.Html)
             Assert.Contains(">Contract<", b.Html)
+            b.Post(Nothing, "LnkColChooser")
+            b.Get("ColumnChooser.aspx")
+            b.Click("cmdSave", Fields("chkColumns$6", "on"))
+            b.Get("Billing/BReview.aspx")
+            b.Post(Fields("txtFrom", "CCC", "txtTo", "CCC"), "lnkRefresh")
+            Assert.Contains(">Description<", b.Html)
         Finally
             'the saved columns (joint columns hidden) would hold for the other bill review tests
             _site.Execute("DELETE FROM BQSTable WHERE ParamName = 'DRARARA_SUPERVISOR_CCGRIDBRBR'")

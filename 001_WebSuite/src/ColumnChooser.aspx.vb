@@ -27,8 +27,8 @@ Partial Public Class ColumnChooser
         Dim ls_Visible() As String = ls_Columns.Split("|")(0).Split(",")
         Dim ls_Value As New Text.StringBuilder
         For Each lo_Item As ListItem In chkColumns.Items
-            'a locked column keeps the state the grid had
-            ls_Value.Append(IIf(lo_Item.Enabled, lo_Item.Selected.ToString, ls_Visible(CInt(lo_Item.Value)))).Append(",")
+            'a locked column keeps the state the grid had; the ticks are read from the form (Mono's CheckBoxList keeps none)
+            ls_Value.Append(IIf(lo_Item.Enabled, (Request.Form(chkColumns.UniqueID & "$" & lo_Item.Value) <> "").ToString, ls_Visible(CInt(lo_Item.Value)))).Append(",")
         Next
         ls_Value.Append(ls_Columns.Substring(ls_Columns.IndexOf("|"))).Append("$").Append(Session("gridName"))
         gf_WriteSettings(CType(Session("cnGlobal"), OleDbConnection), "CC" & Session("gridName"), ls_Value.ToString, True, UCase(Session("gs_UserID")))

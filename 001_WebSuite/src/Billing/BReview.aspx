@@ -51,7 +51,7 @@
 <asp:CheckBox ID="chkAutoApplyRetainer" runat="server" AutoPostBack="true" />
 <asp:CheckBox ID="chkUsePercent" runat="server" />
 <asp:Panel ID="pnlMain" runat="server"></asp:Panel>
-<asp:DataGrid ID="gridBR" runat="server" style="left:8px" AutoGenerateColumns="false" AllowSorting="true" AllowPaging="true" PagerStyle-Position="TopAndBottom">
+<asp:DataGrid ID="gridBR" runat="server" style="left:8px;" AutoGenerateColumns="false" AllowSorting="true" AllowPaging="true" PagerStyle-Position="TopAndBottom">
 <Columns>
 <asp:BoundColumn DataField="Row" HeaderText="Bill" SortExpression="Row" />
 <asp:ButtonColumn CommandName="Select" Text="Select" HeaderText="Select" />
