@@ -205,22 +205,23 @@ Public Class BillingTests
     End Sub
 
     <Fact>
-    Public Sub A_saved_manual_invoice_is_opened_edited_and_saved_again()
+    Public Sub A_saved_manual_invoice_is_opened_edited_and_saved_again_with_all_its_lines()
         Dim b As Browser = _site.LoggedIn()
         SeedProject("CME2", "PMEA")
-        SeedManualInvoice("PMEA", "CME2", "7401", "Old A", 100)
+        SeedManualInvoice("PMEA", "CME2", "7401", "Old A", 100, "Old A2", 50)
         SeedManualInvoice("PMEA", "CME2", "7402", "Old B", 200)
         b.Get("Billing/ManualInvoice.aspx")
-        Dim id As String = _site.Scalar("SELECT TransactionID FROM TransactionTable WHERE TransactionInvNum='7402'").ToString()
+        Assert.Contains("<option value=""7402"">7402</option>", b.Html) 'the previous invoices to copy from
+        Dim id As String = _site.Scalar("SELECT TransactionID FROM TransactionTable WHERE TransactionInvNum='7401'").ToString()
         b.Post(Fields("ddInvNum", id), "ddInvNum")
-        Assert.Equal("7402", b.FormFields()("txtInv"))
-        Dim edit As String = b.SelectTarget("grdManualInv", "Old B", "Edit")
+        Assert.Equal("7401", b.FormFields()("txtInv"))
+        Dim edit As String = b.SelectTarget("grdManualInv", "Old A", "Edit")
         b.Post(Nothing, edit)
         Dim row As String = RowPrefix(b.Html, "grdManualInv", "txtEditAmount")
-        b.Post(Fields(row & "txtEditDescription", "New B", row & "txtEditAmount", "250"), b.SelectTarget("grdManualInv", "", "Update"))
+        b.Post(Fields(row & "txtEditDescription", "New A", row & "txtEditAmount", "250"), b.SelectTarget("grdManualInv", "", "Update"))
         b.Post(Fields("Hidden1", "false"), "lnkProcess")
-        Assert.Equal("250", _site.Scalar("SELECT TransactionInvBillAmt FROM TransactionTable WHERE TransactionInvNum='7402'").ToString())
-        Assert.Equal("New B", _site.Scalar("SELECT ManInvDetailDesc FROM ManInvDetail INNER JOIN TransactionTable ON ManInvDetail.TransactionID = TransactionTable.TransactionID WHERE TransactionInvNum='7402'").ToString())
+        Assert.Equal("300", _site.Scalar("SELECT TransactionInvBillAmt FROM TransactionTable WHERE TransactionInvNum='7401'").ToString())
+        Assert.Equal("New A|Old A2", String.Join("|", _site.Rows("SELECT ManInvDetailDesc FROM ManInvDetail INNER JOIN TransactionTable ON ManInvDetail.TransactionID = TransactionTable.TransactionID WHERE TransactionInvNum='7401' ORDER BY ManInvDetailDesc")))
     End Sub
 
     <Fact>
@@ -310,10 +311,17 @@ Public Class BillingTests
         Return id
     End Function
 
-    Private Sub SeedManualInvoice(ByVal project As String, ByVal client As String, ByVal invNum As String, ByVal line As String, ByVal amount As Double)
-        Dim id As String = SeedInvoice(project, client, invNum, amount, -1)
-        _site.Execute("INSERT INTO ManInvDetail (ManInvDetailID, TransactionID, ManInvDetailDesc, ManInvDetailAmt, ManInvDetailTaxPerc, ManInvDetailTaxAmt, ManInvDetailTot, ExpFlag, ManInvItemType, ManInvLineNum) " &
-             "VALUES ('" & Guid.NewGuid().ToString() & "', '" & id & "', ?, ?, 0, 0, ?, 0, 1, 0)", line, amount, amount)
+    ''' <summary>A manual invoice of the given lines (description, amount, ...).</summary>
+    Private Sub SeedManualInvoice(ByVal project As String, ByVal client As String, ByVal invNum As String, ByVal ParamArray lines() As Object)
+        Dim total As Double = 0
+        For i As Integer = 1 To lines.Length - 1 Step 2
+            total += CDbl(lines(i))
+        Next
+        Dim id As String = SeedInvoice(project, client, invNum, total, -1)
+        For i As Integer = 0 To lines.Length - 2 Step 2
+            _site.Execute("INSERT INTO ManInvDetail (ManInvDetailID, TransactionID, ManInvDetailDesc, ManInvDetailAmt, ManInvDetailTaxPerc, ManInvDetailTaxAmt, ManInvDetailTot, ExpFlag, ManInvItemType, ManInvLineNum) " &
+                 "VALUES ('" & Guid.NewGuid().ToString() & "', '" & id & "', ?, ?, 0, 0, ?, 0, 1, ?)", lines(i), lines(i + 1), lines(i + 1), i \ 2)
+        Next
     End Sub
 
     ''' <summary>A posted, billable time entry of today by the supervisor.</summary>

@@ -76,6 +76,8 @@ Partial Public Class ManualInvoice
             ddInvNum.DataTextField = "TransactionInvNum"
             ddInvNum.DataValueField = "TransactionID"
             ddInvNum.DataBind()
+            'a first, empty entry lets the first invoice be picked (a change event)
+            ddInvNum.Items.Insert(0, "")
         Catch ex As Exception
 
         Finally

@@ -300,6 +300,8 @@ Partial Public Class ManualInvoice
         ' fp_CreateInvFromExistingInv is the transaction ID, not the invoice number.
         ddInvNum.DataValueField = "TransactionID"
         ddInvNum.DataBind()
+        'a first, empty entry lets the first invoice be picked (a change event)
+        ddInvNum.Items.Insert(0, "")
 
     End Sub
     Private Sub fp_GetBRSecurity(ByVal UID As String)

@@ -129,7 +129,7 @@ Namespace Global.System.Data.OleDb
         Public Shadows Function ExecuteReader(ByVal behavior As CommandBehavior) As OleDbDataReader
             Dim cmd As SqliteCommand = BuildInner(behavior)
             Try
-                Return New OleDbDataReader(cmd, cmd.ExecuteReader(behavior))
+                Return New OleDbDataReader(cmd, cmd.ExecuteReader(behavior), behavior)
             Catch ex As SqliteException
                 cmd.Dispose()
                 Throw Wrap(ex)

@@ -1,7 +1,8 @@
 ' Stand-in for System.Data.OleDb.OleDbDataReader (Mono has no OleDb; see OleDbConnection.vb): hands every
 ' call on to the Mono.Data.Sqlite reader, and frees the SQLite command when closed. A computed column
 ' (no declared type, e.g. Max(TEDate)) that holds a stored date's text gives a Date, as Jet does; so does a
-' date column that was given a date as text in another form.
+' date column that was given a date as text in another form. Its schema tells keys and columns that refuse
+' nulls only when the command asked for CommandBehavior.KeyInfo, as an OleDb reader does.
 
 Namespace Global.System.Data.OleDb
 
@@ -10,10 +11,12 @@ Namespace Global.System.Data.OleDb
 
         Private ReadOnly _cmd As SqliteCommand
         Private ReadOnly _r As SqliteDataReader
+        Private ReadOnly _behavior As CommandBehavior
 
-        Friend Sub New(ByVal cmd As SqliteCommand, ByVal reader As SqliteDataReader)
+        Friend Sub New(ByVal cmd As SqliteCommand, ByVal reader As SqliteDataReader, ByVal behavior As CommandBehavior)
             _cmd = cmd
             _r = reader
+            _behavior = behavior
         End Sub
 
         Public Overrides Sub Close()
@@ -22,7 +25,15 @@ Namespace Global.System.Data.OleDb
         End Sub
 
         Public Overrides Function GetSchemaTable() As DataTable
-            Return _r.GetSchemaTable()
+            Dim t As DataTable = _r.GetSchemaTable()
+            If (_behavior And CommandBehavior.KeyInfo) = 0 Then
+                For Each row As DataRow In t.Rows
+                    row("IsKey") = False
+                    row("IsUnique") = False
+                    row("AllowDBNull") = True
+                Next
+            End If
+            Return t
         End Function
 
         Public Overrides ReadOnly Property Depth As Integer
