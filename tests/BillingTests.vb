@@ -116,6 +116,22 @@ Public Class BillingTests
     End Sub
 
     <Fact>
+    Public Sub A_manual_invoice_from_an_estimate_keeps_its_less_amount_billed_line()
+        Dim b As Browser = _site.LoggedIn()
+        SeedProject("CMEST", "PMEST")
+        SeedInvoice("PMEST", "CMEST", "7601", 830)
+        _site.Execute("INSERT INTO Budget (BudgetID, BudgetGroupDesc, Status, IsEstimate) VALUES ('EMEST', 'Estimate', 'Active', -1)")
+        _site.Execute("INSERT INTO BudgetActivity (BAID, BudgetID, ActivityID, BADescription, BAHours, BARate) VALUES ('" & Guid.NewGuid().ToString() & "', 'EMEST', 'A1', 'Design', 10, 100)")
+        b.Get("Billing/ManualInvoice.aspx")
+        b.Post(Nothing, "lnkNew")
+        b.Post(Fields("txtProjectID", "PMEST"), "txtProjectID")
+        b.Post(Fields("ddEstimate", "EMEST"), "ddEstimate")
+        b.Post(Fields("Hidden1", "false"), "lnkProcess")
+        Assert.Equal("Design|1000|Less Amount Billed|-830", String.Join("|", _site.Rows("SELECT ManInvDetailDesc, ManInvDetailTot FROM ManInvDetail INNER JOIN TransactionTable ON ManInvDetail.TransactionID = TransactionTable.TransactionID WHERE ProjectID='PMEST' AND ManInvDetailAmt IS NOT NULL ORDER BY ManInvLineNum")))
+        Assert.Equal("170", _site.Scalar("SELECT TransactionInvBillAmt FROM TransactionTable WHERE ProjectID='PMEST' AND TransactionManInv=-1").ToString())
+    End Sub
+
+    <Fact>
     Public Sub A_discount_entered_in_bill_review_lowers_the_invoiced_amount()
         Dim b As Browser = _site.LoggedIn()
         SeedProject("CDS", "PDS")

@@ -330,7 +330,7 @@ Partial Public Class ManualInvoice
             drEx("TaxAmt") = ""
             If dAmt <> 0 Then
                 drEx("TotalAmt") = CStr(dAmt)
-                fd_MITot.Item(irow) = FormatCurrency(CStr(dAmt), -1, TriState.UseDefault, TriState.UseDefault, TriState.UseDefault)
+                fd_MITot.Item(irow) = CStr(dAmt)
             Else
                 drEx("TotalAmt") = FormatCurrency("0", -1, TriState.UseDefault, TriState.UseDefault, TriState.UseDefault)
                 fd_MITot.Item(irow) = 0

@@ -301,7 +301,7 @@ Partial Public Class ManualInvoice
             dr("TaxAmt") = ""
             If BeforeBilled <> 0 Then
                 dr("TotalAmt") = CStr(BeforeBilled)
-                fd_MITot(i) = FormatCurrency(CStr(BeforeBilled))
+                fd_MITot(i) = CStr(BeforeBilled)
             Else
                 dr("TotalAmt") = FormatCurrency("0")
                 fd_MITot(i) = 0
