@@ -132,6 +132,22 @@ Public Class BillingTests
     End Sub
 
     <Fact>
+    Public Sub A_manual_invoice_from_unbilled_time_and_expenses_bills_both()
+        Dim b As Browser = _site.LoggedIn()
+        SeedProject("CMTE", "PMTE")
+        SeedTime("PMTE", 2, 100, "N")
+        'an expense as the expense log writes it (no write-up factor)
+        _site.Execute("INSERT INTO ExpenseLog (ELID, EmployeeID, ProjectID, ExpID, ELDescription, ELCost, ELUnits, ELMarkUp, ELChgAmt, ELDate, ELBilled, ELBillable, ELPosted, ELTax1, ELTax2, ELTax3) " &
+             "VALUES ('" & Guid.NewGuid().ToString() & "','SUPERVISOR','PMTE','X1','Taxi',20,1,0,20,?,'N',-1,-1,0,0,0)", Today)
+        b.Get("Billing/ManualInvoice.aspx")
+        b.Post(Nothing, "lnkNew")
+        b.Post(Fields("txtProjectID", "PMTE"), "txtProjectID")
+        b.Post(Nothing, "lnkRefreshTE")
+        b.Post(Fields("Hidden1", "false"), "lnkProcess")
+        Assert.Equal("220", _site.Scalar("SELECT TransactionInvBillAmt FROM TransactionTable WHERE ProjectID='PMTE'").ToString())
+    End Sub
+
+    <Fact>
     Public Sub A_discount_entered_in_bill_review_lowers_the_invoiced_amount()
         Dim b As Browser = _site.LoggedIn()
         SeedProject("CDS", "PDS")
