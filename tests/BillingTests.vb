@@ -237,6 +237,29 @@ Public Class BillingTests
     End Sub
 
     <Fact>
+    Public Sub A_voided_invoice_is_listed_as_void_and_is_not_voided_again()
+        Dim b As Browser = _site.LoggedIn()
+        SeedProject("CVD", "PVD")
+        SeedInvoice("PVD", "CVD", "7801", 120)
+        _site.Execute("INSERT INTO BQSTable (ParamName, ParamValue) VALUES ('FRMINVREV_VOIDINVOICES', '1')")
+        Try
+            InvoiceReviewOf(b, "PVD")
+            b.SelectRow("gridIR", "PVD")
+            b.Post(Nothing, "lnkReverse")
+            Assert.Contains("Selected Invoice(s) were Voided  Successfully!", b.Alerts())
+            b.Post(Fields("chkProj", "on", "txtProj", "PVD", "chkShowVoidInvoices", "on"), "lnkRefresh")
+            Assert.Matches("name=""gridIR\$ctl\d+\$chkIsVoid""[^>]*checked", b.Html)
+            b.SelectRow("gridIR", "PVD")
+            b.Post(Nothing, "lnkReverse")
+            Assert.Equal("", b.Alerts())
+            Assert.Equal("1", _site.Scalar("SELECT COUNT(*) FROM TransactionArchive WHERE TransactionInvNum='7801'").ToString())
+        Finally
+            'voiding instead of reversing would hold for the other invoice review tests
+            _site.Execute("DELETE FROM BQSTable WHERE ParamName = 'FRMINVREV_VOIDINVOICES'")
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub A_saved_manual_invoice_is_opened_edited_and_saved_again_with_all_its_lines()
         Dim b As Browser = _site.LoggedIn()
         SeedProject("CME2", "PMEA")

@@ -103,7 +103,7 @@
 <asp:BoundColumn DataField="Total Tax" HeaderText="Total Tax" SortExpression="Total Tax" />
 <asp:BoundColumn DataField="Due Date" HeaderText="Due Date" SortExpression="Due Date" DataFormatString="{0:d}" />
 <asp:BoundColumn DataField="Memo" HeaderText="Memo" />
-<asp:TemplateColumn HeaderText="Void"><ItemTemplate><asp:CheckBox ID="chkIsVoid" runat="server" Enabled="false" Checked='<%# Eval("IsVoid").Equals(1) %>' /></ItemTemplate></asp:TemplateColumn>
+<asp:TemplateColumn HeaderText="Void"><ItemTemplate><asp:CheckBox ID="chkIsVoid" runat="server" Enabled="false" Checked='<%# Eval("IsVoid").Equals(-1) %>' /></ItemTemplate></asp:TemplateColumn>
 <asp:TemplateColumn HeaderText="Journal"><ItemTemplate><asp:LinkButton ID="lstProjJournal" runat="server" Text="Journal" /></ItemTemplate></asp:TemplateColumn>
 </Columns>
 </asp:DataGrid>
