@@ -79,7 +79,7 @@ Public Class BillingTests
     End Sub
 
     <Fact>
-    Public Sub The_write_up_page_refuses_an_amount_that_is_no_number()
+    Public Sub The_write_up_page_takes_a_percent_or_a_plain_number_and_refuses_other_text()
         Dim b As Browser = _site.LoggedIn()
         SeedProject("CWU", "PWU")
         _site.Execute("INSERT INTO TimeEntry (TEID, EmployeeID, ProjectID, ActivityID, TEDate, TEHours, TEBillRate, WUD, TETax1, TETax2, TETax3, TEBillStatus, TEBill, TEPosted, TEXtraWork, TEDescription) " &
@@ -92,7 +92,9 @@ Public Class BillingTests
         Dim row As String = RowPrefix(b.Html, "gridTE", "chkSelect")
         b.Post(Fields("txtWUDPercentage", "ten", row & "chkSelect", "on"), "lnkUpdate")
         Assert.Contains("Write-Up / Write Down Amount is incorrect", b.Alerts())
-        b.Post(Fields("txtWUDPercentage", "10", row & "chkSelect", "on"), "lnkUpdate")
+        b.Post(Fields("txtWUDPercentage", "-20", row & "chkSelect", "on"), "lnkUpdate")
+        Assert.Equal(0.8, CDbl(_site.Scalar("SELECT WUD FROM TimeEntry WHERE ProjectID='PWU'")), 3)
+        b.Post(Fields("txtWUDPercentage", "10%", RowPrefix(b.Html, "gridTE", "chkSelect") & "chkSelect", "on"), "lnkUpdate")
         Assert.Equal(1.1, CDbl(_site.Scalar("SELECT WUD FROM TimeEntry WHERE ProjectID='PWU'")), 3)
     End Sub
 
@@ -111,6 +113,38 @@ Public Class BillingTests
         b.Post(Fields("Hidden1", "false"), "lnkProcess")
         Assert.Equal("400", _site.Scalar("SELECT TransactionInvBillAmt FROM TransactionTable WHERE ProjectID='PMI' AND TransactionManInv=-1").ToString())
         Assert.Equal("Survey", _site.Scalar("SELECT ManInvDetailDesc FROM ManInvDetail INNER JOIN TransactionTable ON ManInvDetail.TransactionID = TransactionTable.TransactionID WHERE ProjectID='PMI'").ToString())
+    End Sub
+
+    <Fact>
+    Public Sub A_manual_invoice_from_an_estimate_keeps_its_less_amount_billed_line()
+        Dim b As Browser = _site.LoggedIn()
+        SeedProject("CMEST", "PMEST")
+        SeedInvoice("PMEST", "CMEST", "7601", 830)
+        _site.Execute("INSERT INTO Budget (BudgetID, BudgetGroupDesc, Status, IsEstimate) VALUES ('EMEST', 'Estimate', 'Active', -1)")
+        _site.Execute("INSERT INTO BudgetActivity (BAID, BudgetID, ActivityID, BADescription, BAHours, BARate) VALUES ('" & Guid.NewGuid().ToString() & "', 'EMEST', 'A1', 'Design', 10, 100)")
+        b.Get("Billing/ManualInvoice.aspx")
+        b.Post(Nothing, "lnkNew")
+        b.Post(Fields("txtProjectID", "PMEST"), "txtProjectID")
+        b.Post(Fields("ddEstimate", "EMEST"), "ddEstimate")
+        b.Post(Fields("Hidden1", "false"), "lnkProcess")
+        Assert.Equal("Design|1000|Less Amount Billed|-830", String.Join("|", _site.Rows("SELECT ManInvDetailDesc, ManInvDetailTot FROM ManInvDetail INNER JOIN TransactionTable ON ManInvDetail.TransactionID = TransactionTable.TransactionID WHERE ProjectID='PMEST' AND ManInvDetailAmt IS NOT NULL ORDER BY ManInvLineNum")))
+        Assert.Equal("170", _site.Scalar("SELECT TransactionInvBillAmt FROM TransactionTable WHERE ProjectID='PMEST' AND TransactionManInv=-1").ToString())
+    End Sub
+
+    <Fact>
+    Public Sub A_manual_invoice_from_unbilled_time_and_expenses_bills_both()
+        Dim b As Browser = _site.LoggedIn()
+        SeedProject("CMTE", "PMTE")
+        SeedTime("PMTE", 2, 100, "N")
+        'an expense as the expense log writes it (no write-up factor)
+        _site.Execute("INSERT INTO ExpenseLog (ELID, EmployeeID, ProjectID, ExpID, ELDescription, ELCost, ELUnits, ELMarkUp, ELChgAmt, ELDate, ELBilled, ELBillable, ELPosted, ELTax1, ELTax2, ELTax3) " &
+             "VALUES ('" & Guid.NewGuid().ToString() & "','SUPERVISOR','PMTE','X1','Taxi',20,1,0,20,?,'N',-1,-1,0,0,0)", Today)
+        b.Get("Billing/ManualInvoice.aspx")
+        b.Post(Nothing, "lnkNew")
+        b.Post(Fields("txtProjectID", "PMTE"), "txtProjectID")
+        b.Post(Nothing, "lnkRefreshTE")
+        b.Post(Fields("Hidden1", "false"), "lnkProcess")
+        Assert.Equal("220", _site.Scalar("SELECT TransactionInvBillAmt FROM TransactionTable WHERE ProjectID='PMTE'").ToString())
     End Sub
 
     <Fact>
@@ -203,22 +237,46 @@ Public Class BillingTests
     End Sub
 
     <Fact>
-    Public Sub A_saved_manual_invoice_is_opened_edited_and_saved_again()
+    Public Sub A_voided_invoice_is_listed_as_void_and_is_not_voided_again()
+        Dim b As Browser = _site.LoggedIn()
+        SeedProject("CVD", "PVD")
+        SeedInvoice("PVD", "CVD", "7801", 120)
+        _site.Execute("INSERT INTO BQSTable (ParamName, ParamValue) VALUES ('FRMINVREV_VOIDINVOICES', '1')")
+        Try
+            InvoiceReviewOf(b, "PVD")
+            b.SelectRow("gridIR", "PVD")
+            b.Post(Nothing, "lnkReverse")
+            Assert.Contains("Selected Invoice(s) were Voided  Successfully!", b.Alerts())
+            b.Post(Fields("chkProj", "on", "txtProj", "PVD", "chkShowVoidInvoices", "on"), "lnkRefresh")
+            Assert.Matches("name=""gridIR\$ctl\d+\$chkIsVoid""[^>]*checked", b.Html)
+            b.SelectRow("gridIR", "PVD")
+            b.Post(Nothing, "lnkReverse")
+            Assert.Equal("", b.Alerts())
+            Assert.Equal("1", _site.Scalar("SELECT COUNT(*) FROM TransactionArchive WHERE TransactionInvNum='7801'").ToString())
+        Finally
+            'voiding instead of reversing would hold for the other invoice review tests
+            _site.Execute("DELETE FROM BQSTable WHERE ParamName = 'FRMINVREV_VOIDINVOICES'")
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub A_saved_manual_invoice_is_opened_edited_and_saved_again_with_all_its_lines()
         Dim b As Browser = _site.LoggedIn()
         SeedProject("CME2", "PMEA")
-        SeedManualInvoice("PMEA", "CME2", "7401", "Old A", 100)
+        SeedManualInvoice("PMEA", "CME2", "7401", "Old A", 100, "Old A2", 50)
         SeedManualInvoice("PMEA", "CME2", "7402", "Old B", 200)
         b.Get("Billing/ManualInvoice.aspx")
-        Dim id As String = _site.Scalar("SELECT TransactionID FROM TransactionTable WHERE TransactionInvNum='7402'").ToString()
+        Assert.Contains("<option value=""7402"">7402</option>", b.Html) 'the previous invoices to copy from
+        Dim id As String = _site.Scalar("SELECT TransactionID FROM TransactionTable WHERE TransactionInvNum='7401'").ToString()
         b.Post(Fields("ddInvNum", id), "ddInvNum")
-        Assert.Equal("7402", b.FormFields()("txtInv"))
-        Dim edit As String = b.SelectTarget("grdManualInv", "Old B", "Edit")
+        Assert.Equal("7401", b.FormFields()("txtInv"))
+        Dim edit As String = b.SelectTarget("grdManualInv", "Old A", "Edit")
         b.Post(Nothing, edit)
         Dim row As String = RowPrefix(b.Html, "grdManualInv", "txtEditAmount")
-        b.Post(Fields(row & "txtEditDescription", "New B", row & "txtEditAmount", "250"), b.SelectTarget("grdManualInv", "", "Update"))
+        b.Post(Fields(row & "txtEditDescription", "New A", row & "txtEditAmount", "250"), b.SelectTarget("grdManualInv", "", "Update"))
         b.Post(Fields("Hidden1", "false"), "lnkProcess")
-        Assert.Equal("250", _site.Scalar("SELECT TransactionInvBillAmt FROM TransactionTable WHERE TransactionInvNum='7402'").ToString())
-        Assert.Equal("New B", _site.Scalar("SELECT ManInvDetailDesc FROM ManInvDetail INNER JOIN TransactionTable ON ManInvDetail.TransactionID = TransactionTable.TransactionID WHERE TransactionInvNum='7402'").ToString())
+        Assert.Equal("300", _site.Scalar("SELECT TransactionInvBillAmt FROM TransactionTable WHERE TransactionInvNum='7401'").ToString())
+        Assert.Equal("New A|Old A2", String.Join("|", _site.Rows("SELECT ManInvDetailDesc FROM ManInvDetail INNER JOIN TransactionTable ON ManInvDetail.TransactionID = TransactionTable.TransactionID WHERE TransactionInvNum='7401' ORDER BY ManInvDetailDesc")))
     End Sub
 
     <Fact>
@@ -261,13 +319,11 @@ Public Class BillingTests
     End Sub
 
     <Fact>
-    Public Sub A_column_unticked_in_the_column_chooser_is_hidden_in_bill_review()
+    Public Sub A_column_unticked_in_the_column_chooser_is_hidden_in_bill_review_until_ticked_again()
         Dim b As Browser = _site.LoggedIn()
         SeedProject("CCC", "PCC")
         SeedTime("PCC", 2, 40)
         b.Get("Billing/BReview.aspx")
-        b.Post(Fields("txtFrom", "CCC", "txtTo", "CCC"), "lnkRefresh")
-        Assert.Contains(">Description<", b.Html)
         b.Post(Nothing, "LnkColChooser")
         Assert.Contains("window.open('../ColumnChooser.aspx'", b.Html)
         b.Get("ColumnChooser.aspx")
@@ -280,6 +336,12 @@ Public Class BillingTests
             Assert.Contains(">PCC<", b.Html)
             Assert.DoesNotContain(">Description<", b.Html)
             Assert.Contains(">Contract<", b.Html)
+            b.Post(Nothing, "LnkColChooser")
+            b.Get("ColumnChooser.aspx")
+            b.Click("cmdSave", Fields("chkColumns$6", "on"))
+            b.Get("Billing/BReview.aspx")
+            b.Post(Fields("txtFrom", "CCC", "txtTo", "CCC"), "lnkRefresh")
+            Assert.Contains(">Description<", b.Html)
         Finally
             'the saved columns (joint columns hidden) would hold for the other bill review tests
             _site.Execute("DELETE FROM BQSTable WHERE ParamName = 'DRARARA_SUPERVISOR_CCGRIDBRBR'")
@@ -304,10 +366,17 @@ Public Class BillingTests
         Return id
     End Function
 
-    Private Sub SeedManualInvoice(ByVal project As String, ByVal client As String, ByVal invNum As String, ByVal line As String, ByVal amount As Double)
-        Dim id As String = SeedInvoice(project, client, invNum, amount, -1)
-        _site.Execute("INSERT INTO ManInvDetail (ManInvDetailID, TransactionID, ManInvDetailDesc, ManInvDetailAmt, ManInvDetailTaxPerc, ManInvDetailTaxAmt, ManInvDetailTot, ExpFlag, ManInvItemType, ManInvLineNum) " &
-             "VALUES ('" & Guid.NewGuid().ToString() & "', '" & id & "', ?, ?, 0, 0, ?, 0, 1, 0)", line, amount, amount)
+    ''' <summary>A manual invoice of the given lines (description, amount, ...).</summary>
+    Private Sub SeedManualInvoice(ByVal project As String, ByVal client As String, ByVal invNum As String, ByVal ParamArray lines() As Object)
+        Dim total As Double = 0
+        For i As Integer = 1 To lines.Length - 1 Step 2
+            total += CDbl(lines(i))
+        Next
+        Dim id As String = SeedInvoice(project, client, invNum, total, -1)
+        For i As Integer = 0 To lines.Length - 2 Step 2
+            _site.Execute("INSERT INTO ManInvDetail (ManInvDetailID, TransactionID, ManInvDetailDesc, ManInvDetailAmt, ManInvDetailTaxPerc, ManInvDetailTaxAmt, ManInvDetailTot, ExpFlag, ManInvItemType, ManInvLineNum) " &
+                 "VALUES ('" & Guid.NewGuid().ToString() & "', '" & id & "', ?, ?, 0, 0, ?, 0, 1, ?)", lines(i), lines(i + 1), lines(i + 1), i \ 2)
+        Next
     End Sub
 
     ''' <summary>A posted, billable time entry of today by the supervisor.</summary>
