@@ -35,6 +35,18 @@ Public Class PeopleTests
     End Sub
 
     <Fact>
+    Public Sub A_client_account_totals_the_labour_of_all_its_projects()
+        Dim b As Browser = _site.LoggedInToNewDataFile()
+        b.Get("Client/Client.aspx")
+        b.Post(Fields("txtCliID", "C900", "txtCliCo", "Juliet"), "lnkSave")
+        _site.Execute("INSERT INTO Project(ProjectID, ClientID) VALUES('P91','C900'),('P92','C900')")
+        _site.Execute("INSERT INTO TimeEntry(TEID, ProjectID, TEDate, TEHours, TEBillRate, TECostRate, TETax1, TETax2, TETax3) VALUES" &
+            "('{44444444-4444-4444-4444-444444444441}','P91','2026-01-05 00:00:00',1,100,50,0,0,0),('{44444444-4444-4444-4444-444444444442}','P92','2026-01-06 00:00:00',2,100,50,0,0,0)")
+        b.SelectRow("gridClient", "C900")
+        Assert.Equal("$300.00", Value(b, "lblNetLaborBillAmt"))
+    End Sub
+
+    <Fact>
     Public Sub A_client_id_in_use_is_refused_and_a_client_with_projects_is_kept()
         Dim b As Browser = _site.LoggedInToNewDataFile()
         b.Get("Client/Client.aspx")

@@ -5,7 +5,7 @@
 '   a + b -> jetadd(a, b) (adds numbers, joins strings); a & b -> jetcat(a, b) (Null joins as '');
 '   ISNULL(x) / ISNULL(x, y) -> jetisnull(...); CONVERT(type, x) -> CAST(x AS type);
 '   {guid {...}} and GUID text -> lowercase GUID text; UPDATE .. SET T.c = -> SET c =; UNION (SELECT ..) ->
-'   UNION SELECT ..; DELETE T.c FROM -> DELETE FROM.
+'   UNION SELECT ..; IN((SELECT ..)) -> IN(SELECT ..); DELETE T.c FROM -> DELETE FROM.
 ' IIf, Coalesce, Abs, CASE, CAST and the aggregates are SQLite's own.
 
 Namespace Global.System.Data.OleDb
@@ -189,6 +189,12 @@ Namespace Global.System.Data.OleDb
                             items.RemoveAt(nx)
                             items.InsertRange(nx, g)
                             items.Insert(nx + g.Count, Tok(" "c, " "))
+                        End If
+                    End If
+                    If IsWord(it, "IN") AndAlso nextIsGroup Then
+                        Dim g As List(Of Item) = items(nx).Children.Where(Function(x) x.Kind <> " "c).ToList()
+                        If g.Count = 1 AndAlso g(0).Kind = "G"c AndAlso IsWord(g(0).Children.FirstOrDefault(Function(x) x.Kind <> " "c), "SELECT") Then
+                            items(nx).Children = g(0).Children                                   ' Jet: IN((SELECT ...))
                         End If
                     End If
                     If IsWord(it, "DELETE") AndAlso nx < items.Count AndAlso Not IsWord(items(nx), "FROM") Then
