@@ -301,7 +301,7 @@ Public Class PeopleTests
     End Sub
 
     <Fact>
-    Public Sub A_vendor_put_in_two_groups_is_shown_in_them_again()
+    Public Sub A_vendor_put_in_two_groups_is_shown_in_them_again_and_moved_or_taken_out()
         Dim b As Browser = _site.LoggedInToNewDataFile()
         _site.Execute("INSERT INTO EmployeeGroup(EGID, EGName, IsVendorGroup, IsInActive) VALUES('VG1','One',-1,0),('VG2','Two',-1,0),('VG3','Three',-1,0)")
         b.Get("Vendor/Vendor.aspx")
@@ -313,6 +313,11 @@ Public Class PeopleTests
         b.Get("Vendor/VendorGroup.aspx")
         Assert.True(IsTicked(b, "gridGroup", "chkSel", "VG3"))
         Assert.False(IsTicked(b, "gridGroup", "chkSel", "VG2"))
+        Dim vg1 As String = b.CheckBoxName("gridGroup", "chkSel", "VG1"), vg2 As String = b.CheckBoxName("gridGroup", "chkSel", "VG2"), vg3 As String = b.CheckBoxName("gridGroup", "chkSel", "VG3")
+        b.Post(Fields(vg1, "", vg2, "on", vg3, ""), "lnkSave")   ' an empty value posts a box unticked
+        Assert.Equal("VG2", _site.Scalar("SELECT group_concat(EGID) FROM EmployeeGroupDetail WHERE EmployeeID='V500' AND EGID LIKE 'VG%'"))
+        b.Post(Fields(vg1, "", vg2, "", vg3, ""), "lnkSave")
+        Assert.Equal(0L, _site.Scalar("SELECT COUNT(*) FROM EmployeeGroupDetail WHERE EmployeeID='V500' AND EGID LIKE 'VG%'"))
     End Sub
 
     <Theory>

@@ -375,19 +375,9 @@ Public Class VendorGroup
                 chk = FindControl("gridGroup$ctl" & TxtId & "$chkSel")
                 If Not chk Is Nothing Then
                     If chk.Checked = True Then
-                        If cGrpSel = "" Then
-                            cGrpSel = gridGroup.Items(intRecCount).Cells(1).Text
-                        Else
-                            cGrpSel = cGrpSel & "," & gridGroup.Items(intRecCount).Cells(1).Text
-                        End If
+                        cGrpSel = cGrpSel & gridGroup.Items(intRecCount).Cells(1).Text & ","
                     Else
-                        If chk.Checked = False Then
-                            If cGrpSel = "" Then
-                                cGrpUnSel = gridGroup.Items(intRecCount).Cells(1).Text
-                            Else
-                                cGrpUnSel = cGrpUnSel & "," & gridGroup.Items(intRecCount).Cells(1).Text
-                            End If
-                        End If
+                        cGrpUnSel = cGrpUnSel & gridGroup.Items(intRecCount).Cells(1).Text & ","
                     End If
                 End If
             Next
@@ -400,7 +390,7 @@ Public Class VendorGroup
 
             intcnt = GrpUnarray.Length
             If intcnt > 1 Then
-                For intRecCount = 0 To intcnt - 1
+                For intRecCount = 0 To intcnt - 2
                     sSql = "DELETE FROM EmployeeGroupDetail WHERE (EmployeeID = ? AND EGID = ?);"
                     l_Cmd = New System.Data.OleDb.OleDbCommand(sSql, Session("cnGlobal"))
                     l_Cmd.Parameters.AddWithValue("@EmployeeID", strEditId)
@@ -411,7 +401,7 @@ Public Class VendorGroup
             End If
             intcnt = Grparray.Length
             If intcnt > 1 Then
-                For intRecCount = 0 To intcnt - 1
+                For intRecCount = 0 To intcnt - 2
                     If ff_ChechDupe(strEditId, Grparray(intRecCount)) = False Then
                         strNewId = System.Guid.NewGuid
                         sSql = "INSERT INTO EmployeeGroupDetail(EGDetailID, EmployeeID, EGID) VALUES(? , ?, ?);"
