@@ -151,13 +151,13 @@ Public Class PeopleTests
     Public Sub A_client_filter_is_saved_and_shown_when_the_filter_page_opens_again()
         Dim b As Browser = _site.LoggedInToNewDataFile()
         b.Get("Client/Client.aspx")
-        b.Post(Fields("txtCliID", "C600", "txtCliCo", "Fox"), "lnkSave")
-        b.Post(Fields("txtCliID", "C601", "txtCliCo", "Golf"), "lnkSave")
+        b.Post(Fields("txtCliID", "C601", "txtCliCo", "Fox"), "lnkSave")
+        b.Post(Fields("txtCliID", "C6010", "txtCliCo", "Golf"), "lnkSave")
         b.Get("FilterPageClient.aspx")
-        b.Post(Fields(b.CheckBoxName("gridClient", "chkClie", "C601"), "on"), "lnkSaveClieFilters")
+        b.Post(Fields(b.CheckBoxName("gridClient", "chkClie", "C6010"), "on"), "lnkSaveClieFilters")
         b.Get("FilterPageClient.aspx")
-        Assert.Matches("name=""" & Regex.Escape(b.CheckBoxName("gridClient", "chkClie", "C601")) & """[^>]*checked", b.Html)
-        Assert.DoesNotMatch("name=""" & Regex.Escape(b.CheckBoxName("gridClient", "chkClie", "C600")) & """[^>]*checked", b.Html)
+        Assert.Matches("name=""" & Regex.Escape(b.CheckBoxName("gridClient", "chkClie", "C6010")) & """[^>]*checked", b.Html)
+        Assert.DoesNotMatch("name=""" & Regex.Escape(b.CheckBoxName("gridClient", "chkClie", "C601")) & """[^>]*checked", b.Html)
     End Sub
 
     <Fact>
@@ -321,18 +321,18 @@ Public Class PeopleTests
     End Sub
 
     <Theory>
-    <InlineData("FilterPageEmployee.aspx", "gridEmployee", "chkEmp", "INSERT INTO Employee(EmployeeID, EmpFName, EmpLName, Status) VALUES('F1','a','b','Active'),('F2','a','b','Active')")>
-    <InlineData("FilterPageActivity.aspx", "gridActivity", "chkSel", "INSERT INTO Activity(ActivityID, ActivityDescription) VALUES('F1','a'),('F2','b')")>
-    <InlineData("FilterPageExpense.aspx", "gridExpense", "chkSel", "INSERT INTO Expense(ExpID, ExpDescription) VALUES('F1','a'),('F2','b')")>
-    <InlineData("FilterPageProjectBI.aspx", "gridProject", "chkProj", "INSERT INTO Project(ProjectID, ProjectName, ProjectStatus) VALUES('F1','a','Active'),('F2','b','Active')")>
+    <InlineData("FilterPageEmployee.aspx", "gridEmployee", "chkEmp", "INSERT INTO Employee(EmployeeID, EmpFName, EmpLName, Status) VALUES('F1','a','b','Active'),('F10','a','b','Active')")>
+    <InlineData("FilterPageActivity.aspx", "gridActivity", "chkSel", "INSERT INTO Activity(ActivityID, ActivityDescription) VALUES('F1','a'),('F10','b')")>
+    <InlineData("FilterPageExpense.aspx", "gridExpense", "chkSel", "INSERT INTO Expense(ExpID, ExpDescription) VALUES('F1','a'),('F10','b')")>
+    <InlineData("FilterPageProjectBI.aspx", "gridProject", "chkProj", "INSERT INTO Project(ProjectID, ProjectName, ProjectStatus) VALUES('F1','a','Active'),('F10','b','Active')")>
     Public Sub A_filter_page_keeps_the_ticked_record(ByVal page As String, ByVal grid As String, ByVal box As String, ByVal rows As String)
         Dim b As Browser = _site.LoggedInToNewDataFile()
         _site.Execute(rows)
         b.Get(page)
-        b.Post(Fields(b.CheckBoxName(grid, box, "F2"), "on"), "lnkSaveProjFilters")
+        b.Post(Fields(b.CheckBoxName(grid, box, "F10"), "on"), "lnkSaveProjFilters")
         Assert.Contains("Changes Applied Successfully", b.Html)
         b.Get(page)
-        Assert.True(IsTicked(b, grid, box, "F2"))
+        Assert.True(IsTicked(b, grid, box, "F10"))
         Assert.False(IsTicked(b, grid, box, "F1"))
     End Sub
 

@@ -147,7 +147,7 @@ Partial Class FilterPaeProjectBI
             'load the filters
             For li_Loop As Integer = 0 To li_Count - 1
                 Dim lsprojectID As String = gridProject.Items(li_Loop).Cells(1).Text & ""
-                If lsprojectID <> "" AndAlso lsSettings.IndexOf(lsprojectID) >= 0 Then
+                If lsprojectID <> "" AndAlso lsSettings.IndexOf("'" & lsprojectID & "'") >= 0 Then
                     Dim lschkSelect As CheckBox
                     If li_Loop < 8 Then
                         lsChkBoxSuffix = 0 & CType(li_Loop + 2, String)

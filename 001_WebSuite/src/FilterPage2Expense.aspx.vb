@@ -295,9 +295,9 @@ Public Class FilterPageExpense
         If lsFilters <> "" Then
             For lnDG_ItemCount As Integer = 0 To lnGridCount - 1
                 Dim lsGDCell_Text As String = CStr(gridExpense.Items(lnDG_ItemCount).Cells(1).Text)
-                ' The stored list is quoted, comma-separated cell texts, matched here by
-                ' substring.
-                If lsFilters.IndexOf(lsGDCell_Text) >= 0 Then
+                ' The stored list is quoted, comma-separated cell texts; the quoted form stops
+                ' 'F1' from matching inside 'F10'.
+                If lsFilters.IndexOf("'" & lsGDCell_Text & "'") >= 0 Then
                     Dim lochkSelect As CheckBox
                     If lnDG_ItemCount < 8 Then
                         lsControlID = CStr(0) & CStr(lnDG_ItemCount + 2)

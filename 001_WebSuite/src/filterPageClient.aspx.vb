@@ -78,7 +78,7 @@ Public Class filterPageClient
         If lsFilters <> "" Then
             For z As Integer = 0 To intRowCount - 1
                 Dim lsCode As String = CType(gridClient.Items(z).Cells(1).Text, String)
-                If lsFilters.IndexOf(lsCode) >= 0 Then
+                If lsFilters.IndexOf("'" & lsCode & "'") >= 0 Then
                     Dim allControls As CheckBox
                     If z < 8 Then
                         strSGID = CType(0, String) & CType(z + 2, String)

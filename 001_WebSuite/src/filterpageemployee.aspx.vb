@@ -97,7 +97,7 @@ Public Class filterpageemployee
             For iRow = 0 To iEmployeeCount - 1
                 ' Cells(1) is read as the employee ID, and the saved list is searched for it.
                 sEmployeeID = gridEmployee.Items.Item(iRow).Cells(1).Text
-                If sSettingKey.IndexOf(sEmployeeID) >= 0 Then
+                If sSettingKey.IndexOf("'" & sEmployeeID & "'") >= 0 Then
                     ' Row N's checkbox is looked up by the unique ID suffix ctl(N+2), zero-padded
                     ' to two digits below 10. For example, row 3 gives "gridemployee$ctl05$chkEmp"
                     ' and row 8 gives "gridemployee$ctl10$chkEmp". This must match the same
