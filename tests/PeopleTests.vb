@@ -224,8 +224,6 @@ Public Class PeopleTests
         Assert.Equal("E300", Value(b, "txtEmpClone"))
         b.Post(Fields("txtCloneID", "E301"), "lnkSave")
         Assert.Equal("Ng", _site.Scalar("SELECT EmpLName FROM Employee WHERE EmployeeID='E301' AND IsSub=0"))
-        ' The page's markup keeps its answer for a second (OutputCache), and Mono serves a postback from it too.
-        Threading.Thread.Sleep(1100)
         b.Get("Employee/EmployeeClone.aspx")
         b.Post(Fields("txtCloneID", "E300"), "lnkSave")
         Assert.Contains("You have entered a duplicate Employee ID. Employee ID must be a unique value.", b.Html)

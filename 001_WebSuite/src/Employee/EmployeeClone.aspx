@@ -1,6 +1,5 @@
 <%@ page language="C#" autoeventwireup="false" codebehind="EmployeeClone.aspx.vb" inherits="WebSuite.EmployeeClone" enableEventValidation="false" enableViewStateMac="False" %>
 
-<%@ OutputCache Duration="1" Location="none" VaryByParam="*" %>
 
 <html xmlns="http://www.w3.org/1999/xhtml">
 <head runat="server">
