@@ -171,6 +171,22 @@ Public Class AdminTests
         Assert.Matches("name=""gridGroup\$ctl02\$chkSel"" checked=""checked""", b.Html)
     End Sub
 
+    <Fact>
+    Public Sub Every_activity_and_expense_code_is_listed_page_by_page()
+        Dim b As Browser = _site.LoggedInToNewDataFile()
+        For i As Integer = 1 To 11
+            _site.Insert("Activity", "ActivityID", "A" & i & ":", "ActivityCode", "A" & i, "ActivityDescription", "Code " & i)
+            _site.Insert("Expense", "ExpID", "X" & i & ":", "ExpCode", "X" & i, "ExpDescription", "Expense " & i)
+        Next
+        b.Get("Activity/ActivityCodes.aspx")
+        Assert.DoesNotContain("<td>GEN:VAC</td>", b.Html)
+        b.Post(Nothing, Regex.Match(b.Html, "__doPostBack\(&#39;(gridActivity\$ctl\d+\$ctl\d+)&#39;,&#39;&#39;\)"">&gt;<").Groups(1).Value)
+        Assert.Contains("<td>A9:</td>", b.Html)
+        Assert.Contains("<td>GEN:VAC</td>", b.Html)
+        b.Get("ExpenseCode.aspx")
+        Assert.Contains("<td>X9:</td>", b.Html)
+    End Sub
+
     ''' <summary>
     ''' Creates a service fee schedule in the window the page opens for it, then posts the page back as
     ''' that window's call to RefreshOpener does.

@@ -48,6 +48,7 @@ Public Class ActivityCodes
             fp_getUserSecurityActivity(Session("gs_UserID"))
             fp_ImplementSecurities()
             Dim stemp As String = "ORDER BY " & gf_GetSettings(CType(Session("cnGlobal"), System.Data.OleDb.OleDbConnection), "GRIDSORTFIELD_ACTIVITY", "ActivityID", True, Session("gs_UserID").ToUpper())
+            Session("fs_OrderBy_AC") = stemp
             fs_MaxRecords = gf_GetSettings(CType(Session("cnGlobal"), System.Data.OleDb.OleDbConnection), "MAX_RECORDS", Session("MaximumRecords"), False, "")
             fp_GetActivityCodeCustomLabel()
             fp_DisplayActivityCustomLabels()

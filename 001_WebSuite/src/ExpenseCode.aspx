@@ -3,7 +3,7 @@
 <head id="Head1" runat="server"><title></title></head>
 <body><form id="Form1" runat="server">
 <asp:Image id="imgCover" runat="server" />
-<asp:DataGrid id="gridExp" runat="server" AutoGenerateColumns="false" AllowPaging="true" AllowCustomPaging="true" AllowSorting="true"><Columns>
+<asp:DataGrid id="gridExp" runat="server" AutoGenerateColumns="false" AllowSorting="true"><Columns>
 <asp:ButtonColumn CommandName="Select" Text="Select" />
 <asp:BoundColumn DataField="ExpID" HeaderText="ExpID" SortExpression="ExpID" />
 <asp:BoundColumn DataField="ExpCode" HeaderText="ExpCode" SortExpression="ExpCode" />

@@ -2,7 +2,7 @@
 <html>
 <head id="Head1" runat="server"><title></title></head>
 <body><form id="Form1" runat="server">
-<asp:DataGrid id="gridActivity" runat="server" AutoGenerateColumns="false" AllowPaging="true" AllowCustomPaging="true" AllowSorting="true"><Columns>
+<asp:DataGrid id="gridActivity" runat="server" AutoGenerateColumns="false" AllowPaging="true" AllowSorting="true"><Columns>
 <asp:ButtonColumn CommandName="Select" Text="Select" />
 <asp:BoundColumn DataField="ActivityID" HeaderText="ActivityID" SortExpression="ActivityID" />
 <asp:BoundColumn DataField="ActivityCode" HeaderText="ActivityCode" SortExpression="ActivityCode" />
