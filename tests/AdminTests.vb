@@ -187,6 +187,22 @@ Public Class AdminTests
         Assert.Contains("<td>X9:</td>", b.Html)
     End Sub
 
+    <Fact>
+    Public Sub Every_group_is_listed_and_every_expense_group_can_be_ticked()
+        Dim b As Browser = _site.LoggedInToNewDataFile()
+        _site.Insert("Expense", "ExpID", "MIL:01", "ExpCode", "MIL", "ExpSub", "01", "ExpDescription", "Mileage")
+        For i As Integer = 1 To 12
+            _site.Insert("ExpenseGroup", "XGID", "G" & i.ToString("00"), "XGName", "Group " & i)
+        Next
+        b.Get("Groups.aspx?VWBY=Expense")
+        Assert.Contains("<td>G12</td>", b.Html)
+        b.Get("ExpenseCode.aspx")
+        b.SelectRow("gridExp", "MIL:01")
+        b.Get("ExpenseGroup.aspx")
+        b.ClickImage("cmdSave", Fields(b.CheckBoxName("gridGroup", "chkSel", "G12"), "on"))
+        Assert.Equal("G12", _site.Scalar("SELECT XGID FROM ExpenseGroupDetail WHERE ExpID = 'MIL:01'"))
+    End Sub
+
     ''' <summary>
     ''' Creates a service fee schedule in the window the page opens for it, then posts the page back as
     ''' that window's call to RefreshOpener does.

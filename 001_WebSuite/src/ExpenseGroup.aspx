@@ -3,7 +3,7 @@
 <head><title>ExpenseGroup</title></head>
 <body><form id="Form1" runat="server">
 <asp:Label id="lblNoGroup" runat="server" />
-<asp:DataGrid id="gridGroup" runat="server" AutoGenerateColumns="false" AllowPaging="true" AllowCustomPaging="true" AllowSorting="true"><Columns>
+<asp:DataGrid id="gridGroup" runat="server" AutoGenerateColumns="false" AllowPaging="true" PageSize="100" AllowSorting="true"><PagerStyle Visible="false" /><Columns>
 <asp:TemplateColumn><ItemTemplate> <asp:CheckBox id="chkSel" runat="server" />
 </ItemTemplate></asp:TemplateColumn><asp:BoundColumn DataField="XGID" HeaderText="XGID" SortExpression="XGID" />
 <asp:BoundColumn DataField="XGName" HeaderText="XGName" SortExpression="XGName" />

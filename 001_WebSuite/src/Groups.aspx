@@ -2,7 +2,7 @@
 <html>
 <head id="Head1" runat="server"><title></title></head>
 <body><form id="Form1" runat="server">
-<asp:DataGrid id="gridGrps" runat="server" AutoGenerateColumns="false" AllowPaging="true" AllowSorting="true"><Columns>
+<asp:DataGrid id="gridGrps" runat="server" AutoGenerateColumns="false" AllowSorting="true"><Columns>
 <asp:ButtonColumn CommandName="Select" Text="Select" />
 <asp:BoundColumn DataField="GID" HeaderText="GID" SortExpression="GID" />
 <asp:BoundColumn DataField="GNAME" HeaderText="GNAME" SortExpression="GNAME" />
