@@ -68,9 +68,9 @@
 <asp:BoundColumn DataField="Amount" HeaderText="Amount" SortExpression="Amount" />
 <asp:BoundColumn DataField="FSExpMarkup" HeaderText="FSExpMarkup" SortExpression="FSExpMarkup" />
 <asp:BoundColumn DataField="Reimbursable" HeaderText="Reimbursable" SortExpression="Reimbursable" />
-<asp:TemplateColumn />
-<asp:TemplateColumn />
-<asp:TemplateColumn />
+<asp:BoundColumn DataField="Tax1_Rate" HeaderText="Tax1_Rate" SortExpression="Tax1_Rate" />
+<asp:BoundColumn DataField="Tax2_Rate" HeaderText="Tax2_Rate" SortExpression="Tax2_Rate" />
+<asp:BoundColumn DataField="Tax3_Rate" HeaderText="Tax3_Rate" SortExpression="Tax3_Rate" />
 <asp:BoundColumn DataField="FSCounter" HeaderText="FSCounter" SortExpression="FSCounter" />
 </Columns></asp:DataGrid>
 <asp:TextBox id="TxtFSAssigned" runat="server" />
