@@ -204,6 +204,26 @@ Public Class AdminTests
         Assert.Equal("G12", _site.Scalar("SELECT XGID FROM ExpenseGroupDetail WHERE ExpID = 'MIL:01'"))
     End Sub
 
+    ''' <summary>Expense fee schedule EFS1 with lines for E1, E2 and E3 costing 2, 3 and 1, on its page.</summary>
+    Private Function ExpenseFeeScheduleOfThreeLines() As Browser
+        Dim b As Browser = _site.LoggedInToNewDataFile()
+        _site.Insert("FeeScheduleExp", "FSExpID", "EFS1", "FSName", "Standard expenses", "Status", "Active")
+        For i As Integer = 1 To 3
+            _site.Insert("FeeScheduleDetailExp", "FSCounter", Guid.NewGuid().ToString(), "FSExpID", "EFS1", "EmployeeID", "E" & i, "ExpID", "X" & i, "ExpCost", {2, 3, 1}(i - 1))
+        Next
+        b.Get("FeeSchedule/ExpenseFeeSchedule.aspx")
+        Return b
+    End Function
+
+    <Fact>
+    Public Sub The_expense_fee_schedule_line_selected_after_a_sort_is_the_one_deleted()
+        Dim b As Browser = ExpenseFeeScheduleOfThreeLines()
+        b.Post(Nothing, b.SelectTarget("grdExpenseFeeSchedule", "", "ExpCost"))
+        b.SelectRow("grdExpenseFeeSchedule", "E1")
+        b.ClickImage("cmdDelete")
+        Assert.Equal({"E2", "E3"}, _site.Rows("SELECT EmployeeID FROM FeeScheduleDetailExp ORDER BY EmployeeID"))
+    End Sub
+
     ''' <summary>
     ''' Creates a service fee schedule in the window the page opens for it, then posts the page back as
     ''' that window's call to RefreshOpener does.

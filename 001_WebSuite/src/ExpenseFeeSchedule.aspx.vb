@@ -816,7 +816,7 @@ Partial Public Class ExpenseFeeSchedule
     Private Sub fp_DelRecord()
         Try
             Dim lv_dtSDet As DataTable = CType(Session("dt_ExpScheduleDetails"), DataTable)
-            lv_dtSDet.Rows(grdExpenseFeeSchedule.SelectedIndex).Delete()
+            lv_dtSDet.Select("FSCounter='" & grdExpenseFeeSchedule.SelectedItem.Cells(12).Text.Trim & "'")(0).Delete()
             CType(Session("da_ExpScheduleDetails"), OleDb.OleDbDataAdapter).Update(lv_dtSDet)
 
             Call fp_floodGrid()
