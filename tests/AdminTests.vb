@@ -224,6 +224,14 @@ Public Class AdminTests
         Assert.Equal({"E2", "E3"}, _site.Rows("SELECT EmployeeID FROM FeeScheduleDetailExp ORDER BY EmployeeID"))
     End Sub
 
+    <Fact>
+    Public Sub Deleting_an_expense_fee_schedule_deletes_its_lines()
+        Dim b As Browser = ExpenseFeeScheduleOfThreeLines()
+        b.ClickImage("cmdDelScheduleID")
+        Assert.Equal(0L, _site.Scalar("SELECT COUNT(*) FROM FeeScheduleExp"))
+        Assert.Equal(0L, _site.Scalar("SELECT COUNT(*) FROM FeeScheduleDetailExp"))
+    End Sub
+
     ''' <summary>
     ''' Creates a service fee schedule in the window the page opens for it, then posts the page back as
     ''' that window's call to RefreshOpener does.

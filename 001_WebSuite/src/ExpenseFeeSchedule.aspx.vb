@@ -897,6 +897,8 @@ Partial Public Class ExpenseFeeSchedule
             Dim com As New OleDb.OleDbCommand(sqlStr, cn)
             com.Parameters.AddWithValue("@FSExpID", lv_str_DelID)
             com.ExecuteNonQuery()
+            com.CommandText = "DELETE FROM FeeScheduleDetailExp WHERE FSExpID = ?;"
+            com.ExecuteNonQuery()
         Catch ex As Exception
 
         End Try
