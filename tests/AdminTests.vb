@@ -232,6 +232,16 @@ Public Class AdminTests
         Assert.Equal(0L, _site.Scalar("SELECT COUNT(*) FROM FeeScheduleDetailExp"))
     End Sub
 
+    <Fact>
+    Public Sub The_expense_fee_schedule_sorts_its_own_lines_after_a_find_on_the_service_fee_schedule()
+        Dim b As Browser = ExpenseFeeScheduleOfThreeLines()
+        b.Get("FeeSchedule/ServiceFeeSchedule.aspx")
+        b.Click("cmdFind", Fields("txtFind", "NOBODY"))
+        b.Get("FeeSchedule/ExpenseFeeSchedule.aspx")
+        b.Post(Nothing, b.SelectTarget("grdExpenseFeeSchedule", "", "ExpCost"))
+        Assert.Equal(3, Regex.Matches(b.Html, "<td>E\d</td>").Count)
+    End Sub
+
     ''' <summary>
     ''' Creates a service fee schedule in the window the page opens for it, then posts the page back as
     ''' that window's call to RefreshOpener does.

@@ -43,6 +43,7 @@ Partial Public Class ExpenseFeeSchedule
         gp_AddGlobalClientVar(Me.Page)
         If IsPostBack = False Then
             Session("DelFS") = ""
+            Session("WhereClause") = ""
             Call fp_AssignCustomLabels() 'Assign the Expense Dropdown to the custom label.
             Call fp_adoptBrowserCompatability()
             Call fp_CheckSecurity(Session("gs_UserID"))
