@@ -12,7 +12,7 @@
 <asp:Label id="Label8" runat="server" />
 <asp:TextBox id="txtGrpID" runat="server" />
 <asp:TextBox id="txtGrpName" runat="server" />
-<asp:RequiredFieldValidator id="RequiredFieldValidator1" runat="server" ControlToValidate="txtGrpID" EnableClientScript="false" />
+<asp:RequiredFieldValidator id="RequiredFieldValidator1" runat="server" ControlToValidate="txtGrpID" ValidationGroup="Save" ErrorMessage="Enter a group ID." />
 <asp:CheckBox id="chkinactive" runat="server" />
 <asp:Panel id="pnlCtrls" runat="server"></asp:Panel>
 <asp:Label id="lblTitle" runat="server" />
@@ -26,8 +26,8 @@
 <asp:ImageButton id="cmdDelete" runat="server" AlternateText="cmdDelete" />
 <asp:LinkButton id="lnkNew" runat="server" Text="lnkNew" />
 <asp:ImageButton id="cmdNew" runat="server" AlternateText="cmdNew" />
-<asp:LinkButton id="lnkSave" runat="server" Text="lnkSave" />
-<asp:ImageButton id="cmdSave" runat="server" AlternateText="cmdSave" />
+<asp:LinkButton id="lnkSave" runat="server" Text="lnkSave" ValidationGroup="Save" />
+<asp:ImageButton id="cmdSave" runat="server" AlternateText="cmdSave" ValidationGroup="Save" OnClientClick="return Page_ClientValidate('Save');" />
 <asp:ImageButton id="cmdUpdate" runat="server" AlternateText="cmdUpdate" />
 <asp:LinkButton id="lnkUpdate" runat="server" Text="lnkUpdate" />
 <asp:ImageButton id="cmdHelp" runat="server" AlternateText="cmdHelp" />
