@@ -235,4 +235,13 @@ Public Class SettingsReportsTests
         Assert.DoesNotMatch("id=""imgEmployee""[^>]*aspNetDisabled", employee.Html)
     End Sub
 
+    <Fact>
+    Public Sub Each_browse_button_of_global_settings_opens_the_file_list_for_its_own_box()
+        Dim b As Browser = _site.LoggedInToNewDataFile()
+        b.Get("GlobalSettings.aspx")
+        Dim boxes As List(Of String) = Regex.Matches(b.Html, "<img[^>]*id=""cmdBrowse\w+""[^>]*folderlist.aspx\?frm=GlobalSettings&amp;txtBox=(\w+)&").Cast(Of Match)().Select(Function(m) m.Groups(1).Value).ToList()
+        Assert.Equal(Regex.Matches(b.Html, "<img[^>]*id=""cmdBrowse").Count, boxes.Distinct().Count())
+        Assert.All(boxes, Sub(box) Assert.Matches("<input[^>]*id=""" & box & """", b.Html))
+    End Sub
+
 End Class
