@@ -74,6 +74,9 @@ Public Class SettingsReportsTests
         b.Post(Fields("itxtMaxRecords", "250"), "lnkSave")
         b.Get("WebiSettings.aspx")
         Assert.Equal("250", b.FormFields()("itxtMaxRecords"))
+        ' A field code chosen from the list goes into the invoice number format.
+        b.Post(Fields("ddAvailableFields", "CLIENT ID", "itxtLastPrintInvoice", "{1000}-"), "ddAvailableFields")
+        Assert.Equal("{1000}-[CLIENTID]", b.FormFields()("itxtLastPrintInvoice"))
         b.Get("frmComp.aspx")
         b.Post(Fields("txtCity", "Oslo"), "lnkSave")
         b.Get("frmComp.aspx")

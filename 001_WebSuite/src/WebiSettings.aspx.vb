@@ -336,6 +336,14 @@ Public Class WebiSettings
             ' empty.
             Session("LastInvNum") = "{1000}"
         End If
+        ' The field codes fp_InsertCode puts into the invoice number format, after an empty entry.
+        ddAvailableFields.Items.Add("")
+        For Each ls_Field As String In New String() {" ID", " Name", " Company"}
+            ddAvailableFields.Items.Add(Session("Client_CustomLabel").ToString.ToUpper & ls_Field)
+        Next
+        For Each ls_Field As String In New String() {" ID", " Name", " Manager", " CODE", " PHASE"}
+            ddAvailableFields.Items.Add(Session("gs_Project_CusLabels_0").ToString.ToUpper & ls_Field)
+        Next
 
         itxtDateEntOlder.Text = gf_GetSettings(CType(Session("cnGlobal"), OleDbConnection), "DATE_ENT_OLDER", "365", False, "")
         itxtDateEntGreater.Text = gf_GetSettings(CType(Session("cnGlobal"), OleDbConnection), "DATE_ENT_GREATER", "365", False, "")
