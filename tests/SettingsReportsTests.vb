@@ -126,13 +126,17 @@ Public Class SettingsReportsTests
     End Sub
 
     <Fact>
-    Public Sub A_reports_navigator_link_opens_its_report_in_the_viewer()
+    Public Sub A_reports_navigator_link_opens_its_report_in_the_viewer_or_says_that_its_file_is_missing()
         ReportFile("Project", "Project Manager Billing Analysis.rpt")
         Dim b As Browser = _site.LoggedInToNewDataFile()
         b.Get("ReportsNavigator.aspx")
         b.Post(Nothing, "LinkPMBilling")
         Assert.Contains("window.open('WebiReports/Report_View.aspx'", b.Html)
         Assert.Contains("Reports\Project\Project Manager Billing Analysis.rpt</td>", ViewerTable(b))
+        b.Get("ReportsNavigator.aspx")
+        b.Post(Nothing, "LinkCashReceipt")
+        Assert.Matches("could not locate the following file\\n\\n.*Cash Receipt Journal.rpt\\n", b.Alerts())
+        Assert.DoesNotContain("Report_View.aspx", b.Html)
     End Sub
     <Fact>
     Public Sub A_report_file_browsed_from_the_report_list_fills_its_file_box_with_the_name_under_Reports()

@@ -9,7 +9,7 @@ Imports System.Data.OleDb
 Imports System.Web.HttpContext
 
 Public Module mdlReports
-    Private gs_ReportDir As String
+    Private gs_ReportDir As String = System.Web.HttpRuntime.AppDomainAppPath & "Reports"
 
     Private gs_Company_CusLabels(15) As String
     Private gs_Company_CusLabelsType(5) As String
@@ -329,8 +329,11 @@ Public Module mdlReports
         'Look for the report in alternative locations when it is not found
         If Not (System.IO.File.Exists(ls_ReportFile)) Then
 
-            'Try to see if report is located in gs_ReportDir 
-            Dim aa As String = gf_GetCorrectPath(gs_ReportDir, ls_ReportFile.Substring(ls_ReportFile.LastIndexOf("\")))
+            'Try to see if report is located in gs_ReportDir (a folder that is not there holds none)
+            Dim aa As String = ""
+            On Error Resume Next
+            aa = gf_GetCorrectPath(gs_ReportDir, ls_ReportFile.Substring(ls_ReportFile.LastIndexOf("\")))
+            On Error GoTo Err_PrintReportNET
             If aa <> "" Then
                 ls_ReportFile = aa
             Else
@@ -338,6 +341,7 @@ Public Module mdlReports
                 BadReportPath = BadReportPath & ls_ReportFile & vbLf & vbLf
                 BadReportPath = BadReportPath & " Please make sure the Project or Global settings are pointing" & vbLf
                 BadReportPath = BadReportPath & " to the correct file." & vbLf & vbLf
+                gp_PrintReportNET = BadReportPath
                 Exit Function
             End If
         End If
