@@ -123,6 +123,11 @@ Public Class SettingsReportsTests
         Dim table As String = ViewerTable(b)
         Assert.Contains("Reports\Project\Project List.rpt</td>", table)
         Assert.Contains("<th>Selection formula</th><td>({Project.ProjectID} = 'P1')</td>", table)
+        ' Opened again, the page shows the report chosen last time when it is chosen again.
+        b.Get("WebiReports/MoreReports.aspx")
+        b.Post(Fields("__EVENTARGUMENT", "ec|" & group), "tv")
+        b.Post(Fields("__EVENTARGUMENT", "sel|" & report), "tv")
+        Assert.Equal("\Project\Project List.rpt", b.Text("lblReportName"))
     End Sub
 
     <Fact>

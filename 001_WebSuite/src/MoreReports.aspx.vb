@@ -149,7 +149,7 @@ Partial Public Class MoreReports
             rpt_Name = rpt_Name.Substring(rpt_Name.IndexOf("/"))
             rpt_Name = rpt_Name.Replace("/", "\")
 
-            If Session("LastSelectedReport") = rpt_Name Then
+            If lblReportName.Text = rpt_Name Then
 
             Else
                 lblReportName.Text = rpt_Name
