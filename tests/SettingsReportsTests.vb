@@ -144,19 +144,25 @@ Public Class SettingsReportsTests
         Assert.DoesNotContain("Report_View.aspx", b.Html)
     End Sub
     <Fact>
-    Public Sub A_report_file_browsed_from_the_report_list_fills_its_file_box_with_the_name_under_Reports()
+    Public Sub A_report_file_browsed_from_the_report_list_is_kept_by_its_name_and_found_in_its_group_folder()
         ReportFile("Billing", "Browsed.rpt")
         Dim b As Browser = _site.LoggedInToNewDataFile()
         b.Get("ReportList/ReportList.aspx")
         Dim box As String = Regex.Match(b.Html, "window.open\(&#39;Resources.aspx\?reqtextbxName=(\w+)&#39;").Groups(1).Value
         Assert.Contains("id=""" & box & """", b.Html)
         b.Get("ReportList/Resources.aspx?reqtextbxName=" & box)
-        Dim chosen As String = Regex.Match(b.Html, "getElementById\(&#39;" & box & "&#39;\).value=&#39;([^&]*)&#39;;window.close\(\);"">[^<]*Browsed.rpt<").Groups(1).Value.Replace("\\", "\")
-        Assert.Equal("Billing\Browsed.rpt", chosen)
+        Dim chosen As String = Regex.Match(b.Html, "getElementById\(&#39;" & box & "&#39;\).value=&#39;([^&]*)&#39;;window.close\(\);"">Billing\\Browsed.rpt<").Groups(1).Value
+        Assert.Equal("Browsed.rpt", chosen)
         b.Get("ReportList/ReportList.aspx")
         b.Post(Nothing, "lnkNew")
-        b.Post(Fields("txtReportName", "Browsed Report", box, chosen, "txtGroupName", "Billing"), "lnkSave")
-        Assert.Equal("Billing\Browsed.rpt", _site.Scalar("SELECT ReportFileName FROM ReportList WHERE ReportName='Browsed Report'"))
+        b.Post(Fields("txtReportName", "Expense Fee Schedule Report", box, chosen, "txtGroupName", "Billing"), "lnkSave")
+        Assert.Equal("Browsed.rpt", _site.Scalar("SELECT ReportFileName FROM ReportList WHERE ReportName='Expense Fee Schedule Report'"))
+        ' The next report is not taken for the browsed one.
+        b.Post(Fields("txtReportName", "Typed Report", "txtReportFile", "Typed.rpt"), "lnkSave")
+        Assert.Contains("<td>Typed Report</td>", b.Html)
+        b.Get("ManagementNavigator.aspx")
+        b.Post(Nothing, "lnkrptEFS")
+        Assert.Matches("Reports.Billing.Browsed.rpt</td>", ViewerTable(b))
     End Sub
 
     <Fact>

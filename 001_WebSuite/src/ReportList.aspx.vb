@@ -329,6 +329,7 @@ Public Class ReportList
         txtGroupName.Text = ""
         txtReportFile.Text = ""
         txtReportName.Text = ""
+        Textbox1.Text = ""
     End Sub
     ''' <summary>
     ''' After a delete, reloads page 0 and selects its first row.

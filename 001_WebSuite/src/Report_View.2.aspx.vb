@@ -43,9 +43,10 @@ Partial Public Class Report_View
 
     ''' <summary>
     ''' Written from its callers: loads the report that Session("Report_Name") names (a file path, or a
-    ''' report name kept in ReportList), gives it the session's date and range filters as its selection
-    ''' formula and hands it to the viewer. A user barred from the report in ReportControl gets the
-    ''' security message; a report that cannot be loaded gets the error screen.
+    ''' report name kept in ReportList, its file under Reports or a group folder of it), gives it the
+    ''' session's date and range filters as its selection formula and hands it to the viewer. A user
+    ''' barred from the report in ReportControl gets the security message; a report that cannot be
+    ''' loaded gets the error screen.
     ''' </summary>
     Private Function InitCrystalViewer() As Boolean
         s_RName = Session("Report_Name") & ""
@@ -63,6 +64,9 @@ Partial Public Class Report_View
                         Return False
                     End If
                     s_RName = Request.PhysicalApplicationPath & "Reports\" & rd.GetValue(0)
+                    'or in the group folder under Reports that holds it
+                    Dim ls_InGroup As String = GetCorrectPath(Request.PhysicalApplicationPath & "Reports", "\" & rd.GetValue(0))
+                    If Not IO.File.Exists(s_RName) And ls_InGroup <> "" Then s_RName = ls_InGroup
                 End If
                 rd.Close()
             End If

@@ -1,8 +1,8 @@
 ''' <summary>
 ''' The report file picker that the report list's browse button opens (ReportList/Resources.aspx):
-''' lists the .rpt files under the site's Reports folder, named as ReportList.ReportFileName keeps them
-''' (relative to Reports, with backslashes); a file's link puts its name into the opener's
-''' reqtextbxName box and closes.
+''' lists the .rpt files under the site's Reports folder (shown relative to Reports); a file's link puts
+''' its bare file name, as ReportList.ReportFileName keeps it, into the opener's reqtextbxName box and
+''' closes.
 ''' </summary>
 Partial Public Class Resources
     Inherits System.Web.UI.Page
@@ -14,7 +14,7 @@ Partial Public Class Resources
             Dim ls_Name As String = ls_File.Substring(ls_Root.Length).TrimStart(IO.Path.DirectorySeparatorChar).Replace(IO.Path.DirectorySeparatorChar, "\"c)
             Dim lo_Link As New HyperLink
             lo_Link.Text = ls_Name
-            lo_Link.NavigateUrl = "javascript:window.opener.document.getElementById('" & Request.QueryString("reqtextbxName") & "').value='" & ls_Name.Replace("\", "\\").Replace("'", "\'") & "';window.close();"
+            lo_Link.NavigateUrl = "javascript:window.opener.document.getElementById('" & Request.QueryString("reqtextbxName") & "').value='" & IO.Path.GetFileName(ls_File).Replace("'", "\'") & "';window.close();"
             phList.Controls.Add(lo_Link)
             phList.Controls.Add(New LiteralControl("<br />"))
         Next
