@@ -262,4 +262,19 @@ Public Class SettingsReportsTests
         Assert.All(boxes, Sub(box) Assert.Matches("<input[^>]*id=""" & box & """", b.Html))
     End Sub
 
+    <Fact>
+    Public Sub An_employees_security_settings_are_saved_as_a_named_template()
+        Dim b As Browser = _site.LoggedInToNewDataFile()
+        b.Get("Employee/Employee.aspx")
+        b.Post(Fields("txtEmpID", "E300", "txtEmpFName", "Cy", "txtEmpLName", "Ng", "txtEmpBR", "100", "txtEmpCR", "50"), "lnkSave")
+        b.Get("UserManagement.aspx")
+        b.Post(Fields(Regex.Match(b.Html, "name=""(igridWebUsers\$ctl\d+\$chkUser)""").Groups(1).Value, "on"), "ilnkbtnSave")
+        b.Get("Security/FrmSecurity.aspx")
+        b.Post(Fields("ddlEmployee", "E300"), "ddlEmployee")
+        b.Get("NSS.aspx")
+        b.Post(Fields("cmdTemplate", "Custom"), "lnkSave")
+        Assert.Equal(_site.Rows("SELECT ModuleID, Settings FROM SecurityTable WHERE EmployeeID='E300' ORDER BY ModuleID"),
+                     _site.Rows("SELECT ModuleID, Settings FROM EmpSecurityTemplate WHERE SettingName='Custom' ORDER BY ModuleID"))
+    End Sub
+
 End Class

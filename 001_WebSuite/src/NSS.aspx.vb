@@ -114,7 +114,7 @@ Partial Public Class NSS
     End Sub
 
     Protected Sub btnSave_Click(ByVal sender As System.Object, ByVal e As System.Web.UI.ImageClickEventArgs) Handles btnSave.Click
-
+        fp_SaveTemp()
     End Sub
 
     Sub fp_LoadTemp()
@@ -280,6 +280,7 @@ Partial Public Class NSS
     End Sub
 
     Protected Sub lnkSave_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles lnkSave.Click
+        fp_SaveTemp()
     End Sub
 
     Sub fp_PopulateNSSCombo()
