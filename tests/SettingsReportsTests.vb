@@ -277,4 +277,25 @@ Public Class SettingsReportsTests
                      _site.Rows("SELECT ModuleID, Settings FROM EmpSecurityTemplate WHERE SettingName='Custom' ORDER BY ModuleID"))
     End Sub
 
+    <Fact>
+    Public Sub Printing_a_bill_or_an_invoice_hands_the_viewer_that_document()
+        Dim b As Browser = _site.LoggedInToNewDataFile()
+        _site.Insert("Client", "ClientID", "CPR", "ClientCompany", "Print Co", "Status", -1)
+        _site.Insert("Project", "ProjectID", "PPR", "ProjectName", "Print job", "ClientID", "CPR", "ProjectConType", "T&E", "EmployeeID", "SUPERVISOR", "Status", -1, "ProjectStatus", "Active")
+        _site.Insert("Activity", "ActivityID", "A1", "ActivityDescription", "Design")
+        _site.Insert("TimeEntry", "TEID", Guid.NewGuid().ToString(), "EmployeeID", "SUPERVISOR", "ProjectID", "PPR", "ActivityID", "A1", "TEDate", Today, "TEHours", 2, "TEBillRate", 50, "WUD", 1, "TEBillStatus", "L", "TEBill", -1, "TEPosted", -1)
+        Dim id As String = Guid.NewGuid().ToString()
+        _site.Insert("TransactionTable", "TransactionID", id, "TransactionInvNum", "8001", "ProjectID", "PPR", "ClientID", "CPR", "InvoiceDate", Today, "TransactionDate", Today, "TransactionInvBillAmt", 100, "TransactionInvSendBillFlag", "L", "CurrentMultiplier", 1, "EmployeeID", "SUPERVISOR")
+        b.Get("Billing/BReview.aspx")
+        b.Post(Fields("txtFrom", "CPR", "txtTo", "CPR"), "lnkRefresh")
+        b.SelectRow("gridBR")
+        b.Post(Nothing, "lnkPrint")
+        Assert.Contains("<th>Selection formula</th><td>{Project.ProjectID} = 'PPR'</td>", ViewerTable(b))
+        b.Get("Billing/InvReview.aspx")
+        b.Post(Fields("chkProj", "on", "txtProj", "PPR"), "lnkRefresh")
+        b.SelectRow("gridIR", "PPR")
+        b.Post(Nothing, "lnkPrint")
+        Assert.Contains("<th>Selection formula</th><td>{TransactionTable.TransactionID} = '" & id & "'</td>", ViewerTable(b))
+    End Sub
+
 End Class

@@ -44,9 +44,9 @@ Partial Public Class Report_View
     ''' <summary>
     ''' Written from its callers: loads the report that Session("Report_Name") names (a file path, or a
     ''' report name kept in ReportList, its file under Reports or a group folder of it), gives it the
-    ''' session's date and range filters as its selection formula and hands it to the viewer. A user
-    ''' barred from the report in ReportControl gets the security message; a report that cannot be
-    ''' loaded gets the error screen.
+    ''' session's date and range filters and the document the caller chose as its selection formula
+    ''' and hands it to the viewer. A user barred from the report in ReportControl gets the security
+    ''' message; a report that cannot be loaded gets the error screen.
     ''' </summary>
     Private Function InitCrystalViewer() As Boolean
         s_RName = Session("Report_Name") & ""
@@ -85,6 +85,18 @@ Partial Public Class Report_View
             filterProjectID("Project.ProjectID")
             filterClientID("Client.ClientID")
             Record_Selection = filterEmployeeID("Employee.EmployeeID")
+            'the document the caller chose: an invoice, a bill, a manual invoice or a payment
+            Dim ls_Chosen As String = ""
+            If Session("CalledFrom") = "Billing\InvReview.aspx" Then
+                ls_Chosen = "{TransactionTable.TransactionID} = " & FormulaString(Session("IR_TransID"))
+            ElseIf Session("CalledFrom") = "Billing\BReview.aspx" Then
+                ls_Chosen = "{Project.ProjectID} = " & FormulaString(Session("BR_TEDProjectID"))
+            ElseIf Session("Report_Name") = "Manual Invoice" Then
+                ls_Chosen = "{TransactionTable.TransactionInvNum} = " & FormulaString(Session("MI_InvNum"))
+            ElseIf Session("Report_Name") = "Account Transaction Details" And Session("PrevPayID") & "" <> "" Then
+                ls_Chosen = "{TransactionTable.PayID} = " & FormulaString(Session("PrevPayID"))
+            End If
+            If ls_Chosen <> "" Then Selection_Formula = IIf(Selection_Formula = "", ls_Chosen, Selection_Formula & " and " & ls_Chosen)
             crReportDocument.DataDefinition.RecordSelectionFormula = Selection_Formula
             Session("crReportDocument") = crReportDocument
             CrystalReportViewer1.ReportSource = crReportDocument
