@@ -4,26 +4,26 @@
 <body><form id="Form1" runat="server">
 <asp:Panel id="Panel4" runat="server"></asp:Panel>
 <asp:DataGrid id="igridWebUsers" runat="server" AutoGenerateColumns="false" AllowPaging="true" AllowCustomPaging="true" AllowSorting="true"><Columns>
-<asp:TemplateColumn><ItemTemplate> <asp:CheckBox id="chkUser" runat="server" Checked='<%# Convert.ToBoolean(Eval("IsWebSuiteUser")) %>' />
-</ItemTemplate></asp:TemplateColumn><asp:BoundColumn DataField="EmployeeID" HeaderText="EmployeeID" SortExpression="EmployeeID" />
-<asp:BoundColumn DataField="EmpLName" HeaderText="EmpLName" SortExpression="EmpLName" />
-<asp:BoundColumn DataField="EmpFName" HeaderText="EmpFName" SortExpression="EmpFName" />
+<asp:TemplateColumn HeaderText="Web user"><ItemTemplate> <asp:CheckBox id="chkUser" runat="server" Checked='<%# Convert.ToBoolean(Eval("IsWebSuiteUser")) %>' />
+</ItemTemplate></asp:TemplateColumn><asp:BoundColumn DataField="EmployeeID" HeaderText="Employee ID" SortExpression="EmployeeID" />
+<asp:BoundColumn DataField="EmpLName" HeaderText="Last name" SortExpression="EmpLName" />
+<asp:BoundColumn DataField="EmpFName" HeaderText="First name" SortExpression="EmpFName" />
 </Columns></asp:DataGrid>
-<asp:LinkButton id="lnkHelp" runat="server" Text="lnkHelp" />
-<asp:LinkButton id="ilnkbtnRefresh" runat="server" Text="ilnkbtnRefresh" />
-<asp:LinkButton id="ilnkbtnReturn" runat="server" Text="ilnkbtnReturn" />
-<asp:ImageButton id="ibtnSave" runat="server" AlternateText="ibtnSave" />
-<asp:LinkButton id="ilnkbtnSave" runat="server" Text="ilnkbtnSave" />
-<asp:ImageButton id="ibtnReturn" runat="server" AlternateText="ibtnReturn" />
-<asp:ImageButton id="ibtnRefresh" runat="server" AlternateText="ibtnRefresh" />
+<asp:LinkButton id="lnkHelp" runat="server" Text="Help" />
+<asp:LinkButton id="ilnkbtnRefresh" runat="server" Text="Refresh" />
+<asp:LinkButton id="ilnkbtnReturn" runat="server" Text="Close" />
+<asp:ImageButton id="ibtnSave" runat="server" AlternateText="Save" />
+<asp:LinkButton id="ilnkbtnSave" runat="server" Text="Save" />
+<asp:ImageButton id="ibtnReturn" runat="server" AlternateText="Close" />
+<asp:ImageButton id="ibtnRefresh" runat="server" AlternateText="Refresh" />
 <asp:Label id="lblRows" runat="server" />
-<asp:DropDownList id="ddRows" runat="server" AutoPostBack="true"><asp:ListItem Value="10">10</asp:ListItem><asp:ListItem Value="20">20</asp:ListItem><asp:ListItem Value="50">50</asp:ListItem><asp:ListItem Value="100">100</asp:ListItem></asp:DropDownList>
-<asp:CheckBox id="ichkOnlyWebUsers" runat="server" />
+Rows per page: <asp:DropDownList id="ddRows" runat="server" AutoPostBack="true"><asp:ListItem Value="10">10</asp:ListItem><asp:ListItem Value="20">20</asp:ListItem><asp:ListItem Value="50">50</asp:ListItem><asp:ListItem Value="100">100</asp:ListItem></asp:DropDownList><br />
+<asp:CheckBox id="ichkOnlyWebUsers" runat="server" Text="Show web users only" /><br />
 <asp:Panel id="pnlTop" runat="server"></asp:Panel>
-<asp:TextBox id="itxtNoOfAvailableLicense" runat="server" />
-<asp:TextBox id="itxtNoOfAssignedUsers" runat="server" />
+Licences available: <asp:TextBox id="itxtNoOfAvailableLicense" runat="server" /><br />
+Web users assigned: <asp:TextBox id="itxtNoOfAssignedUsers" runat="server" /><br />
 <asp:Label id="Label1" runat="server" />
-<asp:TextBox id="itxtnoOfLicense" runat="server" />
+Licences paid for: <asp:TextBox id="itxtnoOfLicense" runat="server" /><br />
 <asp:Label id="Label2" runat="server" />
 <asp:Label id="Label3" runat="server" />
 <asp:Panel id="Panel1" runat="server"></asp:Panel>

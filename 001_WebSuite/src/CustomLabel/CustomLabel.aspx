@@ -2,33 +2,33 @@
 <html>
 <head><title>CustomLabel</title><script type="text/javascript" src="../Script/CustomLabel.js"></script></head>
 <body><form id="form1" runat="server">
-<asp:ImageButton id="cmdUpdate" runat="server" AlternateText="cmdUpdate" />
-<asp:LinkButton id="lnkUpdate" runat="server" Text="lnkUpdate" />
-<asp:LinkButton id="lnkClose" runat="server" Text="lnkClose" />
-<asp:LinkButton id="lnkPrint" runat="server" Text="lnkPrint" />
-<asp:ImageButton id="cmdPrint" runat="server" AlternateText="cmdPrint" />
-<asp:LinkButton id="lnkHelp" runat="server" Text="lnkHelp" />
-<asp:LinkButton id="lnkDelete" runat="server" Text="lnkDelete" />
-<asp:ImageButton id="cmdDelete" runat="server" AlternateText="cmdDelete" />
-<asp:ImageButton id="cmdClose" runat="server" AlternateText="cmdClose" />
+<asp:ImageButton id="cmdUpdate" runat="server" AlternateText="Update" />
+<asp:LinkButton id="lnkUpdate" runat="server" Text="Update" />
+<asp:LinkButton id="lnkClose" runat="server" Text="Close" />
+<asp:LinkButton id="lnkPrint" runat="server" Text="Print" />
+<asp:ImageButton id="cmdPrint" runat="server" AlternateText="Print" />
+<asp:LinkButton id="lnkHelp" runat="server" Text="Help" />
+<asp:LinkButton id="lnkDelete" runat="server" Text="Reset" />
+<asp:ImageButton id="cmdDelete" runat="server" AlternateText="Reset" />
+<asp:ImageButton id="cmdClose" runat="server" AlternateText="Close" />
 <asp:Label id="lblMsg" runat="server" />
-<asp:ImageButton id="cmdHelp" runat="server" AlternateText="cmdHelp" />
+<asp:ImageButton id="cmdHelp" runat="server" AlternateText="Help" />
 <asp:Panel id="Panel1" runat="server"></asp:Panel>
 <asp:HiddenField id="hidoprstatus" runat="server" />
 <asp:Label id="Label2" runat="server" />
 <asp:Label id="Label8" runat="server" />
-<asp:DropDownList id="cmbMask" runat="server" />
-<asp:DropDownList id="cmbDataType" runat="server" />
-<asp:TextBox id="txtMask" runat="server" />
-<asp:TextBox id="txtcaption" runat="server" />
+Predefined masks: <asp:DropDownList id="cmbMask" runat="server" /><br />
+Data type: <asp:DropDownList id="cmbDataType" runat="server" /><br />
+Mask: <asp:TextBox id="txtMask" runat="server" /><br />
+Caption: <asp:TextBox id="txtcaption" runat="server" /><br />
 <asp:Label id="Label1" runat="server" />
 <asp:Panel id="Panel3" runat="server"></asp:Panel>
 <asp:Label id="Label3" runat="server" />
 <asp:Label id="Label4" runat="server" />
-<asp:TextBox id="lblTableName" runat="server" />
-<asp:TextBox id="lblFieldName" runat="server" />
+Table: <asp:TextBox id="lblTableName" runat="server" /><br />
+Field: <asp:TextBox id="lblFieldName" runat="server" /><br />
 <asp:Image id="Image1" runat="server" />
-<asp:TreeView id="trvCustomLabel" runat="server"><Nodes><asp:TreeNode Text="Custom Label">
+Choose a label: <asp:TreeView id="trvCustomLabel" runat="server"><Nodes><asp:TreeNode Text="Custom Label">
 <asp:TreeNode Text="Company"><asp:TreeNode Text="Caption" /><asp:TreeNode Text="Main Expense Tax (MET)" /><asp:TreeNode Text="Main Service Tax (MST)" /></asp:TreeNode>
 <asp:TreeNode Text="Employee"><asp:TreeNode Text="Caption" /><asp:TreeNode Text="Custom1" /><asp:TreeNode Text="Custom2" /><asp:TreeNode Text="Custom3" /><asp:TreeNode Text="Custom4" /><asp:TreeNode Text="Custom5" /></asp:TreeNode>
 <asp:TreeNode Text="Time Entry"><asp:TreeNode Text="Caption" /><asp:TreeNode Text="Flag1" /><asp:TreeNode Text="Flag2" /><asp:TreeNode Text="Flag3" /></asp:TreeNode>

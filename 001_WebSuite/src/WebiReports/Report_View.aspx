@@ -3,17 +3,17 @@
 <html>
 <head><title>Report_View</title></head>
 <body><form id="Form1" runat="server">
-<asp:LinkButton id="lnkExport" runat="server" Text="lnkExport" />
-<asp:DropDownList id="cmbExportType" runat="server" />
-<asp:ImageButton id="cmdClose" runat="server" AlternateText="cmdClose" />
-<asp:LinkButton id="lnkPrint" runat="server" Text="lnkPrint" />
-<asp:ImageButton id="cmdPrint" runat="server" AlternateText="cmdPrint" />
-<asp:LinkButton id="lnkHelp" runat="server" Text="lnkHelp" />
-<asp:LinkButton id="lnkClose" runat="server" Text="lnkClose" />
-<asp:LinkButton id="lnkfirst" runat="server" Text="lnkfirst" />
-<asp:LinkButton id="lnknext" runat="server" Text="lnknext" />
-<asp:LinkButton id="lnkprev" runat="server" Text="lnkprev" />
-<asp:LinkButton id="lnklnklast" runat="server" Text="lnklnklast" />
+<asp:LinkButton id="lnkExport" runat="server" Text="Export" />
+as <asp:DropDownList id="cmbExportType" runat="server" />
+<asp:ImageButton id="cmdClose" runat="server" AlternateText="Close" />
+<asp:LinkButton id="lnkPrint" runat="server" Text="Print" />
+<asp:ImageButton id="cmdPrint" runat="server" AlternateText="Print" />
+<asp:LinkButton id="lnkHelp" runat="server" Text="Help" />
+<asp:LinkButton id="lnkClose" runat="server" Text="Close" />
+<asp:LinkButton id="lnkfirst" runat="server" Text="First page" />
+<asp:LinkButton id="lnknext" runat="server" Text="Next page" />
+<asp:LinkButton id="lnkprev" runat="server" Text="Previous page" />
+<asp:LinkButton id="lnklnklast" runat="server" Text="Last page" />
 <asp:Label id="Label3" runat="server" />
 <asp:Panel id="Panel3" runat="server"></asp:Panel>
 <asp:Label id="Label1" runat="server" />
