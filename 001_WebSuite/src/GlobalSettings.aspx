@@ -1,6 +1,6 @@
 <%@ Page Language="C#" AutoEventWireup="false" Inherits="WebSuite.GlobalSettings" %>
 <html>
-<head><title>GlobalSettings</title></head>
+<head><title>GlobalSettings</title><script type="text/javascript" src="Script/General.js"></script><script type="text/javascript" src="Script/Settings.js"></script></head>
 <body><form id="form1" runat="server">
 <asp:Panel id="pnlOptions" runat="server"></asp:Panel>
 <asp:CheckBox id="ichkAutoCompleteProject" runat="server" Text="Mark projects completed in bill review" /><br />

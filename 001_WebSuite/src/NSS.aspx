@@ -1,5 +1,5 @@
 <%@ Page Language="C#" AutoEventWireup="false" Inherits="WebSuite.NSS" %>
-<html><head runat="server"><title></title></head><body>
+<html><head runat="server"><title></title><script type="text/javascript" src="Script/General.js"></script></head><body>
 <form id="Form1" runat="server">
 <asp:Label ID="lbl_first" runat="server" />
 <asp:Label ID="lbl_sec" runat="server" />

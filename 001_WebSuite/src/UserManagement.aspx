@@ -1,6 +1,6 @@
 <%@ Page Language="C#" AutoEventWireup="false" Inherits="WebSuite.UserManagement" %>
 <html>
-<head><title>UserManagement</title></head>
+<head><title>UserManagement</title><script type="text/javascript" src="Script/General.js"></script><script type="text/javascript" src="Script/Settings.js"></script></head>
 <body><form id="Form1" runat="server">
 <asp:Panel id="Panel4" runat="server"></asp:Panel>
 <asp:DataGrid id="igridWebUsers" runat="server" AutoGenerateColumns="false" AllowPaging="true" AllowCustomPaging="true" AllowSorting="true"><Columns>

@@ -1,6 +1,6 @@
 <%@ Page Language="C#" AutoEventWireup="false" Inherits="WebSuite.UserPreference" %>
 <html>
-<head><title>UserPreference</title></head>
+<head><title>UserPreference</title><script type="text/javascript" src="Script/General.js"></script></head>
 <body><form id="Form1" runat="server">
 <asp:LinkButton id="lnkSave" runat="server" Text="Save" />
 <asp:ImageButton id="cmdSave" runat="server" AlternateText="Save" />

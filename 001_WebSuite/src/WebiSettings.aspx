@@ -1,6 +1,6 @@
 <%@ Page Language="C#" AutoEventWireup="false" Inherits="WebSuite.WebiSettings" %>
 <html>
-<head><title>WebiSettings</title></head>
+<head><title>WebiSettings</title><script type="text/javascript" src="Script/General.js"></script><script type="text/javascript" src="Script/Settings.js"></script></head>
 <body><form id="Form1" runat="server">
 Standard hours per day: <asp:TextBox id="txtEmpStndHrsDay" runat="server" /><br />
 Expenses may be dated up to this many days ahead: <asp:TextBox id="itxtDateEntGreaterexp" runat="server" /><br />

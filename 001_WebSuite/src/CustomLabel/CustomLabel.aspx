@@ -1,6 +1,6 @@
 <%@ Page Language="C#" AutoEventWireup="false" Inherits="WebSuite.CustomLabel" %>
 <html>
-<head><title>CustomLabel</title><script type="text/javascript" src="../Script/CustomLabel.js"></script></head>
+<head><title>CustomLabel</title><script type="text/javascript" src="../Script/General.js"></script><script type="text/javascript" src="../Script/CustomLabel.js"></script></head>
 <body><form id="form1" runat="server">
 <asp:ImageButton id="cmdUpdate" runat="server" AlternateText="Update" />
 <asp:LinkButton id="lnkUpdate" runat="server" Text="Update" />

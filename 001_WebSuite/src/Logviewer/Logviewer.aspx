@@ -1,6 +1,6 @@
 <%@ Page Language="C#" AutoEventWireup="false" Inherits="WebSuite.Logviewer" %>
 <html>
-<head><title>Logviewer</title></head>
+<head><title>Logviewer</title><script type="text/javascript" src="../Script/General.js"></script></head>
 <body><form id="Form1" runat="server">
 <asp:Label id="lblAction" runat="server" />
 <asp:Label id="lblViewBy" runat="server" Text="View by:" />

@@ -1,6 +1,6 @@
 <%@ Page Language="C#" AutoEventWireup="false" Inherits="WebSuite.ReportList_ReportSecurity" %>
 <html>
-<head id="Head1" runat="server"><title>ReportList_ReportSecurity</title></head>
+<head id="Head1" runat="server"><title>ReportList_ReportSecurity</title><script type="text/javascript" src="../Script/General.js"></script></head>
 <body><form id="Form1" runat="server">
 <asp:Panel id="Panel2" runat="server"></asp:Panel>
 <asp:DataGrid id="gridReportSecurity" runat="server" AutoGenerateColumns="false" AllowPaging="true" AllowCustomPaging="true" AllowSorting="true"><Columns>

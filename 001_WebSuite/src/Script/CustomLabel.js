@@ -21,3 +21,18 @@ function clearControls(name, node) {
 }
 function chkIsGlobal(op) { return op != 'reset' || confirm('Reset the selected custom labels?'); }
 function FillMask() { var m = document.getElementById('cmbMask').value; document.getElementById('txtMask').value = m == 'None(Default)' ? '' : m; }
+// Mask box: keeps only the mask characters ( ) & ? 9 - : . ; a key in the predefined list copies its mask.
+function MaskItems(e) {
+    e = e || window.event;
+    if ((e.target || e.srcElement).id == 'cmbMask') { FillMask(); return true; }
+    var box = document.getElementById('txtMask'), kept = box.value.replace(/[^()&?9\-:.]/g, '');
+    if (kept != box.value) box.value = kept;
+    return true;
+}
+// Tree: the id of the node link clicked (its link fills the editor), so the click goes on.
+function GetTreeVwNodeId(e) {
+    e = e || window.event;
+    var a = e.target || e.srcElement;
+    while (a && a.tagName != 'A') a = a.parentNode;
+    return a ? a.id : true;
+}

@@ -1,8 +1,9 @@
 <%@ Page Language="C#" AutoEventWireup="false" Inherits="WebSuite.CopyTo" %>
 <html>
-<head runat="server"><title></title></head>
+<head runat="server"><title></title><script type="text/javascript" src="../Script/General.js"></script></head>
 <body>
 <form id="Form1" runat="server">
+<select id="lstMatch" size="6" style="display:none"></select>
 Copy the security settings of employee: <asp:TextBox ID="txtEmpClone" runat="server" /><br />
 <asp:Label ID="Label1" runat="server" />
 <asp:Label ID="Label2" runat="server" />

@@ -1,6 +1,6 @@
 <%@ Page Language="C#" AutoEventWireup="false" Inherits="WebSuite.MoreReports" %>
 <html>
-<head><title>MoreReports</title></head>
+<head><title>MoreReports</title><script type="text/javascript" src="../Script/General.js"></script></head>
 <body><form id="form1" runat="server">
 Choose a report: <asp:TreeView id="tv" runat="server" />
 <asp:Panel id="Panel1" runat="server"></asp:Panel>

@@ -1,7 +1,7 @@
 <%@ Page Language="C#" AutoEventWireup="false" Inherits="WebSuite.Report_View" %>
 <%@ Register TagPrefix="CR" Namespace="CrystalDecisions.Web" Assembly="WebSuite" %>
 <html>
-<head><title>Report_View</title></head>
+<head><title>Report_View</title><script type="text/javascript" src="../Script/General.js"></script><script type="text/javascript" src="../Script/Settings.js"></script></head>
 <body><form id="Form1" runat="server">
 <asp:LinkButton id="lnkExport" runat="server" Text="Export" />
 as <asp:DropDownList id="cmbExportType" runat="server" />
