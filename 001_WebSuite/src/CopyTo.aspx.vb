@@ -52,7 +52,7 @@ Public Class CopyTo
         fp_CreateClone()
     End Sub
 
-    Private Sub lnkSave_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub lnkSave_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles lnkSave.Click
         fp_CreateClone()
     End Sub
     Private Sub fp_CreateClone()
