@@ -1,6 +1,4 @@
-// Budget, estimate and fee schedule pages: the new-budget/new-estimate/new-schedule popups call this on their
-// opener after saving, so the opener posts back and picks up the new ID.
-function RefreshOpener() { __doPostBack("", ""); }
+// Budget and estimate pages (and converting a budget to an estimate): the client functions their code-behind attaches.
 
 // Budget and estimate line boxes: a blank box becomes 0, as the server turns it before saving, and a number
 // is rounded to the page's decimal places (txtDecPlaces).
