@@ -1,6 +1,5 @@
 // Client functions the time and expense pages call (plain versions).
 function showTEPages(id, url) { var f = document.getElementById('objiframe'); if (f) f.src = url; return false; }
-function OpenPage(url, name) { window.open(url, name); }
 // wbfrmPrintTC2 prints the week view's rows for Source=WeekView, SimpleTE's for SimpleTE, else the sheet view's.
 function PrintTEReport(view, page) { window.open('wbfrmPrintTC2.aspx?Source=' + view, 'PrintTC'); return false; }
 function PrintELReport(kind) { window.open(kind == 'EL2' ? 'wbfrmPrintEL2.aspx' : 'wbfrmPrintEL.aspx', 'PrintEL'); return false; }
@@ -42,7 +41,7 @@ function calculatetime() {
 function ChangeAHrs() { var a = teEl('txtaHours'), b = teEl('txtTEHours'); if (validateNumbers(a) && b && b.value == '') b.value = a.value; }
 function ChangeBHrs() { var a = teEl('txtaHours'), b = teEl('txtTEHours'); if (validateNumbers(b) && a && a.value == '') a.value = b.value; }
 // The week view shows (and prints) the employee or project typed; wait for the type-ahead to fill the box.
-function cmbEmpProj_onchange() { setTimeout(function () { if (teEl('cmdRefresh')) teEl('cmdRefresh').click(); }, 200); }
+function cmbEmpProj_onchange() { setTimeout(function () { if (teEl('cmdRefresh')) teEl('cmdRefresh').click(); }, 0); }
 
 // Expense log: amount = units x cost x (1 + markup%) x (1 + taxes%), as the save computes it.
 function CheckOverFlow(box) {
@@ -86,7 +85,7 @@ function SimpleTEOnFocus(box) {
 function SimpleTEOnChange(box) {
     teSetDirty('1');
     // The server reloads the project's activities when a row's project box posts back with the project id.
-    if (/\$txtProjectID$/.test(box.name) && box.value != '') setTimeout(function () { __doPostBack(box.id, box.value); }, 200);
+    if (/\$txtProjectID$/.test(box.name) && box.value != '') setTimeout(function () { __doPostBack(box.id, box.value); }, 0);
 }
 // Row totals (last column), day totals and the week total (footer), as the sheet shows them after a refresh.
 function SimpleTEOnBlur(box) {
