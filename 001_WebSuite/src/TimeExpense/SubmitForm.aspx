@@ -11,9 +11,9 @@
 <asp:RadioButton ID="rbEmpManager" runat="server" GroupName="Action" Text="Employee manager" />
 <asp:RadioButton ID="rbClientmanager" runat="server" GroupName="Action" Text="Client manager" />
 <asp:RadioButton ID="rbProjManager" runat="server" GroupName="Action" Text="Project manager" />
-<asp:ImageButton ID="imgbtnOK" runat="server" AlternateText="btnOK" />
-<asp:ImageButton ID="imgbtnCancel" runat="server" AlternateText="btnCancel" />
-<asp:DropDownList ID="cmbEmp" runat="server" />
+<asp:ImageButton ID="imgbtnOK" runat="server" AlternateText="OK" />
+<asp:ImageButton ID="imgbtnCancel" runat="server" AlternateText="Cancel" />
+Submit to employee: <asp:DropDownList ID="cmbEmp" runat="server" />
 <asp:LinkButton ID="lnkOK" runat="server" Text="OK" />
 <asp:Panel ID="Panel1" runat="server"></asp:Panel>
 </form>

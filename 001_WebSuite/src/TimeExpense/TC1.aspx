@@ -5,12 +5,12 @@
 <form id="Form1" runat="server">
 <script type="text/javascript" src="../Script/TimeExpense.js"></script>
 <asp:Label ID="lblCompany" runat="server" />
-<asp:TextBox ID="txtMsg" runat="server" />
-<asp:LinkButton ID="lnkPrintTE" runat="server" Text="PrintTE" />
-<asp:CheckBox ID="chkSubmitted" runat="server" />
+<asp:TextBox ID="txtMsg" Text="No entries to show." runat="server" />
+<asp:LinkButton ID="lnkPrintTE" runat="server" Text="Print time entries" />
+<asp:CheckBox ID="chkSubmitted" Text="Submitted only" runat="server" />
 <asp:LinkButton ID="lnkSubmit" runat="server" Text="Submit" />
 <asp:ImageButton ID="cmdSubmit" runat="server" AlternateText="Submit" />
-<asp:LinkButton ID="lnkLastTen" runat="server" Text="LastTen" />
+<asp:LinkButton ID="lnkLastTen" runat="server" Text="Last entries" />
 <asp:LinkButton ID="lnkClose" runat="server" Text="Close" />
 <asp:LinkButton ID="lnkHelp" runat="server" Text="Help" />
 <asp:LinkButton ID="lnkPrint" runat="server" Text="Print" />
@@ -19,95 +19,95 @@
 <asp:LinkButton ID="lnkFind" runat="server" Text="Find" />
 <asp:LinkButton ID="lnkNew" runat="server" Text="New" />
 <asp:ImageButton ID="cmdNew" runat="server" AlternateText="New" />
-<asp:RadioButton ID="rViewBy2" runat="server" />
+<asp:RadioButton ID="rViewBy2" Text="Calendar sets the entry date" runat="server" />
 <asp:Calendar ID="Calendar1" runat="server" />
 <asp:Panel ID="pnlCalendar" runat="server"></asp:Panel>
-<asp:Image ID="ImgCover" runat="server" AlternateText="ImgCover" />
+<asp:Image ID="ImgCover" runat="server" AlternateText="Click New or select an entry to edit it" />
 <asp:HiddenField ID="txtDecPlaces" runat="server" />
 <asp:LinkButton ID="lnkUpdate" runat="server" Text="Update" />
-<asp:CheckBox ID="chkFilters" runat="server" AutoPostBack="true" />
+<asp:CheckBox ID="chkFilters" Text="Filter the lists" runat="server" AutoPostBack="true" />
 <asp:Panel ID="pnlTB" runat="server"></asp:Panel>
 <asp:LinkButton ID="lnkToday" runat="server" Text="Today" />
-<asp:LinkButton ID="LnkEmpProjFilters" runat="server" Text="EmpProjFilters" />
-<asp:Label ID="lblRows" runat="server" />
+<asp:LinkButton ID="LnkEmpProjFilters" runat="server" Text="Employee/project list filters" />
+<asp:Label ID="lblRows" Text="Rows per page:" runat="server" />
 <asp:DropDownList ID="ddRows" runat="server" AutoPostBack="true"><asp:ListItem>10</asp:ListItem><asp:ListItem>20</asp:ListItem><asp:ListItem>30</asp:ListItem><asp:ListItem>50</asp:ListItem><asp:ListItem>100</asp:ListItem></asp:DropDownList>
-<asp:Label ID="lblViewBy" runat="server" />
-<asp:Label ID="lblEmpProj" runat="server" />
-<asp:Label ID="lblPeriod" runat="server" />
-<asp:Label ID="lblPeriodIncl" runat="server" />
 <asp:ImageButton ID="cmdRefresh" runat="server" AlternateText="Refresh" />
+<asp:Label ID="lblViewBy" Text="View by:" runat="server" />
 <asp:DropDownList ID="cmbViewBy" runat="server" AutoPostBack="true"><asp:ListItem>Employee</asp:ListItem><asp:ListItem>Project</asp:ListItem><asp:ListItem>Vendor</asp:ListItem></asp:DropDownList>
+<asp:Label ID="lblPeriod" Text="Period:" runat="server" />
 <asp:DropDownList ID="cmbPeriod" runat="server"><asp:ListItem>Day</asp:ListItem><asp:ListItem>Week</asp:ListItem><asp:ListItem>Bi-Weekly</asp:ListItem><asp:ListItem>Month</asp:ListItem><asp:ListItem>Bi-Monthly</asp:ListItem><asp:ListItem>Semi-Monthly</asp:ListItem><asp:ListItem>Year</asp:ListItem><asp:ListItem>All</asp:ListItem></asp:DropDownList>
-<asp:DropDownList ID="ddMonth" runat="server"><asp:ListItem>1</asp:ListItem><asp:ListItem>2</asp:ListItem><asp:ListItem>3</asp:ListItem><asp:ListItem>4</asp:ListItem><asp:ListItem>5</asp:ListItem><asp:ListItem>6</asp:ListItem><asp:ListItem>7</asp:ListItem><asp:ListItem>8</asp:ListItem><asp:ListItem>9</asp:ListItem><asp:ListItem>10</asp:ListItem><asp:ListItem>11</asp:ListItem><asp:ListItem>12</asp:ListItem></asp:DropDownList>
-<asp:DropDownList ID="ddDay" runat="server"><asp:ListItem>1</asp:ListItem><asp:ListItem>2</asp:ListItem><asp:ListItem>3</asp:ListItem><asp:ListItem>4</asp:ListItem><asp:ListItem>5</asp:ListItem><asp:ListItem>6</asp:ListItem><asp:ListItem>7</asp:ListItem><asp:ListItem>8</asp:ListItem><asp:ListItem>9</asp:ListItem><asp:ListItem>10</asp:ListItem><asp:ListItem>11</asp:ListItem><asp:ListItem>12</asp:ListItem><asp:ListItem>13</asp:ListItem><asp:ListItem>14</asp:ListItem><asp:ListItem>15</asp:ListItem><asp:ListItem>16</asp:ListItem><asp:ListItem>17</asp:ListItem><asp:ListItem>18</asp:ListItem><asp:ListItem>19</asp:ListItem><asp:ListItem>20</asp:ListItem><asp:ListItem>21</asp:ListItem><asp:ListItem>22</asp:ListItem><asp:ListItem>23</asp:ListItem><asp:ListItem>24</asp:ListItem><asp:ListItem>25</asp:ListItem><asp:ListItem>26</asp:ListItem><asp:ListItem>27</asp:ListItem><asp:ListItem>28</asp:ListItem><asp:ListItem>29</asp:ListItem><asp:ListItem>30</asp:ListItem><asp:ListItem>31</asp:ListItem></asp:DropDownList>
-<asp:DropDownList ID="ddYear" runat="server"><asp:ListItem>1980</asp:ListItem><asp:ListItem>1981</asp:ListItem><asp:ListItem>1982</asp:ListItem><asp:ListItem>1983</asp:ListItem><asp:ListItem>1984</asp:ListItem><asp:ListItem>1985</asp:ListItem><asp:ListItem>1986</asp:ListItem><asp:ListItem>1987</asp:ListItem><asp:ListItem>1988</asp:ListItem><asp:ListItem>1989</asp:ListItem><asp:ListItem>1990</asp:ListItem><asp:ListItem>1991</asp:ListItem><asp:ListItem>1992</asp:ListItem><asp:ListItem>1993</asp:ListItem><asp:ListItem>1994</asp:ListItem><asp:ListItem>1995</asp:ListItem><asp:ListItem>1996</asp:ListItem><asp:ListItem>1997</asp:ListItem><asp:ListItem>1998</asp:ListItem><asp:ListItem>1999</asp:ListItem><asp:ListItem>2000</asp:ListItem><asp:ListItem>2001</asp:ListItem><asp:ListItem>2002</asp:ListItem><asp:ListItem>2003</asp:ListItem><asp:ListItem>2004</asp:ListItem><asp:ListItem>2005</asp:ListItem><asp:ListItem>2006</asp:ListItem><asp:ListItem>2007</asp:ListItem><asp:ListItem>2008</asp:ListItem><asp:ListItem>2009</asp:ListItem><asp:ListItem>2010</asp:ListItem><asp:ListItem>2011</asp:ListItem><asp:ListItem>2012</asp:ListItem><asp:ListItem>2013</asp:ListItem><asp:ListItem>2014</asp:ListItem><asp:ListItem>2015</asp:ListItem><asp:ListItem>2016</asp:ListItem><asp:ListItem>2017</asp:ListItem><asp:ListItem>2018</asp:ListItem><asp:ListItem>2019</asp:ListItem><asp:ListItem>2020</asp:ListItem><asp:ListItem>2021</asp:ListItem><asp:ListItem>2022</asp:ListItem><asp:ListItem>2023</asp:ListItem><asp:ListItem>2024</asp:ListItem><asp:ListItem>2025</asp:ListItem><asp:ListItem>2026</asp:ListItem><asp:ListItem>2027</asp:ListItem><asp:ListItem>2028</asp:ListItem><asp:ListItem>2029</asp:ListItem><asp:ListItem>2030</asp:ListItem><asp:ListItem>2031</asp:ListItem><asp:ListItem>2032</asp:ListItem><asp:ListItem>2033</asp:ListItem><asp:ListItem>2034</asp:ListItem><asp:ListItem>2035</asp:ListItem><asp:ListItem>2036</asp:ListItem><asp:ListItem>2037</asp:ListItem><asp:ListItem>2038</asp:ListItem><asp:ListItem>2039</asp:ListItem><asp:ListItem>2040</asp:ListItem></asp:DropDownList>
+<asp:Label ID="lblPeriodIncl" Text="Period includes:" runat="server" />
+Month: <asp:DropDownList ID="ddMonth" runat="server"><asp:ListItem>1</asp:ListItem><asp:ListItem>2</asp:ListItem><asp:ListItem>3</asp:ListItem><asp:ListItem>4</asp:ListItem><asp:ListItem>5</asp:ListItem><asp:ListItem>6</asp:ListItem><asp:ListItem>7</asp:ListItem><asp:ListItem>8</asp:ListItem><asp:ListItem>9</asp:ListItem><asp:ListItem>10</asp:ListItem><asp:ListItem>11</asp:ListItem><asp:ListItem>12</asp:ListItem></asp:DropDownList>
+Day: <asp:DropDownList ID="ddDay" runat="server"><asp:ListItem>1</asp:ListItem><asp:ListItem>2</asp:ListItem><asp:ListItem>3</asp:ListItem><asp:ListItem>4</asp:ListItem><asp:ListItem>5</asp:ListItem><asp:ListItem>6</asp:ListItem><asp:ListItem>7</asp:ListItem><asp:ListItem>8</asp:ListItem><asp:ListItem>9</asp:ListItem><asp:ListItem>10</asp:ListItem><asp:ListItem>11</asp:ListItem><asp:ListItem>12</asp:ListItem><asp:ListItem>13</asp:ListItem><asp:ListItem>14</asp:ListItem><asp:ListItem>15</asp:ListItem><asp:ListItem>16</asp:ListItem><asp:ListItem>17</asp:ListItem><asp:ListItem>18</asp:ListItem><asp:ListItem>19</asp:ListItem><asp:ListItem>20</asp:ListItem><asp:ListItem>21</asp:ListItem><asp:ListItem>22</asp:ListItem><asp:ListItem>23</asp:ListItem><asp:ListItem>24</asp:ListItem><asp:ListItem>25</asp:ListItem><asp:ListItem>26</asp:ListItem><asp:ListItem>27</asp:ListItem><asp:ListItem>28</asp:ListItem><asp:ListItem>29</asp:ListItem><asp:ListItem>30</asp:ListItem><asp:ListItem>31</asp:ListItem></asp:DropDownList>
+Year: <asp:DropDownList ID="ddYear" runat="server"><asp:ListItem>1980</asp:ListItem><asp:ListItem>1981</asp:ListItem><asp:ListItem>1982</asp:ListItem><asp:ListItem>1983</asp:ListItem><asp:ListItem>1984</asp:ListItem><asp:ListItem>1985</asp:ListItem><asp:ListItem>1986</asp:ListItem><asp:ListItem>1987</asp:ListItem><asp:ListItem>1988</asp:ListItem><asp:ListItem>1989</asp:ListItem><asp:ListItem>1990</asp:ListItem><asp:ListItem>1991</asp:ListItem><asp:ListItem>1992</asp:ListItem><asp:ListItem>1993</asp:ListItem><asp:ListItem>1994</asp:ListItem><asp:ListItem>1995</asp:ListItem><asp:ListItem>1996</asp:ListItem><asp:ListItem>1997</asp:ListItem><asp:ListItem>1998</asp:ListItem><asp:ListItem>1999</asp:ListItem><asp:ListItem>2000</asp:ListItem><asp:ListItem>2001</asp:ListItem><asp:ListItem>2002</asp:ListItem><asp:ListItem>2003</asp:ListItem><asp:ListItem>2004</asp:ListItem><asp:ListItem>2005</asp:ListItem><asp:ListItem>2006</asp:ListItem><asp:ListItem>2007</asp:ListItem><asp:ListItem>2008</asp:ListItem><asp:ListItem>2009</asp:ListItem><asp:ListItem>2010</asp:ListItem><asp:ListItem>2011</asp:ListItem><asp:ListItem>2012</asp:ListItem><asp:ListItem>2013</asp:ListItem><asp:ListItem>2014</asp:ListItem><asp:ListItem>2015</asp:ListItem><asp:ListItem>2016</asp:ListItem><asp:ListItem>2017</asp:ListItem><asp:ListItem>2018</asp:ListItem><asp:ListItem>2019</asp:ListItem><asp:ListItem>2020</asp:ListItem><asp:ListItem>2021</asp:ListItem><asp:ListItem>2022</asp:ListItem><asp:ListItem>2023</asp:ListItem><asp:ListItem>2024</asp:ListItem><asp:ListItem>2025</asp:ListItem><asp:ListItem>2026</asp:ListItem><asp:ListItem>2027</asp:ListItem><asp:ListItem>2028</asp:ListItem><asp:ListItem>2029</asp:ListItem><asp:ListItem>2030</asp:ListItem><asp:ListItem>2031</asp:ListItem><asp:ListItem>2032</asp:ListItem><asp:ListItem>2033</asp:ListItem><asp:ListItem>2034</asp:ListItem><asp:ListItem>2035</asp:ListItem><asp:ListItem>2036</asp:ListItem><asp:ListItem>2037</asp:ListItem><asp:ListItem>2038</asp:ListItem><asp:ListItem>2039</asp:ListItem><asp:ListItem>2040</asp:ListItem></asp:DropDownList>
 <asp:LinkButton ID="lnkRefresh" runat="server" Text="Refresh" />
+<asp:Label ID="lblEmpProj" runat="server" />
 <asp:TextBox ID="txtEmpProj" runat="server" />
-<asp:LinkButton ID="lnkNextDay" runat="server" Text="NextDay" />
-<asp:LinkButton ID="lnkPreviousDay" runat="server" Text="PreviousDay" />
-<asp:Image ID="lstcmbEmp1" runat="server" AlternateText="lstcmbEmp1" />
+<asp:LinkButton ID="lnkNextDay" runat="server" Text="Next day" />
+<asp:LinkButton ID="lnkPreviousDay" runat="server" Text="Previous day" />
+<asp:Image ID="lstcmbEmp1" runat="server" AlternateText="Pick employee, project or vendor from list" />
 <asp:Panel ID="pnlSelection" runat="server"></asp:Panel>
-<asp:TextBox ID="txtActivity" runat="server" />
-<asp:TextBox ID="txtEmpProj2" runat="server" />
-<asp:Label ID="Label2" runat="server" />
-<asp:DropDownList ID="ddStartTime" runat="server" />
-<asp:LinkButton ID="lnkNextDay2" runat="server" Text="NextDay2" />
-<asp:LinkButton ID="lnkToday2" runat="server" Text="Today2" />
-<asp:CheckBox ID="chkSubmit" runat="server" />
-<asp:DropDownList ID="ddYear2" runat="server"><asp:ListItem>1980</asp:ListItem><asp:ListItem>1981</asp:ListItem><asp:ListItem>1982</asp:ListItem><asp:ListItem>1983</asp:ListItem><asp:ListItem>1984</asp:ListItem><asp:ListItem>1985</asp:ListItem><asp:ListItem>1986</asp:ListItem><asp:ListItem>1987</asp:ListItem><asp:ListItem>1988</asp:ListItem><asp:ListItem>1989</asp:ListItem><asp:ListItem>1990</asp:ListItem><asp:ListItem>1991</asp:ListItem><asp:ListItem>1992</asp:ListItem><asp:ListItem>1993</asp:ListItem><asp:ListItem>1994</asp:ListItem><asp:ListItem>1995</asp:ListItem><asp:ListItem>1996</asp:ListItem><asp:ListItem>1997</asp:ListItem><asp:ListItem>1998</asp:ListItem><asp:ListItem>1999</asp:ListItem><asp:ListItem>2000</asp:ListItem><asp:ListItem>2001</asp:ListItem><asp:ListItem>2002</asp:ListItem><asp:ListItem>2003</asp:ListItem><asp:ListItem>2004</asp:ListItem><asp:ListItem>2005</asp:ListItem><asp:ListItem>2006</asp:ListItem><asp:ListItem>2007</asp:ListItem><asp:ListItem>2008</asp:ListItem><asp:ListItem>2009</asp:ListItem><asp:ListItem>2010</asp:ListItem><asp:ListItem>2011</asp:ListItem><asp:ListItem>2012</asp:ListItem><asp:ListItem>2013</asp:ListItem><asp:ListItem>2014</asp:ListItem><asp:ListItem>2015</asp:ListItem><asp:ListItem>2016</asp:ListItem><asp:ListItem>2017</asp:ListItem><asp:ListItem>2018</asp:ListItem><asp:ListItem>2019</asp:ListItem><asp:ListItem>2020</asp:ListItem><asp:ListItem>2021</asp:ListItem><asp:ListItem>2022</asp:ListItem><asp:ListItem>2023</asp:ListItem><asp:ListItem>2024</asp:ListItem><asp:ListItem>2025</asp:ListItem><asp:ListItem>2026</asp:ListItem><asp:ListItem>2027</asp:ListItem><asp:ListItem>2028</asp:ListItem><asp:ListItem>2029</asp:ListItem><asp:ListItem>2030</asp:ListItem><asp:ListItem>2031</asp:ListItem><asp:ListItem>2032</asp:ListItem><asp:ListItem>2033</asp:ListItem><asp:ListItem>2034</asp:ListItem><asp:ListItem>2035</asp:ListItem><asp:ListItem>2036</asp:ListItem><asp:ListItem>2037</asp:ListItem><asp:ListItem>2038</asp:ListItem><asp:ListItem>2039</asp:ListItem><asp:ListItem>2040</asp:ListItem></asp:DropDownList>
-<asp:DropDownList ID="ddDay2" runat="server"><asp:ListItem>1</asp:ListItem><asp:ListItem>2</asp:ListItem><asp:ListItem>3</asp:ListItem><asp:ListItem>4</asp:ListItem><asp:ListItem>5</asp:ListItem><asp:ListItem>6</asp:ListItem><asp:ListItem>7</asp:ListItem><asp:ListItem>8</asp:ListItem><asp:ListItem>9</asp:ListItem><asp:ListItem>10</asp:ListItem><asp:ListItem>11</asp:ListItem><asp:ListItem>12</asp:ListItem><asp:ListItem>13</asp:ListItem><asp:ListItem>14</asp:ListItem><asp:ListItem>15</asp:ListItem><asp:ListItem>16</asp:ListItem><asp:ListItem>17</asp:ListItem><asp:ListItem>18</asp:ListItem><asp:ListItem>19</asp:ListItem><asp:ListItem>20</asp:ListItem><asp:ListItem>21</asp:ListItem><asp:ListItem>22</asp:ListItem><asp:ListItem>23</asp:ListItem><asp:ListItem>24</asp:ListItem><asp:ListItem>25</asp:ListItem><asp:ListItem>26</asp:ListItem><asp:ListItem>27</asp:ListItem><asp:ListItem>28</asp:ListItem><asp:ListItem>29</asp:ListItem><asp:ListItem>30</asp:ListItem><asp:ListItem>31</asp:ListItem></asp:DropDownList>
-<asp:Label ID="lblTEDate" runat="server" />
-<asp:Label ID="lblEmpProj2" runat="server" />
 <asp:Label ID="lblActivityID" runat="server" />
-<asp:Label ID="lblTEDescription" runat="server" />
+<asp:TextBox ID="txtActivity" runat="server" />
+<asp:Label ID="lblEmpProj2" runat="server" />
+<asp:TextBox ID="txtEmpProj2" runat="server" />
+<asp:Label ID="Label2" Text="Start time:" runat="server" />
+<asp:DropDownList ID="ddStartTime" runat="server" />
+<asp:LinkButton ID="lnkNextDay2" runat="server" Text="Next day" />
+<asp:LinkButton ID="lnkToday2" runat="server" Text="Today" />
+<asp:CheckBox ID="chkSubmit" Text="Submit for approval" runat="server" />
+<asp:Label ID="lblTEDate" Text="Entry date:" runat="server" />
+Month: <asp:DropDownList ID="ddMonth2" runat="server"><asp:ListItem>1</asp:ListItem><asp:ListItem>2</asp:ListItem><asp:ListItem>3</asp:ListItem><asp:ListItem>4</asp:ListItem><asp:ListItem>5</asp:ListItem><asp:ListItem>6</asp:ListItem><asp:ListItem>7</asp:ListItem><asp:ListItem>8</asp:ListItem><asp:ListItem>9</asp:ListItem><asp:ListItem>10</asp:ListItem><asp:ListItem>11</asp:ListItem><asp:ListItem>12</asp:ListItem></asp:DropDownList>
+Day: <asp:DropDownList ID="ddDay2" runat="server"><asp:ListItem>1</asp:ListItem><asp:ListItem>2</asp:ListItem><asp:ListItem>3</asp:ListItem><asp:ListItem>4</asp:ListItem><asp:ListItem>5</asp:ListItem><asp:ListItem>6</asp:ListItem><asp:ListItem>7</asp:ListItem><asp:ListItem>8</asp:ListItem><asp:ListItem>9</asp:ListItem><asp:ListItem>10</asp:ListItem><asp:ListItem>11</asp:ListItem><asp:ListItem>12</asp:ListItem><asp:ListItem>13</asp:ListItem><asp:ListItem>14</asp:ListItem><asp:ListItem>15</asp:ListItem><asp:ListItem>16</asp:ListItem><asp:ListItem>17</asp:ListItem><asp:ListItem>18</asp:ListItem><asp:ListItem>19</asp:ListItem><asp:ListItem>20</asp:ListItem><asp:ListItem>21</asp:ListItem><asp:ListItem>22</asp:ListItem><asp:ListItem>23</asp:ListItem><asp:ListItem>24</asp:ListItem><asp:ListItem>25</asp:ListItem><asp:ListItem>26</asp:ListItem><asp:ListItem>27</asp:ListItem><asp:ListItem>28</asp:ListItem><asp:ListItem>29</asp:ListItem><asp:ListItem>30</asp:ListItem><asp:ListItem>31</asp:ListItem></asp:DropDownList>
+Year: <asp:DropDownList ID="ddYear2" runat="server"><asp:ListItem>1980</asp:ListItem><asp:ListItem>1981</asp:ListItem><asp:ListItem>1982</asp:ListItem><asp:ListItem>1983</asp:ListItem><asp:ListItem>1984</asp:ListItem><asp:ListItem>1985</asp:ListItem><asp:ListItem>1986</asp:ListItem><asp:ListItem>1987</asp:ListItem><asp:ListItem>1988</asp:ListItem><asp:ListItem>1989</asp:ListItem><asp:ListItem>1990</asp:ListItem><asp:ListItem>1991</asp:ListItem><asp:ListItem>1992</asp:ListItem><asp:ListItem>1993</asp:ListItem><asp:ListItem>1994</asp:ListItem><asp:ListItem>1995</asp:ListItem><asp:ListItem>1996</asp:ListItem><asp:ListItem>1997</asp:ListItem><asp:ListItem>1998</asp:ListItem><asp:ListItem>1999</asp:ListItem><asp:ListItem>2000</asp:ListItem><asp:ListItem>2001</asp:ListItem><asp:ListItem>2002</asp:ListItem><asp:ListItem>2003</asp:ListItem><asp:ListItem>2004</asp:ListItem><asp:ListItem>2005</asp:ListItem><asp:ListItem>2006</asp:ListItem><asp:ListItem>2007</asp:ListItem><asp:ListItem>2008</asp:ListItem><asp:ListItem>2009</asp:ListItem><asp:ListItem>2010</asp:ListItem><asp:ListItem>2011</asp:ListItem><asp:ListItem>2012</asp:ListItem><asp:ListItem>2013</asp:ListItem><asp:ListItem>2014</asp:ListItem><asp:ListItem>2015</asp:ListItem><asp:ListItem>2016</asp:ListItem><asp:ListItem>2017</asp:ListItem><asp:ListItem>2018</asp:ListItem><asp:ListItem>2019</asp:ListItem><asp:ListItem>2020</asp:ListItem><asp:ListItem>2021</asp:ListItem><asp:ListItem>2022</asp:ListItem><asp:ListItem>2023</asp:ListItem><asp:ListItem>2024</asp:ListItem><asp:ListItem>2025</asp:ListItem><asp:ListItem>2026</asp:ListItem><asp:ListItem>2027</asp:ListItem><asp:ListItem>2028</asp:ListItem><asp:ListItem>2029</asp:ListItem><asp:ListItem>2030</asp:ListItem><asp:ListItem>2031</asp:ListItem><asp:ListItem>2032</asp:ListItem><asp:ListItem>2033</asp:ListItem><asp:ListItem>2034</asp:ListItem><asp:ListItem>2035</asp:ListItem><asp:ListItem>2036</asp:ListItem><asp:ListItem>2037</asp:ListItem><asp:ListItem>2038</asp:ListItem><asp:ListItem>2039</asp:ListItem><asp:ListItem>2040</asp:ListItem></asp:DropDownList>
+<asp:Label ID="lblTEDescription" Text="Description:" runat="server" />
 <asp:TextBox ID="txtTEDescription" runat="server" />
-<asp:Label ID="lblaHours" runat="server" />
-<asp:Label ID="lblTEHours" runat="server" />
-<asp:Label ID="lblTECostRate" runat="server" />
-<asp:Label ID="lblTEBillRate" runat="server" />
-<asp:Label ID="lblTETax1" runat="server" />
-<asp:Label ID="lblTETax2" runat="server" />
-<asp:Label ID="lblTETax3" runat="server" />
-<asp:Label ID="lblProjectName" runat="server" />
+<asp:Label ID="lblaHours" Text="Actual hours:" runat="server" />
 <asp:TextBox ID="txtaHours" runat="server" />
+<asp:Label ID="lblTEHours" Text="Hours to bill:" runat="server" />
 <asp:TextBox ID="txtTEHours" runat="server" />
+<asp:Label ID="lblTECostRate" Text="Cost rate:" runat="server" />
 <asp:TextBox ID="txtTECostRate" runat="server" />
+<asp:Label ID="lblTEBillRate" Text="Bill rate:" runat="server" />
 <asp:TextBox ID="txtTEBillRate" runat="server" />
+<asp:Label ID="lblTETax1" Text="Tax 1:" runat="server" />
 <asp:TextBox ID="txtTETax1" runat="server" />
+<asp:Label ID="lblTETax2" Text="Tax 2:" runat="server" />
 <asp:TextBox ID="txtTETax2" runat="server" />
+<asp:Label ID="lblTETax3" Text="Tax 3:" runat="server" />
 <asp:TextBox ID="txtTETax3" runat="server" />
+<asp:Label ID="lblProjectName" runat="server" />
 <asp:TextBox ID="txtProjectName" runat="server" />
-<asp:CheckBox ID="chkBillable" runat="server" />
-<asp:CheckBox ID="chkApproved" runat="server" />
-<asp:CheckBox ID="chkOT" runat="server" />
-<asp:CheckBox ID="chkXtra" runat="server" />
-<asp:CheckBox ID="chkComp" runat="server" />
-<asp:CheckBox ID="chkBillStatus" runat="server" />
-<asp:TextBox ID="txtTEMemo" runat="server" TextMode="MultiLine" />
-<asp:LinkButton ID="lnkEmpProj2Filters" runat="server" Text="EmpProj2Filters" />
-<asp:Label ID="Label1" runat="server" />
+<asp:CheckBox ID="chkBillable" Text="Billable" runat="server" />
+<asp:CheckBox ID="chkApproved" Text="Approved" runat="server" />
+<asp:CheckBox ID="chkOT" Text="Overtime" runat="server" />
+<asp:CheckBox ID="chkXtra" Text="Extra work" runat="server" />
+<asp:CheckBox ID="chkComp" Text="Comp time" runat="server" />
+<asp:CheckBox ID="chkBillStatus" Text="Billed" runat="server" />
+Memo: <asp:TextBox ID="txtTEMemo" runat="server" TextMode="MultiLine" />
+<asp:LinkButton ID="lnkEmpProj2Filters" runat="server" Text="Project/employee list filters" />
+<asp:Label ID="Label1" Text="Stop time:" runat="server" />
 <asp:DropDownList ID="ddStopTime" runat="server" />
-<asp:LinkButton ID="lnkPreviousDay2" runat="server" Text="PreviousDay2" />
-<asp:DropDownList ID="ddMonth2" runat="server"><asp:ListItem>1</asp:ListItem><asp:ListItem>2</asp:ListItem><asp:ListItem>3</asp:ListItem><asp:ListItem>4</asp:ListItem><asp:ListItem>5</asp:ListItem><asp:ListItem>6</asp:ListItem><asp:ListItem>7</asp:ListItem><asp:ListItem>8</asp:ListItem><asp:ListItem>9</asp:ListItem><asp:ListItem>10</asp:ListItem><asp:ListItem>11</asp:ListItem><asp:ListItem>12</asp:ListItem></asp:DropDownList>
-<asp:LinkButton ID="lnkActivityFilters" runat="server" Text="ActivityFilters" />
+<asp:LinkButton ID="lnkPreviousDay2" runat="server" Text="Previous day" />
+<asp:LinkButton ID="lnkActivityFilters" runat="server" Text="Activity list filters" />
 <asp:Label ID="Label3" runat="server" />
 <asp:Label ID="lblOther1" runat="server" />
 <asp:TextBox ID="txtTEOther1" runat="server" />
 <asp:CheckBox ID="chkFlag1" runat="server" />
 <asp:CheckBox ID="chkFlag2" runat="server" />
 <asp:CheckBox ID="chkFlag3" runat="server" />
-<asp:CheckBox ID="chkMatchByName" runat="server" />
-<asp:Image ID="lstcmbEmp2" runat="server" AlternateText="lstcmbEmp2" />
-<asp:Image ID="lstActivity" runat="server" AlternateText="lstActivity" />
+<asp:CheckBox ID="chkMatchByName" Text="Match by name" runat="server" />
+<asp:Image ID="lstcmbEmp2" runat="server" AlternateText="Pick project or employee from list" />
+<asp:Image ID="lstActivity" runat="server" AlternateText="Pick activity from list" />
 <asp:Panel ID="pnlMain" runat="server"></asp:Panel>
 <asp:Label ID="lblBillableHours" runat="server" />
 <asp:Label ID="lblTotHrs" runat="server" />
-<asp:RadioButton ID="rViewBy" runat="server" />
-<asp:TextBox ID="txtTEID" runat="server" />
-<asp:DataGrid ID="gridTE" runat="server" AutoGenerateColumns="false" AllowPaging="true" AllowCustomPaging="true" AllowSorting="true"><Columns><asp:ButtonColumn CommandName="Select" Text="Select" /><asp:TemplateColumn><HeaderTemplate><asp:CheckBox ID="chkSelectHeader" runat="server" /></HeaderTemplate><ItemTemplate> <asp:CheckBox ID="chkSelected" runat="server" /></ItemTemplate></asp:TemplateColumn><asp:BoundColumn DataField="TEID" HeaderText="TEID" SortExpression="TEID" /><asp:BoundColumn DataField="TEDate" HeaderText="TEDate" SortExpression="TEDate" /><asp:BoundColumn DataField="ProjectID" HeaderText="ProjectID" SortExpression="ProjectID" /><asp:BoundColumn DataField="EmployeeID" HeaderText="EmployeeID" SortExpression="EmployeeID" /><asp:BoundColumn DataField="ActivityID" HeaderText="ActivityID" SortExpression="ActivityID" /><asp:BoundColumn DataField="aHours" HeaderText="aHours" SortExpression="aHours" /><asp:BoundColumn DataField="TEHours" HeaderText="TEHours" SortExpression="TEHours" /><asp:BoundColumn DataField="TEDescription" HeaderText="TEDescription" SortExpression="TEDescription" /><asp:BoundColumn DataField="ProjectName" HeaderText="ProjectName" SortExpression="ProjectName" /><asp:BoundColumn DataField="TEBill" HeaderText="TEBill" SortExpression="TEBill" /><asp:BoundColumn DataField="TEPosted" HeaderText="TEPosted" SortExpression="TEPosted" /><asp:BoundColumn DataField="TEBillStatus" HeaderText="TEBillStatus" SortExpression="TEBillStatus" /><asp:BoundColumn DataField="TEMemoExists" HeaderText="TEMemoExists" SortExpression="TEMemoExists" /></Columns></asp:DataGrid>
-<asp:LinkButton ID="lnkCancelAll" runat="server" Text="CancelAll" />
+<asp:RadioButton ID="rViewBy" Text="Calendar sets the view date" runat="server" />
+Entry ID: <asp:TextBox ID="txtTEID" runat="server" />
+<asp:DataGrid ID="gridTE" runat="server" AutoGenerateColumns="false" AllowPaging="true" AllowCustomPaging="true" AllowSorting="true"><Columns><asp:ButtonColumn CommandName="Select" Text="Select" /><asp:TemplateColumn><HeaderTemplate><asp:CheckBox ID="chkSelectHeader" Text="Select all" runat="server" /></HeaderTemplate><ItemTemplate> <asp:CheckBox ID="chkSelected" runat="server" /></ItemTemplate></asp:TemplateColumn><asp:BoundColumn DataField="TEID" HeaderText="Entry ID" SortExpression="TEID" /><asp:BoundColumn DataField="TEDate" HeaderText="Date" SortExpression="TEDate" /><asp:BoundColumn DataField="ProjectID" HeaderText="Project ID" SortExpression="ProjectID" /><asp:BoundColumn DataField="EmployeeID" HeaderText="Employee ID" SortExpression="EmployeeID" /><asp:BoundColumn DataField="ActivityID" HeaderText="Activity ID" SortExpression="ActivityID" /><asp:BoundColumn DataField="aHours" HeaderText="Actual hours" SortExpression="aHours" /><asp:BoundColumn DataField="TEHours" HeaderText="Hours to bill" SortExpression="TEHours" /><asp:BoundColumn DataField="TEDescription" HeaderText="Description" SortExpression="TEDescription" /><asp:BoundColumn DataField="ProjectName" HeaderText="Project name" SortExpression="ProjectName" /><asp:BoundColumn DataField="TEBill" HeaderText="Billable" SortExpression="TEBill" /><asp:BoundColumn DataField="TEPosted" HeaderText="Approved" SortExpression="TEPosted" /><asp:BoundColumn DataField="TEBillStatus" HeaderText="Bill status" SortExpression="TEBillStatus" /><asp:BoundColumn DataField="TEMemoExists" HeaderText="Memo" SortExpression="TEMemoExists" /></Columns></asp:DataGrid>
+<asp:LinkButton ID="lnkCancelAll" runat="server" Text="Cancel" />
 <asp:LinkButton ID="lnkDelete" runat="server" Text="Delete" />
-<asp:ImageButton ID="cmdCancelAll" runat="server" AlternateText="CancelAll" />
+<asp:ImageButton ID="cmdCancelAll" runat="server" AlternateText="Cancel" />
 <asp:ImageButton ID="cmdDelete" runat="server" AlternateText="Delete" />
 <asp:LinkButton ID="lnkSave" runat="server" Text="Save" />
 <asp:ImageButton ID="cmdSave" runat="server" AlternateText="Save" />

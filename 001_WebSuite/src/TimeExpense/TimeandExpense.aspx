@@ -15,11 +15,11 @@
 <asp:Panel ID="pnlTabReviewer" runat="server"></asp:Panel>
 <asp:Panel ID="pnlTabReports" runat="server"></asp:Panel>
 <asp:Panel ID="pnlTabSettings" runat="server"></asp:Panel>
-<asp:LinkButton ID="lnkSheetView" runat="server" Text="SheetView" />
-<asp:LinkButton ID="lnkCalView" runat="server" Text="CalView" />
-<asp:LinkButton ID="lnkEL" runat="server" Text="EL" />
+<asp:LinkButton ID="lnkSheetView" runat="server" Text="Sheet view" />
+<asp:LinkButton ID="lnkCalView" runat="server" Text="Week view" />
+<asp:LinkButton ID="lnkEL" runat="server" Text="Expense log" />
 <asp:LinkButton ID="lnkTimer" runat="server" Text="Timer" />
-<asp:LinkButton ID="lnkSimpleTE" runat="server" Text="SimpleTE" />
+<asp:LinkButton ID="lnkSimpleTE" runat="server" Text="Simple time sheet" />
 <asp:LinkButton ID="lnkReviewer" runat="server" Text="Reviewer" />
 <asp:LinkButton ID="lnkReports" runat="server" Text="Reports" />
 <asp:LinkButton ID="lnkSettings" runat="server" Text="Settings" />

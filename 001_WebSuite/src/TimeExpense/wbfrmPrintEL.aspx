@@ -5,7 +5,7 @@
 <form id="Form1" runat="server">
 <script type="text/javascript" src="../Script/TimeExpense.js"></script>
 <asp:Label ID="lblCoName" runat="server" />
-<asp:LinkButton ID="lnkShowMemos" runat="server" Text="ShowMemos" />
+<asp:LinkButton ID="lnkShowMemos" runat="server" Text="Show memos" />
 <asp:Label ID="Label2" runat="server" />
 <asp:Label ID="Label1" runat="server" />
 <asp:Label ID="lblProjName" runat="server" />
