@@ -35,6 +35,18 @@ Public Class PeopleTests
     End Sub
 
     <Fact>
+    Public Sub A_client_account_totals_the_labour_of_all_its_projects()
+        Dim b As Browser = _site.LoggedInToNewDataFile()
+        b.Get("Client/Client.aspx")
+        b.Post(Fields("txtCliID", "C900", "txtCliCo", "Juliet"), "lnkSave")
+        _site.Execute("INSERT INTO Project(ProjectID, ClientID) VALUES('P91','C900'),('P92','C900')")
+        _site.Execute("INSERT INTO TimeEntry(TEID, ProjectID, TEDate, TEHours, TEBillRate, TECostRate, TETax1, TETax2, TETax3) VALUES" &
+            "('{44444444-4444-4444-4444-444444444441}','P91','2026-01-05 00:00:00',1,100,50,0,0,0),('{44444444-4444-4444-4444-444444444442}','P92','2026-01-06 00:00:00',2,100,50,0,0,0)")
+        b.SelectRow("gridClient", "C900")
+        Assert.Equal("$300.00", Value(b, "lblNetLaborBillAmt"))
+    End Sub
+
+    <Fact>
     Public Sub A_client_id_in_use_is_refused_and_a_client_with_projects_is_kept()
         Dim b As Browser = _site.LoggedInToNewDataFile()
         b.Get("Client/Client.aspx")
@@ -139,13 +151,13 @@ Public Class PeopleTests
     Public Sub A_client_filter_is_saved_and_shown_when_the_filter_page_opens_again()
         Dim b As Browser = _site.LoggedInToNewDataFile()
         b.Get("Client/Client.aspx")
-        b.Post(Fields("txtCliID", "C600", "txtCliCo", "Fox"), "lnkSave")
-        b.Post(Fields("txtCliID", "C601", "txtCliCo", "Golf"), "lnkSave")
+        b.Post(Fields("txtCliID", "C601", "txtCliCo", "Fox"), "lnkSave")
+        b.Post(Fields("txtCliID", "C6010", "txtCliCo", "Golf"), "lnkSave")
         b.Get("FilterPageClient.aspx")
-        b.Post(Fields(b.CheckBoxName("gridClient", "chkClie", "C601"), "on"), "lnkSaveClieFilters")
+        b.Post(Fields(b.CheckBoxName("gridClient", "chkClie", "C6010"), "on"), "lnkSaveClieFilters")
         b.Get("FilterPageClient.aspx")
-        Assert.Matches("name=""" & Regex.Escape(b.CheckBoxName("gridClient", "chkClie", "C601")) & """[^>]*checked", b.Html)
-        Assert.DoesNotMatch("name=""" & Regex.Escape(b.CheckBoxName("gridClient", "chkClie", "C600")) & """[^>]*checked", b.Html)
+        Assert.Matches("name=""" & Regex.Escape(b.CheckBoxName("gridClient", "chkClie", "C6010")) & """[^>]*checked", b.Html)
+        Assert.DoesNotMatch("name=""" & Regex.Escape(b.CheckBoxName("gridClient", "chkClie", "C601")) & """[^>]*checked", b.Html)
     End Sub
 
     <Fact>
@@ -212,8 +224,6 @@ Public Class PeopleTests
         Assert.Equal("E300", Value(b, "txtEmpClone"))
         b.Post(Fields("txtCloneID", "E301"), "lnkSave")
         Assert.Equal("Ng", _site.Scalar("SELECT EmpLName FROM Employee WHERE EmployeeID='E301' AND IsSub=0"))
-        ' The page's markup keeps its answer for a second (OutputCache), and Mono serves a postback from it too.
-        Threading.Thread.Sleep(1100)
         b.Get("Employee/EmployeeClone.aspx")
         b.Post(Fields("txtCloneID", "E300"), "lnkSave")
         Assert.Contains("You have entered a duplicate Employee ID. Employee ID must be a unique value.", b.Html)
@@ -289,7 +299,7 @@ Public Class PeopleTests
     End Sub
 
     <Fact>
-    Public Sub A_vendor_put_in_two_groups_is_shown_in_them_again()
+    Public Sub A_vendor_put_in_two_groups_is_shown_in_them_again_and_moved_or_taken_out()
         Dim b As Browser = _site.LoggedInToNewDataFile()
         _site.Execute("INSERT INTO EmployeeGroup(EGID, EGName, IsVendorGroup, IsInActive) VALUES('VG1','One',-1,0),('VG2','Two',-1,0),('VG3','Three',-1,0)")
         b.Get("Vendor/Vendor.aspx")
@@ -301,21 +311,26 @@ Public Class PeopleTests
         b.Get("Vendor/VendorGroup.aspx")
         Assert.True(IsTicked(b, "gridGroup", "chkSel", "VG3"))
         Assert.False(IsTicked(b, "gridGroup", "chkSel", "VG2"))
+        Dim vg1 As String = b.CheckBoxName("gridGroup", "chkSel", "VG1"), vg2 As String = b.CheckBoxName("gridGroup", "chkSel", "VG2"), vg3 As String = b.CheckBoxName("gridGroup", "chkSel", "VG3")
+        b.Post(Fields(vg1, "", vg2, "on", vg3, ""), "lnkSave")   ' an empty value posts a box unticked
+        Assert.Equal("VG2", _site.Scalar("SELECT group_concat(EGID) FROM EmployeeGroupDetail WHERE EmployeeID='V500' AND EGID LIKE 'VG%'"))
+        b.Post(Fields(vg1, "", vg2, "", vg3, ""), "lnkSave")
+        Assert.Equal(0L, _site.Scalar("SELECT COUNT(*) FROM EmployeeGroupDetail WHERE EmployeeID='V500' AND EGID LIKE 'VG%'"))
     End Sub
 
     <Theory>
-    <InlineData("FilterPageEmployee.aspx", "gridEmployee", "chkEmp", "INSERT INTO Employee(EmployeeID, EmpFName, EmpLName, Status) VALUES('F1','a','b','Active'),('F2','a','b','Active')")>
-    <InlineData("FilterPageActivity.aspx", "gridActivity", "chkSel", "INSERT INTO Activity(ActivityID, ActivityDescription) VALUES('F1','a'),('F2','b')")>
-    <InlineData("FilterPageExpense.aspx", "gridExpense", "chkSel", "INSERT INTO Expense(ExpID, ExpDescription) VALUES('F1','a'),('F2','b')")>
-    <InlineData("FilterPageProjectBI.aspx", "gridProject", "chkProj", "INSERT INTO Project(ProjectID, ProjectName, ProjectStatus) VALUES('F1','a','Active'),('F2','b','Active')")>
+    <InlineData("FilterPageEmployee.aspx", "gridEmployee", "chkEmp", "INSERT INTO Employee(EmployeeID, EmpFName, EmpLName, Status) VALUES('F1','a','b','Active'),('F10','a','b','Active')")>
+    <InlineData("FilterPageActivity.aspx", "gridActivity", "chkSel", "INSERT INTO Activity(ActivityID, ActivityDescription) VALUES('F1','a'),('F10','b')")>
+    <InlineData("FilterPageExpense.aspx", "gridExpense", "chkSel", "INSERT INTO Expense(ExpID, ExpDescription) VALUES('F1','a'),('F10','b')")>
+    <InlineData("FilterPageProjectBI.aspx", "gridProject", "chkProj", "INSERT INTO Project(ProjectID, ProjectName, ProjectStatus) VALUES('F1','a','Active'),('F10','b','Active')")>
     Public Sub A_filter_page_keeps_the_ticked_record(ByVal page As String, ByVal grid As String, ByVal box As String, ByVal rows As String)
         Dim b As Browser = _site.LoggedInToNewDataFile()
         _site.Execute(rows)
         b.Get(page)
-        b.Post(Fields(b.CheckBoxName(grid, box, "F2"), "on"), "lnkSaveProjFilters")
+        b.Post(Fields(b.CheckBoxName(grid, box, "F10"), "on"), "lnkSaveProjFilters")
         Assert.Contains("Changes Applied Successfully", b.Html)
         b.Get(page)
-        Assert.True(IsTicked(b, grid, box, "F2"))
+        Assert.True(IsTicked(b, grid, box, "F10"))
         Assert.False(IsTicked(b, grid, box, "F1"))
     End Sub
 

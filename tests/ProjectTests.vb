@@ -34,14 +34,16 @@ Public Class ProjectTests
         NewBudget(b, "BJOB")
         b.Get("Budget/Budget.aspx")
         b.Post(Fields("ddBudgetId", "BJOB"), "ddBudgetId")
+        b.ClickImage("cmdUpdate", Fields("txtMiscAmt", "200"))
         AddActivityLine(b, "10", "100")
         Assert.Equal("$1,000.00", b.FormFields()("txtLabTotal"))
+        Assert.Equal("$1,200.00", b.FormFields()("txtTotal"))
         Assert.Contains("value=""$1,000.00""", b.Html)
 
         b.SelectRow("gridService", "DESIGN")
         Assert.Equal("10", b.FormFields()("txtHrs"))
         b.ClickImage("cmdUpdate", Fields("txtHrs", "12"))
-        Assert.Equal("$1,200.00", b.FormFields()("txtTotal"))
+        Assert.Equal("$1,400.00", b.FormFields()("txtTotal"))
 
         b.SelectRow("gridService", "DESIGN")
         b.ClickImage("cmdDelete")
@@ -112,7 +114,7 @@ Public Class ProjectTests
     End Sub
 
     <Fact>
-    Public Sub A_new_project_shows_in_the_all_projects_group()
+    Public Sub A_new_project_shows_in_the_all_projects_group_and_the_group_window_names_it()
         Dim b As Browser = _site.LoggedIn()
         NewClient(b)
         b.Get("Project/Project.aspx")
@@ -120,6 +122,8 @@ Public Class ProjectTests
         b.ClickImage("cmdSave", Fields("txtCode", "P800", "txtPhase", "01", "txtName", "Grouped", "txtClientAjax", "C1", "txtMangr", "supervisor", "cmbContractType", "Hourly"))
         SelectProject(b, "P800:01")
         b.Get("Project/ProjectGroup.aspx")
+        Assert.Equal("Grouped", b.Text("lblProjName"))
+        Assert.Equal("supervisor", b.Text("lblProjMan"))
         Dim allRow As Match = Regex.Match(b.Html, "<tr[^>]*>(?:(?!</tr>).)*>ALL<(?:(?!</tr>).)*</tr>", RegexOptions.Singleline)
         Assert.True(allRow.Success)
         Assert.Matches("<input[^>]*chkSel[^>]*checked", allRow.Value)
@@ -297,13 +301,41 @@ Public Class ProjectTests
         NewProject(b, "P790", "Costs")
         NewEmployee(b, "E790")
         OpenProjectControl2(b, "P790:01")
-        b.Post(Fields("txtEmployee", "E790", "txtActivity", "GEN:HOL", "txtControlHours", "5"), "lnkSave")
-        b.Post(Nothing, "lnkNew")
+        ' Stored out of ID order: the grid shows GEN:HOL first.
         b.Post(Fields("txtEmployee", "E790", "txtExpense", "MILES", "txtControlUnits", "2"), "lnkSave")
+        b.Post(Nothing, "lnkNew")
+        b.Post(Fields("txtEmployee", "E790", "txtActivity", "GEN:HOL", "txtControlHours", "5"), "lnkSave")
         b.SelectRow("gridEmpControlData", "MILES")
         Assert.Equal("MILES", b.FormFields()("txtExpense"))
         Assert.Equal("2", b.FormFields()("txtControlUnits"))
         Assert.Equal("", b.FormFields()("txtActivity"))
+    End Sub
+
+    <Fact>
+    Public Sub ProjectControl2_with_security_on_opens_for_the_supervisor_and_refuses_an_employee_without_the_view_right()
+        Dim b As Browser = _site.LoggedInToNewDataFile()
+        Try
+            NewProject(b, "P840", "Secured")
+            NewEmployee(b, "E840")
+            b.Get("UserManagement.aspx")
+            b.Post(Fields(b.CheckBoxName("igridWebUsers", "chkUser", "E840"), "on"), "ilnkbtnSave")
+            b.Get("Security/FrmSecurity.aspx")
+            b.Post(Fields("ddlEmployee", "SUPERVISOR"), "ddlEmployee")
+            b.Click("cmdSave", Fields("rptModules$ctl00$chkFlags$0", "on"))
+            b.Post(Fields("ddlEmployee", "E840"), "ddlEmployee")
+            b.Click("cmdSave", Fields("rptModules$ctl02$chkFlags$0", ""))
+            b = _site.LoggedIn()
+            OpenProjectControl2(b, "P840:01")
+            Assert.Equal("P840:01", b.FormFields()("txtProject"))
+
+            Dim employee As Browser = _site.Browser()
+            employee.Get("default.aspx")
+            employee.Click("cmdOK", Fields("txtID", "E840", "txtPW", "E840"))
+            OpenProjectControl2(employee, "P840:01")
+            Assert.Matches("<left><font face=Arial><b>You don't have \w+ Permissions to access this page", employee.Html)
+        Finally
+            _site.NewDataFile()
+        End Try
     End Sub
 
     ''' <summary>The Assign page's row (its tr) for this project.</summary>
@@ -370,9 +402,11 @@ Public Class ProjectTests
         b.ClickImage("cmdNewOk", Fields("txtID", "EJOB", "txtDesc", "estimate"))
         b.Get("Estimate/Estimate.aspx")
         b.Post(Fields("ddEstimateId", "EJOB"), "ddEstimateId")
+        b.ClickImage("cmdUpdate", Fields("txtMiscAmt", "25"))
         b.Post(Fields("txtact", "DESIGN"), "txtact")
         b.ClickImage("cmdSave", Fields("txtHrs", "4", "txtRate", "25"))
         Assert.Equal("$100.00", b.FormFields()("txtLabTotal"))
+        Assert.Equal("$125.00", b.FormFields()("txtTotal"))
 
         b.SelectRow("gridService", "DESIGN")
         b.ClickImage("cmdUpdate", Fields("txtHrs", "6"))

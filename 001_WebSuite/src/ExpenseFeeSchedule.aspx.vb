@@ -43,6 +43,7 @@ Partial Public Class ExpenseFeeSchedule
         gp_AddGlobalClientVar(Me.Page)
         If IsPostBack = False Then
             Session("DelFS") = ""
+            Session("WhereClause") = ""
             Call fp_AssignCustomLabels() 'Assign the Expense Dropdown to the custom label.
             Call fp_adoptBrowserCompatability()
             Call fp_CheckSecurity(Session("gs_UserID"))
@@ -816,7 +817,7 @@ Partial Public Class ExpenseFeeSchedule
     Private Sub fp_DelRecord()
         Try
             Dim lv_dtSDet As DataTable = CType(Session("dt_ExpScheduleDetails"), DataTable)
-            lv_dtSDet.Rows(grdExpenseFeeSchedule.SelectedIndex).Delete()
+            lv_dtSDet.Select("FSCounter='" & grdExpenseFeeSchedule.SelectedItem.Cells(12).Text.Trim & "'")(0).Delete()
             CType(Session("da_ExpScheduleDetails"), OleDb.OleDbDataAdapter).Update(lv_dtSDet)
 
             Call fp_floodGrid()
@@ -896,6 +897,8 @@ Partial Public Class ExpenseFeeSchedule
             cn = Session("cnGlobal")
             Dim com As New OleDb.OleDbCommand(sqlStr, cn)
             com.Parameters.AddWithValue("@FSExpID", lv_str_DelID)
+            com.ExecuteNonQuery()
+            com.CommandText = "DELETE FROM FeeScheduleDetailExp WHERE FSExpID = ?;"
             com.ExecuteNonQuery()
         Catch ex As Exception
 

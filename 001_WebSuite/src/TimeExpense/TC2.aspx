@@ -1,9 +1,8 @@
 <%@ Page Language="C#" AutoEventWireup="false" Inherits="WebSuite.TC2" %>
 <html>
-<head><title></title></head>
+<head><title></title><script type="text/javascript" src="../Script/General.js"></script><script type="text/javascript" src="../Script/TimeExpense.js"></script></head>
 <body>
 <form id="Form1" runat="server">
-<script type="text/javascript" src="../Script/TimeExpense.js"></script>
 <asp:Label ID="lblTETax2" Text="Tax 2:" runat="server" />
 <asp:TextBox ID="txtTETax2" runat="server" />
 <asp:Label ID="lblTETax3" Text="Tax 3:" runat="server" />
@@ -114,6 +113,7 @@ Year: <asp:DropDownList ID="ddYear2" runat="server"><asp:ListItem>1980</asp:List
 <asp:TextBox ID="txtTEHours" runat="server" />
 <asp:Label ID="lblTETax1" Text="Tax 1:" runat="server" />
 <asp:TextBox ID="txtTETax1" runat="server" />
+<select id="lstMatch" size="6" style="display:none"></select>
 </form>
 </body>
 </html>
