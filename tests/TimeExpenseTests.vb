@@ -90,7 +90,7 @@ Public Class TimeExpenseTests
         Assert.Matches(">9</td>\s*</tr>", b.GridRow("gridTE", "PW"))
 
         b.Get("TimeExpense/SimpleTE.aspx")
-        b.ClickImage("cmdRefresh", Fields("txtEmpProj", "E1"))
+        b.Post(Fields("txtEmpProj", "E1"), "lnkRefresh")
         Dim todaysHours As Func(Of String) = Function()
                                                  Dim shown As Dictionary(Of String, String) = b.FormFields()
                                                  Dim row As String = shown.First(Function(kv) kv.Key.EndsWith("$txtProjectID") AndAlso kv.Value = "PW").Key.Replace("$txtProjectID", "")
@@ -99,6 +99,8 @@ Public Class TimeExpenseTests
         Assert.Equal("2", todaysHours())
         b.Post(Nothing, "lnkNext")
         Assert.Equal("9", todaysHours())
+        b.Get("TimeExpense/wbfrmPrintTC2.aspx?Source=SimpleTE")
+        Assert.Single(Regex.Matches(b.Html, ">Week work<"))
     End Sub
 
     <Fact>

@@ -67,13 +67,12 @@ Public Class wbfrmPrintTC2
                 Source = Request.QueryString("Source")
                 Show = Request.QueryString("Show")
 
-                ' TC_Where is taken from the week view, kept as-is for SimpleTE, or taken from the
-                ' single view. Every query below appends " AND ..." to it, so it must already hold
-                ' a WHERE clause.
+                ' TC_Where is taken from the week view, the simple sheet or the single view. Every
+                ' query below appends " AND ..." to it, so it must already hold a WHERE clause.
                 If Source = "WeekView" Then
                     Session("TC_Where") = Session("TCWV_Where")
                 ElseIf Source = "SimpleTE" Then
-
+                    Session("TC_Where") = Session("TCST_Where")
                 Else
                     Session("TC_Where") = Session("TCSV_Where")
                 End If
