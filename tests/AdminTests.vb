@@ -218,7 +218,7 @@ Public Class AdminTests
     <Fact>
     Public Sub The_expense_fee_schedule_line_selected_after_a_sort_is_the_one_deleted()
         Dim b As Browser = ExpenseFeeScheduleOfThreeLines()
-        b.Post(Nothing, b.SelectTarget("grdExpenseFeeSchedule", "", "ExpCost"))
+        b.Post(Nothing, b.SelectTarget("grdExpenseFeeSchedule", "", "Cost"))
         b.SelectRow("grdExpenseFeeSchedule", "E1")
         b.ClickImage("cmdDelete")
         Assert.Equal({"E2", "E3"}, _site.Rows("SELECT EmployeeID FROM FeeScheduleDetailExp ORDER BY EmployeeID"))
@@ -238,7 +238,7 @@ Public Class AdminTests
         b.Get("FeeSchedule/ServiceFeeSchedule.aspx")
         b.Click("cmdFind", Fields("txtFind", "NOBODY"))
         b.Get("FeeSchedule/ExpenseFeeSchedule.aspx")
-        b.Post(Nothing, b.SelectTarget("grdExpenseFeeSchedule", "", "ExpCost"))
+        b.Post(Nothing, b.SelectTarget("grdExpenseFeeSchedule", "", "Cost"))
         Assert.Equal(3, Regex.Matches(b.Html, "<td>E\d</td>").Count)
     End Sub
 

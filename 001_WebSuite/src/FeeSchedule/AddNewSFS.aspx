@@ -2,7 +2,7 @@
 <html>
 <head><title>AddNewSFS</title></head>
 <body><form id="Form1" runat="server">
-<asp:TextBox id="txtNewScheduleID" runat="server" />
-<asp:TextBox id="txtNewScheduleDesc" runat="server" />
-<asp:ImageButton id="img_Nsave" runat="server" AlternateText="img_Nsave" />
+Schedule ID: <asp:TextBox id="txtNewScheduleID" runat="server" />
+Description: <asp:TextBox id="txtNewScheduleDesc" runat="server" />
+<asp:ImageButton id="img_Nsave" runat="server" AlternateText="Save" />
 </form></body></html>
