@@ -1,6 +1,6 @@
 <%@ Page Language="C#" AutoEventWireup="false" Inherits="WebSuite.ExpenseCodes" %>
 <html>
-<head id="Head1" runat="server"><title></title></head>
+<head id="Head1" runat="server"><title></title><script type="text/javascript" src="Script/General.js"></script><script type="text/javascript" src="Script/Codes.js"></script></head>
 <body><form id="Form1" runat="server">
 <asp:Image id="imgCover" runat="server" />
 <asp:DataGrid id="gridExp" runat="server" AutoGenerateColumns="false" AllowSorting="true"><Columns>

@@ -1,6 +1,6 @@
 <%@ Page Language="C#" AutoEventWireup="false" Inherits="WebSuite.ExpenseGroup" %>
 <html>
-<head><title>ExpenseGroup</title></head>
+<head><title>ExpenseGroup</title><script type="text/javascript" src="Script/General.js"></script></head>
 <body><form id="Form1" runat="server">
 <asp:Label id="lblNoGroup" runat="server" />
 <asp:DataGrid id="gridGroup" runat="server" AutoGenerateColumns="false" AllowPaging="true" PageSize="100" AllowSorting="true"><PagerStyle Visible="false" /><Columns>

@@ -1,6 +1,6 @@
 <%@ Page Language="C#" AutoEventWireup="false" Inherits="WebSuite.ActivityCodes" %>
 <html>
-<head id="Head1" runat="server"><title></title></head>
+<head id="Head1" runat="server"><title></title><script type="text/javascript" src="../Script/General.js"></script></head>
 <body><form id="Form1" runat="server">
 <asp:DataGrid id="gridActivity" runat="server" AutoGenerateColumns="false" AllowPaging="true" AllowSorting="true"><Columns>
 <asp:ButtonColumn CommandName="Select" Text="Select" />

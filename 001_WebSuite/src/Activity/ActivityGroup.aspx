@@ -1,6 +1,6 @@
 <%@ Page Language="C#" AutoEventWireup="false" Inherits="WebSuite.ActivityGroup" %>
 <html>
-<head><title>ActivityGroup</title></head>
+<head><title>ActivityGroup</title><script type="text/javascript" src="../Script/General.js"></script></head>
 <body><form id="Form1" runat="server">
 <asp:Label id="lblNoGroup" runat="server" />
 <asp:DataGrid id="gridActGrp" runat="server" AutoGenerateColumns="false" AllowPaging="true" PageSize="1000"><PagerStyle Visible="false" /><Columns>
@@ -26,6 +26,8 @@
 <asp:Label id="Label1" runat="server" />
 <asp:TextBox id="txtcActivityIDGr" runat="server" AutoPostBack="true" />
 <asp:Image id="imgListActID" runat="server" AlternateText="Choose activity from list" />
+<select id="lstMatch" size="6" style="display:none"></select>
+<input type="hidden" id="Hidden1" value="0" />
 Code: <asp:Label id="lblActCode" runat="server" />
 Sub code: <asp:Label id="lblActSub" runat="server" />
 <asp:Label id="lblSub" runat="server" />

@@ -1,6 +1,6 @@
 <%@ Page Language="C#" AutoEventWireup="false" Inherits="WebSuite.ChartOfAccounts_ChartOfAccounts" %>
 <html>
-<head><title>ChartOfAccounts_ChartOfAccounts</title></head>
+<head><title>ChartOfAccounts_ChartOfAccounts</title><script type="text/javascript" src="../Script/General.js"></script><script type="text/javascript" src="../Script/Codes.js"></script></head>
 <body><form id="form1" runat="server">
 <asp:Label id="lblTitle" runat="server" />
 <asp:Panel id="Panel1" runat="server"></asp:Panel>

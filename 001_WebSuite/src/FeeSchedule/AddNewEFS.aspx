@@ -1,6 +1,6 @@
 <%@ Page Language="C#" AutoEventWireup="false" Inherits="WebSuite.AddNewEFS" %>
 <html>
-<head><title>AddNewEFS</title></head>
+<head><title>AddNewEFS</title><script type="text/javascript" src="../Script/General.js"></script></head>
 <body><form id="Form1" runat="server">
 <asp:CheckBox id="chkBasedOn" runat="server" Text="Based on schedule:" />
 <asp:DropDownList id="ddbasedOn" runat="server" />

@@ -1,6 +1,6 @@
 <%@ Page Language="C#" AutoEventWireup="false" Inherits="WebSuite.ExpenseFeeSchedule" %>
 <html>
-<head><title>ExpenseFeeSchedule</title><script type="text/javascript" src="../Script/Budget.js"></script></head>
+<head><title>ExpenseFeeSchedule</title><script type="text/javascript" src="../Script/General.js"></script><script type="text/javascript" src="../Script/Codes.js"></script></head>
 <body><form id="Form1" runat="server">
 <asp:Label id="lblstatus" runat="server" Text="Status:" /> <asp:DropDownList id="ddStatus" runat="server"><asp:ListItem Value="Active">Active</asp:ListItem><asp:ListItem Value="Inactive">Inactive</asp:ListItem></asp:DropDownList>
 <asp:Label id="lblShID" runat="server" Text="Schedule ID:" /> <asp:DropDownList id="ddScheduleID" runat="server" AutoPostBack="true" />
@@ -14,6 +14,7 @@ Expense group: <asp:DropDownList id="ddXGID" runat="server" />
 <asp:Image id="imgListEmp" runat="server" AlternateText="Choose employee from list" />
 <asp:Label id="Label12" runat="server" Text="Expense" /> <asp:TextBox id="txtExp" runat="server" />
 <asp:Image id="ImgListExpense" runat="server" AlternateText="Choose expense from list" />
+<select id="lstMatch" size="6" style="display:none"></select>
 Markup: <asp:TextBox id="txtMarkup" runat="server" />
 Tax3: <asp:TextBox id="txttax3" runat="server" />
 Tax2: <asp:TextBox id="txttax2" runat="server" />

@@ -1,6 +1,6 @@
 <%@ Page Language="C#" AutoEventWireup="false" Inherits="WebSuite.ServiceFeeSchedule" %>
 <html>
-<head><title>ServiceFeeSchedule</title><script type="text/javascript" src="../Script/Budget.js"></script></head>
+<head><title>ServiceFeeSchedule</title><script type="text/javascript" src="../Script/General.js"></script><script type="text/javascript" src="../Script/Codes.js"></script></head>
 <body><form id="Form1" runat="server">
 <asp:Label id="lblScheduleID" runat="server" Text="Schedule ID:" /> <asp:DropDownList id="FSID" runat="server" AutoPostBack="true" />
 <asp:Label id="lblScheduleStatus" runat="server" Text="Status:" /> <asp:DropDownList id="SFSStatus" runat="server"><asp:ListItem Value="Active">Active</asp:ListItem><asp:ListItem Value="Inactive">Inactive</asp:ListItem></asp:DropDownList>
@@ -31,6 +31,8 @@
 <asp:Image id="imgListEmp" runat="server" AlternateText="Choose employee from list" />
 <asp:Label id="lblActivity" runat="server" Text="Activity" /> <asp:TextBox id="txtActivity" runat="server" />
 <asp:Image id="ImgListActivity" runat="server" AlternateText="Choose activity from list" />
+<select id="lstMatch" size="6" style="display:none"></select>
+<input type="hidden" id="Hidden1" value="0" />
 <asp:Label id="lblOTMul" runat="server" Text="Overtime multiplier:" /> <asp:TextBox id="txtNewOTMul" runat="server" />
 <asp:Label id="lblMinHrs" runat="server" Text="Minimum hours:" /> <asp:TextBox id="txtNewMinHrs" runat="server" />
 <asp:Label id="lblCostRate" runat="server" Text="Cost rate:" /> <asp:TextBox id="txtNewCostRate" runat="server" />
