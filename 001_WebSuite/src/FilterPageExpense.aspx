@@ -6,15 +6,14 @@
 </head>
 <body>
 <form id="Form1" runat="server">
-<asp:DataGrid ID="gridExpense" runat="server" AutoGenerateColumns="False" AllowPaging="True" PageSize="10000" PagerStyle-Visible="False" AllowSorting="True"><Columns><asp:TemplateColumn><HeaderTemplate><asp:CheckBox ID="chkHeader" runat="server" /></HeaderTemplate><ItemTemplate><asp:CheckBox ID="chkSel" runat="server" /></ItemTemplate></asp:TemplateColumn><asp:BoundColumn DataField="ExpID" HeaderText="ExpID" SortExpression="ExpID" /><asp:BoundColumn DataField="ExpDescription" HeaderText="ExpDescription" SortExpression="ExpDescription" /><asp:BoundColumn DataField="ExpBillable" HeaderText="ExpBillable" SortExpression="ExpBillable" /></Columns></asp:DataGrid>
-<asp:Label ID="Label1" runat="server" /><br />
-<asp:Panel ID="Panel4" runat="server"></asp:Panel>
+<asp:Label ID="Label1" Text="Expense Filters" runat="server" /><br />
+<asp:Panel ID="Panel4" runat="server">
+<asp:LinkButton ID="lnkSaveProjFilters" runat="server" Text="Save filters" /> <asp:ImageButton ID="cmdSaveProjFilters" runat="server" AlternateText="Save filters" /> <asp:LinkButton ID="LinkReturn" runat="server" Text="Return" /> <asp:ImageButton ID="cmdReturn" runat="server" AlternateText="Return" /><br />
 <asp:Label ID="Label2" runat="server" /><br />
-<asp:ImageButton ID="cmdReturn" runat="server" AlternateText="Return" /><br />
-<asp:LinkButton ID="LinkReturn" runat="server" Text="LinkReturn" /><br />
-<asp:LinkButton ID="lnkSaveProjFilters" runat="server" Text="SaveProjFilters" /><br />
-<asp:ImageButton ID="cmdSaveProjFilters" runat="server" AlternateText="SaveProjFilters" /><br />
-<asp:Panel ID="Panel1" runat="server"></asp:Panel>
+</asp:Panel>
+<asp:Panel ID="Panel1" runat="server">
+<asp:DataGrid ID="gridExpense" runat="server" AutoGenerateColumns="False" AllowPaging="True" PageSize="10000" PagerStyle-Visible="False" AllowSorting="True"><Columns><asp:TemplateColumn><HeaderTemplate><asp:CheckBox ID="chkHeader" runat="server" Text="All" /></HeaderTemplate><ItemTemplate><asp:CheckBox ID="chkSel" runat="server" /></ItemTemplate></asp:TemplateColumn><asp:BoundColumn DataField="ExpID" HeaderText="Expense ID" SortExpression="ExpID" /><asp:BoundColumn DataField="ExpDescription" HeaderText="Description" SortExpression="ExpDescription" /><asp:BoundColumn DataField="ExpBillable" HeaderText="Billable" SortExpression="ExpBillable" /></Columns></asp:DataGrid><br />
+</asp:Panel>
 </form>
 </body>
 </html>
