@@ -75,9 +75,10 @@ Public Class AdminTests
         b.Get("FeeSchedule/ExpenseFeeSchedule.aspx")
         Assert.Contains("<option selected=""selected"" value=""EFS1"">", b.Html)
         b.ClickImage("cmdNew")
-        b.ClickImage("cmdSave", Fields("txtEmp", "SUPERVISOR", "txtExp", "MIL:01", "txtcost", "0.6", "txtMarkup", "15", "txttax1", "0", "txttax2", "0", "txttax3", "0"))
+        b.ClickImage("cmdSave", Fields("txtEmp", "SUPERVISOR", "txtExp", "MIL:01", "txtcost", "0.6", "txtMarkup", "15", "txttax1", "0", "txttax2", "7.5", "txttax3", "0"))
         Assert.Contains("<td>MIL:01</td>", b.Html)
         Assert.Contains("<td>0.6</td>", b.Html)
+        Assert.Contains("<td>7.5</td>", b.Html)
         b.SelectRow("grdExpenseFeeSchedule", "MIL:01")
         b.Post(Fields("txtcost", "0.7"), "lnkUpdate")
         Assert.Contains("<td>0.7</td>", b.Html)
@@ -169,6 +170,76 @@ Public Class AdminTests
         b.ClickImage("cmdSave", Fields("gridGroup$ctl02$chkSel", "on"))
         b.Get("ExpenseGroup.aspx")
         Assert.Matches("name=""gridGroup\$ctl02\$chkSel"" checked=""checked""", b.Html)
+    End Sub
+
+    <Fact>
+    Public Sub Every_activity_and_expense_code_is_listed_page_by_page()
+        Dim b As Browser = _site.LoggedInToNewDataFile()
+        For i As Integer = 1 To 11
+            _site.Insert("Activity", "ActivityID", "A" & i & ":", "ActivityCode", "A" & i, "ActivityDescription", "Code " & i)
+            _site.Insert("Expense", "ExpID", "X" & i & ":", "ExpCode", "X" & i, "ExpDescription", "Expense " & i)
+        Next
+        b.Get("Activity/ActivityCodes.aspx")
+        Assert.DoesNotContain("<td>GEN:VAC</td>", b.Html)
+        b.Post(Nothing, Regex.Match(b.Html, "__doPostBack\(&#39;(gridActivity\$ctl\d+\$ctl\d+)&#39;,&#39;&#39;\)"">&gt;<").Groups(1).Value)
+        Assert.Contains("<td>A9:</td>", b.Html)
+        Assert.Contains("<td>GEN:VAC</td>", b.Html)
+        b.Get("ExpenseCode.aspx")
+        Assert.Contains("<td>X9:</td>", b.Html)
+    End Sub
+
+    <Fact>
+    Public Sub Every_group_is_listed_and_every_expense_group_can_be_ticked()
+        Dim b As Browser = _site.LoggedInToNewDataFile()
+        _site.Insert("Expense", "ExpID", "MIL:01", "ExpCode", "MIL", "ExpSub", "01", "ExpDescription", "Mileage")
+        For i As Integer = 1 To 12
+            _site.Insert("ExpenseGroup", "XGID", "G" & i.ToString("00"), "XGName", "Group " & i)
+        Next
+        b.Get("Groups.aspx?VWBY=Expense")
+        Assert.Contains("<td>G12</td>", b.Html)
+        b.Get("ExpenseCode.aspx")
+        b.SelectRow("gridExp", "MIL:01")
+        b.Get("ExpenseGroup.aspx")
+        b.ClickImage("cmdSave", Fields(b.CheckBoxName("gridGroup", "chkSel", "G12"), "on"))
+        Assert.Equal("G12", _site.Scalar("SELECT XGID FROM ExpenseGroupDetail WHERE ExpID = 'MIL:01'"))
+    End Sub
+
+    ''' <summary>Expense fee schedule EFS1 with lines for E1, E2 and E3 costing 2, 3 and 1, on its page.</summary>
+    Private Function ExpenseFeeScheduleOfThreeLines() As Browser
+        Dim b As Browser = _site.LoggedInToNewDataFile()
+        _site.Insert("FeeScheduleExp", "FSExpID", "EFS1", "FSName", "Standard expenses", "Status", "Active")
+        For i As Integer = 1 To 3
+            _site.Insert("FeeScheduleDetailExp", "FSCounter", Guid.NewGuid().ToString(), "FSExpID", "EFS1", "EmployeeID", "E" & i, "ExpID", "X" & i, "ExpCost", {2, 3, 1}(i - 1))
+        Next
+        b.Get("FeeSchedule/ExpenseFeeSchedule.aspx")
+        Return b
+    End Function
+
+    <Fact>
+    Public Sub The_expense_fee_schedule_line_selected_after_a_sort_is_the_one_deleted()
+        Dim b As Browser = ExpenseFeeScheduleOfThreeLines()
+        b.Post(Nothing, b.SelectTarget("grdExpenseFeeSchedule", "", "ExpCost"))
+        b.SelectRow("grdExpenseFeeSchedule", "E1")
+        b.ClickImage("cmdDelete")
+        Assert.Equal({"E2", "E3"}, _site.Rows("SELECT EmployeeID FROM FeeScheduleDetailExp ORDER BY EmployeeID"))
+    End Sub
+
+    <Fact>
+    Public Sub Deleting_an_expense_fee_schedule_deletes_its_lines()
+        Dim b As Browser = ExpenseFeeScheduleOfThreeLines()
+        b.ClickImage("cmdDelScheduleID")
+        Assert.Equal(0L, _site.Scalar("SELECT COUNT(*) FROM FeeScheduleExp"))
+        Assert.Equal(0L, _site.Scalar("SELECT COUNT(*) FROM FeeScheduleDetailExp"))
+    End Sub
+
+    <Fact>
+    Public Sub The_expense_fee_schedule_sorts_its_own_lines_after_a_find_on_the_service_fee_schedule()
+        Dim b As Browser = ExpenseFeeScheduleOfThreeLines()
+        b.Get("FeeSchedule/ServiceFeeSchedule.aspx")
+        b.Click("cmdFind", Fields("txtFind", "NOBODY"))
+        b.Get("FeeSchedule/ExpenseFeeSchedule.aspx")
+        b.Post(Nothing, b.SelectTarget("grdExpenseFeeSchedule", "", "ExpCost"))
+        Assert.Equal(3, Regex.Matches(b.Html, "<td>E\d</td>").Count)
     End Sub
 
     ''' <summary>

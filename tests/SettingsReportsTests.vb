@@ -74,6 +74,9 @@ Public Class SettingsReportsTests
         b.Post(Fields("itxtMaxRecords", "250"), "lnkSave")
         b.Get("WebiSettings.aspx")
         Assert.Equal("250", b.FormFields()("itxtMaxRecords"))
+        ' A field code chosen from the list goes into the invoice number format.
+        b.Post(Fields("ddAvailableFields", "CLIENT ID", "itxtLastPrintInvoice", "{1000}-"), "ddAvailableFields")
+        Assert.Equal("{1000}-[CLIENTID]", b.FormFields()("itxtLastPrintInvoice"))
         b.Get("frmComp.aspx")
         b.Post(Fields("txtCity", "Oslo"), "lnkSave")
         b.Get("frmComp.aspx")
@@ -120,31 +123,46 @@ Public Class SettingsReportsTests
         Dim table As String = ViewerTable(b)
         Assert.Contains("Reports\Project\Project List.rpt</td>", table)
         Assert.Contains("<th>Selection formula</th><td>({Project.ProjectID} = 'P1')</td>", table)
+        ' Opened again, the page shows the report chosen last time when it is chosen again.
+        b.Get("WebiReports/MoreReports.aspx")
+        b.Post(Fields("__EVENTARGUMENT", "ec|" & group), "tv")
+        b.Post(Fields("__EVENTARGUMENT", "sel|" & report), "tv")
+        Assert.Equal("\Project\Project List.rpt", b.Text("lblReportName"))
     End Sub
 
     <Fact>
-    Public Sub A_reports_navigator_link_opens_its_report_in_the_viewer()
+    Public Sub A_reports_navigator_link_opens_its_report_in_the_viewer_or_says_that_its_file_is_missing()
         ReportFile("Project", "Project Manager Billing Analysis.rpt")
         Dim b As Browser = _site.LoggedInToNewDataFile()
         b.Get("ReportsNavigator.aspx")
         b.Post(Nothing, "LinkPMBilling")
         Assert.Contains("window.open('WebiReports/Report_View.aspx'", b.Html)
         Assert.Contains("Reports\Project\Project Manager Billing Analysis.rpt</td>", ViewerTable(b))
+        b.Get("ReportsNavigator.aspx")
+        b.Post(Nothing, "LinkCashReceipt")
+        Assert.Matches("could not locate the following file\\n\\n.*Cash Receipt Journal.rpt\\n", b.Alerts())
+        Assert.DoesNotContain("Report_View.aspx", b.Html)
     End Sub
     <Fact>
-    Public Sub A_report_file_browsed_from_the_report_list_fills_its_file_box_with_the_name_under_Reports()
+    Public Sub A_report_file_browsed_from_the_report_list_is_kept_by_its_name_and_found_in_its_group_folder()
         ReportFile("Billing", "Browsed.rpt")
         Dim b As Browser = _site.LoggedInToNewDataFile()
         b.Get("ReportList/ReportList.aspx")
         Dim box As String = Regex.Match(b.Html, "window.open\(&#39;Resources.aspx\?reqtextbxName=(\w+)&#39;").Groups(1).Value
         Assert.Contains("id=""" & box & """", b.Html)
         b.Get("ReportList/Resources.aspx?reqtextbxName=" & box)
-        Dim chosen As String = Regex.Match(b.Html, "getElementById\(&#39;" & box & "&#39;\).value=&#39;([^&]*)&#39;;window.close\(\);"">[^<]*Browsed.rpt<").Groups(1).Value.Replace("\\", "\")
-        Assert.Equal("Billing\Browsed.rpt", chosen)
+        Dim chosen As String = Regex.Match(b.Html, "getElementById\(&#39;" & box & "&#39;\).value=&#39;([^&]*)&#39;;window.close\(\);"">Billing\\Browsed.rpt<").Groups(1).Value
+        Assert.Equal("Browsed.rpt", chosen)
         b.Get("ReportList/ReportList.aspx")
         b.Post(Nothing, "lnkNew")
-        b.Post(Fields("txtReportName", "Browsed Report", box, chosen, "txtGroupName", "Billing"), "lnkSave")
-        Assert.Equal("Billing\Browsed.rpt", _site.Scalar("SELECT ReportFileName FROM ReportList WHERE ReportName='Browsed Report'"))
+        b.Post(Fields("txtReportName", "Expense Fee Schedule Report", box, chosen, "txtGroupName", "Billing"), "lnkSave")
+        Assert.Equal("Browsed.rpt", _site.Scalar("SELECT ReportFileName FROM ReportList WHERE ReportName='Expense Fee Schedule Report'"))
+        ' The next report is not taken for the browsed one.
+        b.Post(Fields("txtReportName", "Typed Report", "txtReportFile", "Typed.rpt"), "lnkSave")
+        Assert.Contains("<td>Typed Report</td>", b.Html)
+        b.Get("ManagementNavigator.aspx")
+        b.Post(Nothing, "lnkrptEFS")
+        Assert.Matches("Reports.Billing.Browsed.rpt</td>", ViewerTable(b))
     End Sub
 
     <Fact>
@@ -233,6 +251,51 @@ Public Class SettingsReportsTests
         employee.Get("ListNavigator.aspx")
         Assert.Matches("id=""imgClient""[^>]*aspNetDisabled", employee.Html)
         Assert.DoesNotMatch("id=""imgEmployee""[^>]*aspNetDisabled", employee.Html)
+    End Sub
+
+    <Fact>
+    Public Sub Each_browse_button_of_global_settings_opens_the_file_list_for_its_own_box()
+        Dim b As Browser = _site.LoggedInToNewDataFile()
+        b.Get("GlobalSettings.aspx")
+        Dim boxes As List(Of String) = Regex.Matches(b.Html, "<img[^>]*id=""cmdBrowse\w+""[^>]*folderlist.aspx\?frm=GlobalSettings&amp;txtBox=(\w+)&").Cast(Of Match)().Select(Function(m) m.Groups(1).Value).ToList()
+        Assert.Equal(Regex.Matches(b.Html, "<img[^>]*id=""cmdBrowse").Count, boxes.Distinct().Count())
+        Assert.All(boxes, Sub(box) Assert.Matches("<input[^>]*id=""" & box & """", b.Html))
+    End Sub
+
+    <Fact>
+    Public Sub An_employees_security_settings_are_saved_as_a_named_template()
+        Dim b As Browser = _site.LoggedInToNewDataFile()
+        b.Get("Employee/Employee.aspx")
+        b.Post(Fields("txtEmpID", "E300", "txtEmpFName", "Cy", "txtEmpLName", "Ng", "txtEmpBR", "100", "txtEmpCR", "50"), "lnkSave")
+        b.Get("UserManagement.aspx")
+        b.Post(Fields(Regex.Match(b.Html, "name=""(igridWebUsers\$ctl\d+\$chkUser)""").Groups(1).Value, "on"), "ilnkbtnSave")
+        b.Get("Security/FrmSecurity.aspx")
+        b.Post(Fields("ddlEmployee", "E300"), "ddlEmployee")
+        b.Get("NSS.aspx")
+        b.Post(Fields("cmdTemplate", "Custom"), "lnkSave")
+        Assert.Equal(_site.Rows("SELECT ModuleID, Settings FROM SecurityTable WHERE EmployeeID='E300' ORDER BY ModuleID"),
+                     _site.Rows("SELECT ModuleID, Settings FROM EmpSecurityTemplate WHERE SettingName='Custom' ORDER BY ModuleID"))
+    End Sub
+
+    <Fact>
+    Public Sub Printing_a_bill_or_an_invoice_hands_the_viewer_that_document()
+        Dim b As Browser = _site.LoggedInToNewDataFile()
+        _site.Insert("Client", "ClientID", "CPR", "ClientCompany", "Print Co", "Status", -1)
+        _site.Insert("Project", "ProjectID", "PPR", "ProjectName", "Print job", "ClientID", "CPR", "ProjectConType", "T&E", "EmployeeID", "SUPERVISOR", "Status", -1, "ProjectStatus", "Active")
+        _site.Insert("Activity", "ActivityID", "A1", "ActivityDescription", "Design")
+        _site.Insert("TimeEntry", "TEID", Guid.NewGuid().ToString(), "EmployeeID", "SUPERVISOR", "ProjectID", "PPR", "ActivityID", "A1", "TEDate", Today, "TEHours", 2, "TEBillRate", 50, "WUD", 1, "TEBillStatus", "L", "TEBill", -1, "TEPosted", -1)
+        Dim id As String = Guid.NewGuid().ToString()
+        _site.Insert("TransactionTable", "TransactionID", id, "TransactionInvNum", "8001", "ProjectID", "PPR", "ClientID", "CPR", "InvoiceDate", Today, "TransactionDate", Today, "TransactionInvBillAmt", 100, "TransactionInvSendBillFlag", "L", "CurrentMultiplier", 1, "EmployeeID", "SUPERVISOR")
+        b.Get("Billing/BReview.aspx")
+        b.Post(Fields("txtFrom", "CPR", "txtTo", "CPR"), "lnkRefresh")
+        b.SelectRow("gridBR")
+        b.Post(Nothing, "lnkPrint")
+        Assert.Contains("<th>Selection formula</th><td>{Project.ProjectID} = 'PPR'</td>", ViewerTable(b))
+        b.Get("Billing/InvReview.aspx")
+        b.Post(Fields("chkProj", "on", "txtProj", "PPR"), "lnkRefresh")
+        b.SelectRow("gridIR", "PPR")
+        b.Post(Nothing, "lnkPrint")
+        Assert.Contains("<th>Selection formula</th><td>{TransactionTable.TransactionID} = '" & id & "'</td>", ViewerTable(b))
     End Sub
 
 End Class
