@@ -2,6 +2,7 @@
 <html>
 <head runat="server" id="Head1"><title id="title1" runat="server"></title>
 <script src="../Script/General.js" type="text/javascript"></script>
+<script src="../Script/People.js" type="text/javascript"></script>
 </head>
 <body>
 <form id="Form1" runat="server">
@@ -86,6 +87,7 @@
 <asp:Label ID="Label20" runat="server" /> <asp:Label ID="Label35" runat="server" /> <asp:Label ID="Label51" runat="server" /> <asp:Label ID="Label43" runat="server" /> <asp:Label ID="Label54" runat="server" /> <asp:Label ID="Label44" runat="server" /> <asp:Label ID="Label53" runat="server" /> <asp:Label ID="Label45" runat="server" /> <asp:Label ID="Label52" runat="server" /> <asp:Label ID="Label57" runat="server" /> <asp:Label ID="Label58" runat="server" />
 </asp:Panel>
 <asp:HiddenField ID="txtDecPlaces" runat="server" /> <input type="hidden" id="Hidden1" name="Hidden1" value="0" /> <input type="hidden" id="Hidden2" name="Hidden2" value="0" /> <input type="hidden" id="Hidden3" name="Hidden3" value="0" />
+<select id="lstMatch" size="6" style="display:none"></select>
 </form>
 </body>
 </html>

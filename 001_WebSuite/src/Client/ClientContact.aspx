@@ -2,6 +2,7 @@
 <html>
 <head runat="server" id="Head1"><title id="title1" runat="server"></title>
 <script src="../Script/General.js" type="text/javascript"></script>
+<script src="../Script/People.js" type="text/javascript"></script>
 </head>
 <body>
 <form id="Form1" runat="server">
@@ -37,6 +38,7 @@
 </asp:Panel>
 <asp:Panel ID="pnlBottom" runat="server"></asp:Panel><br />
 <input type="hidden" id="Hidden1" name="Hidden1" value="0" /> <input type="hidden" id="Hidden2" name="Hidden2" value="0" /> <input type="hidden" id="HdnChkReportWinFocus" name="HdnChkReportWinFocus" value="0" />
+<select id="lstMatch" size="6" style="display:none"></select>
 </form>
 </body>
 </html>

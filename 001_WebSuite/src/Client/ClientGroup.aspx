@@ -19,6 +19,7 @@
 <asp:DataGrid ID="gridGroup" runat="server" AutoGenerateColumns="False" AllowPaging="True" AllowCustomPaging="True" AllowSorting="True"><Columns><asp:TemplateColumn HeaderText="In group"><ItemTemplate><asp:CheckBox ID="chkSel" runat="server" /></ItemTemplate></asp:TemplateColumn><asp:BoundColumn DataField="CGID" HeaderText="Group ID" SortExpression="CGID" /><asp:BoundColumn DataField="CGName" HeaderText="Group name" SortExpression="CGName" /><asp:TemplateColumn HeaderText="Inactive"><ItemTemplate><asp:CheckBox ID="ChkGSel" runat="server" /></ItemTemplate></asp:TemplateColumn></Columns></asp:DataGrid><br />
 </asp:Panel>
 <input type="hidden" id="Hidden1" name="Hidden1" value="0" /> <input type="hidden" id="Hidden2" name="Hidden2" value="0" />
+<select id="lstMatch" size="6" style="display:none"></select>
 </form>
 </body>
 </html>

@@ -2,6 +2,7 @@
 <html>
 <head runat="server"><title></title>
 <script src="../Script/General.js" type="text/javascript"></script>
+<script src="../Script/People.js" type="text/javascript"></script>
 </head>
 <body>
 <form id="form1" runat="server">
@@ -113,6 +114,7 @@
 <asp:Label ID="Label12" runat="server" /> <asp:Label ID="Label23" runat="server" /> <asp:Label ID="Label22" runat="server" /> <asp:Label ID="Label20" runat="server" /> <asp:Label ID="Label35" runat="server" /> <asp:Label ID="Label19" runat="server" /> <asp:Label ID="Label18" runat="server" /> <asp:Label ID="Label17" runat="server" /> <asp:Label ID="Label16" runat="server" /> <asp:Label ID="Label15" runat="server" /> <asp:Label ID="Label13" runat="server" /> <asp:Label ID="Label11" runat="server" /> <asp:Label ID="Label10" runat="server" /> <asp:Label ID="Label9" runat="server" /> <asp:Label ID="Label8" runat="server" /> <asp:Label ID="Label7" runat="server" /> <asp:Label ID="Label6" runat="server" /> <asp:Label ID="Label5" runat="server" /> <asp:Label ID="Label4" runat="server" /> <asp:Label ID="Label3" runat="server" /> <asp:Label ID="Label14" runat="server" /> <asp:Label ID="Label24" runat="server" /> <asp:Label ID="Label51" runat="server" /> <asp:Label ID="Label36" runat="server" /> <asp:Label ID="Label37" runat="server" /> <asp:Label ID="Label38" runat="server" /> <asp:Label ID="Label39" runat="server" /> <asp:Label ID="Label76" runat="server" /> <asp:Label ID="Label77" runat="server" /> <asp:Label ID="Label78" runat="server" /> <asp:Label ID="Label79" runat="server" /> <asp:Label ID="Label80" runat="server" /> <asp:Label ID="Label81" runat="server" />
 </asp:Panel>
 <asp:HiddenField ID="Hidden3" runat="server" Value="0" /> <asp:HiddenField ID="txtDecPlaces" runat="server" />
+<select id="lstMatch" size="6" style="display:none"></select>
 </form>
 </body>
 </html>

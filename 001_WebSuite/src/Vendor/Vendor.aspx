@@ -2,6 +2,7 @@
 <html>
 <head runat="server"><title></title>
 <script src="../Script/General.js" type="text/javascript"></script>
+<script src="../Script/People.js" type="text/javascript"></script>
 </head>
 <body>
 <form id="form1" runat="server">

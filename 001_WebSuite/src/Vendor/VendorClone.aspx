@@ -11,6 +11,7 @@
 <asp:LinkButton ID="lnkSave" runat="server" Text="Save" /> <asp:ImageButton ID="cmbSave" runat="server" AlternateText="Save" /> <asp:LinkButton ID="lnkCancel" runat="server" Text="Cancel" /> <asp:ImageButton ID="cmbCancel" runat="server" AlternateText="Cancel" /><br />
 <asp:Label ID="Label3" runat="server" />
 </asp:Panel>
+<select id="lstMatch" size="6" style="display:none"></select>
 </form>
 </body>
 </html>

@@ -18,6 +18,7 @@
 <asp:DataGrid ID="gridGroup" runat="server" AutoGenerateColumns="False" AllowPaging="True" AllowCustomPaging="True" AllowSorting="True"><Columns><asp:TemplateColumn HeaderText="In group"><ItemTemplate><asp:CheckBox ID="chkSel" runat="server" /></ItemTemplate></asp:TemplateColumn><asp:BoundColumn DataField="EGID" HeaderText="Group ID" SortExpression="EGID" /><asp:BoundColumn DataField="EGName" HeaderText="Group name" SortExpression="EGName" /></Columns></asp:DataGrid><br />
 </asp:Panel>
 <asp:HiddenField ID="hiddenTest" runat="server" />
+<select id="lstMatch" size="6" style="display:none"></select>
 </form>
 </body>
 </html>

@@ -1,0 +1,1 @@
+// Date picker script that Employee/EmployeeClone.aspx loads; the page calls none of its functions.

@@ -1,0 +1,1 @@
+// Calendar script that Employee/EmployeeClone.aspx loads; the page calls none of its functions.
