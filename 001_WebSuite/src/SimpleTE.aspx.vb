@@ -202,13 +202,6 @@ Public Class TimeExpense_SimpleTE
         fp_Refresh()
     End Sub
 
-    Protected Sub lnkRefresh_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles lnkRefresh.Click
-        If Request.Item(postEventArgumentID) = "Save" Then
-            fp_Save()
-        End If
-        fp_Refresh()
-    End Sub
-
     Private Function GetDateFilter(ByVal pPeriod As String, ByVal pDate As Date, Optional ByVal RptPrint As Boolean = False, Optional ByRef fromDate As String = "", Optional ByRef toDate As String = "") As String
         Dim bDateFrom As String = "01/01/1900"
         Dim bDateTo As String = "01/01/2099"
