@@ -391,15 +391,15 @@ Partial Public Class Employee_Employee
                             txtEmpDedAmt2Perc.Text = "0"
                         End If
 
-                        If Not IsDBNull(dr.Item("EmpDentPerc")) Then
-                            txtEmpDedAmt2Amt.Text = dr.Item("EmpDentPerc")
+                        If Not IsDBNull(dr.Item("EmpOtherDeduct2Amt")) Then
+                            txtEmpDedAmt2Amt.Text = dr.Item("EmpOtherDeduct2Amt")
                         Else
                             txtEmpDedAmt2Amt.Text = "0"
                         End If
                         If Not IsDBNull(dr.Item("EPFedStatus")) Then
-                            txtEmpFedAllow.Text = dr.Item("EPFedStatus")
+                            txtEmpFedStatus.Text = dr.Item("EPFedStatus")
                         Else
-                            txtEmpFedAllow.Text = "0"
+                            txtEmpFedStatus.Text = "0"
                         End If
                         If Not IsDBNull(dr.Item("EPFedAllow")) Then
                             txtEmpFedAllow.Text = dr.Item("EPFedAllow")
