@@ -215,7 +215,7 @@ var gs_ItemLists = {
 };
 gs_ItemLists.tc1 = gs_ItemLists.tc1_ajax;
 function gf_ItemKey(box, view) {
-    var p = gs_ItemLists[location.pathname.replace(/^.*\/|\.aspx$/gi, '').toLowerCase()] || {}, k = p[box.id.replace(/^.*_(?=txt)/, '')];
+    var p = gs_ItemLists[location.pathname.replace(/^.*\/|\.aspx$/gi, '').toLowerCase()] || {}, k = p[box.id.replace(/^.*_(?=txt)|_\d+$/g, '')];
     if (k && typeof k != 'string') { var v = document.getElementById(view); k = k[v ? Math.max(v.selectedIndex, 0) : 0]; }
     return k;
 }
