@@ -14,15 +14,15 @@
 <asp:Panel ID="pnlTabProject" runat="server"></asp:Panel>
 <asp:Panel ID="pnlTabReports" runat="server"></asp:Panel>
 <asp:Panel ID="pnlTabSettings" runat="server"></asp:Panel>
-<asp:LinkButton ID="lnkBR" runat="server" Text="lnkBR" />
-<asp:LinkButton ID="lnkMI" runat="server" Text="lnkMI" />
-<asp:LinkButton ID="lnkIR" runat="server" Text="lnkIR" />
-<asp:LinkButton ID="lnkPayment" runat="server" Text="lnkPayment" />
-<asp:LinkButton ID="lnkClient" runat="server" Text="lnkClient" />
-<asp:LinkButton ID="lnkProject" runat="server" Text="lnkProject" />
-<asp:LinkButton ID="lnkReports" runat="server" Text="lnkReports" />
-<asp:LinkButton ID="lnkSettings" runat="server" Text="lnkSettings" />
-<asp:LinkButton ID="lnkLogout" runat="server" Text="lnkLogout" />
+<asp:LinkButton ID="lnkBR" runat="server" Text="Bill review" />
+<asp:LinkButton ID="lnkMI" runat="server" Text="Manual invoice" />
+<asp:LinkButton ID="lnkIR" runat="server" Text="Invoice review" />
+<asp:LinkButton ID="lnkPayment" runat="server" Text="Payments" />
+<asp:LinkButton ID="lnkClient" runat="server" Text="Clients" />
+<asp:LinkButton ID="lnkProject" runat="server" Text="Projects" />
+<asp:LinkButton ID="lnkReports" runat="server" Text="Reports" />
+<asp:LinkButton ID="lnkSettings" runat="server" Text="Settings" />
+<asp:LinkButton ID="lnkLogout" runat="server" Text="Log out" />
 <asp:Panel ID="pnlLogOut" runat="server"></asp:Panel>
 <asp:Panel ID="pnlHdrMain" runat="server"></asp:Panel>
 <asp:Panel ID="pnliFrame" runat="server"><iframe id="ifrmBilling" name="ifrmBilling" width="100%" height="600"></iframe></asp:Panel>

@@ -3,14 +3,14 @@
 <form id="Form1" runat="server">
 <asp:Label ID="Label2" runat="server" />
 <asp:Panel ID="pnlTop" runat="server"></asp:Panel>
-<asp:TextBox ID="txtMemo" runat="server" TextMode="MultiLine" />
+Invoice memo: <asp:TextBox ID="txtMemo" runat="server" TextMode="MultiLine" /><br />
 <asp:Label ID="Label1" runat="server" />
 <asp:Label ID="lblTop" runat="server" />
-<asp:TextBox ID="txtMemo2" runat="server" TextMode="MultiLine" />
+Second memo: <asp:TextBox ID="txtMemo2" runat="server" TextMode="MultiLine" /><br />
 <asp:Panel ID="pnlMain" runat="server"></asp:Panel>
-<asp:ImageButton ID="cmdSave" runat="server" />
-<asp:LinkButton ID="lnkSave" runat="server" Text="lnkSave" />
-<asp:ImageButton ID="cmdClose" runat="server" />
-<asp:LinkButton ID="LnkClose" runat="server" Text="LnkClose" />
+<asp:ImageButton ID="cmdSave" runat="server" AlternateText="Save" />
+<asp:LinkButton ID="lnkSave" runat="server" Text="Save" />
+<asp:ImageButton ID="cmdClose" runat="server" AlternateText="Close" />
+<asp:LinkButton ID="LnkClose" runat="server" Text="Close" />
 <asp:Panel ID="pnlBottom" runat="server"></asp:Panel>
 </form></body></html>
