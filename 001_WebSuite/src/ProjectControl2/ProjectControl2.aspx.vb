@@ -96,6 +96,7 @@ Partial Class Project_ProjectControl2
         End If
         mdlGProc.gp_AddGlobalClientVar(Me.Page)
         If Not Page.IsPostBack Then
+            fp_GetPCSecurity(Session("gs_UserID").ToUpper)
             fp_FillDataTable()
             ControlAttributes()
             mdlGProc.gp_SetCSSGrid(gridEmpControlData)
@@ -122,6 +123,22 @@ Partial Class Project_ProjectControl2
             End If
 
         End If
+    End Sub
+
+    ''' <summary>
+    ''' Session("PCSecurity"): the view, modify/delete and add rights that PreRender reads, as the payment
+    ''' page sets its own: all for the supervisor or with security off, else the employee's project
+    ''' control flags (an empty flag counts as 1).
+    ''' </summary>
+    Private Sub fp_GetPCSecurity(ByVal UID As String)
+        Dim kj() As Byte = {1, 1, 1}
+        If UID <> "SUPERVISOR" AndAlso Session("gb_SecurityOn") = True Then
+            Dim flags() As String = Split(gf_GetSecuritySettings(ToolbarButtons.PROJECTCONTROL, UID, Session("cnGlobal"), True), "|")
+            For k As Integer = 0 To Math.Min(2, flags.Length - 1)
+                If flags(k) = "0" Then kj(k) = 0
+            Next
+        End If
+        Session("PCSecurity") = kj
     End Sub
 
     Private Sub ControlAttributes()
@@ -246,8 +263,8 @@ Partial Class Project_ProjectControl2
         End If
         Obj_ProjCtrl2.SortString = Session.Item("SortStr").ToString
         Dim StrSort As String = Obj_ProjCtrl2.SortString
+        Dim dataview1 As New DataView(tbl)
         Try
-            Dim dataview1 As New DataView(tbl)
             dataview1.Sort = Obj_ProjCtrl2.SortString
             gridEmpControlData.DataSource = dataview1
             gridEmpControlData.DataBind()
@@ -257,7 +274,7 @@ Partial Class Project_ProjectControl2
 
         Dim UserManager As New UserManagement
 
-        UserManager.fp_BindGridCheckBox(tbl, gridEmpControlData, "chkIsExpense", "IsExpense", (CType(gridEmpControlData.CurrentPageIndex * gridEmpControlData.PageSize, Int16)), Page, 2, -1) ' Mono names the first row of a paged grid ctl02 (.NET: ctl03)
+        UserManager.fp_BindGridCheckBox(dataview1.ToTable(), gridEmpControlData, "chkIsExpense", "IsExpense", (CType(gridEmpControlData.CurrentPageIndex * gridEmpControlData.PageSize, Int16)), Page, 2, -1) ' Mono names the first row of a paged grid ctl02 (.NET: ctl03)
 
         If Session.Item("gb_SecurityOn") = True Then
             If Session.Item("PCSecurity")(0) = 0 Then
