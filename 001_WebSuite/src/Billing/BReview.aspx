@@ -1,5 +1,5 @@
 <%@ Page Language="C#" AutoEventWireup="false" Inherits="WebSuite.BReview" %>
-<html><head runat="server"><title></title><script type="text/javascript" src="../Script/Billing.js"></script></head><body>
+<html><head runat="server"><title></title><script type="text/javascript" src="../Script/General.js"></script><script type="text/javascript" src="../Script/Billing.js"></script></head><body>
 <form id="Form1" runat="server">
 <asp:LinkButton ID="lnkToToday" runat="server" Text="To: today" />
 <asp:LinkButton ID="lnkFromNextDay" runat="server" Text="From: next day" />
@@ -9,6 +9,7 @@
 <asp:DropDownList ID="cmbFrom" runat="server" /><br />
 To ID: <asp:TextBox ID="txtTo" runat="server" /><br />
 From ID: <asp:TextBox ID="txtFrom" runat="server" /><br />
+<select id="lstMatch" size="6" style="display:none"></select>
 <asp:Image ID="LnkListFROM" runat="server" AlternateText="Choose the From entry from a list" />
 <asp:Image ID="LnkListTO" runat="server" AlternateText="Choose the To entry from a list" />
 <asp:Panel ID="Panel2" runat="server"></asp:Panel>

@@ -1,5 +1,5 @@
 <%@ Page Language="C#" AutoEventWireup="false" Inherits="WebSuite.IRMemo" %>
-<html><head runat="server"><title></title><script type="text/javascript" src="../Script/Billing.js"></script></head><body>
+<html><head runat="server"><title></title><script type="text/javascript" src="../Script/General.js"></script><script type="text/javascript" src="../Script/Billing.js"></script></head><body>
 <form id="Form1" runat="server">
 <asp:Label ID="Label2" runat="server" />
 <asp:Panel ID="pnlTop" runat="server"></asp:Panel>

@@ -1,5 +1,5 @@
 <%@ Page Language="C#" AutoEventWireup="false" Inherits="WebSuite.InvReview" %>
-<html><head runat="server"><title></title><script type="text/javascript" src="../Script/Billing.js"></script></head><body>
+<html><head runat="server"><title></title><script type="text/javascript" src="../Script/General.js"></script><script type="text/javascript" src="../Script/Billing.js"></script></head><body>
 <form id="Form1" runat="server">
 <asp:Label ID="Label8" runat="server" />
 <asp:ImageButton ID="cmdMemo" runat="server" AlternateText="Invoice memo" />

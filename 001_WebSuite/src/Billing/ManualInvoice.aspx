@@ -1,7 +1,9 @@
 <%@ Page Language="C#" AutoEventWireup="false" Inherits="WebSuite.ManualInvoice" %>
-<html><head runat="server"><title></title><script type="text/javascript" src="../Script/Billing.js"></script></head><body>
+<html><head runat="server"><title></title><script type="text/javascript" src="../Script/General.js"></script><script type="text/javascript" src="../Script/Billing.js"></script></head><body>
 <form id="Form2" runat="server">
 <input type="hidden" id="Hidden1" name="Hidden1" />
+<input type="hidden" id="Hidden2" value="0" />
+<select id="lstMatch" size="6" style="display:none"></select>
 Subtotal: <asp:TextBox ID="lblsubtotal" runat="server" /><br />
 <asp:Label ID="Label14" runat="server" />
 <asp:Label ID="Label13" runat="server" />

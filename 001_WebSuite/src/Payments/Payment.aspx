@@ -1,6 +1,6 @@
 <%@ Page Language="C#" AutoEventWireup="false" Inherits="WebSuite.DORVEDOR_Payments.Payment" %>
 <%@ Register TagPrefix="uc" TagName="DateControl" Src="DateControl.ascx" %>
-<html><head runat="server"><title></title><script type="text/javascript" src="../Script/Billing.js"></script></head><body>
+<html><head runat="server"><title></title><script type="text/javascript" src="../Script/General.js"></script><script type="text/javascript" src="../Script/Billing.js"></script></head><body>
 <form id="Form1" runat="server">
 Earlier references (click one to use it): <asp:ListBox ID="lstbxReference" runat="server" /><br />
 <asp:CheckBox ID="chkHidePaidInvoices" runat="server" Text="Hide paid invoices" AutoPostBack="true" />
