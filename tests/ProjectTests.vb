@@ -318,7 +318,7 @@ Public Class ProjectTests
             NewProject(b, "P840", "Secured")
             NewEmployee(b, "E840")
             b.Get("UserManagement.aspx")
-            b.Post(Fields(b.CheckBoxName("igridWebUsers", "chkUser", "E840"), "on"), "ilnkbtnSave")
+            b.Post(Fields(b.CheckBoxName("igridWebUsers", "ichkWebUsers", "E840"), "on"), "ilnkbtnSave")
             b.Get("Security/FrmSecurity.aspx")
             b.Post(Fields("ddlEmployee", "SUPERVISOR"), "ddlEmployee")
             b.Click("cmdSave", Fields("rptModules$ctl00$chkFlags$0", "on"))

@@ -86,13 +86,18 @@ Public Class SettingsReportsTests
     <Fact>
     Public Sub An_employee_is_made_a_web_user_and_removed_again()
         Dim b As Browser = _site.LoggedInToNewDataFile()
-        b.Get("Employee/Employee.aspx")
-        b.Post(Fields("txtEmpID", "E100", "txtEmpFName", "Bob", "txtEmpLName", "Stone", "txtEmpBR", "100", "txtEmpCR", "50"), "lnkSave")
+        For Each id As String In {"E100", "E101"}
+            b.Get("Employee/Employee.aspx")
+            b.Post(Fields("txtEmpID", id, "txtEmpFName", "Bob", "txtEmpLName", "Stone", "txtEmpBR", "100", "txtEmpCR", "50"), "lnkSave")
+        Next
         b.Get("UserManagement.aspx")
-        Dim box As String = Regex.Match(b.Html, "name=""(igridWebUsers\$ctl\d+\$chkUser)""").Groups(1).Value
+        Dim box As String = b.CheckBoxName("igridWebUsers", "ichkWebUsers", "E100")
         b.Post(Fields(box, "on"), "ilnkbtnSave")
         b.Get("UserManagement.aspx")
+        ' Only E100's own row is ticked, and every row's tick is checked against the free licences.
         Assert.True(b.FormFields().ContainsKey(box))
+        Assert.False(b.FormFields().ContainsKey(b.CheckBoxName("igridWebUsers", "ichkWebUsers", "E101")))
+        Assert.Equal(2, Regex.Matches(b.Html, "name=""igridWebUsers\$ctl\d+\$ichkWebUsers""[^>]*onclick=""javascript:chkWebUser\(").Count)
         b.Post(Fields(box, ""), "ilnkbtnSave")
         b.Get("UserManagement.aspx")
         Assert.False(b.FormFields().ContainsKey(box))
@@ -231,7 +236,7 @@ Public Class SettingsReportsTests
         b.Get("Employee/Employee.aspx")
         b.Post(Fields("txtEmpID", "E200", "txtEmpFName", "Ann", "txtEmpLName", "Lee", "txtEmpBR", "100", "txtEmpCR", "50"), "lnkSave")
         b.Get("UserManagement.aspx")
-        b.Post(Fields(Regex.Match(b.Html, "name=""(igridWebUsers\$ctl\d+\$chkUser)""").Groups(1).Value, "on"), "ilnkbtnSave")
+        b.Post(Fields(Regex.Match(b.Html, "name=""(igridWebUsers\$ctl\d+\$ichkWebUsers)""").Groups(1).Value, "on"), "ilnkbtnSave")
         Dim general As String = "SELECT Settings FROM SecurityTable WHERE ModuleID=0 AND EmployeeID='E200'"
         Dim password As String = CStr(_site.Scalar(general)).Split("|"c)(0)
         b.Get("Security/FrmSecurity.aspx")
@@ -268,7 +273,7 @@ Public Class SettingsReportsTests
         b.Get("Employee/Employee.aspx")
         b.Post(Fields("txtEmpID", "E300", "txtEmpFName", "Cy", "txtEmpLName", "Ng", "txtEmpBR", "100", "txtEmpCR", "50"), "lnkSave")
         b.Get("UserManagement.aspx")
-        b.Post(Fields(Regex.Match(b.Html, "name=""(igridWebUsers\$ctl\d+\$chkUser)""").Groups(1).Value, "on"), "ilnkbtnSave")
+        b.Post(Fields(Regex.Match(b.Html, "name=""(igridWebUsers\$ctl\d+\$ichkWebUsers)""").Groups(1).Value, "on"), "ilnkbtnSave")
         b.Get("Security/FrmSecurity.aspx")
         b.Post(Fields("ddlEmployee", "E300"), "ddlEmployee")
         b.Get("NSS.aspx")

@@ -37,7 +37,7 @@ Public Class TimeExpenseTests
     Private Function LoggedInAs(ByVal employeeID As String) As Browser
         Dim b As Browser = _site.LoggedIn()
         b.Get("UserManagement.aspx")
-        b.Post(Fields(b.CheckBoxName("igridWebUsers", "chkUser", employeeID), "on"), "ilnkbtnSave")
+        b.Post(Fields(b.CheckBoxName("igridWebUsers", "ichkWebUsers", employeeID), "on"), "ilnkbtnSave")
         Dim employee As Browser = _site.Browser()
         employee.Get("default.aspx")
         employee.Click("cmdOK", Fields("txtID", employeeID, "txtPW", employeeID))

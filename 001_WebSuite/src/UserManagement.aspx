@@ -4,7 +4,7 @@
 <body><form id="Form1" runat="server">
 <asp:Panel id="Panel4" runat="server"></asp:Panel>
 <asp:DataGrid id="igridWebUsers" runat="server" AutoGenerateColumns="false" AllowPaging="true" AllowCustomPaging="true" AllowSorting="true"><Columns>
-<asp:TemplateColumn HeaderText="Web user"><ItemTemplate> <asp:CheckBox id="chkUser" runat="server" Checked='<%# Convert.ToBoolean(Eval("IsWebSuiteUser")) %>' />
+<asp:TemplateColumn HeaderText="Web user"><ItemTemplate> <asp:CheckBox id="ichkWebUsers" runat="server" />
 </ItemTemplate></asp:TemplateColumn><asp:BoundColumn DataField="EmployeeID" HeaderText="Employee ID" SortExpression="EmployeeID" />
 <asp:BoundColumn DataField="EmpLName" HeaderText="Last name" SortExpression="EmpLName" />
 <asp:BoundColumn DataField="EmpFName" HeaderText="First name" SortExpression="EmpFName" />

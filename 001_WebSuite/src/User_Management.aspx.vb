@@ -247,9 +247,8 @@ Partial Public Class UserManagement : Inherits System.Web.UI.Page
 
         intRowCount = igridWebUsers.Items.Count()
 
-        For i = 0 To intRowCount
-            ' Same two-digit container naming as fp_BindGridCheckBox; IDs that are not found are
-            ' skipped.
+        For i = 0 To intRowCount - 1
+            ' Each row's checkbox is found in its grid item.
             If i + CtrlStartCount < 10 Then
                 strChkBoxCtrlId = "0" & CStr(i + CtrlStartCount)
             Else
@@ -258,7 +257,7 @@ Partial Public Class UserManagement : Inherits System.Web.UI.Page
 
             strCtrlName = "igridWebUsers$ctl" & strChkBoxCtrlId & "$ichkWebUsers"
 
-            objChkBox = CType(Page.FindControl(strCtrlName), CheckBox)
+            objChkBox = CType(igridWebUsers.Items(i).FindControl("ichkWebUsers"), CheckBox)
 
             If Not objChkBox Is Nothing Then
                 objChkBox.Attributes.Add("onclick", "javascript:chkWebUser('" & objChkBox.ClientID & "')")
@@ -542,12 +541,10 @@ Skip:
 
             ' intRowNo is the table row shown first on this page and k counts grid rows from zero,
             ' so page index 2 with page size 10 reads table rows 20 to 29 into the checkboxes
-            ' named ctl03 to ctl12.
+            ' of grid rows 0 to 9, each found in its grid item.
             For c = intRowNo To intRowNo + gridName.Items.Count - 1 'since .count property show no of rows not index of rows so reduce count by -1
                 j = c
 
-                ' Row containers are named with at least two digits, so with CtrlStartCount 3 the
-                ' first row gives "igridWebUsers$ctl03$ichkWebUsers" and the eighth gives "ctl10".
                 If k + CtrlStartCount < 10 Then                         'case when id is less than 10 then is id is 1 so take it 01
                     chkbox_ControlName = "0" & CStr(k + CtrlStartCount)
                 Else
@@ -556,7 +553,7 @@ Skip:
                 'Following line will generate complete control id like grid$ctl02$chkbox
                 strCtrlId = gridName.ID & "$ctl" & chkbox_ControlName & "$" & chkBoxName
 
-                Dim objChkBox As CheckBox = CType(Control_Page.FindControl(strCtrlId), CheckBox)
+                Dim objChkBox As CheckBox = CType(gridName.Items(k).FindControl(chkBoxName), CheckBox)
                 ConditionVal = _Datatable.Rows(j)(column_name)
 
                 ' DBNull or 0 clears the box and a value equal to ColVal ticks it; any other value
