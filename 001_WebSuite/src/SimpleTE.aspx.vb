@@ -88,7 +88,7 @@ Public Class TimeExpense_SimpleTE
             Session("AUTOFILL_SIMPLE_ROWCOUNT") = gf_GetSettings(DirectCast(Session("cnGlobal"), OleDbConnection), "AUTOFILL_SIMPLE_ROWCOUNT", "10", True, Session("gs_UserID").ToUpper)
 
             Session("TcSTEmployeeTableAJAX") = Nothing
-            Session("TcSTEmpVenTableAJAX") = Nothing
+            Session("TcSTVendorTableAJAX") = Nothing
             Session("TcSTProjectTableAJAX") = Nothing
             Session("TcSTActivityTableAJAX") = Nothing
 
@@ -157,7 +157,7 @@ Public Class TimeExpense_SimpleTE
             obj_GetDataTable.EmployeeManagerSecurity = Session("gi_TEAllow_RUD_EmpMNGR")
 
             Session("TcSTEmployeeTableAJAX") = obj_GetDataTable.GetDataTable(BQENUMS.DORVEDOR_TableName.Employees, BQENUMS.DORVEDOR_Status.Active, BQENUMS.DORVEDOR_CallingPage.TimeCardPage)
-            Session("TcSTEmpVenTableAJAX") = obj_GetDataTable.GetDataTable(BQENUMS.DORVEDOR_TableName.Vendors, BQENUMS.DORVEDOR_Status.Active, BQENUMS.DORVEDOR_CallingPage.TimeCardPage)
+            Session("TcSTVendorTableAJAX") = obj_GetDataTable.GetDataTable(BQENUMS.DORVEDOR_TableName.Vendors, BQENUMS.DORVEDOR_Status.Active, BQENUMS.DORVEDOR_CallingPage.TimeCardPage)
             Session("TcSTProjectTableAJAX") = obj_GetDataTable.GetDataTable(BQENUMS.DORVEDOR_TableName.Projects, BQENUMS.DORVEDOR_Status.Active, BQENUMS.DORVEDOR_CallingPage.TimeCardPage)
             Session("TcSTActivityTableAJAX") = obj_GetDataTable.GetDataTable(BQENUMS.DORVEDOR_TableName.Activities, BQENUMS.DORVEDOR_Status.Active, BQENUMS.DORVEDOR_CallingPage.TimeCardPage)
 
