@@ -6,11 +6,16 @@
 </head>
 <body>
 <form id="Form1" runat="server">
-<asp:Panel ID="pnlMain" runat="server">
-<asp:Label ID="Label1" Text="Clone from contact ID:" runat="server" /> <asp:TextBox ID="txtcClientConID" runat="server" /> <asp:Image ID="imgListCli" AlternateText="Choose the contact from a list" runat="server" /><br />
-<asp:Label ID="Label2" Text="New contact ID:" runat="server" /> <asp:TextBox ID="txtCloneID" runat="server" /> <asp:RequiredFieldValidator ID="RequiredFieldValidator1" runat="server" ControlToValidate="txtCloneID" ErrorMessage="*" /><br />
-<asp:LinkButton ID="lnkSave" runat="server" Text="Save" /> <asp:ImageButton ID="cmbSave" runat="server" AlternateText="Save" /> <asp:LinkButton ID="lnkCancel" runat="server" Text="Cancel" /> <asp:ImageButton ID="cmbCancel" runat="server" AlternateText="Cancel" /><br />
-</asp:Panel>
+Clone from contact ID: <asp:TextBox ID="txtcClientConID" runat="server" /><br />
+<asp:Image ID="imgListCli" AlternateText="Choose the contact from a list" runat="server" /><br />
+<asp:Label ID="Label1" runat="server" /><br />
+<asp:Label ID="Label2" Text="New contact ID:" runat="server" /> <asp:TextBox ID="txtCloneID" runat="server" /><br />
+<asp:ImageButton ID="cmbSave" runat="server" AlternateText="Save" /><br />
+<asp:ImageButton ID="cmbCancel" runat="server" AlternateText="Cancel" /><br />
+<asp:LinkButton ID="lnkSave" runat="server" Text="Save" /><br />
+<asp:LinkButton ID="lnkCancel" runat="server" Text="Cancel" /><br />
+<asp:RequiredFieldValidator ID="RequiredFieldValidator1" runat="server" ControlToValidate="txtCloneID" ErrorMessage="*" /><br />
+<asp:Panel ID="pnlMain" runat="server"></asp:Panel>
 <select id="lstMatch" size="6" style="display:none"></select>
 </form>
 </body>
