@@ -274,7 +274,7 @@ Partial Class Project_ProjectControl2
 
         Dim UserManager As New UserManagement
 
-        UserManager.fp_BindGridCheckBox(dataview1.ToTable(), gridEmpControlData, "chkIsExpense", "IsExpense", (CType(gridEmpControlData.CurrentPageIndex * gridEmpControlData.PageSize, Int16)), Page, 2, -1) ' Mono names the first row of a paged grid ctl02 (.NET: ctl03)
+        UserManager.fp_BindGridCheckBox(dataview1.ToTable(), gridEmpControlData, "chkIsExpense", "IsExpense", (CType(gridEmpControlData.CurrentPageIndex * gridEmpControlData.PageSize, Int16)), Page, 3, -1)
 
         If Session.Item("gb_SecurityOn") = True Then
             If Session.Item("PCSecurity")(0) = 0 Then
