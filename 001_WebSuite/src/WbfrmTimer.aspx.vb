@@ -53,9 +53,9 @@ Public Class WbfrmTimer
         Else
             objTimeEntry = New GALNOREX_TimeEntry.TimeEntry(Session("cnGlobal"), BQENUMS.DORVEDOR_DataBaseType.SQL)
         End If
-        objTimeEntry.EmployeeTable = fp_GetRow("Employee", "EmployeeID", cmbEmployee.SelectedValue)
-        objTimeEntry.ProjectTable = fp_GetRow("Project", "ProjectID", cmbProject.SelectedValue)
-        objTimeEntry.ActivityTable = fp_GetRow("Activity", "ActivityID", cmbActivity.SelectedValue)
+        objTimeEntry.EmployeeTable = gf_GetRow(Session("cnGlobal"), "Employee", "EmployeeID", cmbEmployee.SelectedValue)
+        objTimeEntry.ProjectTable = gf_GetRow(Session("cnGlobal"), "Project", "ProjectID", cmbProject.SelectedValue)
+        objTimeEntry.ActivityTable = gf_GetRow(Session("cnGlobal"), "Activity", "ActivityID", cmbActivity.SelectedValue)
         objTimeEntry.Billable = CInt(objTimeEntry.ActivityTable.Rows(0).Item("ActivityBillable"))
         objTimeEntry.StartTime = dtStart
         objTimeEntry.StopTime = dtStop
@@ -82,13 +82,4 @@ Public Class WbfrmTimer
         ddList.DataValueField = "ID"
         ddList.DataBind()
     End Sub
-
-    ''' <summary>The rows of the table whose key column holds the value.</summary>
-    Private Function fp_GetRow(ByVal sTable As String, ByVal sKey As String, ByVal sValue As String) As DataTable
-        Dim da As New OleDbDataAdapter("SELECT * FROM " & sTable & " WHERE " & sKey & " = ?;", CType(Session("cnGlobal"), OleDbConnection))
-        da.SelectCommand.Parameters.AddWithValue(sKey, sValue)
-        Dim dt As New DataTable
-        da.Fill(dt)
-        Return dt
-    End Function
 End Class

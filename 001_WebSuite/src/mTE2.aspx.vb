@@ -65,9 +65,9 @@ Partial Public Class mTE2
         Else
             objTimeEntry = New GALNOREX_TimeEntry.TimeEntry(Session("cnGlobal"), BQENUMS.DORVEDOR_DataBaseType.SQL)
         End If
-        objTimeEntry.EmployeeTable = fp_GetRow("Employee", "EmployeeID", Session("gs_UserID"))
-        objTimeEntry.ProjectTable = fp_GetRow("Project", "ProjectID", Split(ddProjID.SelectedValue, " | ")(0))
-        objTimeEntry.ActivityTable = fp_GetRow("Activity", "ActivityID", Split(ddActID.SelectedValue, " | ")(0))
+        objTimeEntry.EmployeeTable = gf_GetRow(Session("cnGlobal"), "Employee", "EmployeeID", Session("gs_UserID"))
+        objTimeEntry.ProjectTable = gf_GetRow(Session("cnGlobal"), "Project", "ProjectID", Split(ddProjID.SelectedValue, " | ")(0))
+        objTimeEntry.ActivityTable = gf_GetRow(Session("cnGlobal"), "Activity", "ActivityID", Split(ddActID.SelectedValue, " | ")(0))
         objTimeEntry.Description = txtDesc.Text
         objTimeEntry.Memo = txtMemo.Text
         objTimeEntry.Billable = CInt(chkBillable.Checked)
@@ -86,13 +86,4 @@ Partial Public Class mTE2
     Protected Sub cmdCancel_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmdCancel.Click
         Response.Redirect("mTimeEntry.aspx", True)
     End Sub
-
-    ''' <summary>The rows of the table whose key column holds the value.</summary>
-    Private Function fp_GetRow(ByVal sTable As String, ByVal sKey As String, ByVal sValue As String) As DataTable
-        Dim da As New OleDbDataAdapter("SELECT * FROM " & sTable & " WHERE " & sKey & " = ?;", CType(Session("cnGlobal"), OleDbConnection))
-        da.SelectCommand.Parameters.AddWithValue(sKey, sValue)
-        Dim dt As New DataTable
-        da.Fill(dt)
-        Return dt
-    End Function
 End Class

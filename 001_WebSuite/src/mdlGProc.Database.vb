@@ -14,6 +14,15 @@ Partial Public Module mdlGProc
         Return gf_CreateDataFile(IO.Path.Combine(lsFolder, pCatalog & ".sqlite"), pErrMsg)
     End Function
 
+    ' The rows of the table whose key column holds the value (the timer and the mobile page hand them to TimeEntry).
+    Public Function gf_GetRow(ByVal pCN As OleDbConnection, ByVal sTable As String, ByVal sKey As String, ByVal sValue As String) As DataTable
+        Dim da As New OleDbDataAdapter("SELECT * FROM " & sTable & " WHERE " & sKey & " = ?;", pCN)
+        da.SelectCommand.Parameters.AddWithValue(sKey, sValue)
+        Dim dt As New DataTable
+        da.Fill(dt)
+        Return dt
+    End Function
+
     ' SQLite has no server logins, so there are no accounts to create.
     Public Function gf_CreateSQLAccounts(ByRef pCN As System.Data.OleDb.OleDbConnection) As Long
         Return 0
