@@ -222,6 +222,7 @@ Public Class PeopleTests
         b.SelectRow("gridEmp", "E300")
         b.Get("Employee/EmployeeClone.aspx")
         Assert.Equal("E300", Value(b, "txtEmpClone"))
+        Assert.Contains(">New employee ID:<", b.Html)
         b.Post(Fields("txtCloneID", "E301"), "lnkSave")
         Assert.Equal("Ng", _site.Scalar("SELECT EmpLName FROM Employee WHERE EmployeeID='E301' AND IsSub=0"))
         b.Get("Employee/EmployeeClone.aspx")
