@@ -42,6 +42,9 @@ Public Class BillingTests
         b.Post(Nothing, "lnkDelete")
         Assert.Contains("Payment deleted successfully.", b.Alerts())
         Assert.Equal("0", _site.Scalar("SELECT COUNT(*) FROM Payment WHERE PayRef='CHK 9'").ToString())
+        b.Post(Nothing, "lnkPrint")
+        Assert.DoesNotContain("{TransactionTable.PayID}", b.Get("WebiReports/Report_View.aspx"))
+        b.Get("Payments/Payment.aspx")
         b.Post(Fields("txtInv_ClientID", "CPY"), "lnkRefresh")
         Assert.Matches(">7001</td><td>[^<]*</td><td>300</td><td>0</td><td>300<", b.Html)
     End Sub

@@ -75,6 +75,7 @@ Public Class Payment
         If Not Page.IsPostBack Then
             'Put user code to initialize the page here
 
+            Session.Remove("PrevPayID")
             GetPaymentSecurity(Session("gs_UserID").ToUpper)
             'take out when we take off gForm.js
             AddAttributesToControls()
@@ -520,6 +521,7 @@ Public Class Payment
         InitializeLayoutGridInvoices()
     End Sub
     Protected Sub txtInv_ClientID_TextChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles txtInv_ClientID.TextChanged
+        Session.Remove("PrevPayID")
         grdApplyPayments.Visible = True
         If ddViewBy.SelectedIndex = 2 Then
             Obj_BL_Payment.EmployeeID = Session("gs_UserID").ToUpper
@@ -613,6 +615,7 @@ Public Class Payment
     Private Sub DeletePayment()
         Obj_DL_Payment.PreviousPayId = Session("PrevPayID")
         Obj_DL_Payment.DeleteP()
+        Session.Remove("PrevPayID")
         If Not Obj_DL_Payment.ReturnMessage.Equals(String.Empty) Then
             Page.ClientScript.RegisterStartupScript(GetType(Payment), "Alert Message", "<script language=Javascript> alert('" & Obj_DL_Payment.ReturnMessage & "'); </script>")
         End If
