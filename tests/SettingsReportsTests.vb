@@ -216,6 +216,13 @@ Public Class SettingsReportsTests
     End Sub
 
     <Fact>
+    Public Sub The_management_navigators_log_out_image_logs_out_through_the_client_script()
+        Dim b As Browser = _site.LoggedInToNewDataFile()
+        b.Get("ManagementNavigator.aspx")
+        Assert.Matches("id=""ImgLogOut""[^>]*onclick=""javascript:LogoutNavigator\(\)", b.Html)
+    End Sub
+
+    <Fact>
     Public Sub Global_settings_refuse_a_request_without_a_login()
         Dim b As Browser = _site.Browser()
         Dim html As String = b.Get("GlobalSettings.aspx")

@@ -117,6 +117,8 @@ Partial Public Class ManagementNavigator
         imgprojectJournal.Attributes.Add("onclick", "javascript:OpenTabbedPage('ManagementNavExplorer.aspx','ProjectJournal','pnlTabProjectJournal')")
         imgprojectAssign.Attributes.Add("onclick", "javascript:OpenTabbedPage('ManagementNavExplorer.aspx','Assign','pnlTabAssign')")
 
+        ImgLogOut.Attributes.Add("onclick", "javascript:LogoutNavigator()")
+
         ' Each help link passes a help page path and true to DisplayHelp.
         lnkCreateProject.Attributes.Add("href", "javascript:DisplayHelp('/how_do_i/how_do_i_create_projects.htm',true)")
         lnkCreateProjectControl.Attributes.Add("href", "javascript:DisplayHelp('/how_do_i/how_do_i_assign_items_to_projects.htm',true)")
