@@ -132,6 +132,15 @@ Public Class TimeExpenseTests
         Assert.EndsWith("/mTimeEntry.aspx", New Uri(employee.Url).AbsolutePath)
     End Sub
 
+    <Fact>
+    Public Sub The_mobile_page_refuses_to_save_for_a_user_with_no_employee_record()
+        Dim b As Browser = _site.LoggedIn()
+        b.Get("mTE2.aspx")
+        b.Click("cmdSave", Fields("ddProjID", "P1 | Project One", "ddActID", "DES | Design", "txtDesc", "No employee", "txtHours", "3"))
+        Assert.Equal("The signed-in user has no employee record.", b.Alerts())
+        Assert.Empty(Entries("No employee"))
+    End Sub
+
     ''' <summary>Security is on for this test (module 23: may run the timer, not two at once) and off again after it.</summary>
     <Fact>
     Public Sub The_timer_saves_the_time_from_start_to_stop_and_no_second_timer_opens_until_it_is_closed()

@@ -57,6 +57,11 @@ Partial Public Class mTE2
             Page.ClientScript.RegisterClientScriptBlock(GetType(mTE2), "Alert Message", "<script language=Javascript> alert('Hours field cannot be empty.'); </script>")
             Exit Sub
         End If
+        Dim dtEmployee As DataTable = gf_GetRow(Session("cnGlobal"), "Employee", "EmployeeID", Session("gs_UserID"))
+        If dtEmployee.Rows.Count = 0 Then
+            Page.ClientScript.RegisterClientScriptBlock(GetType(mTE2), "Alert Message", "<script language=Javascript> alert('The signed-in user has no employee record.'); </script>")
+            Exit Sub
+        End If
 
         ' Written as SimpleTE writes an entry: TimeEntry applies the rates, overtime and comp time rules.
         Dim objTimeEntry As GALNOREX_TimeEntry.TimeEntry
@@ -65,7 +70,7 @@ Partial Public Class mTE2
         Else
             objTimeEntry = New GALNOREX_TimeEntry.TimeEntry(Session("cnGlobal"), BQENUMS.DORVEDOR_DataBaseType.SQL)
         End If
-        objTimeEntry.EmployeeTable = gf_GetRow(Session("cnGlobal"), "Employee", "EmployeeID", Session("gs_UserID"))
+        objTimeEntry.EmployeeTable = dtEmployee
         objTimeEntry.ProjectTable = gf_GetRow(Session("cnGlobal"), "Project", "ProjectID", Split(ddProjID.SelectedValue, " | ")(0))
         objTimeEntry.ActivityTable = gf_GetRow(Session("cnGlobal"), "Activity", "ActivityID", Split(ddActID.SelectedValue, " | ")(0))
         objTimeEntry.Description = txtDesc.Text
