@@ -20,7 +20,7 @@
 <asp:LinkButton id="LnkReturn" runat="server" Text="Return" />
 <asp:LinkButton id="lnkNew" runat="server" Text="New group" />
 <asp:ImageButton id="cmdNew" runat="server" AlternateText="New group" />
-<asp:TextBox id="txtExpDesc" runat="server" />
+New group description: <asp:TextBox id="txtExpDesc" runat="server" />
 <asp:Panel id="Panel3" runat="server"></asp:Panel>
 <asp:CheckBox id="chkShowActiveOnly" runat="server" AutoPostBack="true" Text="Active codes only" />
 <asp:Label id="Label1" runat="server" />

@@ -6,7 +6,7 @@
 <asp:LinkButton ID="lnkMemo" runat="server" Text="Invoice memo" />
 <asp:ImageButton ID="cmdUpdateInvNo" runat="server" AlternateText="Update invoice numbers" />
 <asp:LinkButton ID="lnkUpdateInvNo" runat="server" Text="Update invoice numbers" />
-<asp:DropDownList ID="ddRows" runat="server" AutoPostBack="true"><asp:ListItem Value="10">10</asp:ListItem><asp:ListItem Value="20">20</asp:ListItem><asp:ListItem Value="50">50</asp:ListItem><asp:ListItem Value="100">100</asp:ListItem></asp:DropDownList>
+Rows per page: <asp:DropDownList ID="ddRows" runat="server" AutoPostBack="true"><asp:ListItem Value="10">10</asp:ListItem><asp:ListItem Value="20">20</asp:ListItem><asp:ListItem Value="50">50</asp:ListItem><asp:ListItem Value="100">100</asp:ListItem></asp:DropDownList>
 <asp:ImageButton ID="cmdMarkPrinted" runat="server" AlternateText="Mark the selected invoices printed" />
 <asp:LinkButton ID="lnkClose" runat="server" Text="Close" />
 <asp:ImageButton ID="cmdClose" runat="server" AlternateText="Close" />
