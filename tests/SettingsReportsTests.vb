@@ -217,7 +217,7 @@ Public Class SettingsReportsTests
 
     <Fact>
     Public Sub The_management_navigators_log_out_image_logs_out_through_the_client_script()
-        Dim b As Browser = _site.LoggedInToNewDataFile()
+        Dim b As Browser = _site.LoggedIn()
         b.Get("ManagementNavigator.aspx")
         Assert.Matches("id=""ImgLogOut""[^>]*onclick=""javascript:LogoutNavigator\(\)", b.Html)
     End Sub
