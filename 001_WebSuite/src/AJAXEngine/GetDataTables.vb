@@ -194,11 +194,11 @@ Public Class GetDataTables
             If (_EmployeeManagerSecurity) Then
                 'Make sure the user is able to view his or her own record.
                 If (str_TableName = "E") Then
-                    _ssql &= " AND Employee.EmployeeID='" & SqlText(_CurrentUserLoggedIn) & "' OR (((Employee.EmployeeID) IN (SELECT EmployeeID FROM Employee WHERE Employee.EmpManager='" & SqlText(_CurrentUserLoggedIn) & "' AND (Status = 'Active' AND IsSub <> -1)))) "
+                    _ssql &= " AND (Employee.EmployeeID='" & SqlText(_CurrentUserLoggedIn) & "' OR (((Employee.EmployeeID) IN (SELECT EmployeeID FROM Employee WHERE Employee.EmpManager='" & SqlText(_CurrentUserLoggedIn) & "' AND (Status = 'Active' AND IsSub <> -1))))) "
                 ElseIf (str_TableName = "V") Then
-                    _ssql &= " AND Employee.EmployeeID='" & SqlText(_CurrentUserLoggedIn) & "' OR (((Employee.EmployeeID) IN (SELECT EmployeeID FROM Employee WHERE Employee.EmpManager='" & SqlText(_CurrentUserLoggedIn) & "' AND (Status = 'Active' AND IsSub = -1)))) "
+                    _ssql &= " AND (Employee.EmployeeID='" & SqlText(_CurrentUserLoggedIn) & "' OR (((Employee.EmployeeID) IN (SELECT EmployeeID FROM Employee WHERE Employee.EmpManager='" & SqlText(_CurrentUserLoggedIn) & "' AND (Status = 'Active' AND IsSub = -1))))) "
                 ElseIf (str_TableName = "EV") Then
-                    _ssql &= " AND Employee.EmployeeID='" & SqlText(_CurrentUserLoggedIn) & "' OR (((Employee.EmployeeID) IN (SELECT EmployeeID FROM Employee WHERE Employee.EmpManager='" & SqlText(_CurrentUserLoggedIn) & "' AND (Status = 'Active')))) "
+                    _ssql &= " AND (Employee.EmployeeID='" & SqlText(_CurrentUserLoggedIn) & "' OR (((Employee.EmployeeID) IN (SELECT EmployeeID FROM Employee WHERE Employee.EmpManager='" & SqlText(_CurrentUserLoggedIn) & "' AND (Status = 'Active'))))) "
                 End If
             End If
         Else
@@ -214,10 +214,10 @@ Public Class GetDataTables
                 _ssql &= ") "
             ElseIf (strBudgetID.Length <> 0 And Use_EmpfromBudgetOnly = True) Then
                 If (pCallingPage = BQENUMS.DORVEDOR_CallingPage.TimeCardPage) Then
-                    Dim strEGID As String = " AND (EmployeeID IN(SELECT DISTINCT EmployeeID FROM BudgetActivity WHERE BudgetID = '" & SqlText(strBudgetID) & "')) OR (EmployeeID IN(SELECT EmployeeGroupDetail.EmployeeID FROM BudgetActivity INNER JOIN EmployeeGroupDetail ON BudgetActivity.EGID = EmployeeGroupDetail.EGID WHERE BudgetActivity.BudgetID = '" & SqlText(strBudgetID) & "')) "
+                    Dim strEGID As String = " AND ((EmployeeID IN(SELECT DISTINCT EmployeeID FROM BudgetActivity WHERE BudgetID = '" & SqlText(strBudgetID) & "')) OR (EmployeeID IN(SELECT EmployeeGroupDetail.EmployeeID FROM BudgetActivity INNER JOIN EmployeeGroupDetail ON BudgetActivity.EGID = EmployeeGroupDetail.EGID WHERE BudgetActivity.BudgetID = '" & SqlText(strBudgetID) & "'))) "
                     _ssql &= strEGID
                 Else
-                    Dim strEGID As String = " AND (EmployeeID IN(SELECT DISTINCT EmployeeID FROM BudgetExpense WHERE BudgetID = '" & SqlText(strBudgetID) & "')) OR (EmployeeID IN(SELECT EmployeeGroupDetail.EmployeeID FROM BudgetExpense INNER JOIN EmployeeGroupDetail ON BudgetExpense.EGID = EmployeeGroupDetail.EGID WHERE BudgetExpense.BudgetID = '" & SqlText(strBudgetID) & "')) "
+                    Dim strEGID As String = " AND ((EmployeeID IN(SELECT DISTINCT EmployeeID FROM BudgetExpense WHERE BudgetID = '" & SqlText(strBudgetID) & "')) OR (EmployeeID IN(SELECT EmployeeGroupDetail.EmployeeID FROM BudgetExpense INNER JOIN EmployeeGroupDetail ON BudgetExpense.EGID = EmployeeGroupDetail.EGID WHERE BudgetExpense.BudgetID = '" & SqlText(strBudgetID) & "'))) "
                     _ssql &= strEGID
                 End If
             End If
@@ -280,6 +280,10 @@ Public Class GetDataTables
 
                 strQuery += " (ProjectStatus = 'Active')  AND (PreventTEEL <> -1)"
 
+            ElseIf (_Status = BQENUMS.DORVEDOR_Status.InActive) Then
+
+                strQuery += " (ProjectStatus = 'InActive') AND (PreventTEEL <> -1)"
+
             ElseIf (_Status = BQENUMS.DORVEDOR_Status.All) Then
 
                 strQuery += " (PreventTEEL <> -1)"
@@ -314,6 +318,7 @@ Public Class GetDataTables
                 If _Status = BQENUMS.DORVEDOR_Status.Active Then
                     _ssql += "WHERE (ProjectStatus = 'Active') "
                 ElseIf (_Status = BQENUMS.DORVEDOR_Status.All) Then
+                    _ssql += "WHERE (1=1) "
                 ElseIf (_Status = BQENUMS.DORVEDOR_Status.InActive) Then
                     _ssql += "WHERE (ProjectStatus = 'InActive')  "
                 End If
@@ -326,6 +331,7 @@ Public Class GetDataTables
                 If _Status = BQENUMS.DORVEDOR_Status.Active Then
                     _ssql += " WHERE (ProjectStatus = 'Active')  "
                 ElseIf (_Status = BQENUMS.DORVEDOR_Status.All) Then
+                    _ssql += " WHERE (1=1) "
                 ElseIf (_Status = BQENUMS.DORVEDOR_Status.InActive) Then
                     _ssql += " WHERE (ProjectStatus = 'InActive') "
                 End If
@@ -426,7 +432,7 @@ Public Class GetDataTables
         '          else
         'Step2: Try to fetch Expenses from Budget
         If CDbl(ExpenseGroupControl) = 0 And Not strBudgetID.Length = 0 And Use_ECfromBudgetOnly = True Then
-            Dim strEGID As String = "AND (ExpID IN (SELECT DISTINCT ExpID FROM BudgetExpense WHERE BudgetID = '" & SqlText(strBudgetID) & "')) OR (ExpID IN(SELECT ExpenseGroupDetail.ExpID FROM BudgetExpense INNER JOIN ExpenseGroupDetail ON BudgetExpense.XGID = ExpenseGroupDetail.XGID WHERE BudgetExpense.BudgetID = '" & SqlText(strBudgetID) & "'))"
+            Dim strEGID As String = "AND ((ExpID IN (SELECT DISTINCT ExpID FROM BudgetExpense WHERE BudgetID = '" & SqlText(strBudgetID) & "')) OR (ExpID IN(SELECT ExpenseGroupDetail.ExpID FROM BudgetExpense INNER JOIN ExpenseGroupDetail ON BudgetExpense.XGID = ExpenseGroupDetail.XGID WHERE BudgetExpense.BudgetID = '" & SqlText(strBudgetID) & "')))"
             _ssql = _ssql & strEGID
         Else
             'The last filter is to check the flag about exist employeeGroup control list
@@ -499,7 +505,7 @@ Public Class GetDataTables
 
         'The last filter is to check the flag about exist activityGroup control list
         If EmployeeGroupControl = "0" And strBudgetID IsNot String.Empty And Use_ACfromBudgetOnly = True Then
-            Dim strEGID As String = " AND (ActivityID IN(SELECT DISTINCT ActivityID FROM BudgetActivity WHERE BudgetID = '" & SqlText(strBudgetID) & "')) OR (ActivityID IN(SELECT ActivityGroupDetail.ActivityID FROM BudgetActivity INNER JOIN ActivityGroupDetail ON BudgetActivity.AGID = ActivityGroupDetail.AGID WHERE BudgetActivity.BudgetID = '" & SqlText(strBudgetID) & "'))"
+            Dim strEGID As String = " AND ((ActivityID IN(SELECT DISTINCT ActivityID FROM BudgetActivity WHERE BudgetID = '" & SqlText(strBudgetID) & "')) OR (ActivityID IN(SELECT ActivityGroupDetail.ActivityID FROM BudgetActivity INNER JOIN ActivityGroupDetail ON BudgetActivity.AGID = ActivityGroupDetail.AGID WHERE BudgetActivity.BudgetID = '" & SqlText(strBudgetID) & "')))"
             _ssql += strEGID
         ElseIf EmployeeGroupControl = "0" And _FiltersONOFF Then
             _FilterList = gf_GetSettings(_Connection, "ACTIVITY_FILTERS", "", True, _CurrentUserLoggedIn)
@@ -605,7 +611,7 @@ Public Class GetDataTables
 
         ElseIf (TableName = BQENUMS.DORVEDOR_TableName.Employees) Then
 
-            Return GetEmpVenData("EV", CType(_CallingPage, BQENUMS.DORVEDOR_CallingPage))
+            Return GetEmpVenData("E", CType(_CallingPage, BQENUMS.DORVEDOR_CallingPage))
 
         ElseIf (TableName = BQENUMS.DORVEDOR_TableName.EmpVen) Then
 
