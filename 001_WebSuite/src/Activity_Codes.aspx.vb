@@ -313,7 +313,7 @@ Public Class ActivityCodes
             End While
         Catch ex As Exception
         Finally
-            orstemp.Close()
+            If orstemp IsNot Nothing Then orstemp.Close()
             orstemp = Nothing
             ocmdTemp.Dispose()
             ocmdTemp = Nothing
