@@ -217,8 +217,9 @@ Public Class ActivityGroup
         gCmd = New OleDbCommand(strSQL, cnLocal)
         gCmd.Parameters.AddWithValue("?", If(varcID, String.Empty))
         gdr = gCmd.ExecuteReader
+        Try
         While gdr.Read
-            If gdr.Item("ActivityCode") <> "" Then
+            If Not IsDBNull(gdr.Item("ActivityCode")) AndAlso gdr.Item("ActivityCode") <> "" Then
                 lblActCode.Text = gdr.Item("ActivityCode")
             End If
 
@@ -226,7 +227,7 @@ Public Class ActivityGroup
                 lblActSub.Text = gdr.Item("ActivitySub")
             End If
 
-            If gdr.Item("ActivityDescription") <> "" Then
+            If Not IsDBNull(gdr.Item("ActivityDescription")) AndAlso gdr.Item("ActivityDescription") <> "" Then
                 txtActivityDesc.Text = gdr.Item("ActivityDescription")
             End If
 
@@ -246,7 +247,9 @@ Public Class ActivityGroup
                 End If
             Next iLoopCtr
         End While
-        gdr.Close()
+        Finally
+            gdr.Close()
+        End Try
         Call fp_RefreshGrid(varcID)
     End Sub
 
@@ -321,6 +324,8 @@ Public Class ActivityGroup
 
     End Sub
 
+    Private moSaveTrans As OleDbTransaction = Nothing
+
     Private Sub fp_SaveGroup()
         Dim strChkSel As String = String.Empty
         Dim strChkNotSel As String = String.Empty
@@ -331,6 +336,20 @@ Public Class ActivityGroup
             Dim iRowsCount As Integer
             iRowsCount = gridActGrp.Items.Count
             ActivityIDSel = Request.Form("txtcActivityIDGr") ' This is the selected Activity for which the groups need to be saved.
+            If String.IsNullOrEmpty(ActivityIDSel) Then
+                lblNoGroup.Visible = True
+                lblNoGroup.Text = "Please enter a valid " & Session("Activity_CustomLabel") & " ID."
+                Exit Sub
+            End If
+            Dim loChkCmd As New OleDbCommand("SELECT Count(*) FROM Activity WHERE ActivityID = ?", CType(Session("cnGlobal"), OleDbConnection))
+            loChkCmd.Parameters.AddWithValue("?", ActivityIDSel)
+            If loChkCmd.ExecuteScalar() = 0 Then
+                loChkCmd.Dispose()
+                lblNoGroup.Visible = True
+                lblNoGroup.Text = "Please enter a valid " & Session("Activity_CustomLabel") & " ID."
+                Exit Sub
+            End If
+            loChkCmd.Dispose()
 
             Dim iLoopCtr As Int32
             Dim Cnt As Int32
@@ -358,6 +377,7 @@ Public Class ActivityGroup
             Dim strNoSels() As String = Split(strChkSel, ",")
             Dim strNoUnSels() As String = Split(strChkNotSel, ",")
             Dim iransel As Integer
+            moSaveTrans = CType(Session("cnGlobal"), OleDbConnection).BeginTransaction()
 
             ' Use String NotSelected First and the Delete them first
             iransel = strNoUnSels.Length - 1
@@ -366,6 +386,7 @@ Public Class ActivityGroup
                 For Cnt = 0 To iransel - 1
                     strSQL = "DELETE FROM ActivityGroupDetail WHERE (ActivityID =?" & " AND AGID = ?);"
                     Dim loCmd As New OleDbCommand(strSQL, CType(Session("cnGlobal"), OleDbConnection))
+                    loCmd.Transaction = moSaveTrans
                     loCmd.Parameters.AddWithValue("?", If(ActivityIDSel, String.Empty))
                     loCmd.Parameters.AddWithValue("?", If(strNoUnSels(Cnt), String.Empty))
                     loCmd.ExecuteNonQuery()
@@ -383,6 +404,7 @@ Public Class ActivityGroup
                         Dim guid As System.Guid = System.Guid.NewGuid
                         strSQL = "INSERT INTO ActivityGroupDetail(AGDetailID, ActivityID, AGID) VALUES(? , ?,?);"
                         Dim loCmd As New OleDbCommand(strSQL, CType(Session("cnGlobal"), OleDbConnection))
+                        loCmd.Transaction = moSaveTrans
                         loCmd.Parameters.AddWithValue("?", guid.ToString)
                         loCmd.Parameters.AddWithValue("?", If(ActivityIDSel, String.Empty))
                         loCmd.Parameters.AddWithValue("?", If(strNoSels(Cnt), String.Empty))
@@ -393,13 +415,22 @@ Public Class ActivityGroup
                 Next Cnt
             End If
 
+            moSaveTrans.Commit()
+            moSaveTrans = Nothing
         Catch ex As Exception
+            If Not moSaveTrans Is Nothing Then
+                moSaveTrans.Rollback()
+                moSaveTrans = Nothing
+            End If
+            lblNoGroup.Visible = True
+            lblNoGroup.Text = "The " & Session("Activity_CustomLabel") & " groups could not be saved."
             Exit Sub
         End Try
     End Sub
 
     Private Function ff_ChechDupe(ByVal val1 As String, ByVal val2 As String) As Boolean
         Dim loCmd As New OleDbCommand("Select Count(*) from ActivityGroupDetail where ActivityID=? and AGID=?", CType(Session("cnGlobal"), OleDbConnection))
+        loCmd.Transaction = moSaveTrans
         loCmd.Parameters.AddWithValue("?", If(val1, String.Empty))
         loCmd.Parameters.AddWithValue("?", If(val2, String.Empty))
         If loCmd.ExecuteScalar() > 0 Then
