@@ -75,7 +75,7 @@ Partial Class AddNewEFS
             Session("da_ExpSchedule") = da
 
         Catch ex As Exception
-
+            Throw
         End Try
     End Sub
     Private Sub img_Nsave_Click(ByVal sender As System.Object, ByVal e As System.Web.UI.ImageClickEventArgs) Handles img_Nsave.Click
@@ -143,6 +143,7 @@ Partial Class AddNewEFS
             Next
             CType(Session("da_ExpScheduleDetails"), OleDbDataAdapter).Update(CType(Session("dt_ExpScheduleDetails"), DataTable))
         Catch ex As Exception
+            Throw
         End Try
     End Sub
 
