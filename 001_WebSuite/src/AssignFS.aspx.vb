@@ -734,6 +734,8 @@ Partial Public Class Project_Assign
                 updateCommand.ExecuteNonQuery()
             End If
         Catch ex As Exception
+            Me.Page.ClientScript.RegisterClientScriptBlock(GetType(Project_Assign), "Alert Message", "<script language=Javascript> alert('The assignments could not be saved. Please try again.'); </script>")
+            Exit Sub
         End Try
 
         Try
@@ -765,7 +767,7 @@ Partial Public Class Project_Assign
                 updateCommand.ExecuteNonQuery()
             End If
         Catch ex As Exception
-
+            Me.Page.ClientScript.RegisterClientScriptBlock(GetType(Project_Assign), "Alert Message", "<script language=Javascript> alert('The assignments could not be saved. Please try again.'); </script>")
         Finally
             updateCommand = Nothing
         End Try
@@ -964,7 +966,7 @@ Partial Public Class Project_Assign
                     Exit Sub
                 Else
                     gridAssignFS.VirtualItemCount = liVoucherNoCount
-                    Session("fs_AssignFS_SQL") = Session("fs_AssignFSSelect") & Session("fs_AssignFSWhere") & Session("fs_projOrderBy") & ";"
+                    Session("fs_AssignFS_SQL") = Session("fs_AssignFSSelect") & Session("fs_AssignFSWhere") & IIf(Session("fs_projOrderBy") <> "", Session("fs_projOrderBy"), " " & Session("fs_AssignFSOrderBy")) & ";"
                     gridAssignFS.CurrentPageIndex = 0
                     dt = gf_GetDataTable(CType(Session("cnGlobal"), OleDbConnection), CType(Session("fs_AssignFS_SQL"), String), CType(0, Int16), CShort(ddRows.SelectedValue), CType(Session("MaximumRecords"), Integer), False)
 
