@@ -148,7 +148,7 @@ Namespace BQENUMS
 		Sub New(ByVal ConnectionString As String)
 			Try
 				' The connection is opened here and stays open for the life of the object. Any
-				' failure in the constructor is swallowed, leaving only the steps that finished.
+				' failure in the constructor is passed on to the caller.
 				If m_OledbConnection.ConnectionString = String.Empty Then
 					m_OledbConnection.ConnectionString = ConnectionString
 				End If
@@ -164,6 +164,7 @@ Namespace BQENUMS
 				GeneratePaymentTableStructure()
 				GeneratePreviousPaymentTableStructure()
 			Catch ex As Exception
+				Throw
 
 			End Try
 		End Sub
@@ -529,17 +530,17 @@ Namespace BQENUMS
 						' Client and invoice views show the whole payment. Project view shows only
 						' the part applied to the listed transaction.
 						If m_ViewBy = DORVEDOR_ViewBY.Client Or m_ViewBy = DORVEDOR_ViewBY.Invoice Then
-							dr_newrow("PayAmt") = .Rows(i_currentrow).Item("PayAmt") & ""
+							dr_newrow("PayAmt") = .Rows(i_currentrow).Item("PayAmt")
 						Else
 							'if within project: show only the transaction amount applied. No payment should be half applied (in case of project view) unless different pages have different items selected while being paid
-							dr_newrow("PayAmt") = .Rows(i_currentrow).Item("TransactionPayAmtApplied") & ""
+							dr_newrow("PayAmt") = .Rows(i_currentrow).Item("TransactionPayAmtApplied")
 						End If
 						dr_newrow("PayRef") = .Rows(i_currentrow).Item("PayRef") & ""
 						dr_newrow("PayMethod") = .Rows(i_currentrow).Item("PayMethod") & ""
 						dr_newrow("PayMemo") = .Rows(i_currentrow).Item("PayMemo") & ""
 
 						dr_newrow("TransactionInvNum") = .Rows(i_currentrow).Item("TransactionInvNum") & ""
-						dr_newrow("TransactionPayAmtApplied") = .Rows(i_currentrow).Item("TransactionPayAmtApplied") & ""
+						dr_newrow("TransactionPayAmtApplied") = .Rows(i_currentrow).Item("TransactionPayAmtApplied")
 						' PayRetainer stays DBNull when the source is null. An empty string cannot
 						' be stored in a Double column.
 						If Not IsDBNull(.Rows(i_currentrow).Item("PayRetainer")) Then
