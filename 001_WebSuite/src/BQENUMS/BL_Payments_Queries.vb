@@ -295,7 +295,7 @@ Public MustInherit Class BL_Payments_Queries
 		ElseIf m_RetrieveEmployeeProjectsOnly Then
 			m_Query.Append(" WHERE EmployeeID = '" & SqlEscape(m_EmployeeID) & "'")
 			If m_ShowActiveOnly Then
-				m_Query.Append(" AND ProjectStatus='Active' or ProjectStatus IS NULL ")
+				m_Query.Append(" AND (ProjectStatus='Active' or ProjectStatus IS NULL) ")
 			End If
 		Else
 			If m_ShowActiveOnly Then
