@@ -119,7 +119,7 @@ Namespace BQWebSuite_ProjectControl
 			oledbCmd.CommandType = CommandType.Text
 			oledbCmd.Connection = Me.GetConnection
 			Dim TestSQL As String
-			' If the count query fails, the error is dropped and the insert below is still
+			' If the count query fails, the error is passed on to the caller and no insert is
 			' attempted.
 			Try
 				' A row with the same ProjectID, ControlType and ControlID ends the call without
@@ -134,17 +134,18 @@ Namespace BQWebSuite_ProjectControl
 					Exit Sub
 				End If
 			Catch ex As Exception
+				Throw
 			Finally
 				TestSQL = Nothing
 				oledbCmd.CommandText = Nothing
 			End Try
 
-			' Insert errors are dropped as well, so the caller cannot tell whether a row was
-			' written.
+			' Insert errors are passed on to the caller as well.
 			Try
 				oledbCmd.CommandText = str_Query.ToString
 				oledbCmd.ExecuteNonQuery()
 			Catch ex As Exception
+				Throw
 			Finally
 				str_Query = Nothing
 				oledbCmd.CommandText = Nothing
@@ -195,6 +196,7 @@ Namespace BQWebSuite_ProjectControl
 					Exit Sub
 				End If
 			Catch ex As Exception
+				Throw
 			Finally
 				TestSQL = Nothing
 				oledbCmd.CommandText = Nothing
@@ -204,6 +206,7 @@ Namespace BQWebSuite_ProjectControl
 				oledbCmd.CommandText = str_Query.ToString
 				oledbCmd.ExecuteNonQuery()
 			Catch ex As Exception
+				Throw
 			Finally
 				str_Query = Nothing
 				oledbCmd.CommandText = Nothing
@@ -243,6 +246,7 @@ Namespace BQWebSuite_ProjectControl
 				End If
 				oledbCmd.ExecuteScalar()
 			Catch ex As Exception
+				Throw
 			Finally
 				str_Query = Nothing
 			End Try
@@ -274,6 +278,7 @@ Namespace BQWebSuite_ProjectControl
 				End If
 				oledbCmd.ExecuteScalar()
 			Catch ex As Exception
+				Throw
 			Finally
 				str_Query = Nothing
 			End Try
@@ -303,6 +308,7 @@ Namespace BQWebSuite_ProjectControl
 				End If
 				oledbCmd.ExecuteScalar()
 			Catch ex As Exception
+				Throw
 			Finally
 				str_Query = Nothing
 			End Try
@@ -316,9 +322,8 @@ Namespace BQWebSuite_ProjectControl
 			Dim ds As DataSet = New DataSet
 			Dim dt As DataTable = New DataTable
 			' Page numbers start at 0, so page 2 with size 25 skips 50 rows and returns rows 51 to
-			' 75. The product is computed as Int16 before the Try, so a result above 32767 raises
-			' an overflow to the caller.
-			Dim iPageCount As Integer = pCurrentPage * pPageSize
+			' 75. The product is computed as Integer before the Try.
+			Dim iPageCount As Integer = CInt(pCurrentPage) * pPageSize
 			Try
 				' Get specific table and map it to WS
 				If GetAllRows = True Then
