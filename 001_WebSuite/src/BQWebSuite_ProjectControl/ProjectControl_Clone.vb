@@ -129,7 +129,7 @@ Public Class ProjectControl_Clone
                 i = i + 1
             End While
             ' The Finally block still runs after this Return, so the reader is always closed.
-            Return iCnt
+            Return i
         Catch ex As Exception
 
         Finally
@@ -175,7 +175,7 @@ Public Class ProjectControl_Clone
                 m_ProjectGroupItems(i) = CStr(odr.Item("EmployeeID"))
                 i = i + 1
             End While
-            Return iCnt
+            Return i
         Catch ex As Exception
 
         Finally
