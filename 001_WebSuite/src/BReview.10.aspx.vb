@@ -263,6 +263,7 @@ Partial Public Class BReview
                 lblTo.Enabled = False
             Else
                 Page.ClientScript.RegisterClientScriptBlock(GetType(BReview), "Alert Message", "<script language=Javascript> alert('Please choose a ClientID.'); </script>")
+                Return
             End If
         End If
         ' Cleared so the regenerated bills start with no recorded entry updates.
@@ -414,7 +415,7 @@ Partial Public Class BReview
         End If
         Try
             ' Clicking the same column again flips the stored order. A new column always starts
-            ' ascending, and the stored order is only rewritten on a repeat click.
+            ' ascending, and the stored order is set to ascending with it.
             If Session("BRLastSortField") = e.SortExpression.ToString Then
                 If Session("BRLastSortOrder") = "ASC" Then
                     strsortexpression = e.SortExpression.ToString & " DESC"
@@ -425,6 +426,7 @@ Partial Public Class BReview
                 End If
             Else
                 strsortexpression = e.SortExpression.ToString & " ASC"
+                Session("BRLastSortOrder") = "ASC"
             End If
 
             ' The sort works on the full bill table in session, not on the page currently shown.
@@ -472,6 +474,7 @@ Partial Public Class BReview
                 lblTo.Enabled = False
             Else
                 Page.ClientScript.RegisterClientScriptBlock(GetType(BReview), "Alert Message", "<script language=Javascript> alert('Please choose a ClientID.'); </script>")
+                Return
             End If
         End If
         Session("BR_ENTRIES_UPDATED") = ""
