@@ -252,7 +252,7 @@ Don:
 
         cnTemp = Session("cnGlobal")
 
-        Dim sSQL As String = "SELECT ProjectMemo FROM Project WHERE Project.ProjectID='" & Replace(pProjectID, "'", "''") & " ' AND Project.UseProjectMemoOnInv=-1"
+        Dim sSQL As String = "SELECT ProjectMemo FROM Project WHERE Project.ProjectID='" & Replace(pProjectID, "'", "''") & "' AND Project.UseProjectMemoOnInv=-1"
 
         Dim table As DataTable = gf_GetDataTable(cnTemp, sSQL, 0, 10, 5000, False)
 
