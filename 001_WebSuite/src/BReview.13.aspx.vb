@@ -38,7 +38,7 @@ Partial Public Class BReview : Inherits System.Web.UI.Page
 
             If CDate(drep(0).Item("InvDate")).Month - 1 <> ddInvMonth.SelectedIndex Or CDate(drep(0).Item("InvDate")).Day - 1 <> ddInvDay.SelectedIndex Or CDate(drep(0).Item("InvDate")).Year <> CDbl(ddInvYear.SelectedValue) Then
                 Dim i As Integer
-                For i = 0 To JI_ModifiedBill.GetUpperBound(1)
+                For i = 0 To JI_ModifiedBill.GetUpperBound(0)
                     JI_ModifiedBill(i, 2) = mdlGProc.gf_ConvertDateToString(ddInvDay.SelectedValue, ddInvMonth.SelectedValue, ddInvYear.SelectedValue)
                 Next
             Else
@@ -114,6 +114,7 @@ Partial Public Class BReview : Inherits System.Web.UI.Page
                 lblTo.Enabled = False
             Else
                 Me.Page.ClientScript.RegisterClientScriptBlock(GetType(BReview), "Alert Message", "<script language=Javascript> alert('Please choose a ClientID.'); </script>")
+                Exit Sub
             End If
         End If
         Session("BR_ENTRIES_UPDATED") = ""
