@@ -45,10 +45,29 @@ Partial Public Class BReview
 #End Region
 
     ''' <summary>
-    ''' Shared, so a single 101 x 10 array (indices 0..100 and 0..9) is used by every request and
-    ''' every user in the application, not per session.
+    ''' Kept in the session, so each user has their own 101 x 10 array (indices 0..100 and 0..9).
     ''' </summary>
-    Private Shared JI_ModifiedBill(100, 9)
+    Private Shared Property JI_ModifiedBill() As Object(,)
+        Get
+            Dim lvBill As Object(,) = TryCast(HttpContext.Current.Session("JI_ModifiedBill"), Object(,))
+            If lvBill Is Nothing Then
+                lvBill = New Object(100, 9) {}
+                HttpContext.Current.Session("JI_ModifiedBill") = lvBill
+            End If
+            Return lvBill
+        End Get
+        Set(ByVal value As Object(,))
+            HttpContext.Current.Session("JI_ModifiedBill") = value
+        End Set
+    End Property
+
+    Private Shared Function fp_EscapeSetting(ByVal pvText As String) As String
+        Return Replace(pvText, ",", "%2C")
+    End Function
+
+    Private Shared Function fp_UnescapeSetting(ByVal pvText As String) As String
+        Return Replace(pvText, "%2C", ",")
+    End Function
 
 #Region "BR Methods"
 
@@ -70,8 +89,7 @@ Partial Public Class BReview
         ' Set to an empty string rather than Nothing, unlike the other keys.
         Session("BR_ENTRIES_UPDATED") = ""
         Session("isJI") = False
-        ' Replacing the shared array here clears it for all users at once, not only for the one
-        ' leaving the page.
+        ' Replacing the array here clears it only for the user leaving the page.
         JI_ModifiedBill = New Object(100, 9) {}
         fp_ChangeLtoN()
         ' Saved while the controls still hold the user's last choices, before leaving the page.
@@ -256,12 +274,12 @@ Partial Public Class BReview
             ddToMonth.SelectedIndex = laSplit(7)
             ddToYear.SelectedIndex = laSplit(8)
 
-            txtminBillAmt.Text = laSplit(9)
+            txtminBillAmt.Text = fp_UnescapeSetting(laSplit(9))
 
             ddRows.SelectedIndex = laSplit(10)
 
-            txtFrom.Text = laSplit(12)
-            txtTo.Text = laSplit(13)
+            txtFrom.Text = fp_UnescapeSetting(laSplit(12))
+            txtTo.Text = fp_UnescapeSetting(laSplit(13))
 
         Else
 
@@ -305,14 +323,13 @@ Partial Public Class BReview
         lvValue = lvValue & "," & ddToMonth.SelectedIndex
         lvValue = lvValue & "," & ddToYear.SelectedIndex
 
-        ' Text values are joined without escaping, so a comma typed into this box or into
-        ' txtFrom/txtTo shifts every later field when the string is read back.
-        lvValue = lvValue & "," & txtminBillAmt.Text
+        ' Text values have commas escaped so they do not shift later fields when read back.
+        lvValue = lvValue & "," & fp_EscapeSetting(txtminBillAmt.Text)
         lvValue = lvValue & "," & ddRows.SelectedIndex
         lvValue = lvValue & "," & CInt(chkFilters.Checked)
 
-        lvValue = lvValue & "," & txtFrom.Text
-        lvValue = lvValue & "," & txtTo.Text
+        lvValue = lvValue & "," & fp_EscapeSetting(txtFrom.Text)
+        lvValue = lvValue & "," & fp_EscapeSetting(txtTo.Text)
 
         gf_WriteSettings(CType(Session("cnGlobal"), System.Data.OleDb.OleDbConnection), "BR_DisplaySettings", lvValue, True, lvUserID)
 

@@ -495,8 +495,8 @@ Partial Public Class BReview
         If gridBR.SelectedIndex >= 0 And Session("BR_TEDProjectID") Is Nothing = False Then
             fp_SaveDisplaySettings()
             Session("isJI") = False
-            ' JI_ModifiedBill is Shared, so this reset to a 101 by 10 array is seen by every user
-            ' of the application, not only this session.
+            ' JI_ModifiedBill is kept in the session, so this reset to a 101 by 10 array is seen
+            ' only by this session.
             JI_ModifiedBill = New Object(100, 9) {}
             Session("ReturnURL") = "BReview.aspx"
             Me.MaintainScrollPositionOnPostBack = False
