@@ -249,11 +249,11 @@ Partial Public Class BReview
                     For admin As Integer = 0 To oDS.Tables("Reccurring").Rows.Count - 1
                         With oDS.Tables("Reccurring").Rows(admin)
                             If Not IsDBNull(.Item("TDate")) Then
-                                ' DateDiff by month counts calendar month boundaries crossed,
-                                ' not full months. Jan 31 to Feb 1 gives iMonths 1 with iDays
-                                ' 1.
+                                ' iMonths counts full months elapsed, so Jan 31 to Feb 1
+                                ' gives iMonths 0 with iDays 1.
                                 iDays = DateDiff(DateInterval.Day, .Item("TDate"), Now())
                                 iMonths = DateDiff(DateInterval.Month, .Item("TDate"), Now())
+                                If DateAdd(DateInterval.Month, iMonths, CDate(.Item("TDate"))) > Now() Then iMonths = iMonths - 1
                                 Dim iYear As Int16 = DateDiff(DateInterval.Year, .Item("TDate"), Now())
                             End If
 
@@ -289,8 +289,8 @@ Partial Public Class BReview
                                     If iDays > 28 Then
                                         row("AmtNextDue") = CStr(Int(iDays / 14) * CDec(row("AmtNextDue")))
                                     End If
-                                ' Because iMonths counts boundaries, Jan 20 to Feb 5 (16 days,
-                                ' iMonths 1) bills twice the amount.
+                                ' Because iMonths counts full months, Jan 20 to Feb 5 (16 days,
+                                ' iMonths 0) bills one period.
                                 Case "Semimonthly"
                                     If iDays < 15 Then
                                         bSkipRecurring = True
