@@ -53,6 +53,9 @@ Partial Public Class BReview
                     lstrSql = lstrSql & strFilter
                     lstrSql = lstrSql & " AND ((TimeEntry.TEPosted)=-1)) "
             End Select
+            If (Session("giBR_SkipEmployeeControl") = False) And (Session("gb_SecurityOn") = True) And (Session("gs_UserID").ToUpper <> "SUPERVISOR") Then
+                lstrSql += " AND (EmployeeControl.ControlType=1 AND  EmployeeControl.EmployeeID='" & Replace(CStr(Session("gs_UserID")), "'", "''") & "') "
+            End If
             lstrSql = lstrSql & "GROUP BY TimeEntry.ProjectID "
             lstrSql = lstrSql & "ORDER BY TimeEntry.ProjectID; "
 
@@ -477,6 +480,7 @@ Partial Public Class BReview
                     ldrNew.Item("WUD") = "1"
 
                     ldrNew.Item("ClientRetAvail") = 0
+                    ldrNew.Item("ClientRetApplied") = 0
                     'Get retainer paid
                     If lobjDataSet.Tables("Pay").Rows.Count <> 0 Then
                         larRows = lobjDataSet.Tables("Pay").Select("ProjectID = '" & lstrProject.Replace("'", "''") & "'")
@@ -765,7 +769,7 @@ Partial Public Class BReview
                             End If
 
                             'Calculate new service tax amount and service amount for bill sched
-                            ldrNew.Item("ServiceTaxAmt") = CStr(ldblAmt * ldblServiceTaxObject)
+                            ldrNew.Item("ServiceTaxAmt") = CStr(ldblAmt * ldblServiceTaxObject / (1 + ldblServiceTaxObject))
                             ldrNew.Item("ServiceAmt") = CStr(ldblAmt - CDbl(ldrNew.Item("ServiceTaxAmt")))
 
                             If IsDBNull(ldrNew.Item("ActualServiceAmt")) = True Then
@@ -862,11 +866,11 @@ Partial Public Class BReview
                                 ldblProjectExpenseWithTax = ldblProjectExpense + (ldblProjectExpense * (Convert.ToDecimal(ldrNew.Item("MainExpenseTax")) / 100))
                                 ldblProjectExpenseTax = ldblProjectExpenseWithTax - ldblProjectExpense
 
-                                If CDec(txtMETCeil.Text) > 0 Then
+                                If CDec(ldblMETCeil) > 0 Then
                                     'Check to see if it's over the main tax ceiling amount
-                                    If ldblProjectExpenseTax > CDec(txtMETCeil.Text) Then
-                                        ldblProjectExpenseWithTax = ldblProjectExpenseWithTax - ldblProjectExpenseTax + CDec(txtMETCeil.Text)
-                                        ldblProjectExpenseTax = CDec(txtMETCeil.Text)
+                                    If ldblProjectExpenseTax > CDec(ldblMETCeil) Then
+                                        ldblProjectExpenseWithTax = ldblProjectExpenseWithTax - ldblProjectExpenseTax + CDec(ldblMETCeil)
+                                        ldblProjectExpenseTax = CDec(ldblMETCeil)
                                     End If
                                 End If
 
@@ -875,11 +879,11 @@ Partial Public Class BReview
                                 ldblNewServiceTax = ldblNewServiceAmt / (1 + (Convert.ToDecimal(ldrNew.Item("MainServiceTax")) / 100))
                                 ldblNewExpense = ldblNewServiceAmt - ldblNewServiceTax
 
-                                If CDec(txtMSTCeil.Text) > 0 Then
+                                If CDec(ldblMSTCeil) > 0 Then
                                     'Check to see if it's over the main tax ceiling amount
-                                    If ldblNewExpense > CDec(txtMSTCeil.Text) Then
-                                        ldblNewServiceTax += ldblNewExpense - CDec(txtMSTCeil.Text)
-                                        ldblNewExpense = CDec(txtMSTCeil.Text)
+                                    If ldblNewExpense > CDec(ldblMSTCeil) Then
+                                        ldblNewServiceTax += ldblNewExpense - CDec(ldblMSTCeil)
+                                        ldblNewExpense = CDec(ldblMSTCeil)
                                     End If
                                 End If
 
@@ -917,18 +921,18 @@ Partial Public Class BReview
                                 ldblNewServiceTax = ldblNewServiceAmt + (ldblNewServiceAmt * (Convert.ToDecimal(ldrNew.Item("MainServiceTax")) / 100))
                                 ldblNewExpense = ldblNewServiceTax - ldblNewServiceAmt
 
-                                If CDec(txtMSTCeil.Text) > 0 Then
+                                If CDec(ldblMSTCeil) > 0 Then
                                     'Check to see if it's over the main tax ceiling amount
-                                    If ldblNewExpense > CDec(txtMSTCeil.Text) Then
-                                        ldblNewExpense = CDec(txtMSTCeil.Text)
+                                    If ldblNewExpense > CDec(ldblMSTCeil) Then
+                                        ldblNewExpense = CDec(ldblMSTCeil)
                                     End If
 
                                 End If
 
-                                If CDec(txtMETCeil.Text) > 0 Then
+                                If CDec(ldblMETCeil) > 0 Then
                                     'Check to see if it's over the main tax ceiling amount
-                                    If ldblProjectExpenseTax > CDec(txtMETCeil.Text) Then
-                                        ldblProjectExpenseTax = CDec(txtMETCeil.Text)
+                                    If ldblProjectExpenseTax > CDec(ldblMETCeil) Then
+                                        ldblProjectExpenseTax = CDec(ldblMETCeil)
                                     End If
 
                                 End If
@@ -956,7 +960,9 @@ Partial Public Class BReview
 
                         End If
 
-                    Catch
+                    Catch ex As Exception
+                        Call fp_ExceptionHandler(ex)
+                        Continue For
                     End Try
 
 
