@@ -15,13 +15,13 @@ Partial Class BReview
         On Error Resume Next
         Dim dt As DataTable = CType(Session("dtBR"), DataTable)
         ' The row is looked up by the grid's first cell text, not by position in the table.
-        Dim dr() As DataRow = dt.Select("Row='" & gridBR.Items(rowIndex).Cells(0).Text & "'")
+        Dim dr() As DataRow = dt.Select("Row='" & Replace(gridBR.Items(rowIndex).Cells(0).Text, "'", "''") & "'")
         Session("BR_SelectedBillNo") = gridBR.Items(gridBR.SelectedIndex).Cells(0).Text.Trim()
-        Session("BR_TEDProjectID") = dr(0)("ProjectID")
-        Session("BR_TEDProjectName") = dr(0)("Description")
-        Session("BR_TEDClientID") = dr(0)("ClientID")
 
         If dr.Length > 0 Then
+            Session("BR_TEDProjectID") = dr(0)("ProjectID")
+            Session("BR_TEDProjectName") = dr(0)("Description")
+            Session("BR_TEDClientID") = dr(0)("ClientID")
             ImgCover.Visible = False
 
             txtInvNo.ReadOnly = chkJointInvoice.Checked
@@ -240,6 +240,10 @@ Partial Class BReview
                     CType(gridBR.Items(RowIDs).FindControl("lstProjJournal"), LinkButton).Attributes.Add("href", "javascript:var Nwnd= window.open('../Project/ProjectJournal.aspx?jProjectID=" & Server.UrlEncode(gridBR.Items(RowIDs).Cells(4).Text) & "&jLinkID=" & Server.UrlEncode(BillNo) & "&JType=1','ProjectJournal','status=0,top=200,left=50,toolbar=0,width=804,height=240,scrollbars=0,resizable=0');Nwnd.focus();")
                 Next
             End If
+        Else
+            Session("BR_TEDProjectID") = Nothing
+            Session("BR_TEDProjectName") = Nothing
+            Session("BR_TEDClientID") = Nothing
         End If
 
 
@@ -274,6 +278,10 @@ Partial Class BReview
         txtMainServiceTax.Text = ""
         txtActualServiceAmt.Text = ""
         txtContractAmt.Text = ""
+        txtExtraAmountBilledtoDate.Text = ""
+        txtExtraAmount.Text = ""
+        txtServiceTaxAmtBilledtoDate.Text = ""
+        txtMemo.Text = ""
     End Sub
 
     Private Sub fp_ExceptionHandler(ByVal ex As System.Exception)
