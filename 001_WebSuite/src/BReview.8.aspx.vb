@@ -352,7 +352,7 @@ Partial Public Class BReview
                 lDataRow_TransTab("calcExpAmtBilledtoDate") = laProjRowBill(0).Item("ExpAmtBilledtoDate")
                 lDataRow_TransTab("calcServiceTaxAmtBilledtoDate") = laProjRowBill(0).Item("ServiceTaxAmtBilledtoDate")
                 lDataRow_TransTab("calcMSTBilledtoDate") = laProjRowBill(0).Item("MSTBilledToDate")
-                lDataRow_TransTab("calcExpTaxAmtBilledToDate") = laProjRowBill(0).Item("ExpAmtBilledtoDate")
+                lDataRow_TransTab("calcExpTaxAmtBilledToDate") = laProjRowBill(0).Item("ExpTaxAmtBilledtoDate")
                 lDataRow_TransTab("calcMETBilledtoDate") = laProjRowBill(0).Item("METBilledToDate")
 
                 'Used in New BR print routine to allow time percentage value to be used to adjust amount billed on the BR
@@ -368,13 +368,19 @@ Partial Public Class BReview
 
                 Try
                     ' Update inserts only rows still marked Added. Rows from earlier bills were
-                    ' accepted by the previous Update and are not sent again. On failure, Exit Sub
-                    ' also skips the last-invoice-number update and the disposal at the end, even
-                    ' for bills already saved.
+                    ' accepted by the previous Update and are not sent again. On failure, the loop
+                    ' ends, and the last-invoice-number update and the disposal at the end still
+                    ' run for bills already saved.
                     lOleDBDataAdapter_TransTab.Update(lDataTable_TransTab)
                 Catch ex As System.Exception
                     fp_ExceptionHandler(ex)
-                    Exit Sub
+                    If Not draftInvoice Then
+                        ' The unsaved bill's number is dropped, so it does not advance the last
+                        ' invoice number.
+                        intCount -= 1
+                        ReDim Preserve laInvNums(intCount - 1)
+                    End If
+                    Exit For
 
                 End Try
 
@@ -444,11 +450,11 @@ Partial Public Class BReview
 
                     'Auto Project Completion Process
                     If Session("AutoCompleted") = True Then
-                        ' The sum covers every TransactionTable row of the project, including
-                        ' drafts and the invoice just inserted. Example: contract 10000 and
+                        ' The sum covers every non-draft TransactionTable row of the project,
+                        ' including the invoice just inserted when final. Example: contract 10000 and
                         ' services summed to 10000 marks the project Completed. A contract amount
                         ' of zero or less never completes it.
-                        Dim leSQLClntFee As String = gf_ExecuteQueryScalar("SELECT SUM(TransactionTable.ServiceAmt) FROM TransactionTable where ProjectID ='" & laProjRowBill(0).Item("ProjectID") & "'", Session("cnGlobal"))
+                        Dim leSQLClntFee As String = gf_ExecuteQueryScalar("SELECT SUM(TransactionTable.ServiceAmt) FROM TransactionTable where ProjectID ='" & laProjRowBill(0).Item("ProjectID") & "' AND (TransactionTable.IsDraft = 0 OR TransactionTable.IsDraft IS NULL)", Session("cnGlobal"))
                         Dim leSQLContrAmt As String = gf_ExecuteQueryScalar("SELECT ProjectConAmt FROM Project where ProjectID ='" & laProjRowBill(0).Item("ProjectID") & "'", Session("cnGlobal"))
 
                         If Not leSQLClntFee = "" And Not leSQLContrAmt = "" Then
@@ -499,9 +505,11 @@ Partial Public Class BReview
             End If
         End If
 
-        lOleDBDataAdapter_TransTab.Dispose()
-        lOleDBCommandBuilder_TransTab.Dispose()
-        lDataTable_TransTab.Dispose()
+        If Not lOleDBDataAdapter_TransTab Is Nothing Then
+            lOleDBDataAdapter_TransTab.Dispose()
+            lOleDBCommandBuilder_TransTab.Dispose()
+            lDataTable_TransTab.Dispose()
+        End If
         lDataRow_TransTab = Nothing
 
     End Sub
