@@ -53,7 +53,7 @@ Partial Public Class BReview
                 If bNotNumeric = False Then
                     ' An all-digit entry too long for Int64 throws to the outer handler, and then
                     ' no invoice number is updated.
-                    lNumInv(iStr) = Convert.ToInt64(strInv(iStr).Trim)
+                    lNumInv(iStr) = Convert.ToInt64("0" & strInv(iStr).Trim)
                 Else
                     'Determine The start of the number
                     lMidNum = (strInv(iStr).Length - 1) / 2
@@ -271,13 +271,13 @@ Partial Public Class BReview
                             End If
 
                             'start of calc
-                            If CDate(calcLastPayDate) <= CDate(calcPayDate) Then
+                            If calcPayDate <> "" AndAlso CDate(calcLastPayDate) <= CDate(calcPayDate) Then
                                 'get last payment date
                                 calcLastPayDate = calcPayDate
                                 ' Because the date test above uses <=, a later row with the same
                                 ' payment date replaces the earlier row's amount.
                                 calcPayID = .Rows(rowIdx).Item("PayID")
-                                calcLastBillPayAmt = CDbl(.Rows(rowIdx).Item("TransactionPayAmtApplied"))
+                                calcLastBillPayAmt = CDbl(IIf(IsDBNull(.Rows(rowIdx).Item("TransactionPayAmtApplied")), 0, .Rows(rowIdx).Item("TransactionPayAmtApplied")))
                             End If
                             sTemp = .Rows(rowIdx).Item("TransactionPayAmtApplied") & ""
                             If sTemp = "" Then sTemp = "0"
@@ -308,11 +308,11 @@ Partial Public Class BReview
             '************************************************************************************************
             calcAmtOwedToDate = calcAmtBilledtoDate - (calcAmtPaidtoDate + calcAmtCreditedtoDate + calcAmtWriteOfftoDate)
 
-            ' Every scalar below passes through this Long, so hours and amounts are rounded half
-            ' to even to whole numbers before they are stored: 7.5 becomes 8 and 6.5 becomes 6.
+            ' Every scalar below passes through this Double, so hours and amounts keep their
+            ' fractions when they are stored: 7.5 stays 7.5 and 6.5 stays 6.5.
             ' Above it, billed 1000 less paid 600, credited 50 and written off 100 leaves 250
             ' owed; the retainer total is kept apart and not subtracted.
-            Dim calcHoursWorkedtoDate As Long = 0
+            Dim calcHoursWorkedtoDate As Double = 0
             '************************************************************************************************
             ' Now calculate the hours worked to date.
             '   Hours Worked includes only the fees BILLABLE and BILLED to the client. 
