@@ -142,7 +142,7 @@ Partial Public Class BReview
                             ' managed by the current user.
                             ls_SQL = "SELECT DISTINCT(Client.ClientID & ';. ' & Client.ClientCompany)  as ID "
                         Else
-                            ls_SQL = "SELECT DISTINCT(Client.ClientID + ';. ' + Client.ClientCompany)  as ID "
+                            ls_SQL = "SELECT DISTINCT(Client.ClientID + ';. ' + ISNULL(Client.ClientCompany,''))  as ID "
                         End If
                         ls_SQL = ls_SQL & " FROM Client INNER JOIN Project ON Client.ClientID = Project.ClientID  "
                         ls_SQL = ls_SQL & " WHERE Project.EmployeeID ='" & Replace(Session.Item("gs_UserID").ToString, "'", "''") & "' AND Project.ProjectStatus <> 'Main' "
