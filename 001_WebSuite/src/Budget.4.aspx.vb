@@ -79,7 +79,7 @@ Partial Public Class Budget
                 End If
                 If Session("BudgetMode") = "Edit Activity" Then
                     ' The selected row is read before validation. Any exception in this method
-                    ' falls to the empty Catch at the end, which skips the grid refresh and total.
+                    ' falls to the Catch at the end, which shows an alert and skips the grid refresh and total.
                     Dim selectedActiviyId As String = gridService.SelectedItem.Cells(0).Text
                     If txtact.Text.Trim = "" And ddAGID.SelectedValue = "" Then
                         sError = "You must enter a value for either " & Session("Activity_CustomLabel") & "ID or " & Session("Activity_CustomLabel") & " GroupID"
@@ -178,7 +178,7 @@ Partial Public Class Budget
             Dim dblTotal As Double
             ' Labor and expense totals are read only after both grids are refilled. Example: 1200
             ' labor + 50 misc + 300 expense = 1550.
-            dblTotal = totalLab + Convert.ToDouble(mdlGProc.gf_ConvertNumToUSDecimal(txtMiscAmt.Text)) + totalExp
+            dblTotal = totalLab + fp_ToUSDecimal(txtMiscAmt.Text) + totalExp
 
             ' Currency formatting uses the current culture, e.g. 1550 becomes "$1,550.00" under
             ' en-US.
@@ -196,7 +196,7 @@ Partial Public Class Budget
                 fp_AddExpense()
             End If
         Catch ex As Exception
-
+            Page.ClientScript.RegisterClientScriptBlock(GetType(Budget), "Alert message", "<script language = javascript> alert('The changes could not be saved.');</script>")
         Finally
             ' cmd is a class field reused for each statement, so only the last command created is
             ' disposed here.
