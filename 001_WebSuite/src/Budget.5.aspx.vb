@@ -64,6 +64,9 @@ Partial Public Class Budget
                     End Try
 
                 Catch exErr As Exception
+                    sMsg = "Unable to save the " & Session("Activity_CustomLabel") & "."
+                    Page.ClientScript.RegisterClientScriptBlock(GetType(Budget), "Alert message", "<script language = javascript> alert('" & sMsg & "');</" & "script>")
+                    Exit Sub
                 Finally
                     If Not cmd Is Nothing Then
                         cmd.Dispose()
@@ -122,6 +125,9 @@ Partial Public Class Budget
 
                     lnkAddNewExp.Enabled = Session("AllowUpdate_Budget")
                 Catch exErr As Exception
+                    sMsg = "Unable to save the " & Session("EC_CustomLabel") & "."
+                    Page.ClientScript.RegisterClientScriptBlock(GetType(Budget), "Alert message", "<script language = javascript> alert('" & sMsg & "');</" & "script>")
+                    Exit Sub
                 Finally
                     If Not cmd Is Nothing Then
                         cmd.Dispose()
@@ -206,7 +212,7 @@ Partial Public Class Budget
                     txtDesc.Text = dreader("ActivityDescription") & ""
                     If chkGetRatesFromActivity.Checked = True Then
                         txtHrs.Text = dreader("AC_MinHours") & ""
-                        rate = dreader("AC_BillRate") & ""
+                        If dreader("AC_BillRate") & "" <> "" Then rate = dreader("AC_BillRate") & ""
                     End If
                 End While
 
