@@ -159,7 +159,7 @@ Partial Public Class Budget
         Try
             If Session("BudgetMode") = "Edit Expense" Then
                 ' With no selected row SelectedItem is Nothing, and the outer Catch ends the
-                ' delete without a message.
+                ' delete with an alert.
                 If GridExpense.SelectedItem.Cells(0).Text <> "" Then
                     mStrID = GridExpense.SelectedItem.Cells(0).Text
                     sSql = "Delete from BudgetExpense where BEID = ?"
@@ -208,6 +208,7 @@ Partial Public Class Budget
                 Page.ClientScript.RegisterClientScriptBlock(GetType(Budget), "Alert Message", "<script language=Javascript> alert('Please Select a Row to Delete.'); </script>")
             End If
         Catch ex As Exception
+            Page.ClientScript.RegisterClientScriptBlock(GetType(Budget), "Alert Message", "<script language=Javascript> alert('The selected row could not be deleted.'); </script>")
             Exit Sub
         Finally
             If Not cmd Is Nothing Then
@@ -262,6 +263,7 @@ Partial Public Class Budget
             ' Shows the details for whichever budget the refreshed list now selects.
             fp_SelectBudgetDetails()
         Catch ex As Exception
+            Page.ClientScript.RegisterClientScriptBlock(GetType(Budget), "Alert Message", "<script language=Javascript> alert('The budget could not be fully deleted.'); </script>")
             Exit Sub
         Finally
             If Not cmd Is Nothing Then
@@ -351,6 +353,7 @@ Partial Public Class Budget
                 End If
             Else
                 LsSortExpression = e.SortExpression.ToString & " ASC"
+                Session("BudgGridExp_LastSortOrder") = "ASC"
             End If
             Session("fs_BudgExpOrderBy") = " ORDER BY " & LsSortExpression
             ' The stored base query for the grid gets the new ORDER BY appended. The order is also
@@ -384,6 +387,7 @@ Partial Public Class Budget
                 End If
             Else
                 LsSortExpression = e.SortExpression.ToString & " ASC"
+                Session("BudgGridServ_LastSortOrder") = "ASC"
             End If
             Session("fs_BudgServOrderBy") = " ORDER BY " & LsSortExpression
             sSql = Session("ls_BudgServSql") & Session("fs_BudgServOrderBy") & ";"
