@@ -78,6 +78,7 @@ Partial Public Class Budget
             txtUnit.Text = 1
             txtDone.Text = ""
         Catch Exp As Exception
+            Throw
         Finally
             If cmd IsNot Nothing Then
                 cmd.Dispose()
@@ -155,6 +156,7 @@ Partial Public Class Budget
                 End While
             End If
         Catch Exp As Exception
+            Throw
         Finally
             If cmd IsNot Nothing Then
                 cmd.Dispose()
@@ -281,6 +283,7 @@ Partial Public Class Budget
                 End If
 
             Catch Exp As Exception
+                Throw
             Finally
                 If cmd IsNot Nothing Then
                     cmd.Dispose()
@@ -329,6 +332,7 @@ Partial Public Class Budget
                 End If
 
             Catch Exp As Exception
+                Throw
             Finally
                 If cmd IsNot Nothing Then
                     cmd.Dispose()
