@@ -289,7 +289,7 @@ Partial Class ChartOfAccounts_ChartOfAccounts
     Protected Sub TreeView1_TreeNodeDataBound(ByVal sender As Object, ByVal e As TreeNodeEventArgs) Handles TreeView1.TreeNodeDataBound
         'The treeNodeDataBound makes a node inactive and add  to the Treeview in Red color
         If e.Node.Checked Then
-            e.Node.ToolTip.Insert(0, "InActive Account")
+            e.Node.ToolTip = e.Node.ToolTip.Insert(0, "InActive Account")
         Else
             e.Node.ToolTip = "Active Account"
         End If
@@ -513,6 +513,8 @@ Partial Class ChartOfAccounts_ChartOfAccounts
             cmdU.Parameters.AddWithValue("@AccountID", txtaccno.Text)
             cmdU.ExecuteNonQuery()
         Catch ex As Exception
+            Page.ClientScript.RegisterClientScriptBlock(GetType(ChartOfAccounts_ChartOfAccounts), "Alert Message", "<script language=Javascript> alert('" + ex.Message.ToString + "'); </script>")
+            Exit Sub
         Finally
         End Try
         '---sets the selected node to selected---
@@ -646,9 +648,10 @@ Partial Class ChartOfAccounts_ChartOfAccounts
         End Try
     End Sub
     Public Sub fp_EditMode()
+        Dim dr As OleDbDataReader = Nothing
         Try
             Dim sSQL As String
-            Dim dr As OleDbDataReader
+            Dim sParentID As String = Nothing
 
             Session("ACC_MODE") = "EDIT"
 
@@ -659,10 +662,9 @@ Partial Class ChartOfAccounts_ChartOfAccounts
             dr = cmd.ExecuteReader()
             While dr.Read()
                 DDAcctype.SelectedValue = dr(1)
-                fp_setSubAccoutnOfCombo()
                 txtaccno.Text = dr(0) & ""
                 txtaccname.Text = dr(2) & ""
-                DDSubAcctOf.SelectedValue = IIf(IsDBNull(dr(3)), "", dr(3))
+                sParentID = IIf(IsDBNull(dr(3)), "", dr(3)).ToString()
                 txtaccDescrpsn.Text = dr(4) & ""
                 txtaccBlnc.Text = dr(5) & ""
                 chkinactive.Checked = CBool(dr("IsInActive")) & ""
@@ -679,6 +681,10 @@ Partial Class ChartOfAccounts_ChartOfAccounts
             End While
             dr.Close()
             dr = Nothing
+            If sParentID IsNot Nothing Then
+                fp_setSubAccoutnOfCombo()
+                DDSubAcctOf.SelectedValue = sParentID
+            End If
             fp_SetControlAttributesWhileEdit()
 
             cmdSave.Enabled = False
@@ -689,6 +695,10 @@ Partial Class ChartOfAccounts_ChartOfAccounts
 
         Catch ex As Exception
             Page.ClientScript.RegisterClientScriptBlock(GetType(ChartOfAccounts_ChartOfAccounts), "Alert Message", "<script language=Javascript> alert('" + ex.Message.ToString + "'); </script>")
+        Finally
+            If dr IsNot Nothing AndAlso Not dr.IsClosed Then
+                dr.Close()
+            End If
         End Try
     End Sub
     Public Sub fp_SetControlAttributesWhileEdit()
@@ -762,7 +772,8 @@ Partial Class ChartOfAccounts_ChartOfAccounts
                 PopulateRootLevel()
                 fp_NewAccount()
             Catch ex As Exception
-
+                Page.ClientScript.RegisterClientScriptBlock(GetType(ChartOfAccounts_ChartOfAccounts), "Alert Message", "<script language=Javascript> alert('" + ex.Message.ToString + "'); </script>")
+                PopulateRootLevel()
             End Try
         End If
     End Sub
