@@ -288,10 +288,10 @@ Partial Public Class Client
             ' The row must be in the table before Update, because Update inserts only rows whose
             ' state is Added.
             d_dstSRCProj.Tables("DESTProject").Rows.Add(nrwProject)         'add a row
-            ' Any exception here or above is swallowed by the empty Catch. A failed insert
-            ' therefore leaves no project and shows no message.
+            ' Any exception here or above is passed on to the caller by the Catch. A failed insert
+            ' therefore leaves no project and is not treated as a success.
             apdGeneric.Update(d_dstSRCProj.Tables("DESTProject"))           'update dataadapter
-            gp_UpdateGroupTables(CType(Session("cnGlobal"), OleDb.OleDbConnection), Trim(txtProjCode.Text) & ":" & Session("ProjPhase"), "Project", Session("gs_DataProvider"), "")
+            gp_UpdateGroupTables(CType(Session("cnGlobal"), OleDb.OleDbConnection), l_strProjectID, "Project", Session("gs_DataProvider"), "")
 
             'if duplicate Project ID then alert message
 
@@ -306,6 +306,7 @@ Partial Public Class Client
             End If
 
         Catch ex As Exception
+            Throw
         Finally
             'clean-up memory
             d_dstSRCProj.Dispose()
