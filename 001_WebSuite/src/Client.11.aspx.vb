@@ -52,7 +52,8 @@ Partial Public Class Client
                 lsDate = gf_ConvertDateToString(Session("ClientDay"), Session("ClientMonth"), Session("ClientYear"))
             End If
         Catch ex As Exception
-
+            Page.ClientScript.RegisterClientScriptBlock(GetType(Client), "Alert Message", "<script language=Javascript> alert('Error! Ocurred while Updating data.' ); </script>")
+            Exit Sub
         End Try
         Try
             lsSQL = "UPDATE Client SET "
@@ -92,14 +93,21 @@ Partial Public Class Client
             Session("Clie_CurrencyCountry") = ddClientCurrency.SelectedValue.ToString()
             Dim lCom As OleDbCommand = Nothing
             Dim Name As String
+            Dim loID As Object
+            Session("Clie_TermID") = DBNull.Value
+            Session("Clie_CurrencyID") = DBNull.Value
             If Session("Clie_TermName") <> "" Then
                 Try
                     Name = "Select TermID from TermsTable where Name = ?"
                     lCom = New OleDbCommand(Name, Session("cnGlobal"))
                     lCom.Parameters.AddWithValue("?", Session("Clie_TermName"))
-                    TermID = lCom.ExecuteScalar()
-                    Session("Clie_TermID") = TermID.ToString()
+                    loID = lCom.ExecuteScalar()
+                    If loID IsNot Nothing AndAlso Not IsDBNull(loID) Then
+                        TermID = loID
+                        Session("Clie_TermID") = TermID.ToString()
+                    End If
                 Catch
+                    Throw
                 Finally
                     lCom.Dispose()
                     lCom = Nothing
@@ -110,9 +118,13 @@ Partial Public Class Client
                     Name = "Select CurrencyID from CurrencyMultiplier where Country = ?"
                     lCom = New OleDbCommand(Name, Session("cnGlobal"))
                     lCom.Parameters.AddWithValue("?", Session("Clie_CurrencyCountry"))
-                    CurrencyID = lCom.ExecuteScalar()
-                    Session("Clie_CurrencyID") = CurrencyID.ToString()
+                    loID = lCom.ExecuteScalar()
+                    If loID IsNot Nothing AndAlso Not IsDBNull(loID) Then
+                        CurrencyID = loID
+                        Session("Clie_CurrencyID") = CurrencyID.ToString()
+                    End If
                 Catch
+                    Throw
                 Finally
                     lCom.Dispose()
                     lCom = Nothing
@@ -141,7 +153,7 @@ Partial Public Class Client
             lsSQL = lsSQL & "Joint_Invoice = " & CType(chkJointInvoice.Checked, Short) & ", "
             lsSQL = lsSQL & "Email_Invoice = " & CType(chkEmailInvoice.Checked, Short) & ", "
 
-            If txtMsgOnInvoice.Text.Length > 255 Then txtMsgOnInvoice.Text = txtMsgOnInvoice.Text.Substring(0, 254)
+            If txtMsgOnInvoice.Text.Length > 255 Then txtMsgOnInvoice.Text = txtMsgOnInvoice.Text.Substring(0, 255)
             lsSQL = lsSQL & "MessageOnInvoice = '" & gf_CleanString(txtMsgOnInvoice.Text) & "' "
             lsSQL = lsSQL + " WHERE ClientID = ?;"
 
@@ -177,7 +189,7 @@ Partial Public Class Client
         Finally
             lsSQL = Nothing
             lsDate = Nothing
-            lCommand.Dispose()
+            If lCommand IsNot Nothing Then lCommand.Dispose()
             lCommand = Nothing
         End Try
     End Sub 'fp_Update
@@ -382,6 +394,7 @@ Partial Public Class Client
             End If
             lCommand.Dispose()
         Catch e As Exception
+            Page.ClientScript.RegisterClientScriptBlock(GetType(Client), "Alert Message", "<script language=Javascript> alert('Error! Ocurred while searching data.' ); </script>")
         End Try
     End Sub
 
