@@ -148,10 +148,12 @@ Partial Class Client
 
             Else
                 'When AutoAdd is unchecked the Auto Add project is deleted.
-                txtProjCode.Text = ""
-                ' Unchecking clears the phase as well as the code, so no part of an auto-added
-                ' project is left behind.
-                txtProjPhase.Text = ""
+                If txtProjCode.Text.Trim = txtCliID.Text.Trim Then
+                    txtProjCode.Text = ""
+                    ' Unchecking clears the phase as well as the code, so no part of an auto-added
+                    ' project is left behind.
+                    txtProjPhase.Text = ""
+                End If
                 If txtCliID.Text = "" Then
                     'If the Auto Add box has been unchecked and the client has no entry;
                     'set focus to the client code.
