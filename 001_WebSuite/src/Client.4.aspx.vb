@@ -17,16 +17,17 @@ Partial Public Class Client
         ' session client ID is sent as an empty string rather than null.
         cmd.Parameters.AddWithValue("ClientID", If(Session("cClientID"), ""))
 
-        ' The empty Catch means a failed count leaves iProjectCnt at 0. The page still renders,
-        ' but the server-side active-project warning is not wired up.
+        ' If the count fails, iProjectCnt is set to 1 so the page still renders with the
+        ' active-project warning wired up.
         Try
             ' The DBNull test and the assignment each execute the command, so the query runs
-            ' twice. If the test is skipped or an error occurs, iProjectCnt keeps its default of
+            ' twice. If the result is DBNull, iProjectCnt keeps its default of
             ' 0.
             If Not IsDBNull(cmd.ExecuteScalar) Then
                 iProjectCnt = cmd.ExecuteScalar
             End If
         Catch
+            iProjectCnt = 1
         Finally
             ' Only the command is disposed here. The connection comes from Session("cnGlobal") and
             ' is not closed by this procedure.
