@@ -246,7 +246,7 @@ Partial Public Class Client
                 End If
             End If
 
-            If Not (vInvLogNum = "") And Not (vInvLogNum = "0") Then
+            If Not (vInvLogNum.Trim() = "") And Not (vInvLogNum = "0") Then
                 'TOTAL AMOUNTS PAID
                 If (Not IsDBNull(picklistTimeEntryTotals.Item("TransactionPayAmtApplied"))) Then
                     TotAmtPaid = TotAmtPaid + CType(picklistTimeEntryTotals.Item("TransactionPayAmtApplied"), Double)
@@ -392,6 +392,7 @@ PROC_ERR:
         End If
 
         On Error Resume Next
+        If picklistTimeEntryTotals IsNot Nothing Then picklistTimeEntryTotals.Close()
         cmdTimeEntryTotals = Nothing
 
     End Sub
@@ -413,6 +414,7 @@ PROC_ERR:
             End If
 
         Catch ex As Exception
+            Throw
         End Try
     End Sub
     ''' <summary>
@@ -513,7 +515,6 @@ PROC_ERR:
         MainExpenseTax.Attributes.Add("onkeypress", "javascript:return NumericOnly(event);")
 
         txtExt.Attributes.Add("onfocus", "javascript:Focused(this)")
-        txtExt.Attributes.Add("onblur", "javascript:RatesEdited('MainExpenseTax')")
 
         ' On blur, invalid characters are stripped from the name and free-text fields.
         txtFName.Attributes.Add("onblur", "javascript:RemoveInvalidChrs(this)")
