@@ -107,6 +107,7 @@ Partial Public Class Client
             End If
 
         Catch ex As Exception
+            Throw
         Finally
         End Try
     End Sub
@@ -209,7 +210,7 @@ Partial Public Class Client
             End While
         Catch ex As Exception
         Finally
-            lrsData.Close()
+            If lrsData IsNot Nothing Then lrsData.Close()
             lrsData = Nothing
             lrsCommand.Dispose()
             lrsCommand = Nothing
@@ -251,6 +252,7 @@ Partial Public Class Client
                 End If
             End If
         Catch ex As Exception
+            Throw
         Finally
             If lrsCommand IsNot Nothing Then lrsCommand.Dispose()
             lrsCommand = Nothing
