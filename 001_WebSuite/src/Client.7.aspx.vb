@@ -123,6 +123,7 @@ Partial Public Class Client
 
             BindGrid(gridClient, dt)
         Catch objException As Exception
+            Me.Page.ClientScript.RegisterClientScriptBlock(GetType(Client), "Grid Error", "<script language=Javascript> alert('The client list could not be loaded.'); </script>")
         Finally
             sCountSQL = Nothing
             sSQLCmd = Nothing
@@ -205,6 +206,7 @@ Partial Public Class Client
                 End If
             Else
                 strSortOrder = "Client." + e.SortExpression.ToString() + " ASC"
+                Session("fs_ClieLastSortOrder") = "ASC"
             End If
             Session("ClieSortField") = "Client." + e.SortExpression.ToString()
             Select Case CStr(Session("ClieSortField"))
@@ -452,6 +454,7 @@ Partial Public Class Client
                 End If
             End If    'iCount > 0
         Catch objException As Exception
+            Me.Page.ClientScript.RegisterClientScriptBlock(GetType(Client), "Delete Error", "<script language=Javascript> alert('The client could not be deleted.'); </script>")
         Finally
             cmdTmp.Dispose()
             cmdTmp = Nothing
