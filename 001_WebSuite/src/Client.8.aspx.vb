@@ -216,7 +216,7 @@ Partial Public Class Client
                         termDesc = myCommand.ExecuteScalar
                         ' The term list is selected by its Name, not by TermID, so the list values
                         ' must be term names.
-                        ddClientTerm.SelectedValue = termDesc.ToString
+                        ddClientTerm.SelectedValue = termDesc & ""
                     End If
                     If Not IsDBNull(Session("Clie_CurrencyID")) Then
                         If UCase(Session("gs_DataProvider")) = "SQL" Then
@@ -227,7 +227,7 @@ Partial Public Class Client
                         myCommand = New OleDb.OleDbCommand(mySQL, CType(Session("cnGlobal"), OleDbConnection))
                         currDesc = myCommand.ExecuteScalar
                         ' The currency list is selected by the Country text, not by CurrencyID.
-                        ddClientCurrency.SelectedValue = currDesc.ToString
+                        ddClientCurrency.SelectedValue = currDesc & ""
                     End If
                 End If
             Catch ex As Exception
