@@ -131,7 +131,7 @@ Public Class ClientClone
             drCloneRowNew.ItemArray = DstCClone.Rows(0).ItemArray
 
             'Over-write new ID in new row
-            drCloneRowNew.Item("ClientID") = txtCloneID.Text
+            drCloneRowNew.Item("ClientID") = txtCloneID.Text.Trim
 
             'Add new row in the DataTable
             DstCClone.Rows.Add(drCloneRowNew)
@@ -168,6 +168,7 @@ Public Class ClientClone
             End If
 
         Catch ex As Exception
+            Throw
         Finally
             cmd_Check_Client.Dispose()
         End Try
