@@ -529,6 +529,10 @@ Partial Class Client_ClientContact
                 End If
             End If
         Catch ex As Exception
+            Session("AllowToUse_ClientCon") = False
+            Session("AllowUpdate_ClientCon") = False
+            Session("AllowDelete_ClientCon") = False
+            Session("AllowAddNew_ClientCon") = False
         End Try
 
 
@@ -843,7 +847,7 @@ Partial Class Client_ClientContact
                 End If
             Else
                 lsOrderBy = e.SortExpression.ToString() & " ASC"
-
+                Session("fs_ClieConLastSortOrder") = "ASC"
             End If
 
             Session("ClieConSortField") = e.SortExpression.ToString
