@@ -116,9 +116,8 @@ Partial Class ClientContactClone
             ' "not available" alert and nothing is inserted.
             dr2.ItemArray = dt2.Rows(0).ItemArray 'clone
             dr2("ClientID") = Session("mClientID")
-            ' The untrimmed text is stored, while the duplicate check above used the trimmed
-            ' value.
-            dr2("CliConID") = txtCloneID.Text
+            ' The trimmed text is stored, matching the value used by the duplicate check above.
+            dr2("CliConID") = txtCloneID.Text.Trim
             ' The copy never becomes the main contact.
             dr2("CliConMain") = 0
             dt2.Rows.Add(dr2)
@@ -132,7 +131,11 @@ Partial Class ClientContactClone
             Page.ClientScript.RegisterClientScriptBlock(GetType(ClientContactClone), "MyWin", "<script language=Javascript>window.close(); try{window.opener.RefreshOpener()}catch(e){window.close();};</script>")
             Session("NewCCloneConID") = txtCloneID.Text.Trim 'to refresh the opener page
         Catch ex As Exception
-            Page.ClientScript.RegisterClientScriptBlock(GetType(ClientContactClone), "Alert Message", "<script language=Javascript> alert('Status: Record used for Cloning is not available in the BillQuick Database. It may be deleted by another user.') </script>")
+            If TypeOf ex Is IndexOutOfRangeException Then
+                Page.ClientScript.RegisterClientScriptBlock(GetType(ClientContactClone), "Alert Message", "<script language=Javascript> alert('Status: Record used for Cloning is not available in the BillQuick Database. It may be deleted by another user.') </script>")
+            Else
+                Page.ClientScript.RegisterClientScriptBlock(GetType(ClientContactClone), "Alert Message", "<script language=Javascript> alert('Status: The record could not be saved.') </script>")
+            End If
         Finally
             ' Runs on every outcome, including the validation exits above, so a rejected ID is
             ' also cleared from the box.
@@ -144,8 +147,7 @@ Partial Class ClientContactClone
         Dim Cmd As New OleDbCommand("SELECT Count(*) FROM ClientContact WHERE CliConID=?", CType(Session("cnGlobal"), OleDbConnection))
         Cmd.Parameters.AddWithValue("?", Trim(NewCliConID))
         Try
-            ' The Catch has no Return, so a failed query yields False and the ID is treated as not
-            ' a duplicate.
+            ' A failed query is rethrown to the caller, so the ID is not treated as unique.
             If Cmd.ExecuteScalar() > 0 Then
                 ' The duplicate alert is registered here, so callers only need to refocus the box.
                 Page.ClientScript.RegisterStartupScript(GetType(ClientContactClone), "Alert Message", "<script language=Javascript> alert('You have entered a duplicate " & Session("ClientCon_CustomLabel") & " ID." & Session("ClientCon_CustomLabel") & " ID must be a unique value.'); </script>")
@@ -154,7 +156,7 @@ Partial Class ClientContactClone
                 Return False
             End If
         Catch Err As Exception
-
+            Throw
         Finally
             Cmd.Dispose()
         End Try
