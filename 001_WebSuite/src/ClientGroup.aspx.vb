@@ -103,7 +103,7 @@ Public Class ClientGroup
 
     Private Sub fp_GridRecords()
 
-        Dim cmdCount As New OleDb.OleDbCommand("Select COUNT(CGID) FROM ClientGroupDetail;", Session("cnGlobal"))
+        Dim cmdCount As New OleDb.OleDbCommand("Select COUNT(CGID) FROM ClientGroup where IsInActive<>-1;", Session("cnGlobal"))
         Dim CGroupCount As Integer, Sql As String
 
         Try
@@ -117,7 +117,7 @@ Public Class ClientGroup
 
             Sql = "SELECT CGID,CGName,IsInActive FROM ClientGroup where IsInActive<>-1 ORDER BY CGID;"
 
-            dt = gf_GetDataTable(CType(Session("cnGlobal"), OleDb.OleDbConnection), Sql, 0, 100, Session("MaximumRecords"), False)
+            dt = gf_GetDataTable(CType(Session("cnGlobal"), OleDb.OleDbConnection), Sql, gridGroup.CurrentPageIndex, gridGroup.PageSize, Session("MaximumRecords"), False)
 
             If dt.Rows.Count > 0 Then
                 gridGroup.DataSource = dt
@@ -135,7 +135,8 @@ Public Class ClientGroup
             End If
 
         Catch ex As Exception
-
+            lblNoGroup.Visible = True
+            lblNoGroup.Text = "Unable to load " & Session("Client_CustomLabel") & " Group(s)."
         Finally
             Sql = Nothing
             CGroupCount = Nothing
@@ -186,7 +187,8 @@ Public Class ClientGroup
         End If
     End Sub
     Private Sub gridGroup_PageIndexChanged(ByVal sender As Object, ByVal e As System.Web.UI.WebControls.DataGridPageChangedEventArgs) Handles gridGroup.PageIndexChanged
-
+        gridGroup.CurrentPageIndex = e.NewPageIndex
+        fp_GridRecords()
         fp_LoadGroups(True, gridGroup.CurrentPageIndex)
     End Sub
     Private Sub fp_LoadGroups(Optional ByVal IsSession As Boolean = False, Optional ByVal PageNumber As String = "")
@@ -225,7 +227,7 @@ Public Class ClientGroup
 
                     Data = gridGroup.Items(i).Cells(1).Text & ""
                     If Data <> "" Then
-                        If strSql.IndexOf(Data) >= 0 Then
+                        If ("," & strSql & ",").IndexOf("," & Data & ",") >= 0 Then
                             If i < 7 Then
                                 ctlName = 0 & i + 2
                                 chk = FindControl("gridGroup$ctl" & ctlName & "$chkSel")
@@ -270,7 +272,7 @@ Public Class ClientGroup
 
         Dim dt As New DataTable, strSQL As String
 
-        strSQL = "SELECT CGID, CGName,IsInActive FROM ClientGroup " _
+        strSQL = "SELECT CGID, CGName,IsInActive FROM ClientGroup where IsInActive<>-1 " _
         & " ORDER BY " & sSort & ";"
 
         dt = gf_GetDataTable(CType(Session("cnGlobal"), OleDb.OleDbConnection), strSQL, 0, 10, Session("MaximumRecords"), True)
@@ -328,7 +330,7 @@ Public Class ClientGroup
         Finally
             strSql = Nothing
             cmd = Nothing
-            dr.Close()
+            If Not dr Is Nothing Then dr.Close()
             dr = Nothing
             i = Nothing
             j = Nothing
@@ -384,9 +386,9 @@ Public Class ClientGroup
 
         Finally
             strsql = Nothing
-            dr.Close()
+            If Not dr Is Nothing Then dr.Close()
             dr = Nothing
-            cmd.Dispose()
+            If Not cmd Is Nothing Then cmd.Dispose()
             cmd = Nothing
             i = Nothing
             j = Nothing
@@ -451,15 +453,22 @@ Public Class ClientGroup
             LastIndex = SlctedGroup.Length - 1
             If LastIndex >= 1 Then
                 For i = 0 To LastIndex - 1
-                    guidID = Guid.NewGuid()
-                    strSQL = "INSERT INTO ClientGroupDetail(CGDetailID, ClientID, CGID) VALUES(? , ?,?);"
+                    Dim cmdChk As New OleDb.OleDbCommand("SELECT COUNT(*) FROM ClientGroupDetail WHERE (ClientID =? AND CGID = ?);", Session("cnGlobal"))
+                    cmdChk.Parameters.AddWithValue("@ClientID", cotrolid & "")
+                    cmdChk.Parameters.AddWithValue("@CGID", SlctedGroup(i))
+                    Dim existing As Integer = CInt(cmdChk.ExecuteScalar())
+                    cmdChk.Dispose()
+                    If existing = 0 Then
+                        guidID = Guid.NewGuid()
+                        strSQL = "INSERT INTO ClientGroupDetail(CGDetailID, ClientID, CGID) VALUES(? , ?,?);"
 
-                    Dim cmd As New OleDb.OleDbCommand(strSQL, Session("cnGlobal"))
-                    cmd.Parameters.AddWithValue("@CGDetailID", guidID.ToString)
-                    cmd.Parameters.AddWithValue("@ClientID", cotrolid & "")
-                    cmd.Parameters.AddWithValue("@CGID", SlctedGroup(i))
-                    cmd.ExecuteNonQuery()
-                    cmd.Dispose()
+                        Dim cmd As New OleDb.OleDbCommand(strSQL, Session("cnGlobal"))
+                        cmd.Parameters.AddWithValue("@CGDetailID", guidID.ToString)
+                        cmd.Parameters.AddWithValue("@ClientID", cotrolid & "")
+                        cmd.Parameters.AddWithValue("@CGID", SlctedGroup(i))
+                        cmd.ExecuteNonQuery()
+                        cmd.Dispose()
+                    End If
                 Next i
             End If
 
