@@ -15,10 +15,10 @@ Partial Class ClientHistory
     ''' </summary>
     Dim sortField As String = String.Empty  ' Identify what it sort by (Clicked header).
     ''' <summary>
-    ''' Shared, so one value serves every request and every user in the application, and each sort
-    ''' click flips it for all of them.
+    ''' Per page instance; its value is carried between requests in ViewState, so each sort
+    ''' click flips it only for the current user's page.
     ''' </summary>
-    Shared toggle As Boolean    ' Keep toggle between Asc and Desc order.
+    Dim toggle As Boolean    ' Keep toggle between Asc and Desc order.
     '*******************************************************************
     '
     ' NAME:        Page_Load
@@ -62,11 +62,9 @@ Partial Class ClientHistory
             grdClientHistory.Columns(3).HeaderText = Session("gs_Project_CusLabels_0") & " " & "ID"
         End If
         grdClientHistory.ShowFooter = True
+        ' Read on every request, as each postback starts a new page instance.
+        fs_MaxRecords = gf_GetSettings(CType(Session("cnGlobal"), OleDbConnection), "MAX_RECORDS", Session("MaximumRecords"), False, "") 'max records to display
         If Not IsPostBack Then
-
-            ' Set only on first load; on a postback it keeps its default of 0 when passed to
-            ' gf_GetDataTable.
-            fs_MaxRecords = gf_GetSettings(CType(Session("cnGlobal"), OleDbConnection), "MAX_RECORDS", Session("MaximumRecords"), False, "") 'max records to display
 
             ' The total is reset only on first load; fp_FillHistoryGrid adds to it and later
             ' postbacks reuse the session value.
@@ -195,6 +193,7 @@ Partial Class ClientHistory
             view.Sort = "Invoice, TranDate"
 
             If sortField <> "" Then
+                toggle = CBool(ViewState("toggle"))
                 ' True gives descending and flips to False, so repeated clicks alternate.
                 If toggle = True Then
                     view.Sort = sortField & " DESC "
@@ -203,6 +202,10 @@ Partial Class ClientHistory
                     view.Sort = sortField & " ASC "
                     toggle = True
                 End If
+                ViewState("toggle") = toggle
+                ViewState("sortExpr") = view.Sort
+            ElseIf ViewState("sortExpr") IsNot Nothing Then
+                view.Sort = CStr(ViewState("sortExpr"))
             End If
 
             grdClientHistory.DataSource = view
@@ -231,7 +234,7 @@ Partial Class ClientHistory
     Protected Sub grdClientHistory_ItemDataBound(ByVal sender As Object, ByVal e As System.Web.UI.WebControls.DataGridItemEventArgs) Handles grdClientHistory.ItemDataBound
 
 
-        If e.Item.Cells(0).Text = "Invoice" Then
+        If e.Item.Cells(0).Text.Trim() = "Invoice" Then
             e.Item.BackColor = Color.AliceBlue
 
         End If
