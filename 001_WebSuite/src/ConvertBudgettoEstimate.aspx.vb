@@ -141,6 +141,7 @@ Public Partial Class ConvertBudgettoEstimate
         Dim dr As DataRow
         Dim cb As OleDbCommandBuilder
         Dim dtCurrentdate As Date = System.DateTime.Now
+        Dim lb_HeaderAdded As Boolean = False
         ' The session flag is checked again on the server, so a postback from a disabled button
         ' still cannot save.
         If Not CBool(Session.Item("AllowAddNew_Estimate")) Then
@@ -181,6 +182,7 @@ Public Partial Class ConvertBudgettoEstimate
             ' Only the added row is pending, so the command builder issues a single insert and the
             ' source row is left as it was.
             da.Update(dt)
+            lb_HeaderAdded = True
             
             sSql = "Select * from BudgetActivity where BudgetID =?"
             ' Services and expenses are copied only after the new header row exists, and they take
@@ -190,6 +192,9 @@ Public Partial Class ConvertBudgettoEstimate
             fp_Add_Budget_Services_Expenses(sSql, "AddExpense")
             Page.ClientScript.RegisterClientScriptBlock(GetType(ConvertBudgettoEstimate), "Alert Message", "<script language =javascript>alert('Record Added Successfully');window.close()</script>")
         Catch ex As Exception
+            If lb_HeaderAdded Then
+                fp_RemoveEstimate(txtEstimateID.Text)
+            End If
             Page.ClientScript.RegisterClientScriptBlock(GetType(ConvertBudgettoEstimate), "Alert Message", "<script language =javascript>alert('Error! While Saving Record')</script>")
         Finally
             If Not cmd Is Nothing Then
@@ -201,6 +206,20 @@ Public Partial Class ConvertBudgettoEstimate
             txtEstimateID.Text = ""
             txtEstimateDesc.Text = ""
         End Try
+    End Sub
+
+    ' Removes the rows written for a new estimate ID when its copy did not complete
+    Private Sub fp_RemoveEstimate(ByVal lv_NewId As String)
+        Dim lv_Table As String
+        For Each lv_Table In New String() {"BudgetActivity", "BudgetExpense", "Budget"}
+            Try
+                Using lcmd As New OleDbCommand("Delete from " & lv_Table & " where BudgetID =?", CType(Session.Item("cnGlobal"), OleDbConnection))
+                    lcmd.Parameters.AddWithValue("BudgetID", lv_NewId)
+                    lcmd.ExecuteNonQuery()
+                End Using
+            Catch
+            End Try
+        Next
     End Sub
 
     ' Copies Budget Activities and Expense to Estimate Tables
