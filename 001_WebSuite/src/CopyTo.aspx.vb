@@ -61,6 +61,7 @@ Public Class CopyTo
         Dim cmdSelect As New OleDbCommand
         Dim str As String = String.Empty
         Dim lsNSS As String = String.Empty
+        Dim drCopyToEmpID As OleDb.OleDbDataReader = Nothing
         If txtEmpClone.Text.Trim = txtCloneID.Text.Trim Then
             Me.Page.ClientScript.RegisterClientScriptBlock(GetType(WebSuite.CopyTo), "Alert Message", "<script language=Javascript> alert('Status: Please enter valid EmployeeID.') </script>")
             txtCloneID.Text = ""
@@ -80,7 +81,7 @@ Public Class CopyTo
             cmdSelect.Parameters.AddWithValue("@EmployeeID", ls_EmpID)
             ls_sql = String.Empty
 
-            Dim drCopyToEmpID As OleDb.OleDbDataReader = cmdSelect.ExecuteReader
+            drCopyToEmpID = cmdSelect.ExecuteReader
 
             ls_sql = "SELECT SecurityTable.* FROM SecurityTable"
             Dim da As New OleDbDataAdapter(ls_sql, CType(Session("CnGlobal"), OleDbConnection))
@@ -112,6 +113,7 @@ Public Class CopyTo
                     dt.Rows.Add(tRow)
                 End If
             End While
+            drCopyToEmpID.Close()
             da.Update(dt)
 
             Dim query As String = "select  EmpNSS from Employee where EmployeeID=?;"
@@ -136,7 +138,9 @@ Public Class CopyTo
             End Try
 
         Catch ex As Exception
-
+            Me.Page.ClientScript.RegisterClientScriptBlock(GetType(WebSuite.CopyTo), "Alert Message", "<script language=Javascript> alert('Status: Security settings could not be copied.') </script>")
+        Finally
+            If drCopyToEmpID IsNot Nothing Then drCopyToEmpID.Close()
         End Try
 
     End Sub
