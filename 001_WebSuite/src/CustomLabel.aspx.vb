@@ -155,7 +155,7 @@ Public Class CustomLabel
         Catch ex As Exception
 
         Finally
-            If Not (dreader.IsClosed) Then
+            If Not (dreader Is Nothing) AndAlso Not (dreader.IsClosed) Then
                 dreader.Close()
             End If
 
@@ -353,6 +353,7 @@ Public Class CustomLabel
     ''' adapter update succeeded; any exception inside the Try yields False.
     ''' </summary>
     Private Function fp_saveCustomLabel() As Boolean
+        If Session("giCL_AllowUpdate") = False Then Return False
         ' "1" means a root-level shared field such as State, Zip, Phone or Fax, written to every
         ' table listed for it. Any other value writes one table/field pair.
         Dim sOprStatus As String = Request.Form("hidoprstatus")
@@ -483,6 +484,7 @@ Public Class CustomLabel
             Return True
         Catch ex As Exception
             Dim exc As Exception = ex
+            lblMsg.Text = "Data could not be updated."
         End Try
         Return False
     End Function
@@ -693,8 +695,11 @@ Public Class CustomLabel
     End Sub
 
     Protected Sub cmdDelete_Click(ByVal sender As Object, ByVal e As System.Web.UI.ImageClickEventArgs) Handles cmdDelete.Click
-        fp_deleteCustomLabel()
-        lblMsg.Text = "Data Deleted Successfully"
+        If fp_deleteCustomLabel() Then
+            lblMsg.Text = "Data Deleted Successfully"
+        Else
+            lblMsg.Text = "Data could not be deleted."
+        End If
         getCustomLabelStatus()
         fillPreDefinedMasks()
     End Sub
@@ -705,6 +710,7 @@ Public Class CustomLabel
     ''' Exceptions are swallowed.
     ''' </summary>
     Private Function fp_deleteCustomLabel() As Boolean
+        If Session("giCL_AllowUpdate") = False Then Return False
         Dim sOprStatus As String = Request.Form("hidoprstatus")
         Dim iReturnValue As Integer
         Dim objCmd As OleDbCommand
@@ -735,7 +741,9 @@ Public Class CustomLabel
                         Case "Fax"
                             sStr = "'Employee','Client','Vendor','Company'"
                     End Select
-                    strSQL = "DELETE FROM CustomLabel WHERE cTableName IN (" & sStr & ") AND cFieldName = '" & Replace(sFName, "'", "''") & "'"
+                    If sStr <> String.Empty Then
+                        strSQL = "DELETE FROM CustomLabel WHERE cTableName IN (" & sStr & ") AND cFieldName = '" & Replace(sFName, "'", "''") & "'"
+                    End If
                 Case "0"
                     strSQL = "DELETE FROM CustomLabel WHERE cTableName = '" & Replace(sTableName, "'", "''") & "' AND cFieldName = '" & Replace(sFName, "'", "''") & "'"
                 Case "2"
@@ -753,9 +761,11 @@ Public Class CustomLabel
 
             Dim myConn As System.Data.OleDb.OleDbConnection
             myConn = Session("cnGlobal")
+            If strSQL = String.Empty Then Return False
             gf_ExecuteQuery(myConn, strSQL)
             ' Passing an empty value restores the default captions for whatever was deleted.
             fp_updateCustomSession(sTableName.Trim, sFName.Trim, "")
+            Return True
         Catch
 
         End Try
@@ -763,8 +773,11 @@ Public Class CustomLabel
     End Function
 
     Protected Sub lnkDelete_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles lnkDelete.Click
-        fp_deleteCustomLabel()
-        lblMsg.Text = "Data Deleted Successfully"
+        If fp_deleteCustomLabel() Then
+            lblMsg.Text = "Data Deleted Successfully"
+        Else
+            lblMsg.Text = "Data could not be deleted."
+        End If
         getCustomLabelStatus()
         fillPreDefinedMasks()
     End Sub
