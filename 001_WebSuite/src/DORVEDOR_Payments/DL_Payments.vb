@@ -61,6 +61,7 @@ Public Class DL_Payments : Inherits DL_Payment_Variables
             GetTransactionTableSchema()
 
         Catch ex As Exception
+            _rtnMessage = ex.Message
         End Try
     End Sub
 #End Region
@@ -88,6 +89,7 @@ Public Class DL_Payments : Inherits DL_Payment_Variables
             m_TransactionPayAmtApplied = m_OledbCommand.ExecuteScalar
             Return m_TransactionPayAmtApplied
         Catch ex As Exception
+            _rtnMessage = ex.Message
         Finally
             m_Query = Nothing
             If Not m_OledbCommand Is Nothing Then m_OledbCommand.CommandText = Nothing
@@ -108,6 +110,7 @@ Public Class DL_Payments : Inherits DL_Payment_Variables
             m_OledbCommand.ExecuteNonQuery()
             _rtnMessage = "Payment deleted successfully."
         Catch ex As Exception
+            _rtnMessage = ex.Message
         End Try
 
     End Sub
@@ -169,7 +172,9 @@ Public Class DL_Payments : Inherits DL_Payment_Variables
             UpdatePrevInvoice()
             Return True
         Catch ex As Exception
-            Dim x As String = cb_Transaction.GetUpdateCommand.ToString
+            m_dt_Transaction.RejectChanges()
+            Dim x As String = ex.Message
+            _rtnMessage = x
         End Try
     End Function
 
@@ -224,7 +229,7 @@ Public Class DL_Payments : Inherits DL_Payment_Variables
             m_dt_Transaction.Rows.Add(dr_New)
             da_Transaction.Update(m_dt_Transaction)
             UpdateProjectTableForRetainer()
-            UpdatePaymentTableforRet(dr_New("PayID"), True)
+            UpdatePaymentTableforRet(dr_New("PayID"), isPureRet)
             Return True
         Catch ex As Exception
         End Try
@@ -338,6 +343,7 @@ Public Class DL_Payments : Inherits DL_Payment_Variables
         Dim projectRetainerPaid As Double = 0
         Try
             If obj_BL_Payment Is Nothing Then obj_BL_Payment = New BL_Payments(m_ConnStr)
+            obj_BL_Payment.ProjectID = m_ProjectID
             projectRetainerPaid = obj_BL_Payment.ProjectRetainerPaid
             m_Query = "SELECT * FROM Project WHERE ProjectID = ?;"
             da_Project = New OleDbDataAdapter(m_Query, m_OledbConnection)
@@ -352,7 +358,7 @@ Public Class DL_Payments : Inherits DL_Payment_Variables
                 projectStatus = dt_Project.Rows(0)("ProjectStatus")
                 ' The value set on the row in memory is not sent by the adapter, which later
                 ' updates only PhaseProjectTable, so this statement writes it.
-                m_Query = "UPDATE Project SET ProjectConRetainer=" & projectRetainerPaid & " WHERE ProjectID = ?"
+                m_Query = "UPDATE Project SET ProjectConRetainer=" & projectRetainerPaid.ToString(System.Globalization.CultureInfo.InvariantCulture) & " WHERE ProjectID = ?"
                 m_OledbCommand.CommandText = m_Query
                 m_OledbCommand.Parameters.Clear()
                 m_OledbCommand.Parameters.AddWithValue("?", dt_Project.Rows(0).Item("ProjectID"))
@@ -584,6 +590,7 @@ Public Class DL_Payments : Inherits DL_Payment_Variables
             m_DtPayment.Rows.Add(m_NewRow)
             m_DaPayment.Update(m_DtPayment)
         Catch ex As Exception
+            Throw
         Finally
             If Not m_DtPayment Is Nothing Then m_DtPayment = Nothing
             If Not m_DaPayment Is Nothing Then m_DaPayment = Nothing
