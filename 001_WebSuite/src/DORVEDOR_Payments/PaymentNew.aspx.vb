@@ -238,6 +238,8 @@ Public Class Payment
             GridPreviousPaymentsLoad(BQENUMS.DORVEDOR_ViewBY.Client)
         ElseIf ddViewBy.SelectedIndex = 1 Then
             GridPreviousPaymentsLoad(BQENUMS.DORVEDOR_ViewBY.Project)
+        ElseIf ddViewBy.SelectedIndex = 2 Then
+            GridPreviousPaymentsLoad(BQENUMS.DORVEDOR_ViewBY.Invoice)
         End If
         gridPreviousPayments.SelectedIndex = -1
         gridPreviousPayments.Style("visibility") = "visible"
@@ -266,7 +268,7 @@ Public Class Payment
                 If CStr(Session("PaymentSecurity")).Substring(1, 1) = "1" Then
                     Dim linkid As String = String.Concat(CType(e.Item.Cells(4).Text, String), "{}")
                     CType(e.Item.FindControl("lstProjJournal"), LinkButton).Attributes.Remove("href")
-                    CType(e.Item.FindControl("lstProjJournal"), LinkButton).Attributes.Add("href", "javascript:var Nwnd= window.open('../Project/ProjectJournal.aspx?jProjectID=" & e.Item.Cells(3).Text & "&jLinkID=" & linkid & "&JType=3','ProjectJournal','status=0,top=200,left=50,toolbar=0,width=804,height=240,scrollbars=0,resizable=0');Nwnd.focus();")
+                    CType(e.Item.FindControl("lstProjJournal"), LinkButton).Attributes.Add("href", "javascript:var Nwnd= window.open('../Project/ProjectJournal.aspx?jProjectID='+encodeURIComponent('" & JsStringEncode(e.Item.Cells(3).Text) & "')+'&jLinkID='+encodeURIComponent('" & JsStringEncode(linkid) & "')+'&JType=3','ProjectJournal','status=0,top=200,left=50,toolbar=0,width=804,height=240,scrollbars=0,resizable=0');Nwnd.focus();")
                 End If
         End Select
     End Sub
@@ -516,7 +518,7 @@ Public Class Payment
         Return sb.ToString()
     End Function
     Private Sub ddRows_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles ddRows.SelectedIndexChanged
-        gridPreviousPayments.CurrentPageIndex = 0
+        grdApplyPayments.CurrentPageIndex = 0
         RefreshGridP()
         InitializeLayoutGridInvoices()
     End Sub
@@ -869,6 +871,7 @@ Public Class Payment
             txtClientRetainerAvailable.Text = FormatCurrency(Obj_BL_Payment.ClientRetainerAvailable, CType(Session("No_Decimals"), Integer))
             txtBalance.Text = FormatCurrency(Obj_BL_Payment.NetBalance, CType(Session("No_Decimals"), Integer))
         Catch ex As Exception
+            Page.ClientScript.RegisterStartupScript(GetType(Payment), "Grid Load Error", "<script language=Javascript> alert('Unable to load invoices.'); </script>")
         Finally
             If Not dt Is Nothing Then dt = Nothing
         End Try
@@ -909,6 +912,7 @@ Public Class Payment
             txtClientRetainerAvailable.Text = CStr(Obj_BL_Payment.ClientRetainerAvailable)
             txtBalance.Text = CStr(Obj_BL_Payment.NetBalance)
         Catch ex As Exception
+            Page.ClientScript.RegisterStartupScript(GetType(Payment), "Previous Payments Load Error", "<script language=Javascript> alert('Unable to load previous payments.'); </script>")
         Finally
             If Not dt Is Nothing Then dt = Nothing
         End Try
@@ -1015,6 +1019,8 @@ Public Class Payment
             End If
 
         Catch ex As Exception
+            Page.ClientScript.RegisterStartupScript(GetType(Payment), "Save Error", "<script language=Javascript> alert('Payment could not be saved completely.'); </script>")
+            Return False
         End Try
         fp_SaveJournal()
         RefreshGridP()
