@@ -25,6 +25,7 @@ Partial Public Class EL1
             End If
         Else
             SortExpression = e.SortExpression.ToString() & " ASC"
+            Session("EL_LastSortOrder") = "ASC"
         End If
         Session("EL_OrderByEL") = "ORDER BY " & SortExpression
 
