@@ -604,7 +604,9 @@ Partial Public Class EL1
 
         If UBound(arrSettings) > 2 Then
             cmbViewBy.SelectedIndex = arrSettings(0)
-            chkFilters.Checked = arrSettings(7)
+            If UBound(arrSettings) > 6 Then
+                chkFilters.Checked = arrSettings(7)
+            End If
             If UBound(arrSettings) > 7 Then
                 chkMatchByName.Checked = arrSettings(8)
             End If
