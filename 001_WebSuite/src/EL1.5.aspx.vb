@@ -191,7 +191,7 @@ Partial Public Class EL1
             If bytSecurity(2) = 0 Then Session("giELAllowDelete") = False
             If bytSecurity(3) = 0 Then Session("giELAllowAddNew") = False
             If bytSecurity(4) = 0 Then Session("giELReadAllEmpData") = False
-            If bytSecurity(5) = 0 Then Session("giELPostWhenEmpIsMgr") = False
+            If bytSecurity(5) = 0 Then Session("giELPostWhenEmpIsMgr") = False Else Session("giELPostWhenEmpIsMgr") = True
             If bytSecurity(6) = 0 Then Session("giELAllowPost") = False
             If bytSecurity(7) = 0 Then Session("giELAccesBillCol") = False
             '********************************************************************
