@@ -10,7 +10,7 @@ Partial Public Class EL1
 
         ' Only signed-in users other than SUPERVISOR get the checks below. The ToUpper makes the
         ' SUPERVISOR match ignore case.
-        If Session("gs_UserID") <> "" And Session("gs_UserID").ToString.ToUpper <> "SUPERVISOR" Then
+        If Session("gs_UserID") <> "" AndAlso Session("gs_UserID").ToString.ToUpper <> "SUPERVISOR" Then
             ' A user who can read all employee data, or who has the employee-manager permission
             ' (the empty Then branch), is not limited to their own ID.
             If Session("giELReadAllEmpData") = False Then 'view self only
