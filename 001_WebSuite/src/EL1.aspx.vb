@@ -357,19 +357,26 @@ Partial Public Class EL1
         End If
 
         txtELMemo.Text = strMemo
-        ' A null flag leaves its checkbox as it was, so a value from the previously shown entry
-        ' can carry over.
+        ' A null flag clears its checkbox.
         If Not (IsDBNull(obj_ExpenseLogDataSet.Rows(0).Item("ELBillable"))) Then
             chkBillable.Checked = obj_ExpenseLogDataSet.Rows(0).Item("ELBillable")
+        Else
+            chkBillable.Checked = False
         End If
         If Not (IsDBNull(obj_ExpenseLogDataSet.Rows(0).Item("ELPosted"))) Then
             chkApproved.Checked = obj_ExpenseLogDataSet.Rows(0).Item("ELPosted")
+        Else
+            chkApproved.Checked = False
         End If
         If Not (IsDBNull(obj_ExpenseLogDataSet.Rows(0).Item("Reimbursable"))) Then
             chkReimb.Checked = obj_ExpenseLogDataSet.Rows(0).Item("Reimbursable")
+        Else
+            chkReimb.Checked = False
         End If
         If Not (IsDBNull(obj_ExpenseLogDataSet.Rows(0).Item("ELPaid"))) Then
             chkPaid.Checked = obj_ExpenseLogDataSet.Rows(0).Item("ELPaid")
+        Else
+            chkPaid.Checked = False
         End If
         ' A paid entry's reimbursable flag cannot be changed.
         If chkPaid.Checked Then
@@ -459,7 +466,7 @@ Partial Public Class EL1
         End If
 
 
-        chkBillable.Checked = obj_ExpenseLogDataSet.Rows(0).Item("ELBillable") & ""
+        If Not IsDBNull(obj_ExpenseLogDataSet.Rows(0).Item("ELBillable")) Then chkBillable.Checked = obj_ExpenseLogDataSet.Rows(0).Item("ELBillable")
 
         obj_ExpenseLogDataSet.Dispose()
 
