@@ -226,10 +226,10 @@ Partial Public Class Employee_Employee
         cmdClone.Enabled = Session("AllowAddNew_Emp")
         lnkClone.Enabled = Session("AllowAddNew_Emp")
 
-        ' These assignments override the two above, so Clone ends up controlled only by the
-        ' read/update/delete-all right.
-        cmdClone.Enabled = Session("AllowReadUpdateDeleteAll_Emp")
-        lnkClone.Enabled = Session("AllowReadUpdateDeleteAll_Emp")
+        ' These assignments override the two above, so Clone needs both the add-new and the
+        ' read/update/delete-all rights.
+        cmdClone.Enabled = CBool(Session("AllowAddNew_Emp")) AndAlso CBool(Session("AllowReadUpdateDeleteAll_Emp"))
+        lnkClone.Enabled = CBool(Session("AllowAddNew_Emp")) AndAlso CBool(Session("AllowReadUpdateDeleteAll_Emp"))
 
         cmdGroup.Enabled = Session("AllowGroupToUse_Emp")
         lnkGroup.Enabled = Session("AllowGroupToUse_Emp")
