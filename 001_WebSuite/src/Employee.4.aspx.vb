@@ -102,9 +102,9 @@ Partial Class Employee_Employee
         txtEmpCity.Attributes.Add("onblur", "javascript:RemoveInvalidChrs(this)")
         txtEmpState.Attributes.Add("onblur", "javascript:RemoveInvalidChrs(this)")
         txtEmpCountry.Attributes.Add("onblur", "javascript:RemoveInvalidChrs(this)")
-        ' Add overwrites the existing key, so this replaces the validateEmail onblur handler set
-        ' above. Only RemoveInvalidChrs then runs on blur.
-        txtEmpEmail.Attributes.Add("onblur", "javascript:RemoveInvalidChrs(this)")
+        ' Add overwrites the existing key, so this handler runs both RemoveInvalidChrs and the
+        ' validateEmail check set above on blur.
+        txtEmpEmail.Attributes.Add("onblur", "javascript:RemoveInvalidChrs(this);validateEmail(this,false)")
         txtEmpOther1.Attributes.Add("onblur", "javascript:RemoveInvalidChrs(this)")
         txtEmpOther2.Attributes.Add("onblur", "javascript:RemoveInvalidChrs(this)")
         txtEmpMemo.Attributes.Add("onblur", "javascript:RemoveInvalidChrs(this)")
@@ -326,8 +326,8 @@ Partial Class Employee_Employee
             fo_DBcmd1 = Nothing
 
             ' The grid pages on a virtual count. It gets only one page of rows but shows pager
-            ' links for this total. The count covers every row with IsSub <> -1 and ignores the
-            ' status and permission filters applied below.
+            ' links for this total. It is recounted below once the status and permission filters
+            ' are applied.
             gridEmp.VirtualItemCount = fn_Rows
             ' With no employees there is nothing to clone, so both clone controls are disabled
             ' along with hiding the grid.
@@ -376,7 +376,7 @@ Partial Class Employee_Employee
                 If Session("AllowReadUpdate_Emp_whomIManage") = True And Session("AllowReadUpdateDeleteAll_Emp") = False Then
                     ' Single quotes in the user ID are doubled so the ID stays inside its SQL
                     ' string literal.
-                    fs_SQLstring = "SELECT Employee.EmployeeID,Employee.EmpFName,Employee.EmpLName,Employee.EmpDepartment,Employee.EmpTitle,Employee.Status FROM Employee WHERE IsSub <> -1 AND EmpManager='" & Replace(CStr(Session("gs_UserID")), "'", "''") & "' OR Employee.EmployeeID ='" & Replace(CStr(Session("gs_UserID")), "'", "''") & "'"
+                    fs_SQLstring = "SELECT Employee.EmployeeID,Employee.EmpFName,Employee.EmpLName,Employee.EmpDepartment,Employee.EmpTitle,Employee.Status FROM Employee WHERE IsSub <> -1 AND (EmpManager='" & Replace(CStr(Session("gs_UserID")), "'", "''") & "' OR Employee.EmployeeID ='" & Replace(CStr(Session("gs_UserID")), "'", "''") & "')"
                 End If
 
                 ' Full read/update/delete permission wins over the manager-only query above,
@@ -397,6 +397,11 @@ Partial Class Employee_Employee
             ' below, so both are available outside this method.
             Session("fs_EmpSelect") = fs_SQLstring
 
+            fo_DBcmd1 = New OleDb.OleDbCommand("SELECT COUNT(*) FROM (" & fs_SQLstring & ") AS EmpList;", Session("cnGlobal"))
+            gridEmp.VirtualItemCount = fo_DBcmd1.ExecuteScalar
+            fo_DBcmd1.Dispose()
+            fo_DBcmd1 = Nothing
+
             ' A stored sort must start with its own " ORDER BY" clause, because it is appended
             ' directly to the filter. Without one, the most recently updated employees come first.
             If Session("fs_EmpOrderBy") <> "" Then
@@ -414,14 +419,14 @@ Partial Class Employee_Employee
             'End of GP-650
 
         Catch ex As Exception
-            '--do nothing
+            ClientScript.RegisterStartupScript(Me.GetType(), "EmpGridError", "alert('The employee list could not be loaded.');", True)
 
         Finally
             '--clean up
             fs_SQLstring = Nothing
             fs_orderBy = Nothing
-            ' The Catch swallows any failure in the count, query or binding. The grid then keeps
-            ' whatever it showed before and no error reaches the user.
+            ' The Catch reports any failure in the count, query or binding to the user in an
+            ' alert. The grid then keeps whatever it showed before.
             fn_Rows = Nothing
         End Try
 
