@@ -74,7 +74,7 @@ Partial Class Employee_Employee
             End If
         End If
         ' These assignments run on every request, and the later ones win. The New buttons always
-        ' end disabled and txtEmpID always ends enabled, whatever AllowAddNew_Emp holds.
+        ' end disabled and txtEmpID ends enabled outside Edit mode, whatever AllowAddNew_Emp holds.
         cmdNew.Enabled = Session("AllowAddNew_Emp")
         lnkNew.Enabled = Session("AllowAddNew_Emp")
         lnkSave.Enabled = Session("AllowAddNew_Emp")
@@ -90,7 +90,7 @@ Partial Class Employee_Employee
         lnkCancel.Enabled = True
         cmdNew.Enabled = False
         lnkNew.Enabled = False
-        txtEmpID.Enabled = True
+        txtEmpID.Enabled = (Session("EmpMode") <> "Edit")
         ' When Hidden3 posts 1, focus is left where it was instead of moving to the ID box.
         If Request.Form("Hidden3") <> 1 Then txtEmpID.Focus()
         'Get number of decimal places from settings
@@ -126,6 +126,8 @@ Partial Class Employee_Employee
         txtMangr.Attributes.Add("onkeyup", "javascript:if(this.value.indexOf('[')>=0)this.value='';GetItems(this,event)")
         txtMangr.Attributes.Add("autocomplete", "off")
         txtMangr.Attributes.Add("onblur", "javascript:gf_HideListBox('lstMatch',this,'Employee.aspx','||')")
+        ' A handler that cleared the form to New mode (Cancel, Delete, paging) opens the ID box again.
+        If Session("EmpMode") = "New" Then txtEmpID.Enabled = True
 
         cmdPrint.Enabled = Session("AllowToUse_Emp")
         lnkPrint.Enabled = Session("AllowToUse_Emp")
