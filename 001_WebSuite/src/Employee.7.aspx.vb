@@ -8,12 +8,13 @@ Partial Public Class Employee_Employee
 
     ''' <summary>
     ''' Inserts one new Employee row from the form, then logs it, updates group tables, saves
-    ''' security and can add a WebUsers row. Returns False only when one of the three checks below
-    ''' fails.
+    ''' security and can add a WebUsers row. Returns False when the duplicate ID check or one of
+    ''' the three checks below fails, or when the save raises an error.
     ''' </summary>
     Public Function fp_SaveRecord() As Boolean
         Dim NumWUsers As Int16
         If ff_IsDuplicateEmployeeID(Session.Item("txtEmpID")) Then
+            Return False
         End If
 
         ' ToUpper makes this check ignore case, so "supervisor" is rejected too. fp_ClickNew
@@ -282,6 +283,8 @@ Partial Public Class Employee_Employee
             Session.Item("EmpMode") = ""
             Session.Item("NewECloneID") = Session.Item("txtEmpID")
         Catch exp As Exception
+            Page.ClientScript.RegisterClientScriptBlock(GetType(Employee_Employee), "Alert Message", "<script language=Javascript> alert('The employee record could not be saved. Please check the entered values and try again.'); </script>")
+            Return False
         Finally
             sSQL = Nothing
         End Try
