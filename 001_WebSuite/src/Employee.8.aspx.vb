@@ -100,18 +100,18 @@ Partial Class Employee_Employee
             End If
 
             'filters
-            ls_Update = ls_Update & "EmpPensionPerc = " & gf_ConvertNumToUSDecimal(CStr(CDbl(txtEmpPensPerc.Text))) & ", "
-            ls_Update = ls_Update & "EmpPensionAmt = " & gf_ConvertNumToUSDecimal(CStr(Math.Abs(CDbl(txtEmpPensAmt.Text.ToString())))) & ", "
-            ls_Update = ls_Update & "EmpMedPerc = " & gf_ConvertNumToUSDecimal(CStr(CDbl(txtEmpMedPerc.Text))) & ", "
-            ls_Update = ls_Update & "EmpMedAmt = " & gf_ConvertNumToUSDecimal(CStr(Math.Abs(CDbl(txtEmpMedAmt.Text)))) & ", "
-            ls_Update = ls_Update & "EmpDentAmt = " & gf_ConvertNumToUSDecimal(CStr(Math.Abs(CDbl(txtEmpDentalAmt.Text)))) & ", "
-            ls_Update = ls_Update & "EmpDentPerc = " & gf_ConvertNumToUSDecimal(CStr(CDbl(txtEmpDentalPerc.Text))) & ", "
-            ls_Update = ls_Update & "EmpVisPerc = " & gf_ConvertNumToUSDecimal(CStr(CDbl(txtEmpVisionPerc.Text))) & ", "
-            ls_Update = ls_Update & "EmpVisAmt = " & gf_ConvertNumToUSDecimal(CStr(Math.Abs(CDbl(txtEmpVisionAmt.Text)))) & ", "
-            ls_Update = ls_Update & "EmpDefPymtPerc = " & gf_ConvertNumToUSDecimal(CStr(Math.Abs(CDbl(txtEmpDeferAmt.Text)))) & ", "
-            ls_Update = ls_Update & "EmpDefPymt = " & gf_ConvertNumToUSDecimal(CStr(Math.Abs(CDbl(txtEmpDeferAmt.Text)))) & ", "
-            ls_Update = ls_Update & "EmpCafeteriaPerc = " & gf_ConvertNumToUSDecimal(CStr(CDbl(txtEmpCafPerc.Text))) & ", "
-            ls_Update = ls_Update & "EmpCafeteriaAmt = " & gf_ConvertNumToUSDecimal(CStr(Math.Abs(CDbl(txtEmpCafAmt.Text)))) & ", "
+            ls_Update = ls_Update & "EmpPensionPerc = " & gf_ConvertNumToUSDecimal(CStr(CDbl(IIf(txtEmpPensPerc.Text.Trim().Equals(String.Empty), 0, txtEmpPensPerc.Text.Trim())))) & ", "
+            ls_Update = ls_Update & "EmpPensionAmt = " & gf_ConvertNumToUSDecimal(CStr(Math.Abs(CDbl(IIf(txtEmpPensAmt.Text.Trim().Equals(String.Empty), 0, txtEmpPensAmt.Text.Trim()))))) & ", "
+            ls_Update = ls_Update & "EmpMedPerc = " & gf_ConvertNumToUSDecimal(CStr(CDbl(IIf(txtEmpMedPerc.Text.Trim().Equals(String.Empty), 0, txtEmpMedPerc.Text.Trim())))) & ", "
+            ls_Update = ls_Update & "EmpMedAmt = " & gf_ConvertNumToUSDecimal(CStr(Math.Abs(CDbl(IIf(txtEmpMedAmt.Text.Trim().Equals(String.Empty), 0, txtEmpMedAmt.Text.Trim()))))) & ", "
+            ls_Update = ls_Update & "EmpDentAmt = " & gf_ConvertNumToUSDecimal(CStr(Math.Abs(CDbl(IIf(txtEmpDentalAmt.Text.Trim().Equals(String.Empty), 0, txtEmpDentalAmt.Text.Trim()))))) & ", "
+            ls_Update = ls_Update & "EmpDentPerc = " & gf_ConvertNumToUSDecimal(CStr(CDbl(IIf(txtEmpDentalPerc.Text.Trim().Equals(String.Empty), 0, txtEmpDentalPerc.Text.Trim())))) & ", "
+            ls_Update = ls_Update & "EmpVisPerc = " & gf_ConvertNumToUSDecimal(CStr(CDbl(IIf(txtEmpVisionPerc.Text.Trim().Equals(String.Empty), 0, txtEmpVisionPerc.Text.Trim())))) & ", "
+            ls_Update = ls_Update & "EmpVisAmt = " & gf_ConvertNumToUSDecimal(CStr(Math.Abs(CDbl(IIf(txtEmpVisionAmt.Text.Trim().Equals(String.Empty), 0, txtEmpVisionAmt.Text.Trim()))))) & ", "
+            ls_Update = ls_Update & "EmpDefPymtPerc = " & gf_ConvertNumToUSDecimal(CStr(Math.Abs(CDbl(IIf(txtEmpDeferAmt.Text.Trim().Equals(String.Empty), 0, txtEmpDeferAmt.Text.Trim()))))) & ", "
+            ls_Update = ls_Update & "EmpDefPymt = " & gf_ConvertNumToUSDecimal(CStr(Math.Abs(CDbl(IIf(txtEmpDeferAmt.Text.Trim().Equals(String.Empty), 0, txtEmpDeferAmt.Text.Trim()))))) & ", "
+            ls_Update = ls_Update & "EmpCafeteriaPerc = " & gf_ConvertNumToUSDecimal(CStr(CDbl(IIf(txtEmpCafPerc.Text.Trim().Equals(String.Empty), 0, txtEmpCafPerc.Text.Trim())))) & ", "
+            ls_Update = ls_Update & "EmpCafeteriaAmt = " & gf_ConvertNumToUSDecimal(CStr(Math.Abs(CDbl(IIf(txtEmpCafAmt.Text.Trim().Equals(String.Empty), 0, txtEmpCafAmt.Text.Trim()))))) & ", "
 
             'Bug Fix - CA#0000465
             If Trim(txtEmpDedAmt1Perc.Text) = "" Then
