@@ -122,7 +122,7 @@ Partial Public Class Employee_Employee
                             ls_empSettings = stArr(0) & "|"
                         End If
 
-                        query = "SELECT ModuleID, Settings From EmpSecurityTemplate Where SettingName=?;"
+                        query = "SELECT ModuleID, Settings From EmpSecurityTemplate Where SettingName=? ORDER BY ModuleID;"
                         da = New OleDb.OleDbDataAdapter(query, CType(Session("cnGlobal"), OleDb.OleDbConnection))
                         da.SelectCommand.Parameters.AddWithValue("@SettingName", ddEmpSecurity.Text)
                         da.Fill(empSettingsDT)
@@ -150,20 +150,22 @@ Partial Public Class Employee_Employee
                             ff_setSecuritySettings(CInt(empSettingsDT.Rows(i).Item(0)), EmpID, ls_Settings, ls_SettingsSave)
                         Next
 
+                        ' This is set only when the template was applied without an exception, so
+                        ' a retry with the same template is not skipped after a failure.
+                        fsLastNSS = ddEmpSecurity.Text.Trim
                     Catch ex As Exception
+                        Page.ClientScript.RegisterClientScriptBlock(GetType(Employee_Employee), "Security Alert", _
+                            "<script language=Javascript> alert('" & "Security settings could not be saved." & "'); </script>")
                     Finally
-                        da.Dispose()
+                        If Not da Is Nothing Then
+                            da.Dispose()
+                        End If
                         da = Nothing
                         empSettingsDT.Dispose()
                         empSettingsDT = Nothing
 
                         sqlcmd.Dispose()
                         sqlcmd = Nothing
-
-                        ' This is set in Finally, so it records the template even when the save
-                        ' failed. A retry with the same template is skipped unless
-                        ' explicitlyUpdate is passed.
-                        fsLastNSS = ddEmpSecurity.Text.Trim
                     End Try
             End Select
         End If
@@ -278,7 +280,9 @@ Partial Public Class Employee_Employee
             End While
         Catch ex As Exception
         Finally
-            Dr.Close()
+            If Not Dr Is Nothing Then
+                Dr.Close()
+            End If
             Dr = Nothing
             lcmd.Dispose()
             lcmd = Nothing
@@ -301,7 +305,9 @@ Partial Public Class Employee_Employee
             End While
         Catch ex As Exception
         Finally
-            Dr.Close()
+            If Not Dr Is Nothing Then
+                Dr.Close()
+            End If
             Dr = Nothing
             lcmd.Dispose()
             lcmd = Nothing
