@@ -139,7 +139,7 @@ Partial Public Class EmployeeClone
             Dim drVendor As DataRow = dstVend.NewRow
             'now assign all the column values to the data row
             drVendor.ItemArray = dstVend.Rows(0).ItemArray
-            drVendor("EmployeeID") = txtCloneID.Text
+            drVendor("EmployeeID") = txtCloneID.Text.Trim
             drVendor("BQUser") = False
             dstVend.Rows.Add(drVendor)
             'now update the database with the changes.
@@ -153,11 +153,15 @@ Partial Public Class EmployeeClone
             drVendor = Nothing
 
 
-            gp_UpdateGroupTables(CType(Session("cnGlobal"), OleDbConnection), txtCloneID.Text, "Employee", Session("gs_DataProvider"), "")
+            gp_UpdateGroupTables(CType(Session("cnGlobal"), OleDbConnection), txtCloneID.Text.Trim, "Employee", Session("gs_DataProvider"), "")
             Page.ClientScript.RegisterClientScriptBlock(GetType(EmployeeClone), "MyWin", "<script language=Javascript>window.close(); try{window.opener.RefreshOpener()}catch(e){window.close();};</script>")
             Session("NewECloneID") = txtCloneID.Text.Trim
         Catch ex As Exception
-            Page.ClientScript.RegisterClientScriptBlock(GetType(EmployeeClone), "Alert Message", "<script language=Javascript> alert('Status: Record used for Cloning is not available in the  Database. It may be deleted by another user.') </script>")
+            If TypeOf ex Is IndexOutOfRangeException Then
+                Page.ClientScript.RegisterClientScriptBlock(GetType(EmployeeClone), "Alert Message", "<script language=Javascript> alert('Status: Record used for Cloning is not available in the  Database. It may be deleted by another user.') </script>")
+            Else
+                Page.ClientScript.RegisterClientScriptBlock(GetType(EmployeeClone), "Alert Message", "<script language=Javascript> alert('Status: Unable to create the clone. " & ex.Message.Replace("\", "\\").Replace("'", "\'").Replace("<", " ").Replace(vbCr, " ").Replace(vbLf, " ") & "') </script>")
+            End If
            
         Finally
             txtCloneID.Text = ""
@@ -191,7 +195,7 @@ Partial Public Class EmployeeClone
         imgList.Attributes.Add("onclick", "javascript:var Nwnd= window.open('../TimeExpense/frmList.aspx?txtBx=1&ReqObj=0&CRul=True&reqtextbxName=txtEmpClone&flts=True','List_Form','status=0,top=20,left=70,toolbar=0,width=720,height=580,scrollbars=1,resizable=0')")
         txtCloneID.Attributes.Add("onblur", "javascript:RemoveInvalidChrs(this)")
         txtCloneID.Attributes.Add("onkeypress", "javascript:return checkSpecialChar(this,event)")
-        txtCloneID.Attributes.Add("onblur", "javascript:gf_HideListBox('lstMatch',this,'EmployeeClone.aspx','||')")
+        txtCloneID.Attributes.Add("onblur", "javascript:RemoveInvalidChrs(this);gf_HideListBox('lstMatch',this,'EmployeeClone.aspx','||')")
         cmbCancel.Attributes.Add("onclick", "javascript:window.close()")
 
         lnkCancel.Attributes.Add("onclick", "javascript:window.close()")
