@@ -275,7 +275,7 @@ Partial Public Class EmployeeGroup
             lobjRead = lCmd.ExecuteReader
 
             While lobjRead.Read
-                If lobjRead("EmpFName") <> "" Then
+                If Not IsDBNull(lobjRead("EmpFName")) AndAlso lobjRead("EmpFName") <> "" Then
                     txtEmpName.Text = CType(lobjRead("EmpFName"), String)
                 End If
                 If Not IsDBNull(lobjRead("EmpManager")) Then
@@ -300,10 +300,10 @@ Partial Public Class EmployeeGroup
 
         Catch ex As Exception
         Finally
-            lobjRead.Close()
+            If lobjRead IsNot Nothing Then lobjRead.Close()
             lobjRead = Nothing
             lStr = Nothing
-            lCmd.Dispose()
+            If lCmd IsNot Nothing Then lCmd.Dispose()
             lCmd = Nothing
             sCount = 0
             l_intRecordCount = 0
@@ -335,6 +335,20 @@ Partial Public Class EmployeeGroup
             lCmd = New OleDbCommand(lStr, CType(Session("cnGlobal"), OleDbConnection))
             lCmd.Parameters.AddWithValue("?", pID)
             lobjRead = lCmd.ExecuteReader
+
+            For sCount = 0 To l_intRecordCount
+                If sCount < 7 Then
+                    l_str = "0" & CStr(sCount + 2)
+                Else
+                    l_str = CStr(sCount + 2)
+                End If
+
+                l_chkInnerBox = CType(Me.FindControl("gridGroup$ctl" & l_str & "$chkSel"), CheckBox)
+
+                If l_chkInnerBox IsNot Nothing Then
+                    l_chkInnerBox.Checked = False
+                End If
+            Next
 
             If lobjRead.HasRows Then
                 While lobjRead.Read
@@ -373,9 +387,9 @@ Partial Public Class EmployeeGroup
 
         Catch ex As Exception
         Finally
-            lobjRead.Close()
+            If lobjRead IsNot Nothing Then lobjRead.Close()
             lobjRead = Nothing
-            lCmd.Dispose()
+            If lCmd IsNot Nothing Then lCmd.Dispose()
             lCmd = Nothing
             lStr = Nothing
             l_chkInnerBox = Nothing
@@ -469,6 +483,8 @@ Partial Public Class EmployeeGroup
                 Next
             End If
         Catch ex As Exception
+            lblNoGroup.Visible = True
+            lblNoGroup.Text = "Groups could not be saved: " & ex.Message
         Finally
             lCmd = Nothing
             iRecordCount = 0
@@ -507,6 +523,11 @@ Partial Public Class EmployeeGroup
     End Sub
 
     Private Sub fp_clearAll()
+
+        Dim lCmd As New OleDbCommand("DELETE FROM EmployeeGroupDetail WHERE EmployeeID = ? AND EGID <> 'ALL';", CType(Session("cnGlobal"), OleDbConnection))
+        lCmd.Parameters.AddWithValue("?", txtEmpGrp.Text)
+        lCmd.ExecuteNonQuery()
+        lCmd.Dispose()
 
         Dim dt As New DataTable
         Dim SSQL As String
@@ -547,6 +568,7 @@ Partial Public Class EmployeeGroup
 
     Private Sub gridGroup_PageIndexChanged(ByVal sender As Object, ByVal e As System.Web.UI.WebControls.DataGridPageChangedEventArgs) Handles gridGroup.PageIndexChanged
         gridGroup.CurrentPageIndex = e.NewPageIndex
+        fp_GridRecords()
 
         fp_LoadGroups(True, CStr(gridGroup.CurrentPageIndex))
     End Sub
