@@ -146,7 +146,7 @@ Partial Public Class EL1
             sDesc = mdlGProc.gf_CleanString(sDesc)
         Else
             strSql1 = "SELECT ExpDescription FROM Expense WHERE ExpID = '" & fp_SqlText(sExpID) & "';"
-            sDesc = mdlGProc.gf_ExecuteQueryScalar(strSql1, Session("CnGlobal"))
+            sDesc = fp_SqlText(mdlGProc.gf_ExecuteQueryScalar(strSql1, Session("CnGlobal")))
         End If
 
         ExpUnits = txtUnits.Text.Trim
@@ -614,6 +614,7 @@ Partial Public Class EL1
                     radb.Close()
                 End If
             Else
+                radb.Close()
                 If strCost = "" Or strCost = "0" Then
                     strCost = "0"
                     If pIsExisting = True Then
