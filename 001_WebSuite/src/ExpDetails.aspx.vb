@@ -91,7 +91,7 @@ Partial Class ExpDetails
             ' The saved and sorted copy is this table, so save and sort depend on this key.
             Session("ExpenseDetails") = dt
         Catch ex As Exception
-
+            Throw
         Finally
             sSQL = Nothing : oda.Dispose() : dt.Dispose()
         End Try
@@ -158,6 +158,7 @@ Partial Class ExpDetails
             Session("ExpenseDetails") = dt
             Session("BR_ENTRIES_UPDATED") = "ENTRYDETAILS_UPDATED"
         Catch ex As Exception
+            Throw
 
         Finally
             dt.Dispose() : oda.Dispose() : odb.Dispose()
@@ -222,6 +223,7 @@ Partial Class ExpDetails
                 End If
             Else
                 strSortExpression = e.SortExpression.ToString & " ASC"
+                Session("EDLastSortOrder") = "ASC"
             End If
 
             ' Sorting reorders the table saved in session by fp_PopulateGrid; the database is not
