@@ -273,7 +273,7 @@ Public Class ExpenseGroup
                 Sage_Read.Parameters.AddWithValue("?", l_ExpID)
                 Sage_Reader = Sage_Read.ExecuteReader
                 While Sage_Reader.Read
-                    If Sage_Reader("ExpCode") <> "" Then
+                    If Not IsDBNull(Sage_Reader("ExpCode")) AndAlso Sage_Reader("ExpCode") <> "" Then
                         txtExpCode.Text = CStr(Sage_Reader("ExpCode"))
                     Else
                         txtExpCode.Text = ""
@@ -284,7 +284,7 @@ Public Class ExpenseGroup
                     Else
                         txtExpSub.Text = ""
                     End If
-                    If Sage_Reader("ExpDescription") <> "" Then
+                    If Not IsDBNull(Sage_Reader("ExpDescription")) AndAlso Sage_Reader("ExpDescription") <> "" Then
                         txtExpDesc.Text = CStr(Sage_Reader("ExpDescription"))
                     Else
                         txtExpDesc.Text = ""
@@ -315,7 +315,7 @@ Public Class ExpenseGroup
                 l_Grid = Nothing
                 ' The reader must be closed before fp_RefreshGrid runs, because that method opens
                 ' another reader on the same session connection.
-                Sage_Reader.Close()
+                If Not Sage_Reader Is Nothing Then Sage_Reader.Close()
                 Sage_Reader = Nothing
                 ' This sits in Finally, so the ticks are reapplied for the selected code even when
                 ' the details query fails.
@@ -466,6 +466,8 @@ Public Class ExpenseGroup
                 Next l_X
             End If
         Catch ex As Exception
+            lblNoGroup.Visible = True
+            lblNoGroup.Text = "Unable to save " & Session("EC_CustomLabel") & " Group(s): " & ex.Message
         Finally
             l_NumRecs = Nothing
             l_X = Nothing
@@ -537,14 +539,16 @@ Public Class ExpenseGroup
 
     Private Sub gridGroup_PageIndexChanged(ByVal sender As Object, ByVal e As DataGridPageChangedEventArgs) Handles gridGroup.PageIndexChanged
         ' Ticks for the page are restored from the session cache or the database.
+        gridGroup.CurrentPageIndex = e.NewPageIndex
+        fp_GridRecords()
         fp_LoadGroups(True, CStr(gridGroup.CurrentPageIndex))
     End Sub
 
     Private Sub gridGroup_SortCommand(ByVal source As Object, ByVal e As DataGridSortCommandEventArgs) Handles gridGroup.SortCommand
         Dim strSQL As String
-        ' Repeating the same field flips the stored order. A new field always sorts ascending but
-        ' leaves fs_ExpLastSortOrder as it was. For example, after sorting by XGID DESC, a click
-        ' on XGName gives ASC, and the next click on XGName gives ASC again.
+        ' Repeating the same field flips the stored order. A new field always sorts ascending and
+        ' stores ASC in fs_ExpLastSortOrder. For example, after sorting by XGID DESC, a click
+        ' on XGName gives ASC, and the next click on XGName gives DESC.
         If Session("fs_LastSortField") = e.SortExpression.ToString() Then
             If Session("fs_ExpLastSortOrder") = "ASC" Then
                 strSQL = e.SortExpression.ToString() + " DESC"
@@ -555,15 +559,16 @@ Public Class ExpenseGroup
             End If
         Else
             strSQL = e.SortExpression.ToString() + " ASC"
+            Session("fs_ExpLastSortOrder") = "ASC"
         End If
         Session("fs_LastSortField") = e.SortExpression.ToString()
         Dim dta As New DataTable
         Dim SQLstmt As String = "SELECT XGID,XGName " & _
-        "FROM ExpenseGroup  ORDER BY " & strSQL & ";"
+        "FROM ExpenseGroup WHERE IsInActive<>-1 ORDER BY " & strSQL & ";"
         dta = gf_GetDataTable(CType(Session("cnGlobal"), OleDbConnection), SQLstmt, 0, 10, CInt(Session("MaximumRecords")), True)
         gridGroup.DataSource = dta
         gridGroup.DataBind()
-        fp_LoadGroups(False)
+        fp_RefreshGrid(ddExpID.SelectedValue)
         ' The page cache list is reset after a sort, because the rows on each page have changed.
         Session("ExpGroupPageList") = ""
     End Sub
