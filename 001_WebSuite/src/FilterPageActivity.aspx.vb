@@ -208,7 +208,7 @@ Partial Class FilterPageActivity
             ' and the window closes. Otherwise the browser goes back to ReturnURL.
             If Session("FilterCalledFrom") = "Navigator" Then
                 Session("FilterCalledFrom") = ""
-                Page.ClientScript.RegisterClientScriptBlock(GetType(FilterPageActivity), "1", "<script language=Javascript>window.opener.status='" & Session("showStatus") & "'; window.close()</script>")
+                Page.ClientScript.RegisterClientScriptBlock(GetType(FilterPageActivity), "1", "<script language=Javascript>window.opener.status='" & fp_JsEncode(Convert.ToString(Session("showStatus"))) & "'; window.close()</script>")
             Else
                 Response.Redirect(Session("ReturnURL"))
             End If
@@ -222,7 +222,7 @@ Partial Class FilterPageActivity
         Try
             If Session("FilterCalledFrom") = "Navigator" Then
                 Session("FilterCalledFrom") = ""
-                Page.ClientScript.RegisterClientScriptBlock(GetType(FilterPageActivity), "1", "<script language=Javascript> window.opener.status='" & Session("showStatus") & "';window.close()</script>")
+                Page.ClientScript.RegisterClientScriptBlock(GetType(FilterPageActivity), "1", "<script language=Javascript> window.opener.status='" & fp_JsEncode(Convert.ToString(Session("showStatus"))) & "';window.close()</script>")
             Else
                 Response.Redirect(Session("ReturnURL"))
             End If
@@ -230,6 +230,10 @@ Partial Class FilterPageActivity
             Page.ClientScript.RegisterClientScriptBlock(GetType(FilterPageActivity), "2", "<script language=Javascript>window.close();</script>")
         End Try
     End Sub
+
+    Private Function fp_JsEncode(ByVal sText As String) As String
+        Return sText.Replace("\", "\\").Replace("'", "\'").Replace(vbCr, "\r").Replace(vbLf, "\n").Replace("<", "\x3c")
+    End Function
 
 #End Region
 
