@@ -270,6 +270,8 @@ Partial Class Employee_Employee
             If lintRetVal = 0 Then
                 fp_PopulateEmpGrid(gridEmp.CurrentPageIndex)
                 gridEmp.SelectedIndex = -1
+            Else
+                Exit Sub
             End If
 
             Dim cmdLocal As New OleDb.OleDbCommand("Delete from WebUsers Where EmployeeID = ? AND Misc1 = ?", Session("cnGlobal"))
@@ -288,7 +290,7 @@ Partial Class Employee_Employee
 
 
         Catch ex As Exception
-
+            Page.ClientScript.RegisterClientScriptBlock(GetType(Employee_Employee), "Alert Message", "<script language=Javascript> alert('The employee record could not be deleted completely.'); </script>")
         Finally
             lintRetVal = 0
             fp_CancelCP()
@@ -360,7 +362,6 @@ Partial Class Employee_Employee
 
         Else
             Session("fs_EmpWhere") = ""
-            Exit Sub
         End If
 
         lstrSQL = "SELECT COUNT(*) FROM Employee where Status = 'Active'" & Session("fs_EmpWhere")
@@ -402,6 +403,7 @@ Partial Class Employee_Employee
             lcmdCount.Dispose()
             lcmdCount = Nothing
         Catch ex As Exception
+            Page.ClientScript.RegisterClientScriptBlock(GetType(Employee_Employee), "Alert Message", "<script language=Javascript> alert('The search could not be completed.'); </script>")
         End Try
 
     End Sub
@@ -429,6 +431,7 @@ Partial Class Employee_Employee
             End If
         Else
             lstrSortExpr = e.SortExpression.ToString() & " ASC"
+            Session("fs_EmpLastSortOrder") = "ASC"
         End If
         Session("EmpSortField") = e.SortExpression.ToString()
 
