@@ -177,6 +177,7 @@ Public Class EmployeeProjectData
         If _ProjectFilter IsNot Nothing Then
             _da_EmployeeProjectData.SelectCommand.Parameters.AddWithValue("?", _ProjectFilter)
         End If
+        _cb_Transaction = New OleDbCommandBuilder(_da_EmployeeProjectData)
         ' Fill would add the new rows to those already in the table, so the old rows are cleared
         ' first.
         If _ds_EmployeeProjectData.Tables(_TableName) IsNot Nothing Then
@@ -240,6 +241,10 @@ Public Class EmployeeProjectData
             _dt_EmployeeProjectData = Me._getEmployeeProjectData()
         End If
         Try
+            If _ProjectID.IndexOf(";") > 0 Then _ProjectID = _ProjectID.Substring(0, _ProjectID.IndexOf(";"))
+            If _EmployeeID.IndexOf(";") > 0 Then _EmployeeID = _EmployeeID.Substring(0, _EmployeeID.IndexOf(";"))
+            If _ActivityID.IndexOf(";") > 0 Then _ActivityID = _ActivityID.Substring(0, _ActivityID.IndexOf(";"))
+            If _ExpenseID.IndexOf(";") > 0 Then _ExpenseID = _ExpenseID.Substring(0, _ExpenseID.IndexOf(";"))
             If Me._ActivityID.Length > 0 Then
                 ' Activities are stored with IsExpense 0 and expenses with -1.
                 _IsExpense = 0
@@ -266,9 +271,9 @@ Public Class EmployeeProjectData
                     dr("ID") = _ActivityID
                     _dt_EmployeeProjectData.Rows.Add(dr)
                     _da_EmployeeProjectData.Update(_dt_EmployeeProjectData)
-                    ' Flag codes: "" means no ID was given, "3" means the last step saved, "1"
-                    ' means an activity duplicate, "2" means an expense duplicate, and "12" means
-                    ' both were duplicates.
+                    ' Flag codes: "" means no ID was given, each saved step adds "3", "1" means
+                    ' an activity duplicate and "2" an expense duplicate, so any "1" or "2" in the
+                    ' flag marks a duplicate.
                     flag = "3"
                 Else
                     flag = "1"
@@ -296,12 +301,12 @@ Public Class EmployeeProjectData
                     drNew("ID") = _ExpenseID
                     _dt_EmployeeProjectData.Rows.Add(drNew)
                     _da_EmployeeProjectData.Update(_dt_EmployeeProjectData)
-                    flag = "3"
+                    flag = flag + "3"
                 Else
                     flag = flag + "2"
                 End If
             End If
-            If flag = "1" Or flag = "2" Or flag = "12" Then
+            If flag.Contains("1") Or flag.Contains("2") Then
 
                 _RtnMessage = "Some of the entries were not successfully saved as they would create duplicate entries."
                 Return False
@@ -314,6 +319,8 @@ Public Class EmployeeProjectData
             _RtnMessage = "Data saved successfully."
             Return True
         Catch ex As Exception
+            _dt_EmployeeProjectData.RejectChanges()
+            _RtnMessage = "An error occured while saving an entry."
             Return False
         End Try
     End Function
@@ -331,6 +338,9 @@ Public Class EmployeeProjectData
                 objCmd.Parameters.AddWithValue("?", "{" & lineKey & "}")
             End If
             objCmd.ExecuteNonQuery()
+            For Each drDel As DataRow In _dt_EmployeeProjectData.Select("LineID='" + EscapeFilterValue(lineKey) + "'")
+                _dt_EmployeeProjectData.Rows.Remove(drDel)
+            Next
             _RtnMessage = "Data deleted successfully."
             Return True
 
@@ -402,6 +412,8 @@ Public Class EmployeeProjectData
             End If
             Return True
         Catch ex As Exception
+            _dt_EmployeeProjectData.RejectChanges()
+            _RtnMessage = "An error occured while updating an entry."
             Return False
         End Try
     End Function
@@ -411,7 +423,7 @@ Public Class EmployeeProjectData
     ''' </summary>
     Function GetUnits(ByVal ID As String) As Double
 
-        If Me.CheckForDuplicateRecord(ID) = False Then
+        If Me.CheckForDuplicateRecord(ID) = False AndAlso _ProjectID.Length > 0 AndAlso _EmployeeID.Length > 0 Then
             Dim drs As DataRow() = _dt_EmployeeProjectData.Select("ProjectID='" + EscapeFilterValue(_ProjectID) + "' AND EmployeeID='" + EscapeFilterValue(_EmployeeID) + "' AND ID='" + EscapeFilterValue(ID) + "'")
             Me._EUnits = CType(drs(0)("Units"), Double)
             Me._AUnits = CType(drs(0)("Units"), Double)
