@@ -218,7 +218,7 @@ Public Class CalculateCompTimeOverTime
 
             Case BQENUMS.DORVEDOR_CompTimeFrequency.Yearly
                 _StartDate = CDate("#1/1/" + CStr(_StartDate.Year) + "#")
-                _EndDate = CDate("#December 31 " + CStr(_StartDate.Year) + "#")
+                _EndDate = New Date(_StartDate.Year, 12, 31)
 
         End Select
     End Sub
@@ -391,6 +391,8 @@ Public Class CalculateCompTimeOverTime
         Dim ExtraOTHours As Double
         Dim TempHours As Double
 
+        _IsOTEntry = False
+        _CompTime = False
         TempActivityHour = _aHours
         OTHour = _aHours
         RemainingHours = _aHours
