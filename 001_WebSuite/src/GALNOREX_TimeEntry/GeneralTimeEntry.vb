@@ -5,10 +5,11 @@ Public Class GeneralTimeEntry
 
 #Region "Global Variables"
     ''' <summary>
-    ''' Shared, so each new GeneralTimeEntry replaces the connection used by every shared call,
-    ''' including ReqFieldValidator; one must be constructed before that method runs.
+    ''' Shared per thread, so each new GeneralTimeEntry replaces the connection used by every shared
+    ''' call on the same thread, including ReqFieldValidator; one must be constructed on that thread
+    ''' before that method runs.
     ''' </summary>
-    Private Shared _connection As OleDb.OleDbConnection = Nothing
+    <ThreadStatic()> Private Shared _connection As OleDb.OleDbConnection = Nothing
 #End Region
 
 #Region "Constructor"
