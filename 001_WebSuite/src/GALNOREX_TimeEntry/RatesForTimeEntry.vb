@@ -36,7 +36,8 @@ Public Class RatesForTimeEntry
         ' a null factor makes the product null. Employee is the group member; Employee_1 is the
         ' employee named directly on the detail row.
         strQuery += "Employee.EmpBillRate, Employee.EmpCostRate*Employee.OverheadFactor AS EmpCostRate,  "
-        strQuery += "Employee.EmpOTBillRate, Employee_1.EmpBillRate, Employee_1.EmpOTCostRate*Employee_1.OverheadFactor AS EmpOTCostRate "
+        strQuery += "Employee.EmpOTBillRate, Employee_1.EmpBillRate AS DirectEmpBillRate, Employee_1.EmpOTCostRate*Employee_1.OverheadFactor AS EmpOTCostRate, "
+        strQuery += "Employee_1.EmpCostRate*Employee_1.OverheadFactor AS DirectEmpCostRate "
         ' A detail row matches when its own ActivityID, or any activity in its AGID group, equals
         ' the entry's activity. The employee is matched the same way through EGID.
         strQuery += " FROM Employee RIGHT JOIN (((FeeScheduleDetail AS fsd LEFT JOIN ActivityGroupDetail "
@@ -157,7 +158,10 @@ Public Class RatesForTimeEntry
                 ' rate times the multiplier. Unlike the branch above, a "0" multiplier is not
                 ' excluded here and gives zero rates.
                 If ls_TempBillRate = "" Then
-                    ls_TempBillRate = .Rows(0)("EmpBillRate")
+                    ls_TempBillRate = .Rows(0)("EmpBillRate") & ""
+                    If ls_TempBillRate = "" Then
+                        ls_TempBillRate = .Rows(0)("DirectEmpBillRate") & ""
+                    End If
                 End If
                 _BillRate = Convert.ToDouble(CType(CType(ls_TempBillRate, Double) * CType(.Rows(0)("FSOTMulti"), Double), Decimal))
 
@@ -180,9 +184,9 @@ Public Class RatesForTimeEntry
                     ' FSBRMarkup takes precedence over FSDirectMulti. E.g. bill 80 × markup 1.25 =
                     ' 100, or cost 50 × overhead 1.1 = 55 × multiplier 2 = 110. With neither set,
                     ' _BillRate is unchanged.
-                    _BillRate = Convert.ToDouble(CType(CType(.Rows(0)("EmpBillRate"), Double) * CType(.Rows(0)("FSBRMarkup"), Double), Decimal))
+                    _BillRate = Convert.ToDouble(CType(CType(IIf(IsDBNull(.Rows(0)("EmpBillRate")), .Rows(0)("DirectEmpBillRate"), .Rows(0)("EmpBillRate")), Double) * CType(.Rows(0)("FSBRMarkup"), Double), Decimal))
                 ElseIf ls_FSDirectMulti <> "" Then
-                    _BillRate = Convert.ToDouble(CType(CType(.Rows(0)("EmpCostRate"), Double) * CType(.Rows(0)("FSDirectMulti"), Double), Decimal))
+                    _BillRate = Convert.ToDouble(CType(CType(IIf(IsDBNull(.Rows(0)("EmpCostRate")), .Rows(0)("DirectEmpCostRate"), .Rows(0)("EmpCostRate")), Double) * CType(.Rows(0)("FSDirectMulti"), Double), Decimal))
                 End If
 
                 If Not IsDBNull(.Rows(0)("FSCostRate")) Then
@@ -190,7 +194,11 @@ Public Class RatesForTimeEntry
                     If CType(.Rows(0)("FSCostRate"), Decimal) = 0.0 Then
                         ' A fee schedule cost of 0 means the overhead-adjusted employee cost is
                         ' used.
-                        _CostRate = (CType(.Rows(0)("EmpCostRate"), Decimal))
+                        If Not IsDBNull(.Rows(0)("EmpCostRate")) Then
+                            _CostRate = (CType(.Rows(0)("EmpCostRate"), Decimal))
+                        ElseIf Not IsDBNull(.Rows(0)("DirectEmpCostRate")) Then
+                            _CostRate = (CType(.Rows(0)("DirectEmpCostRate"), Decimal))
+                        End If
 
                     Else
                         _CostRate = (CType(.Rows(0)("FSCostRate"), Decimal))
@@ -218,7 +226,7 @@ Public Class RatesForTimeEntry
         ' leaves the rate unchanged.
         If Me._IsOT = True And _IGNORE_OTRatesFor_COMP_VAC_SICK_HOL = False Then '(select rates first from activity - then employee)
 
-            ls_TempRate = _ActivityTable.Rows(0)("OTBR")
+            ls_TempRate = _ActivityTable.Rows(0)("OTBR") & ""
             If Not ls_TempRate = "" Then
                 If CType(ls_TempRate, Decimal) = 0 Then
                     _BillRate = _EmployeeTable.Rows(0)("EmpOTBillRate")     'then activity
@@ -228,7 +236,8 @@ Public Class RatesForTimeEntry
             End If
             ' Overtime cost always comes from the employee, e.g. EmpOTCostRate 40 × OverHeadFactor
             ' 1.2 = 48. A null factor counts as 1, and a result of 0 leaves _CostRate unchanged.
-            ls_TempRate = _EmployeeTable.Rows(0)("EmpOTCostRate") * IIf(_EmployeeTable.Rows(0)("OverHeadFactor") Is DBNull.Value, 1, _EmployeeTable.Rows(0)("OverHeadFactor"))
+            ls_TempRate = _EmployeeTable.Rows(0)("EmpOTCostRate") & ""
+            If Not ls_TempRate = "" Then ls_TempRate = _EmployeeTable.Rows(0)("EmpOTCostRate") * IIf(_EmployeeTable.Rows(0)("OverHeadFactor") Is DBNull.Value, 1, _EmployeeTable.Rows(0)("OverHeadFactor"))
             If Not ls_TempRate = "" Then
                 If Not CType(ls_TempRate, Decimal) = 0 Then
                     _CostRate = Convert.ToDouble(CType(ls_TempRate, Decimal))
@@ -237,7 +246,7 @@ Public Class RatesForTimeEntry
         ElseIf (_IsOT = True And _IGNORE_OTRatesFor_COMP_VAC_SICK_HOL = True) Or _IsOT = False Then
             ' Regular time, and overtime with the ignore flag set, use the regular activity rates.
             ' A value of 0 falls back to the employee rate; an empty value leaves it unchanged.
-            ls_TempRate = _ActivityTable.Rows(0)("AC_BillRate")
+            ls_TempRate = _ActivityTable.Rows(0)("AC_BillRate") & ""
             If Not ls_TempRate = "" Then
                 If CType(ls_TempRate, Decimal) = 0 Then
                     _BillRate = _EmployeeTable.Rows(0)("EmpBillRate")               'then activity
@@ -246,7 +255,7 @@ Public Class RatesForTimeEntry
                 End If
             End If
 
-            ls_TempRate = _ActivityTable.Rows(0)("AC_CostRate")
+            ls_TempRate = _ActivityTable.Rows(0)("AC_CostRate") & ""
             If Not ls_TempRate = "" Then
                 If CType(ls_TempRate, Decimal) = 0 Then
                     ' Unlike the bill rate fallback, the cost fallback includes OverHeadFactor.
