@@ -673,9 +673,19 @@ Public Class TimeEntry
             _da_TE.Update(_dt_TE)
 
             _ReturnMessage = "Data saved successfully."
+            Return True
         Catch ex As Exception
             _ErrorMessage = "Error:--- " & ex.Message
         End Try
+    End Function
+    ''' <summary>
+    ''' Saves a row with the given ID and drops that ID from the end of InsertedGUIDArray when
+    ''' the row is not saved.
+    ''' </summary>
+    Private Function SaveTracked(ByVal pGUID As String) As Boolean
+        If SaveRecord(pGUID) Then Return True
+        _InsertedGUIDArray = _InsertedGUIDArray.Substring(0, System.Math.Max(0, _InsertedGUIDArray.Length - pGUID.Length - 1))
+        Return False
     End Function
     ''' <summary>
     ''' Adds lv_Time hours of this entry to the project's cost and billing totals. For a new
@@ -789,7 +799,7 @@ Public Class TimeEntry
                 sqlEx = Nothing
                 ' With StopatLimit set, a new entry is blocked once billed labour already exceeds
                 ' the contract. The flag makes InsertTimeEntry return False without saving.
-                If (isDelete = False And CDbl(lv_CurCont) < lvGetActualLabAmt And lv_dsP.Tables("Proj").Rows(0).Item("StopatLimit") = True) Then
+                If (isDelete = False And CDbl(lv_CurCont) <> 0 And CDbl(lv_CurCont) < lvGetActualLabAmt And lv_dsP.Tables("Proj").Rows(0).Item("StopatLimit") = True) Then
                     _ReturnMessage = " Settings for this Project  prevent time entries when over-budget"
                     _IsContractAmountExceeding = True
                     Return False
@@ -824,7 +834,7 @@ Public Class TimeEntry
                             SecondPartConbillRate = Convert.ToDouble(GeneralTimeEntry.RedoHours(SecondPartConbillRate, _minTimeIncr))
                             FirsPartconHours = lv_Time - SecondPartConbillRate
                             lv_Time = FirsPartconHours
-                        ElseIf AmtRemaining <= 0 Then
+                        ElseIf AmtRemaining <= 0 And CDbl(lv_CurCont) <> 0 Then
                             _TEBill = 0
                         End If
                     Else
@@ -1002,12 +1012,13 @@ Public Class TimeEntry
         ' 38 − 4 + 6 = 40 stays within the limit.
         If Not lvmaxLHr Is Nothing AndAlso lvmaxLHr > 0.0 AndAlso (LoggedHr - PrevHrs + _aHours) > lvmaxLHr Then
             If _ProjectTable.Rows(0).Item("StopatCtrlHrs") = True Then
-                _ReturnMessage = "By recording this time you have exceeded the control hours (" & lvmaxLHr & ") by (" & (LoggedHr + _TEHours) - lvmaxLHr & "). Time entry will not be saved beyond the assigned hours. Please contact your supervisor. "
+                _ReturnMessage = "By recording this time you have exceeded the control hours (" & lvmaxLHr & ") by (" & (LoggedHr - PrevHrs + _aHours) - lvmaxLHr & "). Time entry will not be saved beyond the assigned hours. Please contact your supervisor. "
                 Return False
             Else
-                _ReturnMessage = "By recording this time you have exceeded the control hours (" & lvmaxLHr & ") by (" & (LoggedHr + _TEHours) - lvmaxLHr & ")"
+                _ReturnMessage = "By recording this time you have exceeded the control hours (" & lvmaxLHr & ") by (" & (LoggedHr - PrevHrs + _aHours) - lvmaxLHr & ")"
             End If
         End If
+        _dt_TE.Clear()
         If _databaseType = WebSuite.BQENUMS.DORVEDOR_DataBaseType.MSAccess Then
             ' An invalid TEID throws in New Guid, and Rows(0) below throws if no entry has this
             ' ID.
@@ -1316,7 +1327,7 @@ Public Class TimeEntry
                     _InsertedGUIDArray += "," & lv_RandomGuid
                 End If
 
-                SaveRecord(lv_RandomGuid)
+                If Not SaveTracked(lv_RandomGuid) Then Return False
                 ' The remainder is saved as a second, non-billable entry. 8 hours with 5 within
                 ' the contract give a 3-hour entry, and aHours is reduced by the same billable
                 ' part.
@@ -1332,7 +1343,7 @@ Public Class TimeEntry
                         _InsertedGUIDArray += "," & lv_RandomGuid
                     End If
 
-                    SaveRecord(lv_RandomGuid)
+                    If Not SaveTracked(lv_RandomGuid) Then Return False
                     _ReturnMessage = "You have exceeded the contract amount. BillQuick WebSuite will adjust the hours to fit within the contract and if applicable a Non-Billable time entry will be added for the remaining time. " & _ReturnMessage
                 End If
                 Return True
@@ -1377,7 +1388,7 @@ Public Class TimeEntry
                         ' The regular entry stops at start + regular hours. The extra entry then
                         ' starts at that point and keeps the original stop time.
                         _StopTime = GeneralTimeEntry.GetTimeSlotValue(_sstartTime.AddHours(_aHours).ToLongTimeString, _minTimeIncr.ToString, _SSTimeIncr)
-                        SaveRecord(lv_RandomGuid)
+                        If Not SaveTracked(lv_RandomGuid) Then Return False
                         _StartTime = _StopTime
                         _StopTime = System.Math.Round(NewUpdateTime)
                     End If
@@ -1402,7 +1413,7 @@ Public Class TimeEntry
                     Else
                         _InsertedGUIDArray += "," & lv_RandomGuid
                     End If
-                    SaveRecord(lv_RandomGuid)
+                    If Not SaveTracked(lv_RandomGuid) Then Return False
 
                 Else
                     If _TEOT = 0 Then
@@ -1432,7 +1443,7 @@ Public Class TimeEntry
                     End If
                     _TEHours = lv_Time
 
-                    SaveRecord(lv_RandomGuid)
+                    If Not SaveTracked(lv_RandomGuid) Then Return False
                 End If
                 Return True
             End If
@@ -1500,6 +1511,7 @@ Public Class TimeEntry
             End If
         End If
         Dim dt As New DataTable
+        If _ds_TE.Tables.Contains("TimeEntryDetails") Then _ds_TE.Tables("TimeEntryDetails").Clear()
         _da_TE.Fill(_ds_TE, "TimeEntryDetails")
         dt = _ds_TE.Tables("TimeEntryDetails")
         If dt.Rows.Count <= 0 Then
@@ -1625,7 +1637,7 @@ Public Class TimeEntry
             Catch ex As Exception
             End Try
 
-            _ApprovedBy = IIf(IsDBNull(.Item("ApprovedBy")), 0, .Item("ApprovedBy"))
+            _ApprovedBy = IIf(IsDBNull(.Item("ApprovedBy")), "", .Item("ApprovedBy") & "")
             If Not IsDBNull(.Item("ApprovalStatus")) Then
                 _ApprovalStatus = .Item("ApprovalStatus")
             Else
