@@ -42,6 +42,7 @@ Partial Class GlobalSettings
             itxtMaxRecords.Text = Session("MaximumRecords")
         Else
             Session("MaximumRecords") = gf_GetSettings(Session("cnGlobal"), "MAX_RECORDS", "0", False, "")
+            itxtMaxRecords.Text = Session("MaximumRecords")
         End If
 
         '----to assign the value in the LastPrintInvoice text box
@@ -174,9 +175,9 @@ Partial Class GlobalSettings
                 ddFDOYDay.Text = dtFirstSplit(1)
                 ddFDOYYear.Text = dtFirstSplit(2)
             Else
-                ddFDOYMonth.SelectedItem.Text = "MM"
-                ddFDOYDay.SelectedItem.Text = "DD"
-                ddFDOYYear.SelectedItem.Text = "YYYY"
+                ddFDOYMonth.SelectedIndex = ddFDOYMonth.Items.IndexOf(ddFDOYMonth.Items.FindByText("MM"))
+                ddFDOYDay.SelectedIndex = ddFDOYDay.Items.IndexOf(ddFDOYDay.Items.FindByText("DD"))
+                ddFDOYYear.SelectedIndex = ddFDOYYear.Items.IndexOf(ddFDOYYear.Items.FindByText("YYYY"))
             End If
         Catch
         End Try
