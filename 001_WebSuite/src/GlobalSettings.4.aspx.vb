@@ -73,6 +73,7 @@ Partial Public Class GlobalSettings
 
         If chkAutoIncrProjCode.Checked = True Then
             'Save the Next project code only if the Auto-increment checkbox is ON
+            iStr = CStr(txtAutoIncrProjCode.Text)
             If Not (txtAutoIncrProjCode.Text = "") Then
 
                 ' The project code follows the same curly-bracket rule as the invoice number.
@@ -405,7 +406,7 @@ Partial Public Class GlobalSettings
             ' Writes the culture into the application's root web.config. Saving that file restarts
             ' the ASP.NET application, which discards any in-process session state. The check
             ' above compares with the culture of this request, not with the value in the file. Any
-            ' error while opening or saving is ignored, and the settings below are still written.
+            ' error while opening or saving is shown in an alert, and the settings below are still written.
             Try
                 Dim objConfig As System.Configuration.Configuration = WebConfigurationManager.OpenWebConfiguration("~")
                 Dim objGSection As GlobalizationSection = CType(objConfig.GetSection("system.web/globalization"), GlobalizationSection)
@@ -415,6 +416,7 @@ Partial Public Class GlobalSettings
                     objConfig.Save()
                 End If
             Catch
+                Page.ClientScript.RegisterClientScriptBlock(GetType(GlobalSettings), "Alert Message", "<script language=Javascript> alert('The culture setting could not be saved.'); </script>")
             End Try
         End If
 
