@@ -64,7 +64,8 @@ Partial Public Class GlobalSettings
             Me.ddCompTime.DataBind()
 
         Catch ex As Exception
-
+            Page.ClientScript.RegisterClientScriptBlock(GetType(GlobalSettings), _
+            "Activity Load Message", "<script language=Javascript>alert('Activities could not be loaded.') </script>")
         Finally
 
         End Try
@@ -87,10 +88,12 @@ Partial Public Class GlobalSettings
 
         gf_ExecuteQuery(CType(Session("cnGlobal"), OleDb.OleDbConnection), sSql)
 
-        ' Runs whether the box is checked or cleared, and counts NULL as unposted.
-        sSql = "UPDATE TimeEntry SET TEPosted = -1 WHERE (TEPosted IS NULL) OR (TEPosted = 0);"
+        ' Runs only when the box is checked, and counts NULL as unposted.
+        If nAuto = -1 Then
+            sSql = "UPDATE TimeEntry SET TEPosted = -1 WHERE (TEPosted IS NULL) OR (TEPosted = 0);"
 
-        gf_ExecuteQuery(CType(Session("cnGlobal"), OleDb.OleDbConnection), sSql)
+            gf_ExecuteQuery(CType(Session("cnGlobal"), OleDb.OleDbConnection), sSql)
+        End If
 
         Page.ClientScript.RegisterClientScriptBlock(GetType(GlobalSettings), _
         "Alert Message", "<script language=Javascript>alert('Update was successful!') </script>")
@@ -112,12 +115,14 @@ Partial Public Class GlobalSettings
         gf_ExecuteQuery(CType(Session("cnGlobal"), OleDb.OleDbConnection), sSql)
 
 
-        ' Like the time entry update, this posts every unposted expense log regardless of the
-        ' checkbox.
-        sSql = "UPDATE ExpenseLog SET ELPosted = -1 " & _
-              "WHERE (ELPosted IS NULL) OR(ELPosted = 0);"
+        ' Like the time entry update, this posts every unposted expense log only when the
+        ' checkbox is checked.
+        If nAuto = -1 Then
+            sSql = "UPDATE ExpenseLog SET ELPosted = -1 " & _
+                  "WHERE (ELPosted IS NULL) OR(ELPosted = 0);"
 
-        gf_ExecuteQuery(CType(Session("cnGlobal"), OleDb.OleDbConnection), sSql)
+            gf_ExecuteQuery(CType(Session("cnGlobal"), OleDb.OleDbConnection), sSql)
+        End If
 
         Page.ClientScript.RegisterClientScriptBlock(GetType(GlobalSettings), _
         "Alert Message", "<script language=Javascript>alert('Update was successful!') </script>")
