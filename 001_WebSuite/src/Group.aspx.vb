@@ -107,10 +107,10 @@ Public Class Groups
                 lnkHelp.Attributes.Add("href", "javascript:DisplayHelp('../Webihelp/new_client_group.htm',true);")
             Case "Employee"
                 cmdHelp.Attributes.Add("onclick", "javascript:DisplayHelp('../Webihelp/new_employee_group.htm',true);return false;")
-                lnkHelp.Attributes.Add("href", "javascript:DisplayHelp('../Webihelp/new_employee_group.htm',false);return false;")
+                lnkHelp.Attributes.Add("href", "javascript:DisplayHelp('../Webihelp/new_employee_group.htm',false);")
             Case "Vendor"
                 cmdHelp.Attributes.Add("onclick", "javascript:DisplayHelp('../Webihelp/new_vendor_group.htm',true);return false;")
-                lnkHelp.Attributes.Add("href", "javascript:DisplayHelp('../Webihelp/new_vendor_group.htm',false);return false;")
+                lnkHelp.Attributes.Add("href", "javascript:DisplayHelp('../Webihelp/new_vendor_group.htm',false);")
 
             Case "Project"
                 cmdHelp.Attributes.Add("onclick", "javascript:DisplayHelp('../Webihelp/new_project_group.htm',true);return false;")
@@ -259,6 +259,7 @@ Public Class Groups
             gridGrps.DataBind()
 
         Catch ex As Exception
+            Page.ClientScript.RegisterClientScriptBlock(GetType(Groups), "Error Message", "<script language=Javascript> alert('Unable to load the groups.'); </script>")
         Finally
             If gridGrps.Items.Count > 0 Then
                 gridGrps.Visible = True
@@ -470,6 +471,8 @@ Public Class Groups
                 Return False
             End If
         Catch ex As Exception
+            Page.ClientScript.RegisterClientScriptBlock(GetType(Groups), "Error Message", "<script language=Javascript> alert('Unable to check the group ID. The group was not saved.'); </script>")
+            Return True
         Finally
             cmdtemp.Dispose()
         End Try
@@ -540,6 +543,7 @@ Public Class Groups
             BindGrid(Session("GSQLQ"), "ORDER BY CGID;")
             fp_NewGroups()
         Catch ex As Exception
+            Page.ClientScript.RegisterClientScriptBlock(GetType(Groups), "Error Message", "<script language=Javascript> alert('The group could not be saved.'); </script>")
         End Try
     End Sub
     Private Sub fp_UpdateRecord(ByVal strBuilder As String, ByVal sGroupName As String, ByVal sGroupID As String)
@@ -551,6 +555,7 @@ Public Class Groups
             cmdtemp.ExecuteNonQuery()
 
         Catch ex As Exception
+            Page.ClientScript.RegisterClientScriptBlock(GetType(Groups), "Error Message", "<script language=Javascript> alert('The group could not be updated.'); </script>")
         Finally
 
         End Try
