@@ -124,6 +124,8 @@ Public Class IRMemo : Inherits System.Web.UI.Page
             End If
             oCmd.ExecuteNonQuery()
         Catch ex As Exception
+            lblTop.Text = "An Error occured while saving Memo. Error Details: " & HttpUtility.HtmlEncode(ex.Message)
+            lblTop.ForeColor = Drawing.Color.Red
         Finally
             oCmd.Dispose()
             If bOpened Then oConn.Close()
