@@ -340,11 +340,12 @@ Partial Public Class InvReview
         Dim lcmd As OleDbCommand
         Dim lrd_Fill As OleDbDataReader
 ExecuteStoredProcedure:
+        On Error GoTo LocalError
         ' ExecuteReader needs Session("cnGlobal") to already be open.
         lcmd = New OleDbCommand(ls_SQL, Session("cnGlobal"))
         lrd_Fill = lcmd.ExecuteReader
-        ' From here on, errors are no longer sent to LocalError.
-        On Error GoTo 0
+        ' From here on, errors are still sent to LocalError, which closes the reader.
+        On Error GoTo LocalError
 
         Dim lidr_DataRow As DataRow
         Dim hold1 As DataRow
@@ -522,8 +523,8 @@ NextInvoice:
 
 ' Runs after each pass, so the grid is bound again once the archive rows are added.
 ResumeExecuteStoredProcedure:
-        ' Cleanup errors are ignored. This mode stays in force after the jump back for the archive
-        ' pass, until On Error GoTo 0 runs again.
+        ' Cleanup errors are ignored. The archive pass sets its own handler again after the jump
+        ' back.
         On Error Resume Next
         lrd_Fill.Close()
         Session("dtIR") = dtIR
@@ -549,9 +550,10 @@ ResumeExecuteStoredProcedure:
 
         Exit Sub
 
-' Errors raised before the reader opened end here. The reader is closed if it is open, and the
-' grid is not rebound.
+' Errors raised during either pass end here. The reader is closed if it is open, a message is
+' shown, and the grid is not rebound.
 LocalError:
+        Page.ClientScript.RegisterClientScriptBlock(GetType(WebSuite.InvReview), "Load Error Message", "<script language=Javascript> alert('The invoices could not be loaded. The list shown may not be current.'); </script>")
 
         If Not lrd_Fill Is Nothing Then
             If lrd_Fill.IsClosed = False Then
