@@ -35,7 +35,7 @@ Partial Class InvReview
 			If Session("AllowUpdate_IR") = True Then
 				m_strInvNo = CType(gridIR.Items(m_intI).FindControl("txtInvoiceNo"), TextBox).Text
 
-				CType(gridIR.Items(m_intI).FindControl("lstProjJournal"), LinkButton).Attributes.Add("href", "javascript:var Nwnd= window.open('../Project/ProjectJournal.aspx?jProjectID=" & Me.gridIR.Items(m_intI).Cells(4).Text & "&jLinkID=" & HttpUtility.JavaScriptStringEncode(HttpUtility.UrlEncode(m_strInvNo)) & "&JType=2','ProjectJournal','status=0,top=200,left=50,toolbar=0,width=804,height=240,scrollbars=0,resizable=0');Nwnd.focus();")
+				CType(gridIR.Items(m_intI).FindControl("lstProjJournal"), LinkButton).Attributes.Add("href", "javascript:var Nwnd= window.open('../Project/ProjectJournal.aspx?jProjectID=" & HttpUtility.JavaScriptStringEncode(HttpUtility.UrlEncode(Me.gridIR.Items(m_intI).Cells(4).Text)) & "&jLinkID=" & HttpUtility.JavaScriptStringEncode(HttpUtility.UrlEncode(m_strInvNo)) & "&JType=2','ProjectJournal','status=0,top=200,left=50,toolbar=0,width=804,height=240,scrollbars=0,resizable=0');Nwnd.focus();")
 
 			End If
 		Next
@@ -277,7 +277,9 @@ Partial Class InvReview
 		If blnVoidInvoices Then
 			Dim chkVoid As CheckBox = CType(gridIR.SelectedItem.FindControl("chkIsVoid"), CheckBox)
 			If chkVoid.Checked = False Then
-				ff_CopyInvoice(strWhere)
+				If Not ff_CopyInvoice(strWhere) Then
+					Exit Function
+				End If
 			Else
 				Exit Function
 			End If
@@ -394,7 +396,7 @@ ErrorHandler:
 			Dim InvType As String = row(0).Item("TransactionInvSendBill") & ""
 			InvNum = row(0).Item("Inv#") & ""
 			Dim TransID As String = row(0).Item("TransactionID") & ""
-			Dim IsJointTran As Boolean = row(0).Item("TransactionJointInv") & ""
+			Dim IsJointTran As Boolean = (row(0).Item("TransactionJointInv") & "") <> "" AndAlso CBool(row(0).Item("TransactionJointInv"))
 			Dim IsDraft As Boolean
 			If InvNum.Substring(0, 1) = "<" Then
 				IsDraft = True
@@ -485,7 +487,7 @@ ErrorHandler:
 					Session.Item("IR_ProjectInvoiceFile") = gf_GetSettings(CType(Session.Item("cnGlobal"), OleDb.OleDbConnection), "MODULE_REPORTS_JOINTINV", "", False, "") & ""
 				Else
 					Select Case Session.Item("IR_ContractType")
-						Case "Fixed", "Recurring", "Recurring With Cap", "Recurring + Expense"
+						Case "Fixed", "Recurring With Cap", "Recurring + Expense"
 							Session.Item("IR_ProjectInvoiceFile") = gf_GetSettings(CType(Session.Item("cnGlobal"), OleDb.OleDbConnection), "MODULE_REPORTS_FIXEDINV", "", False, "") & ""
 						Case "Hourly"
 							Session.Item("IR_ProjectInvoiceFile") = gf_GetSettings(CType(Session.Item("cnGlobal"), OleDb.OleDbConnection), "MODULE_REPORTS_HOURLYINV", "", False, "") & ""
