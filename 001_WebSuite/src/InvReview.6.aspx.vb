@@ -212,12 +212,11 @@ Partial Public Class InvReview
                 'Show the success msg
                 Page.ClientScript.RegisterClientScriptBlock(GetType(InvReview), "Alert Message", "<script language=Javascript> alert('Invoice number was changed successfully!'); </script>")
             Else
-                ' Exceptions thrown inside this Try are swallowed, so the user gets no message and
-                ' the database may or may not have been updated.
+                ' Exceptions thrown inside this Try are reported to the user in an alert message.
                 Page.ClientScript.RegisterClientScriptBlock(GetType(InvReview), "Alert Message", "<script language=Javascript> alert('Nothing Selected.'); </script>")
             End If 'end of valid grid index
         Catch ex As Exception
-
+            Page.ClientScript.RegisterClientScriptBlock(GetType(InvReview), "Alert Message", "<script language=Javascript> alert('" & ff_JsStringEncode("Invoice number could not be changed: " & ex.Message) & "'); </script>")
         Finally
             dtIR.Dispose()
             myrow = Nothing
