@@ -456,6 +456,7 @@ Partial Public Class InvReview
                 End If
             Else
                 sSortString = e.SortExpression.ToString() & " ASC"
+                Session("IR_LastSortOrder") = "ASC"
             End If
 
             ' The sort applies only to this view. The cached table keeps its own row order.
