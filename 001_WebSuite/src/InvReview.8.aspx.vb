@@ -15,6 +15,7 @@ Partial Public Class InvReview
         Dim dr As DataRow()
         ' Cell 0 holds the Row key that links the grid line to the session table.
         dr = dt.Select("Row=" & gridIR.Items(gridIR.SelectedIndex).Cells(0).Text)
+        Dim sOldFeeText As String = gridIR.Items(gridIR.SelectedIndex).Cells(9).Text
         Try
             dr(0).BeginEdit()
             Dim ApplyDate As String
@@ -60,6 +61,9 @@ Partial Public Class InvReview
             ' Written back so later postbacks see the recalculated fee.
             Session("dtIR") = dt
         Catch
+            If dr.Length > 0 Then dr(0).CancelEdit()
+            gridIR.Items(gridIR.SelectedIndex).Cells(9).Text = sOldFeeText
+            Me.Page.ClientScript.RegisterClientScriptBlock(GetType(InvReview), "Alert Message", "<script language=Javascript> alert('Late fee could not be calculated or saved'); </script>")
         End Try
 
     End Sub
