@@ -203,7 +203,8 @@ Partial Public Class ListNavigator
 
             End If
         Catch ex As Exception
-
+            Session("AllowToUse_Client") = False
+            Session("AllowToUse_ClientCon") = False
         End Try
 
     End Sub
