@@ -13,7 +13,7 @@ Public Class Logviewer : Inherits System.Web.UI.Page
 
     Dim fs_MaxRecords As Integer
     Dim sortfield As String = "DateTime"
-    Shared toggle As Boolean
+    Dim toggle As Boolean
 
 #Region " Web Form Designer Generated Code "
 
@@ -105,7 +105,9 @@ Public Class Logviewer : Inherits System.Web.UI.Page
             gridLogviewer.DataSource = myView
             gridLogviewer.DataBind()
 
-        Catch
+        Catch ex As Exception
+            gridLogviewer.Visible = False
+            Page.ClientScript.RegisterStartupScript(GetType(Logviewer), "LogError", "<script language=Javascript>alert('The log could not be displayed.');</script>")
         End Try
     End Sub
 
@@ -187,7 +189,7 @@ Public Class Logviewer : Inherits System.Web.UI.Page
                     ArrayList.Add("Security")
                     ArrayList.Add("Credit Memo")
                     ArrayList.Add("Retainer History")
-                    ArrayList.Add(Session("gs_Project_CusLabel_0") & " Control")
+                    ArrayList.Add(Session("gs_Project_CusLabels_0") & " Control")
                     ArrayList.Add("Login")
                     cmbAction.DataSource = ArrayList
                     cmbAction.DataBind()
@@ -235,8 +237,8 @@ Public Class Logviewer : Inherits System.Web.UI.Page
         ' handler fills it.
         fp_MakeLogDataTables()
 
+        fp_SetLogViewerSecurity()
         If Not IsPostBack Then
-            fp_SetLogViewerSecurity()
 
             ' The dropdown positions are set before today's date is selected, and the saved
             ' settings are applied last so they override today's date.
@@ -250,6 +252,9 @@ Public Class Logviewer : Inherits System.Web.UI.Page
             fp_getLastSettings()
             fs_MaxRecords = CInt(mdlGProc.gf_GetSettings(CType(Session("cnGlobal"), OleDb.OleDbConnection), "MAX_RECORDS", Session("MaximumRecords"), False, ""))
         End If
+
+        If ViewState("sortfield") IsNot Nothing Then sortfield = CStr(ViewState("sortfield"))
+        If ViewState("toggle") IsNot Nothing Then toggle = CBool(ViewState("toggle"))
 
         fp_PopulateGrid()
     End Sub
@@ -451,7 +456,7 @@ Public Class Logviewer : Inherits System.Web.UI.Page
                             For i As Integer = 0 To Microsoft.VisualBasic.UBound(LogArray) - 1 Step 5
                                 Dim lS_Temp As String = lf_getCustomName()
 
-                                If LogArray(i + 2).Trim = cmbAction.Text.Trim Then
+                                If LogArray(i + 2).Trim = lS_Temp Then
                                     lp_AddToLogView(LogArray, i)
                                 End If
                             Next
@@ -471,6 +476,8 @@ Public Class Logviewer : Inherits System.Web.UI.Page
                 End Select
             End If
         Catch ex As Exception
+            LogTable.Clear()
+            Throw
         End Try
     End Sub
 
@@ -576,7 +583,7 @@ Public Class Logviewer : Inherits System.Web.UI.Page
             Case Else     'Sunday set as the starting day of the week
                 nbrOfDays = 1
         End Select
-        weekdayEnd = DateAdd(DateInterval.Day, Weekday(ldCompareFrom, FirstDayOfWeek.Sunday) - nbrOfDays, ldCompareFrom)
+        weekdayEnd = DateAdd(DateInterval.Day, 8 - Weekday(ldCompareFrom, FirstDayOfWeek.Sunday) - nbrOfDays, ldCompareFrom)
     End Sub
 
 
@@ -593,6 +600,7 @@ Public Class Logviewer : Inherits System.Web.UI.Page
         myDataArray(i + 2) = Replace(myDataArray(i + 2), "Employee", Session("gs_Employee_CusLabels_0"))
         myDataArray(i + 2) = Replace(myDataArray(i + 2), "Vendor", Session("VNDRCustonLabel"))
         myDataArray(i + 2) = Replace(myDataArray(i + 2), "Project", Session("gs_Project_CusLabels_0"))
+        myDataArray(i + 2) = Replace(myDataArray(i + 2), "Client Contact", Session("ClientCon_CustomLabel"))
         myDataArray(i + 2) = Replace(myDataArray(i + 2), "Client", Session("Client_CustomLabel"))
         myDataArray(i + 2) = Replace(myDataArray(i + 2), "Time Entry", Session("TECustomLabel"))
         ' "Expense Log" must be replaced before "Expense". Otherwise it would become the expense
@@ -602,7 +610,6 @@ Public Class Logviewer : Inherits System.Web.UI.Page
         myDataArray(i + 2) = Replace(myDataArray(i + 2), "Estimate", Session("Estimate_CustomLabel"))
         myDataArray(i + 2) = Replace(myDataArray(i + 2), "Activity", Session("Activity_CustomLabel"))
         myDataArray(i + 2) = Replace(myDataArray(i + 2), "Expense", Session("EC_CustomLabel"))
-        myDataArray(i + 2) = Replace(myDataArray(i + 2), "Client Contact", Session("ClientCon_CustomLabel"))
         myDataArray(i + 2) = Replace(myDataArray(i + 2), "Company", Session("CompanyCustomLabel"))
 
         newrow("ModuleType") = myDataArray(i + 2)
@@ -732,6 +739,8 @@ Public Class Logviewer : Inherits System.Web.UI.Page
     Private Sub gridLogviewer_SortCommand(ByVal source As Object, ByVal e As System.Web.UI.WebControls.DataGridSortCommandEventArgs) Handles gridLogviewer.SortCommand
         sortfield = e.SortExpression
         toggle = Not toggle
+        ViewState("sortfield") = sortfield
+        ViewState("toggle") = toggle
         fp_PopulateGrid()
 
     End Sub
