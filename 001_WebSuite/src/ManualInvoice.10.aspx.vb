@@ -25,6 +25,7 @@ Partial Public Class ManualInvoice
         Try
             dtmInvDate = gf_ConvertDateToString(ddday.SelectedValue, ddMonth.SelectedValue, ddYear.SelectedValue)
         Catch ex As Exception
+            Throw
 
 
         End Try
@@ -134,7 +135,7 @@ Partial Public Class ManualInvoice
             dtrNew.Item("LastUpdated") = TimeZone.CurrentTimeZone.ToUniversalTime(Now)
 
             'BUG # 2131
-            Dim dRowLaRate() As DataRow = CType(Session("MInvdtProject"), DataTable).Select("ProjectID = '" & CStr(txtProjectID.Text.Trim) & "'")
+            Dim dRowLaRate() As DataRow = CType(Session("MInvdtProject"), DataTable).Select("ProjectID = '" & Replace(CStr(txtProjectID.Text.Trim), "'", "''") & "'")
 
             If CStr(txtProjectID.Text.Trim) <> "" Then
                 If Not IsDBNull(dRowLaRate(0).Item("TermID")) Then
@@ -326,6 +327,7 @@ Partial Public Class ManualInvoice
             '***********************************************
 
         Catch ex As Exception
+            Throw
         Finally
             '*** Clean up
             cmdInit.Dispose()
