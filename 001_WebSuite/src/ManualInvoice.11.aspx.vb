@@ -248,6 +248,7 @@ Partial Public Class ManualInvoice
             sSQL = sSQL & "From ExpenseLog "
             sSQL = sSQL & "WHERE (((ExpenseLog.TransactionID)= '" & transaction.ToString & "') AND "
             sSQL = sSQL & "((ExpenseLog.ElBilled)='" & "P" & "'));"
+            cmdData.CommandText = sSQL
 
             If Not IsDBNull(cmdData.ExecuteScalar) Then 'IF THERE IS ANY TIME ON THE TRANSACTION FOR PROJECT
                 hoursbilledtodate = cmdData.ExecuteScalar()
@@ -357,8 +358,7 @@ Partial Public Class ManualInvoice
     ''' to fg_CurrTransID, which must already be set.
     ''' </summary>
     Private Sub fp_TEProcessedForB()
-        ' After an error, the command is disposed, a message is raised, and Resume Next carries on
-        ' with the statement after the one that failed.
+        ' After an error, the command is disposed and the error is raised to the caller.
         On Error GoTo 999
 
         Dim cmdTmp As OleDbCommand
@@ -395,8 +395,7 @@ Partial Public Class ManualInvoice
 999:
         cmdTmp.Dispose()
         cmdTmp = Nothing
-        MsgBox("An error has occurred in frmManInv fp_TEProecessedForB. Error: " & ErrorToString() & ", Error #: " & Err.Number, MsgBoxStyle.Exclamation, "Warning")
-        Resume Next
+        Throw New Exception("An error has occurred in frmManInv fp_TEProecessedForB. Error: " & ErrorToString() & ", Error #: " & Err.Number, Err.GetException())
     End Sub
 
     ''' <summary>
@@ -433,7 +432,7 @@ Partial Public Class ManualInvoice
             cmd.ExecuteNonQuery()
 
         Catch ex As Exception
-            Exit Sub
+            Throw
         Finally
             'DEALLOCATE MEMORY
             cmd.Dispose()
@@ -461,7 +460,7 @@ Partial Public Class ManualInvoice
             Me.grdManualInv.SelectedIndex = -1
 
         Catch ex As Exception
-            Exit Sub
+            Throw
         End Try
 
     End Sub
@@ -490,7 +489,7 @@ Partial Public Class ManualInvoice
 
             ' The lookup uses the project table cached in the session as "MInvdtProject". If
             ' nothing matches, the client info and the shared counters keep their old values.
-            foundRows = dtNew.Select("ProjectID = '" & Trim(txtProjectID.Text) & "'")
+            foundRows = dtNew.Select("ProjectID = '" & Replace(Trim(txtProjectID.Text), "'", "''") & "'")
             If foundRows.Length > 0 Then
                 fp_GetClientInfo(Trim(foundRows(0)("ClientID")), "")
                 ' The processed counters restart at 0 whenever a known project is chosen.
@@ -503,7 +502,7 @@ Partial Public Class ManualInvoice
 
 
         Catch ex As Exception
-
+            Throw
         End Try
     End Sub
 
