@@ -144,7 +144,7 @@ Partial Public Class ManualInvoice
 
             Try
                 Dim strSQL As String
-                strSQL = "SELECT BudgetID FROM Budget WHERE (status IS NULL OR status = 'Active' and isEstimate = 0) " _
+                strSQL = "SELECT BudgetID FROM Budget WHERE (status IS NULL OR status = 'Active') and isEstimate = 0 " _
                 & "ORDER BY BudgetID;"
 
                 With cmd
@@ -263,6 +263,8 @@ Partial Public Class ManualInvoice
 
                 Session("MInvdtProject") = dtProject
             Catch ex As Exception
+                Page.ClientScript.RegisterClientScriptBlock(GetType(ManualInvoice), "ProjectLoadError", _
+                    "<script language=Javascript> alert('BillQuick could not load the Projects list. Please try again.') </script>")
             End Try
         End If
     End Sub
@@ -432,8 +434,8 @@ Partial Public Class ManualInvoice
 
                 ' Estimates are budget rows with isEstimate = -1, while the budget list uses
                 ' isEstimate = 0.
-                strSQL = "SELECT BudgetID,BudgetGroupDesc FROM Budget WHERE (status IS NULL OR status = 'Active' " _
-                    & "AND isEstimate = -1) ORDER BY BudgetID;"
+                strSQL = "SELECT BudgetID,BudgetGroupDesc FROM Budget WHERE (status IS NULL OR status = 'Active') " _
+                    & "AND isEstimate = -1 ORDER BY BudgetID;"
 
                 With cmd
                     .Connection = Session("cnGlobal")
