@@ -231,7 +231,7 @@ Partial Public Class ManualInvoice
                     fd_MITax.Item(irow) = wrktax
                     fd_MITaxAmt.Item(irow) = wrktaxamt
                     fd_MIPercentCompleteToTal.Item(irow) = markwrkAmt
-                    fs_ItemID.Item(irow) = iReader("ExpID") & "'"
+                    fs_ItemID.Item(irow) = iReader("ExpID") & ""
                     fs_ItemType.Item(irow) = "0"
 
                 Else
@@ -265,7 +265,7 @@ Partial Public Class ManualInvoice
                     fd_MITax.Item(irow) = wrktax
                     fd_MITaxAmt.Item(irow) = wrktaxamt
                     fd_MIPercentCompleteToTal.Item(irow) = markwrkAmt
-                    fs_ItemID.Item(irow) = iReader("ExpID") & "'"
+                    fs_ItemID.Item(irow) = iReader("ExpID") & ""
                     fs_ItemType.Item(irow) = "0"
                 End If
 
@@ -288,7 +288,7 @@ Partial Public Class ManualInvoice
             End If
             drEx1("ArrayNum") = irow
             drEx1("ExpFlag") = -1
-            drEx1("ManInvItemID") = iReader("ExpID") & "'"
+            drEx1("ManInvItemID") = iReader("ExpID") & ""
             drEx1("ManInvItemType") = "0"
             fi_LastRowNum = irow + 1
             fi_RowNum = irow + 1
