@@ -109,7 +109,7 @@ Partial Public Class ManualInvoice
             fd_MITaxAmt(i) = 0
             fb_ExpFlag(i) = False
             fb_Memo(i) = ""
-            fs_ItemID(i) = reader("ActivityID") & "'"
+            fs_ItemID(i) = reader("ActivityID") & ""
             fs_ItemType(i) = "1"
             dr = myTable.NewRow()
             dr("Description") = reader("BADescription") & ""
@@ -197,10 +197,12 @@ Partial Public Class ManualInvoice
                     If Not IsDBNull(reader("BETax3_Rate")) Then
                         taxrate = taxrate + reader("BETax3_Rate")
                     End If
-                    ' Tax here is on the earned part without markup. With tot 100 and rates 5 plus
-                    ' 3, tax is 108 and taxamt is 8.
-                    tax = tot * (1 + taxrate / 100)
-                    taxamt = tot * (taxrate / 100)
+                    ' Tax here is on the earned part plus any markup. With tot 100, no markup and
+                    ' rates 5 plus 3, tax is 108 and taxamt is 8.
+                    Dim baseAmt As Double = tot
+                    If Not IsDBNull(reader("BEMarkUp")) Then baseAmt = amt
+                    tax = baseAmt * (1 + taxrate / 100)
+                    taxamt = baseAmt * (taxrate / 100)
                     fs_PercentComplete(i) = reader("PercentComplete") & ""
                     amt = FormatNumber(amt, , Microsoft.VisualBasic.TriState.UseDefault, Microsoft.VisualBasic.TriState.UseDefault, Microsoft.VisualBasic.TriState.UseDefault)
                     tax = FormatNumber(tax, , Microsoft.VisualBasic.TriState.UseDefault, Microsoft.VisualBasic.TriState.UseDefault, Microsoft.VisualBasic.TriState.UseDefault)
@@ -266,7 +268,7 @@ Partial Public Class ManualInvoice
             ' -1 and 0 are the numeric True and False in VB, matching the False used on header
             ' rows.
             dr("ExpFlag") = -1
-            dr("ManInvItemID") = reader("ExpID") & "'"
+            dr("ManInvItemID") = reader("ExpID") & ""
             dr("ManInvItemType") = "0"
             fi_LastRowNum = i + 1
             fi_RowNum = i + 1
