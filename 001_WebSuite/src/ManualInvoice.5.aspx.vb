@@ -90,6 +90,8 @@ Partial Public Class ManualInvoice
             ' payment of 300 today leaves a balance due of 630.
             lblBalDue.Text = FormatCurrency(CDbl(lblTotal.Text) - CDbl(mskPaidToday.Text), , , , )
         Catch ex As Exception
+            lblTotal.Text = ""
+            lblBalDue.Text = ""
 
         End Try
     End Sub
@@ -113,7 +115,7 @@ Partial Public Class ManualInvoice
             ls_ProjId = txtProjectID.Text.Trim
 
             Dim RowArray() As Data.DataRow
-            RowArray = CType(Session("MInvdtProject"), DataTable).Select("ProjectID='" & ls_ProjId & "'")
+            RowArray = CType(Session("MInvdtProject"), DataTable).Select("ProjectID='" & ls_ProjId.Replace("'", "''") & "'")
             ' If the project is not in the cached table, RowArray(0) throws and is caught, so
             ' neither retainer field changes.
             ls_ClientId = RowArray(0).Item("ClientID")
@@ -393,13 +395,13 @@ Partial Public Class ManualInvoice
                 lsCAdr = lsCName & lsCAdr
 
                 'Display Address
-                lblClient.Text = lsCAdr.Replace("&", "&&")
+                lblClient.Text = lsCAdr
             End While
 
         Catch ex As Exception
 
         Finally
-            MyReader.Close()
+            If MyReader IsNot Nothing Then MyReader.Close()
         End Try
     End Sub
 
@@ -465,6 +467,7 @@ Partial Public Class ManualInvoice
 
             ' This call resets the tax and total strings to Nothing, so they are set back to "0"
             ' after it.
+            fp_ProcessTEELforN()
             fp_ResetGlobalVariables()
             fp_PopulateManualInvoiceGrid(0, False)
             grdManualInv.SelectedIndex = -1
@@ -491,7 +494,6 @@ Partial Public Class ManualInvoice
             cmdRefreshTE.Enabled = True
             lnkRefreshTE.Enabled = True
 
-            fp_ProcessTEELforN()
             If fb_DeleteJournalEntries Then
                 Dim strSQL As String
                 ' Like has no wildcard here, so this deletes only journal rows whose LinkID is
