@@ -78,8 +78,8 @@ Partial Public Class ManualInvoice
             mskDisc.Text = ""
             mskPaidToday.Text = ""
             mskRetainer.Text = ""
-            txtRetAva.Text = ""
-            txtClientRetainer.Text = ""
+            txtRetAva.Text = Session("MIProjRetAva") & ""
+            txtClientRetainer.Text = Session("MIClientRet") & ""
             txtServiceAmt.Text = ""
             txtExpAmt.Text = ""
             lblBalDue.Text = ""
@@ -239,6 +239,8 @@ Partial Public Class ManualInvoice
                 myTable.Rows(li_RowNum).Item("TaxAmt") = fd_MITaxAmt.Item(li_RowNum)
                 If CDbl(ls_RowTot) <> 0 Then
                     myTable.Rows(li_RowNum).Item("TotalAmt") = CDbl(ls_RowTot)
+                Else
+                    myTable.Rows(li_RowNum).Item("TotalAmt") = 0
                 End If
                 myTable.Rows(li_RowNum).Item("ArrayNum") = li_RowNum
                 myTable.Rows(li_RowNum).Item("ExpFlag") = fb_ExpFlag.Item(li_RowNum)
@@ -273,6 +275,7 @@ Partial Public Class ManualInvoice
                 Session("MInvmyTable") = myTable
             End If
         Catch ex As Exception
+            Page.ClientScript.RegisterClientScriptBlock(GetType(ManualInvoice), "RowError", "<script language=Javascript> alert('The line could not be saved. Check its amount, tax and percent complete.'); </script>")
         End Try
     End Sub
     Private Sub fp_Save(Optional ByVal e As System.Web.UI.WebControls.DataGridCommandEventArgs = Nothing)
