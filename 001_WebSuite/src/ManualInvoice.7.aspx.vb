@@ -56,7 +56,7 @@ Partial Public Class ManualInvoice
         'create the Manual Invoice based on Time and Expesne Details
         'it will not display after a post back (clicking update button).
         Try
-            If lblTotal.Text <> "" And CDbl(lblTotal.Text) > 0 And fb_WarningDisplayed = False Then
+            If lblTotal.Text <> "" AndAlso CDbl(lblTotal.Text) > 0 AndAlso fb_WarningDisplayed = False Then
                 lsUpdateJournalEntries = "Creating a Manual Invoice from Time and Expense data will\n"
                 lsUpdateJournalEntries &= "delete the contents of this invoice and fill it with matching "
                 lsUpdateJournalEntries &= "time and expense data.\n"
@@ -102,9 +102,11 @@ Partial Public Class ManualInvoice
             Else
                 lsInvNum = txtInv.Text.Trim
             End If
+            Dim lsJsProjectID As String = System.Web.HttpUtility.JavaScriptStringEncode(System.Web.HttpUtility.UrlEncode(txtProjectID.Text))
+            Dim lsJsInvNum As String = System.Web.HttpUtility.JavaScriptStringEncode(System.Web.HttpUtility.UrlEncode(lsInvNum))
             'Add Project Journal Attributes for Project Journal
-            cmdProjJournal.Attributes.Add("onclick", "javascript:var Nwnd= window.open('../Project/ProjectJournal.aspx?jProjectID=" & txtProjectID.Text & "&jLinkID=" & lsInvNum & "&JType=5','ProjectJournal','status=0,top=200,left=50,toolbar=0,width=804,height=240,scrollbars=0,resizable=0');Nwnd.focus();return false;")
-            lnkProjJournal.Attributes.Add("href", "javascript:var Nwnd= window.open('../Project/ProjectJournal.aspx?jProjectID=" & txtProjectID.Text & "&jLinkID=" & lsInvNum & "&JType=5','ProjectJournal','status=0,top=200,left=50,toolbar=0,width=804,height=240,scrollbars=0,resizable=0');Nwnd.focus();")
+            cmdProjJournal.Attributes.Add("onclick", "javascript:var Nwnd= window.open('../Project/ProjectJournal.aspx?jProjectID=" & lsJsProjectID & "&jLinkID=" & lsJsInvNum & "&JType=5','ProjectJournal','status=0,top=200,left=50,toolbar=0,width=804,height=240,scrollbars=0,resizable=0');Nwnd.focus();return false;")
+            lnkProjJournal.Attributes.Add("href", "javascript:var Nwnd= window.open('../Project/ProjectJournal.aspx?jProjectID=" & lsJsProjectID & "&jLinkID=" & lsJsInvNum & "&JType=5','ProjectJournal','status=0,top=200,left=50,toolbar=0,width=804,height=240,scrollbars=0,resizable=0');Nwnd.focus();")
 
         End If
 
@@ -255,6 +257,7 @@ Partial Public Class ManualInvoice
                 lblClient.Text = " Missing Client Info"
             End If
         Catch ex As Exception
+            Throw
         Finally
             ldrw_CurTRow = Nothing
             ldrw_CurrentRows = Nothing
@@ -336,6 +339,7 @@ Partial Public Class ManualInvoice
             'associated with the Matter ID with
             'Value of 'L'
         Catch ex As Exception
+            Throw
         Finally
             lcmd_CurrTE.Dispose()
         End Try
@@ -390,6 +394,7 @@ Partial Public Class ManualInvoice
             End With
 
         Catch ex As Exception
+            Throw
         Finally
             lcmd_CurrEL.Dispose()
         End Try
