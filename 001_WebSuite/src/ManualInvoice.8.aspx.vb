@@ -208,6 +208,7 @@ Partial Public Class ManualInvoice
             fi_LastRowNum = fi_RowNum
 
         Catch ex As Exception
+            Page.ClientScript.RegisterClientScriptBlock(GetType(ManualInvoice), "TELoadError", "<script language=Javascript> alert('The time entries could not be loaded. The invoice may be incomplete.'); </script>")
         Finally
             If Not dtrData Is Nothing Then dtrData.Close()
             If Not cmd Is Nothing Then cmd.Dispose()
@@ -409,6 +410,7 @@ Partial Public Class ManualInvoice
             fi_LastRowNum = fi_RowNum
 
         Catch ex As Exception
+            Page.ClientScript.RegisterClientScriptBlock(GetType(ManualInvoice), "ELLoadError", "<script language=Javascript> alert('The expenses could not be loaded. The invoice may be incomplete.'); </script>")
         Finally
             If Not dtrData Is Nothing Then dtrData.Close()
             If Not cmd Is Nothing Then cmd.Dispose()
@@ -503,6 +505,7 @@ Partial Public Class ManualInvoice
             cmdRefresh.Enabled = True : lnkRefresh.Enabled = True
             mskMisc.Focus()
         Catch ex As Exception
+            Page.ClientScript.RegisterClientScriptBlock(GetType(ManualInvoice), "AutoFillError", "<script language=Javascript> alert('The invoice could not be filled. The invoice may be incomplete.'); </script>")
         Finally
             ' Finally also runs on the Exit Sub above and on any error, so the refresh controls
             ' are always re-enabled.
