@@ -59,12 +59,6 @@ Namespace Global.System.Data.OleDb
         End Property
 
         Protected Overrides Property DbTransaction As DbTransaction
-            Get
-                Return Nothing
-            End Get
-            Set(ByVal value As DbTransaction)
-            End Set
-        End Property
 
         Public Overrides Property UpdatedRowSource As UpdateRowSource
             Get

@@ -113,8 +113,12 @@ Namespace Global.System.Data.OleDb
             Return CreateCommand()
         End Function
 
+        Public Shadows Function BeginTransaction() As OleDbTransaction
+            Return New OleDbTransaction(Me, Inner.BeginTransaction())
+        End Function
+
         Protected Overrides Function BeginDbTransaction(ByVal isolationLevel As IsolationLevel) As DbTransaction
-            Throw New NotSupportedException()
+            Return BeginTransaction()
         End Function
 
         Public Overrides Sub ChangeDatabase(ByVal databaseName As String)
