@@ -124,9 +124,10 @@ Public Class StartTests
         Dim b As Browser = _site.LoggedInToNewDataFile()
         _site.Insert("Employee", "EmployeeID", "SMITH", "EmpFName", "Sam", "EmpLName", "Smith", "Status", "Active", "IsSub", 0)
         _site.Insert("Employee", "EmployeeID", "STONE", "EmpFName", "Sue", "EmpLName", "Stone", "Status", "Active", "IsSub", 0)
+        _site.Insert("Employee", "EmployeeID", "SMALL", "EmpFName", "Sid", "EmpLName", "Small", "Status", "Active", "IsSub", -1)
         b.Get("TimeExpense/TC1_AJAX.aspx")
-        Assert.Equal("SMITH;. Sam Smith;. EMP", b.Get("AJAXEngine/GetItems.aspx?key=TcSVEmployeeTableAJAX&text=sm&any=0"))
+        Assert.Equal("SMITH;. Sam Smith", b.Get("AJAXEngine/GetItems.aspx?key=TcSVEmployeeTableAJAX&text=sm&any=0"))
         Assert.Equal("", b.Get("AJAXEngine/GetItems.aspx?key=TcSVEmployeeTableAJAX&text=sue&any=0"))
-        Assert.Equal("STONE;. Sue Stone;. EMP", b.Get("AJAXEngine/GetItems.aspx?key=TcSVEmployeeTableAJAX&text=sue&any=1"))
+        Assert.Equal("STONE;. Sue Stone", b.Get("AJAXEngine/GetItems.aspx?key=TcSVEmployeeTableAJAX&text=sue&any=1"))
     End Sub
 End Class
