@@ -256,6 +256,17 @@ Public Class TimeExpenseTests
     End Sub
 
     <Fact>
+    Public Sub A_fee_schedule_row_naming_the_employee_marks_up_the_employees_own_rates()
+        _site.Insert("Project", "ProjectID", "PF", "ClientID", "C1", "ProjectName", "Fee Project", "ProjectStatus", "Active", "ProjectConType", "Hourly", "FSID", "FS1")
+        _site.Insert("FeeScheduleDetail", "FSCounter", Guid.NewGuid().ToString(), "FSID", "FS1", "ActivityID", "DES", "EmployeeID", "E1", "FSBillRate", DBNull.Value, "FSBRMarkup", 1.5, "FSCostRate", 0)
+        Dim b As Browser = _site.LoggedIn()
+        b.Get("TimeExpense/TC1_AJAX.aspx")
+        b.Post(Nothing, "lnkNew")
+        b.Post(Fields("txtEmpProj", "E1", "txtEmpProj2", "PF", "txtActivity", "DES", "txtTEDescription", "Fee work", "txtTEHours", "2", "txtaHours", "2"), "lnkSave")
+        Assert.Equal({"2|0|0|150|40|0|0"}, Entries("Fee work"))
+    End Sub
+
+    <Fact>
     Public Sub Hours_past_the_comp_time_limit_are_split_off_as_comp_time()
         Dim b As Browser = _site.LoggedIn()
         EnterTime(b, "TC1_AJAX.aspx", "E3", "10", "Comp day")
