@@ -133,7 +133,7 @@ Public Class RatesForTimeEntry
                                 ' With activity rates switched on, a non-empty AC_CostRate, zero
                                 ' included, replaces the employee cost just read.
                                 If _ProjectTable.Rows(0)("ACRateSwitch") = -1 Then
-                                    ls_TempRate = _ActivityTable.Rows(0)("AC_CostRate")
+                                    ls_TempRate = _ActivityTable.Rows(0)("AC_CostRate") & ""
                                     If Not ls_TempRate = "" Then
                                         _CostRate = CType(ls_TempRate, Decimal)
                                     End If
