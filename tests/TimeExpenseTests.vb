@@ -267,6 +267,16 @@ Public Class TimeExpenseTests
     End Sub
 
     <Fact>
+    Public Sub Billable_time_on_a_fixed_project_with_no_contract_amount_stays_billable()
+        _site.Insert("Project", "ProjectID", "PX", "ClientID", "C1", "ProjectName", "Open Fixed", "ProjectStatus", "Active", "ProjectConType", "Fixed", "ProjectConAmt", 0)
+        Dim b As Browser = _site.LoggedIn()
+        b.Get("TimeExpense/TC1_AJAX.aspx")
+        b.Post(Nothing, "lnkNew")
+        b.Post(Fields("txtEmpProj", "E1", "txtEmpProj2", "PX", "txtActivity", "DES", "txtTEDescription", "Open work", "txtTEHours", "2", "txtaHours", "2", "chkBillable", "on"), "lnkSave")
+        Assert.Equal({"2|-1"}, _site.Rows("SELECT TEHours, TEBill FROM TimeEntry WHERE TEDescription='Open work'"))
+    End Sub
+
+    <Fact>
     Public Sub Hours_past_the_comp_time_limit_are_split_off_as_comp_time()
         Dim b As Browser = _site.LoggedIn()
         EnterTime(b, "TC1_AJAX.aspx", "E3", "10", "Comp day")
