@@ -193,6 +193,20 @@ Public Class TimeExpenseTests
     End Sub
 
     <Fact>
+    Public Sub An_expense_with_no_billable_flag_opens_unticked_after_a_billable_one()
+        _site.Insert("ExpenseLog", "ELID", Guid.NewGuid().ToString(), "EmployeeID", "E2", "ProjectID", "P1", "ExpID", "X1", "ELDate", Today, "ELUnits", 1, "ELCost", 1, "ELChgAmt", 1, "ELBillable", -1, "ELDescription", "Flagged")
+        _site.Insert("ExpenseLog", "ELID", Guid.NewGuid().ToString(), "EmployeeID", "E2", "ProjectID", "P1", "ExpID", "X1", "ELDate", Today, "ELUnits", 1, "ELCost", 1, "ELChgAmt", 1, "ELBillable", DBNull.Value, "ELDescription", "Unflagged")
+        Dim b As Browser = _site.LoggedIn()
+        b.Get("TimeExpense/EL1.aspx")
+        b.Post(Fields("txtEmpProj", "E2"), "lnkRefresh")
+        b.SelectRow("gridEL", "Flagged")
+        Assert.True(b.FormFields().ContainsKey("chkBillable"))
+        b.SelectRow("gridEL", "Unflagged")
+        Assert.Equal("Unflagged", b.FormFields()("txtELDescription"))
+        Assert.False(b.FormFields().ContainsKey("chkBillable"))
+    End Sub
+
+    <Fact>
     Public Sub The_printed_expense_lists_sort_by_the_column_clicked()
         For Each units As Integer In {2, 1}
             _site.Insert("ExpenseLog", "ELID", Guid.NewGuid().ToString(), "EmployeeID", "E2", "ProjectID", "P1", "ExpID", "X1", "ELDate", Today, "ELUnits", units, "ELCost", 1, "ELChgAmt", units, "ELDescription", "Print " & Chr(67 - units))
