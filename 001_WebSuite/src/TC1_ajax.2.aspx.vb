@@ -400,6 +400,7 @@ Partial Public Class TC1_AJAX
             End If
         Else
             strSortField = e.SortExpression.ToString & " ASC"
+            Session("TCSV_LastSortOrder") = "ASC"
         End If
         Session("TCSV_OrderBy") = "ORDER BY " & strSortField
         ' The query is rebuilt from the same session parts as on first load. The employee
