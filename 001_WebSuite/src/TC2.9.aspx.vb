@@ -40,6 +40,7 @@ Partial Public Class TC2
             End If
         Else
             strAppend = " ASC"
+            Session("UMLastSortOrder") = "ASC"
         End If
         ' Only the direction suffix is passed and saved. UMLastSortField is updated only after
         ' this refresh has run.
