@@ -178,6 +178,7 @@ Public Class wbfrmPrintEL2
             End If
         Else
             SortOrder = NewSortField + " ASC"
+            Session("fs_LastSortOrder") = "ASC"
         End If
         Session("fs_LastSortField") = NewSortField
 
