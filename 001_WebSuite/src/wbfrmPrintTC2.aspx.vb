@@ -310,6 +310,7 @@ Public Class wbfrmPrintTC2
             End If
         Else
             SortSequ = SortString & " ASC"
+            Session("fs_LastSortOrder") = "ASC"
         End If
 
         Session("fs_LastSortField") = SortString
