@@ -1193,7 +1193,7 @@ Public Class TimeExpense_SimpleTE
     End Sub
 
     Protected Sub Page_PreRender(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.PreRender
-        If Not Session("gs_UserID") = "" And Not Session("gs_UserID").ToString.ToUpper = "SUPERVISOR" Then    ' If TCST is loaded then set employeeid to current userid(not supervisor)
+        If Not Session("gs_UserID") = "" AndAlso Not Session("gs_UserID").ToString.ToUpper = "SUPERVISOR" Then    ' If TCST is loaded then set employeeid to current userid(not supervisor)
             If Session("giTERUDNUrTEs") = False Then
                 If Session("gi_TEAllow_RUD_EmpMNGR") <> True Then ' Employee's manager keeps the selected id
                     txtEmpProj.Text = Session("gs_UserID")
@@ -1215,7 +1215,7 @@ Public Class TimeExpense_SimpleTE
         strEmployeeID = System.Web.HttpUtility.JavaScriptStringEncode(System.Web.HttpUtility.UrlEncode(txtEmpProj.Text))
         strProjectID = ""
 
-        If Not Session("gs_UserID") = "" And Not Session("gs_UserID").ToString.ToUpper = "SUPERVISOR" Then
+        If Not Session("gs_UserID") = "" AndAlso Not Session("gs_UserID").ToString.ToUpper = "SUPERVISOR" Then
             Dim strSQLCmd As String = "SELECT isSub FROM Employee WHERE EmployeeID='" & fp_SqlText(txtEmpProj.Text) & "';"
             Dim strEmp As String = gf_ExecuteQueryScalar(strSQLCmd, DirectCast(Session("cnGlobal"), OleDbConnection))
             If Not strEmp = "" Then
