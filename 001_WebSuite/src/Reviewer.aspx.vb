@@ -552,7 +552,7 @@ Partial Public Class Reviewer
         If ByteUserSecArray(3) = 0 Then Session("giELAllowAddNew") = False
         If ByteUserSecArray(4) = 0 Then Session("giELReadAllEmpData") = False
 
-        If ByteUserSecArray(5) = 0 Then Session("giELPostWhenEmpIsMgr") = False
+        If ByteUserSecArray(5) = 0 Then Session("giELPostWhenEmpIsMgr") = False Else Session("giELPostWhenEmpIsMgr") = True
         If ByteUserSecArray(6) = 0 Then Session("giELAllowPost") = False
         If ByteUserSecArray(7) = 0 Then Session("giELAccesBillCol") = False
         If ByteUserSecArray(9) = 0 Then Session("giELAllowRemb") = False
