@@ -44,7 +44,7 @@ Partial Public Class BReview : Inherits System.Web.UI.Page
             Else
                 JI_ModifiedBill(CInt(iNumber), 2) = CDate(drep(0).Item("InvDate"))
                 Dim i As Integer
-                For i = 0 To JI_ModifiedBill.GetUpperBound(1)
+                For i = 0 To JI_ModifiedBill.GetUpperBound(0)
                     JI_ModifiedBill(i, 2) = CDate(drep(0).Item("InvDate"))
                 Next
             End If
