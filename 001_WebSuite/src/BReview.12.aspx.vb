@@ -216,13 +216,13 @@ CheckSelected:
                 Call fp_GetOtherValues(drNewPB, sProj)
 
                 'Check for per line cap
-                If CDec(Me.txtMSTCeil.Text) > 0 AndAlso _
+                If Me.txtMSTCeil.Text <> "" AndAlso CDec(Me.txtMSTCeil.Text) > 0 AndAlso _
                     Convert.ToDecimal(drNewPB("MainServiceTaxAmt")) > CDec(Me.txtMSTCeil.Text) Then
                     drNewPB("AmtNextDue") = ((Convert.ToDecimal(drNewPB("AmtNextDue")) - Convert.ToDecimal(drNewPB("MainServiceTaxAmt"))) + CDec(Me.txtMSTCeil.Text)).ToString()
                     drNewPB("MainServiceTaxAmt") = Me.txtMSTCeil.Text
                 End If
 
-                If CDec(Me.txtMETCeil.Text) > 0 AndAlso _
+                If Me.txtMETCeil.Text <> "" AndAlso CDec(Me.txtMETCeil.Text) > 0 AndAlso _
                 Convert.ToDecimal(drNewPB("MainExpenseTaxAmt")) > CDec(Me.txtMETCeil.Text) Then
                     drNewPB("AmtNextDue") = ((Convert.ToDecimal(drNewPB("AmtNextDue")) - Convert.ToDecimal(drNewPB("MainExpenseTaxAmt"))) + CDec(Me.txtMETCeil.Text)).ToString()
                     drNewPB("MainExpenseTaxAmt") = Me.txtMETCeil.Text
