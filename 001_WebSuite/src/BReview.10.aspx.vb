@@ -364,7 +364,7 @@ Partial Public Class BReview
                     CType(e.Item.FindControl("lstProjJournal"), LinkButton).Attributes.Remove("href")
                     ' Cells(4) supplies jProjectID and Cells(0) the link ID, so reordering grid
                     ' columns changes which values reach the journal page.
-                    CType(e.Item.FindControl("lstProjJournal"), LinkButton).Attributes.Add("href", "javascript:var Nwnd= window.open('../Project/ProjectJournal.aspx?jProjectID=" & e.Item.Cells(4).Text & "&jLinkID=" & oProjNumber & "&JType=1','ProjectJournal','status=0,top=200,left=50,toolbar=0,width=804,height=240,scrollbars=0,resizable=0');Nwnd.focus();")
+                    CType(e.Item.FindControl("lstProjJournal"), LinkButton).Attributes.Add("href", "javascript:var Nwnd= window.open('../Project/ProjectJournal.aspx?jProjectID=" & Server.UrlEncode(e.Item.Cells(4).Text) & "&jLinkID=" & Server.UrlEncode(oProjNumber) & "&JType=1','ProjectJournal','status=0,top=200,left=50,toolbar=0,width=804,height=240,scrollbars=0,resizable=0');Nwnd.focus();")
                 End If
         End Select
 
