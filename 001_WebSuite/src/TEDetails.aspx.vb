@@ -81,7 +81,7 @@ Public Class TEDetails
             ' without querying again.
             Session("TimeDetails") = Table1
         Catch ex As Exception
-
+            Throw
         Finally
             Table1.Dispose()
         End Try
@@ -170,7 +170,7 @@ Public Class TEDetails
             Session("TimeDetails") = TimeTable
             Session("BR_ENTRIES_UPDATED") = "ENTRYDETAILS_UPDATED"
         Catch ex As Exception
-
+            Throw
         Finally
             TimeTable.Dispose()
             Adapt1.Dispose()
@@ -218,6 +218,7 @@ Public Class TEDetails
                 End If
             Else
                 strSort = CType(e.SortExpression.ToString(), String) + " ASC"
+                Session("TDLastSortOrder") = "ASC"
             End If
             dvSort = New DataView(Session("TimeDetails"))
             dvSort.Sort = strSort
