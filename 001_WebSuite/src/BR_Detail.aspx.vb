@@ -498,6 +498,7 @@ Partial Public Class WriteUpPage
                 End If
             Else
                 strSortExp = e.SortExpression.ToString() + " ASC"
+                Session("WUDLastSortOrder") = "ASC"
             End If
 
             sortView = New DataView(CType(Session("BR_WUDTimeEntries"), DataTable))
