@@ -28,6 +28,21 @@ Public Class BillingTests
     End Sub
 
     <Fact>
+    Public Sub Processing_a_bill_keeps_its_fractional_hours_and_the_expense_tax_billed_to_date()
+        Dim b As Browser = _site.LoggedIn()
+        SeedProject("CBH", "PBH")
+        Dim earlier As String = SeedInvoice("PBH", "CBH", "7401", 105)
+        _site.Execute("UPDATE TransactionTable SET ExpAmt = 100, ExpTaxAmt = 5 WHERE TransactionID = '" & earlier & "'")
+        SeedTime("PBH", 2.5, 40)
+        b.Get("Billing/BReview.aspx")
+        b.Post(Fields("txtFrom", "CBH", "txtTo", "CBH"), "lnkRefresh")
+        b.SelectRow("gridBR", "PBH")
+        b.Post(Nothing, "lnkProcess")
+        Assert.Contains("Selected Bill was Successfully Processed.", b.Alerts())
+        Assert.Equal("2.5|5", String.Join("|", _site.Rows("SELECT calcHoursWorked, calcExpTaxAmtBilledToDate FROM TransactionTable WHERE ProjectID='PBH' AND TransactionInvNum <> '7401'")))
+    End Sub
+
+    <Fact>
     Public Sub A_payment_applied_to_an_invoice_lowers_its_balance_and_deleting_it_restores_the_balance()
         Dim b As Browser = _site.LoggedIn()
         SeedProject("CPY", "PPY")
@@ -57,6 +72,7 @@ Public Class BillingTests
         b.Get("Payments/Payment.aspx")
         b.Post(Fields("txtAmount", "50", "chkApplyRet", "on", "txtInv_ClientID", "CRT", "txtProjectID", "PRT"), "lnkSave")
         Assert.Contains("Retainer recorded successfully.", b.Alerts())
+        Assert.Equal("50", _site.Scalar("SELECT ProjectConRetainer FROM Project WHERE ProjectID='PRT'").ToString())
 
         b.Post(Fields("txtInv_ClientID", "CRT", "txtProjectID", "PRT"), "lnkRefresh")
         Dim row As String = RowPrefix(b.Html, "grdApplyPayments", "chkSelInv")
@@ -193,6 +209,34 @@ Public Class BillingTests
         Assert.Contains("Joint Invoice was Successfully Processed.", b.Alerts())
         Assert.Equal("2", _site.Scalar("SELECT COUNT(*) FROM TransactionTable WHERE TransactionInvNum='9001' AND TransactionJointInv=-1").ToString())
         Assert.Equal("170", _site.Scalar("SELECT SUM(TransactionInvBillAmt) FROM TransactionTable WHERE TransactionInvNum='9001'").ToString())
+    End Sub
+
+    <Fact>
+    Public Sub A_joint_invoice_keeps_an_edited_amount_when_another_user_refreshes_bill_review()
+        Dim b As Browser = _site.LoggedIn()
+        SeedProject("CJU", "PU1")
+        SeedProject("", "PU2", "CJU")
+        SeedTime("PU1", 3, 50)
+        SeedTime("PU2", 2, 10)
+        b.Get("Billing/BReview.aspx")
+        b.Post(Fields("chkJointInvoice", "on"), "chkJointInvoice")
+        b.Post(Fields("txtFrom", "CJU"), "lnkRefresh")
+        b.SelectRow("gridBR", "PU1")
+        Assert.Equal("150", b.FormFields()("txtNetBill"))
+        b.Post(Fields("txtNetBill", "99"), b.SelectTarget("gridBR", "PU2"))
+
+        Dim other As Browser = _site.LoggedIn()
+        other.Get("Billing/BReview.aspx")
+        other.Post(Fields("txtFrom", "CX", "txtTo", "CX"), "lnkRefresh")
+
+        Dim boxes As New Dictionary(Of String, String)
+        For Each m As Match In Regex.Matches(b.Html, "name=""(gridBR\$ctl\d+\$)chkJoint""")
+            boxes(m.Groups(1).Value & "chkJoint") = "on"
+            boxes(m.Groups(1).Value & "txtJInvNo") = "9002"
+        Next
+        b.Post(boxes, "lnkProcess")
+        Assert.Contains("Joint Invoice was Successfully Processed.", b.Alerts())
+        Assert.Equal("PU1|99|PU2|20", String.Join("|", _site.Rows("SELECT ProjectID, TransactionInvBillAmt FROM TransactionTable WHERE TransactionInvNum='9002' ORDER BY ProjectID")))
     End Sub
 
     <Fact>
