@@ -93,9 +93,9 @@ Partial Public Class InvReview
             ddToDay.SelectedValue = Microsoft.VisualBasic.Day(Now())
             ddToYear.SelectedValue = Microsoft.VisualBasic.Year(Now())
 
-            ddLFMonth.SelectedIndex = Month(Now())
-            ddLFDay.SelectedIndex = Microsoft.VisualBasic.Day(Now())
-            ddLFYear.SelectedIndex = Microsoft.VisualBasic.Year(Now())
+            ddLFMonth.SelectedValue = Month(Now())
+            ddLFDay.SelectedValue = Microsoft.VisualBasic.Day(Now())
+            ddLFYear.SelectedValue = Microsoft.VisualBasic.Year(Now())
 
             ddRows.SelectedIndex = 0
             chkFilters.Checked = False
