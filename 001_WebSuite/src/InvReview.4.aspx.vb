@@ -416,7 +416,7 @@ ExecuteStoredProcedure:
             lidr_DataRow("ProjectIRateDays") = lrd_Fill("cProjectIRateDays") & ""
             lidr_DataRow("ProjectIRate") = lrd_Fill("cProjectIRate") & ""
 
-            If lrd_Fill("cTransactionJointInv") Then
+            If lidr_DataRow(9) <> "" AndAlso CBool(lidr_DataRow(9)) Then
                 lidr_DataRow(5) = "JOINT INV"                        ' Project Name
             Else
                 lidr_DataRow(5) = lrd_Fill("cProjectName") & ""                         ' Project Name
@@ -463,7 +463,7 @@ ExecuteStoredProcedure:
                 lidr_DataRow("LateFeeRecd") = "0"
             End If
 
-            If lrd_Fill("cTransactionJointInv") Then
+            If lidr_DataRow(9) <> "" AndAlso CBool(lidr_DataRow(9)) Then
                 If lidr_DataRow("ProjIDJoint") = "" Then
                     lidr_DataRow("ProjIDJoint") = lidr_DataRow("Project ID")
                 Else
@@ -501,7 +501,7 @@ ExecuteStoredProcedure:
             If IsDBNull(lidr_DataRow(31)) Then lidr_DataRow(31) = 0
             lidr_DataRow(32) = lrd_Fill("cTotalTax")
             If IsDBNull(lidr_DataRow(32)) Then lidr_DataRow(32) = 0
-            If lrd_Fill("cTransactionJointInv") Then
+            If lidr_DataRow(9) <> "" AndAlso CBool(lidr_DataRow(9)) Then
                 lidr_DataRow(33) = ff_getDueDate(True, lrd_Fill("cProjectID") & "", lrd_Fill("cClientID") & "", lrd_Fill("cTransactionDate") & "")
             Else
                 lidr_DataRow(33) = ff_getDueDate(False, lrd_Fill("cProjectID") & "", lrd_Fill("cClientID") & "", lrd_Fill("cTransactionDate") & "")
