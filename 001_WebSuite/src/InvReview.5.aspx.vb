@@ -470,7 +470,7 @@ ErrorHandler:
 		Session.Item("IR_ContractType") = row(0).Item("ProjectConType")
 		Session.Item("IR_InvNum") = row(0).Item("Inv#")
 		Session.Item("IR_TransID") = row(0).Item("TransactionID")
-		Session.Item("IR_IsJointInv") = CBool(row(0).Item("TransactionJointInv"))
+		Session.Item("IR_IsJointInv") = (row(0).Item("TransactionJointInv") & "") <> "" AndAlso CBool(row(0).Item("TransactionJointInv"))
 		Session.Item("IR_IsManualInv") = CBool(row(0).Item("IsManualInv"))
 		Session.Item("IR_ProjectInvoiceType") = row(0).Item("InvType") & ""
 		Session.Item("IR_ProjectInvoiceFile") = row(0).Item("InvFile") & ""
