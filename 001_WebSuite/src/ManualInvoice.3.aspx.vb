@@ -215,10 +215,12 @@ Partial Public Class ManualInvoice
                     If Not IsDBNull(iReader("BETax3_Rate")) Then
                         wrktax = wrktax + iReader("BETax3_Rate")
                     End If
-                    ' Tax is taken on the earned amount before markup. With an earned amount of 50
-                    ' at 8 percent, the tax is 4 and the total is 54.
-                    wrkTot = markwrkAmt * (1 + (wrktax / 100))
-                    wrktaxamt = markwrkAmt * (wrktax / 100)
+                    ' Tax is taken on the earned amount plus any markup. With an earned amount of
+                    ' 50, no markup and 8 percent, the tax is 4 and the total is 54.
+                    Dim baseAmt As Double = markwrkAmt
+                    If Not IsDBNull(iReader("BEMarkUp")) Then baseAmt = wrkAmt
+                    wrkTot = baseAmt * (1 + (wrktax / 100))
+                    wrktaxamt = baseAmt * (wrktax / 100)
                     fs_PercentComplete.Item(irow) = (iReader("PercentComplete") & "")
 
                     wrkAmt = FormatNumber(wrkAmt, -1, TriState.UseDefault, TriState.UseDefault, TriState.UseDefault)
