@@ -248,7 +248,7 @@ Partial Public Class ManualInvoice
             Session("MInvmyTable") = myTable
             fp_CalcArrayTotsLoop()
 
-            Dim ldrw_ProjectFound() As DataRow = CType(Session("MInvdtProject"), DataTable).Select("ProjectID = '" & Trim(txtProjectID.Text) & "'")
+            Dim ldrw_ProjectFound() As DataRow = CType(Session("MInvdtProject"), DataTable).Select("ProjectID = '" & Replace(Trim(txtProjectID.Text), "'", "''") & "'")
             If ldrw_ProjectFound.Length > 0 Then
                 fp_GetClientInfo(ldrw_ProjectFound(0)("ClientID") & "", ldrw_ProjectFound(0)("CliConID") & "")
                 fs_CurrClientID = ldrw_ProjectFound(0)("ClientID") & ""
