@@ -28,7 +28,7 @@ Partial Public Class ManualInvoice
             Exit Sub
         End If
 
-        ' From here on, any error jumps to the empty handler. The sub then ends silently,
+        ' From here on, any error jumps to the handler. The sub then ends with an alert,
         ' without the saved status message.
         On Error GoTo cmdProcess_Click_Error
 
@@ -44,7 +44,7 @@ Partial Public Class ManualInvoice
         Exit Sub
 
 cmdProcess_Click_Error:
-
+        Page.ClientScript.RegisterClientScriptBlock(GetType(ManualInvoice), "ProcessError", "<script language=Javascript> alert('The invoice could not be processed. " & HttpUtility.JavaScriptStringEncode(Err.Description) & "'); </script>")
     End Sub
 
     ''' <summary>
@@ -214,6 +214,7 @@ cmdProcess_Click_Error:
             Exit Sub
 
 lnkProcess_Click_Error:
+            Page.ClientScript.RegisterClientScriptBlock(GetType(ManualInvoice), "ProcessError", "<script language=Javascript> alert('The invoice could not be processed. " & HttpUtility.JavaScriptStringEncode(Err.Description) & "'); </script>")
         End If
 
 
