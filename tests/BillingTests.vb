@@ -135,6 +135,22 @@ Public Class BillingTests
     End Sub
 
     <Fact>
+    Public Sub A_manual_invoice_dated_on_a_day_its_month_lacks_is_not_saved_and_the_user_is_told()
+        Dim b As Browser = _site.LoggedIn()
+        SeedProject("CMD", "PMD")
+        b.Get("Billing/ManualInvoice.aspx")
+        b.Post(Nothing, "lnkNew")
+        b.Post(Fields("txtProjectID", "PMD"), "txtProjectID")
+        Dim edit As String = b.SelectTarget("grdManualInv", "", "Edit")
+        b.Post(Nothing, edit)
+        Dim row As String = RowPrefix(b.Html, "grdManualInv", "txtEditAmount")
+        b.Post(Fields(row & "txtEditDescription", "Survey", row & "txtEditAmount", "400", row & "txtEditTaxPerc", "0"), edit)
+        b.Post(Fields("Hidden1", "false", "ddday", "31", "ddMonth", "4"), "lnkProcess")
+        Assert.Contains("The invoice could not be processed.", b.Alerts())
+        Assert.Equal("0", _site.Scalar("SELECT COUNT(*) FROM TransactionTable WHERE ProjectID='PMD'").ToString())
+    End Sub
+
+    <Fact>
     Public Sub A_manual_invoice_from_an_estimate_keeps_its_less_amount_billed_line()
         Dim b As Browser = _site.LoggedIn()
         SeedProject("CMEST", "PMEST")
@@ -151,6 +167,23 @@ Public Class BillingTests
     End Sub
 
     <Fact>
+    Public Sub A_manual_invoice_from_an_estimate_bills_a_half_done_expense_with_its_markup_under_plain_item_ids()
+        Dim b As Browser = _site.LoggedIn()
+        SeedProject("CMMK", "PMMK")
+        _site.Execute("INSERT INTO Budget (BudgetID, BudgetGroupDesc, Status, IsEstimate) VALUES ('EMMK', 'Estimate', 'Active', -1)")
+        _site.Execute("INSERT INTO BudgetActivity (BAID, BudgetID, ActivityID, BADescription, BAHours, BARate) VALUES ('" & Guid.NewGuid().ToString() & "', 'EMMK', 'A1', 'Design', 2, 100)")
+        'half of 10 prints at 20 done, marked up 10 percent: 110
+        _site.Execute("INSERT INTO BudgetExpense (BEID, BudgetID, ExpID, BEDescription, BEUnits, BEAmt, BEMarkup, PercentComplete) VALUES ('" & Guid.NewGuid().ToString() & "', 'EMMK', 'X1', 'Prints', 10, 20, 10, 50)")
+        b.Get("Billing/ManualInvoice.aspx")
+        b.Post(Nothing, "lnkNew")
+        b.Post(Fields("txtProjectID", "PMMK"), "txtProjectID")
+        b.Post(Fields("ddEstimate", "EMMK"), "ddEstimate")
+        b.Post(Fields("Hidden1", "false"), "lnkProcess")
+        Assert.Equal("310", _site.Scalar("SELECT TransactionInvBillAmt FROM TransactionTable WHERE ProjectID='PMMK' AND TransactionManInv=-1").ToString())
+        Assert.Equal("A1|X1", String.Join("|", _site.Rows("SELECT ManInvItemID FROM ManInvDetail INNER JOIN TransactionTable ON ManInvDetail.TransactionID = TransactionTable.TransactionID WHERE ProjectID='PMMK' AND ManInvItemID IS NOT NULL ORDER BY ManInvLineNum")))
+    End Sub
+
+    <Fact>
     Public Sub A_manual_invoice_from_unbilled_time_and_expenses_bills_both()
         Dim b As Browser = _site.LoggedIn()
         SeedProject("CMTE", "PMTE")
@@ -164,6 +197,20 @@ Public Class BillingTests
         b.Post(Nothing, "lnkRefreshTE")
         b.Post(Fields("Hidden1", "false"), "lnkProcess")
         Assert.Equal("220", _site.Scalar("SELECT TransactionInvBillAmt FROM TransactionTable WHERE ProjectID='PMTE'").ToString())
+    End Sub
+
+    <Fact>
+    Public Sub Time_read_into_a_manual_invoice_is_free_again_when_a_new_invoice_is_started()
+        Dim b As Browser = _site.LoggedIn()
+        SeedProject("CMHL", "PMHL")
+        SeedTime("PMHL", 2, 100, "N")
+        b.Get("Billing/ManualInvoice.aspx")
+        b.Post(Nothing, "lnkNew")
+        b.Post(Fields("txtProjectID", "PMHL"), "txtProjectID")
+        b.Post(Nothing, "lnkRefreshTE")
+        Assert.Equal("L", _site.Scalar("SELECT TEBillStatus FROM TimeEntry WHERE ProjectID='PMHL'").ToString())
+        b.Post(Nothing, "lnkNew")
+        Assert.Equal("N", _site.Scalar("SELECT TEBillStatus FROM TimeEntry WHERE ProjectID='PMHL'").ToString())
     End Sub
 
     <Fact>
