@@ -1351,6 +1351,7 @@ Public Class Estimate
             End If
         Else
             SortExp = e.SortExpression.ToString & " ASC"
+            Session("EstGridExp_LastSortOrder") = "ASC"
         End If
 
         ' Build the SQL Order By clause and save it in a session variable for 
@@ -1385,6 +1386,7 @@ Public Class Estimate
             End If
         Else
             SortExp = e.SortExpression.ToString & " ASC"
+            Session("EstGridServ_LastSortOrder") = "ASC"
         End If
 
         ' Build the SQL Order By clause and save it in a session variable for 
