@@ -268,6 +268,7 @@ Partial Public Class Project
             End If
         Else
             strCUrrentOrderBy = e.SortExpression.ToString + " ASC"
+            Session("pfs_LastSortOrder") = "ASC"
         End If
 
         Session("ProjectSortField") = e.SortExpression.ToString
