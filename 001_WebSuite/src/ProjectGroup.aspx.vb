@@ -228,6 +228,7 @@ Partial Class ProjectGroup
             End If
         Else
             strDirection = e.SortExpression.ToString + " ASC"
+            Session("fs_LastSortOrder") = "ASC"
         End If
         Session("fs_LastSortField") = e.SortExpression.ToString
 
