@@ -1126,6 +1126,9 @@ Public Class Estimate
 
                     cmd.ExecuteNonQuery()
                 Catch ex As Exception
+                    s_Error = "Unable to save the " & Session("Activity_CustomLabel") & "."
+                    Page.ClientScript.RegisterClientScriptBlock(GetType(Estimate), "Alert message", "<script language = javascript> alert('" & s_Error & "');</script>")
+                    Exit Sub
                 Finally
                     If Not cmd Is Nothing Then
                         cmd.Dispose()
@@ -1175,6 +1178,9 @@ Public Class Estimate
 
                     cmd.ExecuteNonQuery()
                 Catch ex As Exception
+                    s_Error = "Unable to save the " & Session("EC_CustomLabel") & "."
+                    Page.ClientScript.RegisterClientScriptBlock(GetType(Estimate), "Alert message", "<script language = javascript> alert('" & s_Error & "');</script>")
+                    Exit Sub
                 Finally
                     If Not cmd Is Nothing Then
                         cmd.Dispose()
