@@ -1011,6 +1011,7 @@ Public Class Estimate
                 End If
             End If
         Catch ex As Exception
+            Page.ClientScript.RegisterClientScriptBlock(GetType(Estimate), "Alert message", "<script language = javascript> alert('The changes could not be saved.');</script>")
         Finally
             If Not cmd Is Nothing Then
                 cmd.Dispose()
