@@ -1272,6 +1272,7 @@ Public Class Estimate
                 Page.ClientScript.RegisterClientScriptBlock(GetType(Estimate), "Alert Message", "<script language=Javascript> alert('Please Select a Row to Delete.'); </script>")
             End If
         Catch ex As Exception
+            Page.ClientScript.RegisterClientScriptBlock(GetType(Estimate), "Alert Message", "<script language=Javascript> alert('The selected row could not be deleted.'); </script>")
         Finally
             If Not cmd Is Nothing Then
                 cmd.Dispose()
@@ -1306,6 +1307,7 @@ Public Class Estimate
             fp_SelectEstimateDetails()
 
         Catch ex As Exception
+            Page.ClientScript.RegisterClientScriptBlock(GetType(Estimate), "Alert Message", "<script language=Javascript> alert('The estimate could not be fully deleted.'); </script>")
         Finally
             If Not cmd Is Nothing Then
                 cmd.Dispose()
