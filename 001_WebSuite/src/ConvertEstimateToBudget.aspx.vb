@@ -97,6 +97,7 @@ Partial Class Estimate_ConvertEstimateToBudget
 
     End Sub
     Private Sub fp_saveBudget()
+        Dim lb_HeaderAdded As Boolean = False
         Try
             If txtBudgetID.Text.Trim = "" Then
 
@@ -111,6 +112,7 @@ Partial Class Estimate_ConvertEstimateToBudget
             End If
 
             fp_addBudget()
+            lb_HeaderAdded = True
             fp_checkforGroup_ALL()
             fp_addBudetServices()
             fp_addExpenses()
@@ -120,9 +122,24 @@ Partial Class Estimate_ConvertEstimateToBudget
 
 
         Catch ex As Exception
+            If lb_HeaderAdded Then
+                fp_RemoveBudget(txtBudgetID.Text.Trim)
+            End If
             Page.ClientScript.RegisterClientScriptBlock(GetType(Estimate_ConvertEstimateToBudget), "Alert Message", "<script language=Javascript> alert('Error Saving Data!');window.close() </script>")
 
         End Try
+    End Sub
+    ' Removes the rows written for a new budget ID when its copy did not complete
+    Private Sub fp_RemoveBudget(ByVal lv_NewId As String)
+        For Each lv_Table As String In New String() {"BudgetActivity", "BudgetExpense", "Budget"}
+            Try
+                Dim cmdDelete As New OleDbCommand("Delete from " & lv_Table & " where BudgetID=?", Session("cnGlobal"))
+                cmdDelete.Parameters.AddWithValue("@BudgetID", lv_NewId)
+                cmdDelete.ExecuteNonQuery()
+                cmdDelete.Dispose()
+            Catch ex As Exception
+            End Try
+        Next
     End Sub
     Private Sub fp_addMiscActExp()
         Try
