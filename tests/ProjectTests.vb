@@ -73,6 +73,22 @@ Public Class ProjectTests
     End Sub
 
     <Fact>
+    Public Sub A_budget_line_takes_the_fee_schedule_rate_for_an_activity_without_a_bill_rate()
+        Dim b As Browser = _site.LoggedIn()
+        _site.Execute("INSERT INTO Activity (ActivityID, ActivityCode, ActivitySub, ActivityDescription, AC_MinHours) VALUES ('NORATE:01', 'NORATE', '01', 'No rate', 0)")
+        _site.Execute("INSERT INTO FeeSchedule (FSID, FSName, Status) VALUES ('FS860', 'Fees', 'Active')")
+        _site.Execute("INSERT INTO FeeScheduleDetail (FSCounter, FSID, ActivityID, EmployeeID, FSBillRate, FSMinHours) VALUES (?, 'FS860', 'NORATE:01', 'supervisor', 75, 2)", Guid.NewGuid().ToString())
+        NewBudget(b, "BRATE")
+        b.Get("Budget/Budget.aspx")
+        b.Post(Fields("ddBudgetId", "BRATE"), "ddBudgetId")
+        b.Post(Fields("ddSFS", "FS860"), "ddSFS")
+        b.Post(Fields("chkGetRatesFromActivity", "on"), "chkGetRatesFromActivity")
+        b.Post(Fields("txtEmp", "supervisor"), "txtEmp")
+        b.Post(Fields("txtact", "NORATE:01"), "txtact")
+        Assert.Equal("75", b.FormFields()("txtRate"))
+    End Sub
+
+    <Fact>
     Public Sub A_budget_converts_to_an_estimate_with_its_lines()
         Dim b As Browser = _site.LoggedIn()
         NewBudget(b, "BCONV")
