@@ -257,6 +257,24 @@ Public Class ProjectTests
         Assert.DoesNotContain("checked", AssignedBox(b, "gridActivity", "GEN:SICK"))
     End Sub
 
+    <Fact>
+    Public Sub Project_control_clones_to_a_group_that_lists_a_project_twice_without_an_empty_project()
+        Dim b As Browser = _site.LoggedIn()
+        NewProject(b, "P850", "Source")
+        NewProject(b, "P851", "Member")
+        _site.Execute("INSERT INTO ProjectGroup (PGID, PGName) VALUES ('PG850', 'Twice')")
+        For i As Integer = 1 To 2
+            _site.Execute("INSERT INTO ProjectGroupDetail (PGDetailID, ProjectID, PGID) VALUES (?, 'P851:01', 'PG850')", Guid.NewGuid().ToString())
+        Next
+        b.Get("Project/ProjectControl.aspx")
+        b.Post(Fields("cmbID", "P850:01"), "cmbID")
+        Dim act As String = Regex.Match(AssignedBox(b, "gridActivity", "GEN:HOL"), "name=""([^""]*)""").Groups(1).Value
+        b.ClickImage("cmdSave", Fields(act, "on"))
+        b.ClickImage("cmdClone", Fields("cmbGroup", "PG850"))
+        Assert.Equal(1L, _site.Scalar("SELECT COUNT(*) FROM ProjectControl WHERE ProjectID='P851:01' AND ControlID='GEN:HOL'"))
+        Assert.Equal(0L, _site.Scalar("SELECT COUNT(*) FROM ProjectControl WHERE ProjectID=''"))
+    End Sub
+
     Private Shared Sub NewEmployee(ByVal b As Browser, ByVal id As String)
         b.Get("Employee/Employee.aspx")
         b.Post(Fields("txtEmpID", id, "txtEmpFName", "Ann", "txtEmpLName", "Lee", "txtEmpBR", "100", "txtEmpCR", "50"), "lnkSave")
