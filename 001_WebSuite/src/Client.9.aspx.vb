@@ -128,10 +128,10 @@ Partial Public Class Client
             oRow("Joint_Invoice") = CShort(chkJointInvoice.Checked)
             oRow("EmployeeID") = txtcClientManager.Text
             oRow("Email_Invoice") = CShort(chkEmailInvoice.Checked)
-            ' A 300-character message is stored as its first 254 characters. A message of exactly
+            ' A 300-character message is stored as its first 255 characters. A message of exactly
             ' 255 is kept whole. The text box is cut too, so the page shows what was saved.
             If txtMsgOnInvoice.Text.Length > 255 Then
-                txtMsgOnInvoice.Text = txtMsgOnInvoice.Text.Substring(0, 254)
+                txtMsgOnInvoice.Text = txtMsgOnInvoice.Text.Substring(0, 255)
             End If
             oRow("MessageOnInvoice") = gf_CleanString(txtMsgOnInvoice.Text)
             oRow("ClientSince") = f_dateClientSince
