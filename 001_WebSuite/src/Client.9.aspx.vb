@@ -260,7 +260,7 @@ Partial Public Class Client
     End Sub
     ''' <summary>
     ''' Returns True on a duplicate and clears the ID box. The count compares the trimmed ID. If the
-    ''' query throws, the function returns the default False, so the save goes ahead.
+    ''' query throws, the error is passed on to the caller, so the save does not go ahead.
     ''' </summary>
     Private Function ff_IsDuplicateClientID(ByVal NewClientID As String) As Boolean
         'Function to Check for duplicate ID value.
@@ -281,7 +281,7 @@ Partial Public Class Client
             End If
             ff_IsDuplicateClientID = False
         Catch ex As Exception
-            'Continue Processing
+            Throw
         Finally
             cmdDuplicate.Dispose()
             cmdDuplicate = Nothing
