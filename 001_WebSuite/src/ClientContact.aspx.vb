@@ -1408,7 +1408,7 @@ Partial Class Client_ClientContact
 
 
         Catch ex As Exception
-
+            Throw
 
         Finally
             CBuild.Dispose()
