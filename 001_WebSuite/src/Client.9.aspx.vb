@@ -142,34 +142,34 @@ Partial Public Class Client
             Session("Clie_CurrencyCountry") = ddClientCurrency.SelectedValue.ToString
 
             Dim cmd As OleDbCommand = Nothing
-            ' A failed term lookup is ignored. Session("Clie_TermID") then keeps whatever it held
-            ' before this save.
+            ' A failed term lookup is passed on, so nothing is saved. A name with no row leaves
+            ' Session("Clie_TermID") as it was before this save.
             If Session("Clie_TermName") <> "" Then
                 Try
                     Sql = "Select TermID from TermsTable where Name = ?"
                     cmd = New OleDbCommand(Sql, Session("cnGlobal"))
                     cmd.Parameters.AddWithValue("?", Session("Clie_TermName").ToString())
-                    Dim temp As Guid = cmd.ExecuteScalar()
-                    Session("Clie_TermID") = temp.ToString()
+                    Dim temp As Object = cmd.ExecuteScalar()
+                    If temp IsNot Nothing AndAlso Not IsDBNull(temp) Then Session("Clie_TermID") = CType(temp, Guid).ToString()
                 Catch
-                    '-----No Action Required.
+                    Throw
                 Finally
                     cmd.Dispose()
                     cmd = Nothing
                 End Try
             End If
 
-            ' The currency lookup follows the same rule: a failure leaves
-            ' Session("Clie_CurrencyID") unchanged.
+            ' The currency lookup follows the same rule: a failure is passed on, and a country with
+            ' no row leaves Session("Clie_CurrencyID") unchanged.
             If Session("Clie_CurrencyCountry") <> "" Then
                 Try
                     Sql = "Select CurrencyID from CurrencyMultiplier where Country = ?"
                     cmd = New OleDbCommand(Sql, Session("cnGlobal"))
                     cmd.Parameters.AddWithValue("?", Session("Clie_CurrencyCountry").ToString())
-                    Dim CurrTemp As Guid = cmd.ExecuteScalar()
-                    Session("Clie_CurrencyID") = CurrTemp.ToString()
+                    Dim CurrTemp As Object = cmd.ExecuteScalar()
+                    If CurrTemp IsNot Nothing AndAlso Not IsDBNull(CurrTemp) Then Session("Clie_CurrencyID") = CType(CurrTemp, Guid).ToString()
                 Catch
-                    '-----No Action Required.
+                    Throw
                 Finally
                     cmd.Dispose()
                     cmd = Nothing
