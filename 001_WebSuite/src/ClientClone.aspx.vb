@@ -144,7 +144,11 @@ Public Class ClientClone
 
         Catch ex As Exception
 
-            Page.ClientScript.RegisterClientScriptBlock(GetType(ClientClone), "Alert Message", "<script language=Javascript> alert('Status: Record used for Cloning is not available in the BillQuick Database. It may be deleted by another user.') </script>")
+            If TypeOf ex Is IndexOutOfRangeException Then
+                Page.ClientScript.RegisterClientScriptBlock(GetType(ClientClone), "Alert Message", "<script language=Javascript> alert('Status: Record used for Cloning is not available in the BillQuick Database. It may be deleted by another user.') </script>")
+            Else
+                Page.ClientScript.RegisterClientScriptBlock(GetType(ClientClone), "Alert Message", "<script language=Javascript> alert('Status: The record could not be saved.') </script>")
+            End If
 
         Finally
             txtCloneID.Text = ""
