@@ -87,6 +87,7 @@ Public Class VendorClone
                 Return False
             End If
         Catch Excep As Exception
+            Throw
         Finally
             myCmd.Dispose()
             myCmd = Nothing
@@ -118,7 +119,7 @@ Public Class VendorClone
             ' Rows.Item(0) throws when no vendor matches SelID; the Catch below then shows the
             ' "not available" alert, and nothing is inserted.
             drCopy.ItemArray = dtTemp1.Rows.Item(0).ItemArray
-            drCopy.Item("EmployeeID") = txtCloneID.Text
+            drCopy.Item("EmployeeID") = txtCloneID.Text.Trim
             ' IsSub = -1 matches the filter in fp_PopulateCloneCombo, so the clone shows up in the
             ' vendor list.
             drCopy.Item("IsSub") = -1
