@@ -140,7 +140,11 @@ Public Class VendorClone
             Page.ClientScript.RegisterClientScriptBlock(GetType(VendorClone), "MyWin", "<script language=Javascript>window.close(); try{window.opener.RefreshOpener()}catch(e){window.close();};</script>")
             Session.Item("NewECloneID") = txtCloneID.Text.Trim
         Catch Excep As Exception
-            Page.ClientScript.RegisterClientScriptBlock(GetType(VendorClone), "Alert Message", "<script language=Javascript> alert('Status: Record used for Cloning is not available in the VelroVio Database. It may be deleted by another user.') </script>")
+            If TypeOf Excep Is IndexOutOfRangeException Then
+                Page.ClientScript.RegisterClientScriptBlock(GetType(VendorClone), "Alert Message", "<script language=Javascript> alert('Status: Record used for Cloning is not available in the VelroVio Database. It may be deleted by another user.') </script>")
+            Else
+                Page.ClientScript.RegisterClientScriptBlock(GetType(VendorClone), "Alert Message", "<script language=Javascript> alert('Status: The record could not be saved.') </script>")
+            End If
         Finally
             ' Finally also runs after the Exit Sub statements above, so the new ID box is cleared
             ' after every save attempt.
