@@ -267,6 +267,7 @@ Public Class ClientGroup
             End If
         Else
             sSort = e.SortExpression.ToString() & " ASC"
+            Session("fs_ClieLastSortOrder") = "ASC"
         End If
         Session("fs_ClieLastSortField") = e.SortExpression.ToString()
 
