@@ -494,6 +494,7 @@ Public Class VendorGroup
             End If
         Else
             sSortOrder = e.SortExpression.ToString & " ASC"
+            Session("fs_EmpLastSortOrder") = "ASC"
         End If
 
         Session("fs_EmpLastSortField") = e.SortExpression.ToString
