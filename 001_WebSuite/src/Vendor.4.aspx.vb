@@ -187,6 +187,7 @@ Partial Public Class Vendor_Vendor
             End If
         Else
             strSortExp = e.SortExpression.ToString() & " ASC"
+            Session("fs_EmpLastSortOrder") = "ASC"
         End If
 
         Session("EmpSortField") = e.SortExpression.ToString()
