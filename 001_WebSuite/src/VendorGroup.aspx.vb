@@ -272,10 +272,10 @@ Public Class VendorGroup
             Loop
         Catch ex As Exception
         Finally
-            l_DR.Close()
+            If Not l_DR Is Nothing Then l_DR.Close()
             l_DR = Nothing
             sSQL = Nothing
-            l_Cmd.Dispose()
+            If Not l_Cmd Is Nothing Then l_Cmd.Dispose()
             l_Cmd = Nothing
             intCount = Nothing
             sCount = Nothing
@@ -330,9 +330,9 @@ Public Class VendorGroup
             End If
         Catch ex As Exception
         Finally
-            l_DR.Close()
+            If Not l_DR Is Nothing Then l_DR.Close()
             l_DR = Nothing
-            l_Cmd.Dispose()
+            If Not l_Cmd Is Nothing Then l_Cmd.Dispose()
             l_Cmd = Nothing
             sSQL = Nothing
             chk = Nothing
