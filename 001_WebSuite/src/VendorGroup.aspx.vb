@@ -103,7 +103,7 @@ Public Class VendorGroup
     End Sub
     Private Sub fp_GridRecords()
         Dim intRowCount As Integer
-        l_Cmd = New System.Data.OleDb.OleDbCommand("SELECT COUNT(EGID) FROM EmployeeGroup;", Session("cnGlobal"))
+        l_Cmd = New System.Data.OleDb.OleDbCommand("SELECT COUNT(EGID) FROM EmployeeGroup WHERE IsVendorGroup =-1 AND IsInActive <>-1;", Session("cnGlobal"))
 
         If Not IsDBNull(l_Cmd.ExecuteScalar) Then
             intRowCount = l_Cmd.ExecuteScalar
@@ -116,7 +116,7 @@ Public Class VendorGroup
         gridGroup.VirtualItemCount = intRowCount
 
         sSQL = "SELECT EGID,EGName FROM EmployeeGroup WHERE IsVendorGroup =-1 AND IsInActive <>-1   ORDER BY EGID;"
-        dt = gf_GetDataTable(Session("cnGlobal"), sSQL, 0, 100, Session("MaximumRecords"))
+        dt = gf_GetDataTable(Session("cnGlobal"), sSQL, gridGroup.CurrentPageIndex, gridGroup.PageSize, Session("MaximumRecords"))
 
         If dt.Rows.Count > 0 Then
             gridGroup.DataSource = dt
@@ -477,6 +477,8 @@ Public Class VendorGroup
         End If
     End Sub
     Private Sub gridGroup_PageIndexChanged(ByVal sender As Object, ByVal e As System.Web.UI.WebControls.DataGridPageChangedEventArgs) Handles gridGroup.PageIndexChanged
+        gridGroup.CurrentPageIndex = e.NewPageIndex
+        fp_GridRecords()
         fp_LoadGroups(True, gridGroup.CurrentPageIndex)
 
     End Sub
