@@ -336,6 +336,7 @@ Partial Public Class Vendor_Vendor
             dt = gf_GetDataTable(CType(Session("cnGlobal"), OleDbConnection), Session("fs_EmpsSQL"), CShort(PageNumber), CShort(ddRows.SelectedValue), fs_MaxRecords, True)
             BindGrid(gridEmp, dt)
         Catch exp As Exception
+            Page.ClientScript.RegisterClientScriptBlock(GetType(Vendor_Vendor), "Grid Error", "<script language=Javascript> alert('The vendor list could not be loaded.'); </script>")
         Finally
             sSQL = Nothing
             sOrderBy = Nothing
