@@ -776,6 +776,7 @@ Partial Class Client_ClientContact
 
 
         Catch Ex As Exception
+            Page.ClientScript.RegisterClientScriptBlock(GetType(Client_ClientContact), "Grid Error", "<script language=Javascript> alert('The contact list could not be loaded.'); </script>")
         Finally
             lsSql = Nothing
             lsOrderBy = Nothing
@@ -1044,6 +1045,7 @@ Partial Class Client_ClientContact
             End If
 
         Catch ex As Exception
+            Page.ClientScript.RegisterClientScriptBlock(GetType(Client_ClientContact), "Delete Error", "<script language=Javascript> alert('The contact could not be deleted.'); </script>")
         Finally
             lscmdBuild = Nothing
 
