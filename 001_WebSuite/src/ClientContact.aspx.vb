@@ -605,7 +605,7 @@ Partial Class Client_ClientContact
                 Loop
             Catch ex As Exception
             Finally
-                lrsLabelExist.Close()
+                If lrsLabelExist IsNot Nothing Then lrsLabelExist.Close()
                 lrsLabelExist = Nothing
 
                 lscmdBuild.Dispose()
