@@ -62,7 +62,7 @@ Partial Public Class Vendor_Vendor
             Loop
         Catch exp As Exception
         Finally
-            dtrCustomLabel.Close()
+            If dtrCustomLabel IsNot Nothing Then dtrCustomLabel.Close()
             dtrCustomLabel = Nothing
             dtCmd.Dispose()
             dtCmd = Nothing
