@@ -410,6 +410,7 @@ Partial Class Client_ClientContact
             End If
 
         Catch ex As Exception
+            Throw
         End Try
 
 
