@@ -35,6 +35,16 @@ Public Class PeopleTests
     End Sub
 
     <Fact>
+    Public Sub A_project_auto_added_under_a_taken_id_joins_the_all_projects_group_under_its_new_id()
+        Dim b As Browser = _site.LoggedInToNewDataFile()
+        _site.Execute("INSERT INTO Project(ProjectID, ProjectCode, ProjectPhase) VALUES('AC:01','AC','01')")
+        b.Get("Client/Client.aspx")
+        b.Post(Fields("txtCliID", "AC", "txtCliCo", "Acme", "chkAutoAdd", "on", "txtProjCode", "AC", "txtProjPhase", "01", "txtcClientManager", "supervisor"), "lnkSave")
+        Assert.Equal("AC", _site.Scalar("SELECT ClientID FROM Project WHERE ProjectID='AC:011'"))
+        Assert.Equal(1L, _site.Scalar("SELECT COUNT(*) FROM ProjectGroupDetail WHERE ProjectID='AC:011' AND PGID='ALL'"))
+    End Sub
+
+    <Fact>
     Public Sub A_client_account_totals_the_labour_of_all_its_projects()
         Dim b As Browser = _site.LoggedInToNewDataFile()
         b.Get("Client/Client.aspx")
@@ -145,6 +155,21 @@ Public Class PeopleTests
         Dim g2 As String = b.CheckBoxName("gridGroup", "chkSel", "G2")
         Assert.Matches("name=""" & Regex.Escape(g2) & """[^>]*checked", b.Html)
         Assert.DoesNotMatch("name=""" & Regex.Escape(g1) & """[^>]*checked", b.Html)
+        b.Post(Fields("Hidden1", "1"), "lnkSave")
+        Assert.Equal(1L, _site.Scalar("SELECT COUNT(*) FROM ClientGroupDetail WHERE ClientID='C500' AND CGID='G2'"))
+    End Sub
+
+    <Fact>
+    Public Sub A_client_group_past_the_first_page_is_shown_on_the_next_page()
+        Dim b As Browser = _site.LoggedInToNewDataFile()
+        For i As Integer = 1 To 12
+            _site.Execute("INSERT INTO ClientGroup(CGID, CGName, IsInActive) VALUES(?,?,0)", "G" & i.ToString("00"), "Group " & i)
+        Next
+        b.Get("Client/ClientGroup.aspx")
+        Assert.Null(b.GridRow("gridGroup", "G12"))
+        b.Post(Nothing, b.SelectTarget("gridGroup", "", "&gt;"))
+        Assert.NotNull(b.GridRow("gridGroup", "G12"))
+        Assert.Null(b.GridRow("gridGroup", "G01"))
     End Sub
 
     <Fact>
