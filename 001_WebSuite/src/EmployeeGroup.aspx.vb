@@ -592,6 +592,7 @@ Partial Public Class EmployeeGroup
             End If
         Else
             strSort = e.SortExpression.ToString() & " ASC"
+            Session("fs_EmpLastSortOrder") = "ASC"
         End If
         Session("fs_EmpLastSortField") = e.SortExpression.ToString()
 
