@@ -131,6 +131,7 @@ Public Class FilterPageExpense
             End If
         Else
             lsSort = e.SortExpression.ToString() + " ASC"
+            Session.Item("fs_LastSortOrder") = "ASC"
         End If
 
         Session.Item("fs_LastSortField") = e.SortExpression.ToString()
