@@ -258,7 +258,7 @@ Public Class FilterPageExpense
             ' without it redirects instead.
             If Session.Item("FilterCalledFrom") = "Navigator" Then
                 Session.Item("FilterCalledFrom") = ""
-                Page.ClientScript.RegisterClientScriptBlock(GetType(FilterPageExpense), "1", "<script language=Javascript> window.opener.status='" & Session.Item("showStatus") & "';window.close()</script>")
+                Page.ClientScript.RegisterClientScriptBlock(GetType(FilterPageExpense), "1", "<script language=Javascript> window.opener.status='" & fp_JsEncode(Convert.ToString(Session.Item("showStatus"))) & "';window.close()</script>")
             Else
                 ' Response.Redirect ends the request by aborting the thread, and that abort also
                 ' passes through the Catch below.
@@ -274,7 +274,7 @@ Public Class FilterPageExpense
             Page.MaintainScrollPositionOnPostBack = False
             If Session.Item("FilterCalledFrom") = "Navigator" Then
                 Session.Item("FilterCalledFrom") = ""
-                Page.ClientScript.RegisterClientScriptBlock(GetType(FilterPageExpense), "1", "<script language=Javascript> window.opener.status='" & Session.Item("showStatus") & "';window.close()</script>")
+                Page.ClientScript.RegisterClientScriptBlock(GetType(FilterPageExpense), "1", "<script language=Javascript> window.opener.status='" & fp_JsEncode(Convert.ToString(Session.Item("showStatus"))) & "';window.close()</script>")
             Else
                 Page.Response.Redirect("TimeExpense/EL1.aspx")
             End If
@@ -282,6 +282,10 @@ Public Class FilterPageExpense
             Page.ClientScript.RegisterClientScriptBlock(GetType(FilterPageExpense), "2", "<script language=Javascript>window.close();</script>")
         End Try
     End Sub
+
+    Private Function fp_JsEncode(ByVal sText As String) As String
+        Return sText.Replace("\", "\\").Replace("'", "\'").Replace(vbCr, "\r").Replace(vbLf, "\n").Replace("<", "\x3c")
+    End Function
 
     ''' <summary>
     ''' Re-checks rows whose cell text appears in the saved filters. It reads gridExpense.Items, so
