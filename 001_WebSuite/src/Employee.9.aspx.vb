@@ -341,7 +341,9 @@ Partial Public Class Employee_Employee
             End While
         Catch ex As Exception
         Finally
-            Dr.Close()
+            If Not Dr Is Nothing Then
+                Dr.Close()
+            End If
             Dr = Nothing
             Lcmd.Dispose()
             Lcmd = Nothing
