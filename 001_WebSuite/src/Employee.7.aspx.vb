@@ -13,6 +13,7 @@ Partial Public Class Employee_Employee
     ''' </summary>
     Public Function fp_SaveRecord() As Boolean
         Dim NumWUsers As Int16
+        Session.Item("txtEmpID") = Trim(Session.Item("txtEmpID"))
         If ff_IsDuplicateEmployeeID(Session.Item("txtEmpID")) Then
             Return False
         End If
@@ -43,7 +44,7 @@ Partial Public Class Employee_Employee
             adapt.Fill(dt)
             Dim newRow As Data.DataRow
             newRow = dt.NewRow
-            newRow("EmployeeID") = txtEmpID.Text
+            newRow("EmployeeID") = txtEmpID.Text.Trim
             newRow("IsSub") = 0
             newRow("EmpSSN") = txtEmpSS.Text
             newRow("EmpSalt") = ddEmpSalute.SelectedValue
