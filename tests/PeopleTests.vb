@@ -103,6 +103,28 @@ Public Class PeopleTests
     End Sub
 
     <Fact>
+    Public Sub An_employee_whose_benefit_box_is_cleared_is_updated()
+        Dim b As Browser = _site.LoggedInToNewDataFile()
+        b.Get("Employee/Employee.aspx")
+        b.Post(Fields("txtEmpID", "E110", "txtEmpFName", "Bo", "txtEmpLName", "Ray", "txtEmpBR", "100", "txtEmpCR", "50", "txtEmpPensPerc", "4"), "lnkSave")
+        b.SelectRow("gridEmp", "E110")
+        b.Post(Fields("txtEmpPensPerc", "", "txtEmpTitle", "Clerk"), "lnkUpdate")
+        Assert.Equal("Clerk|0", String.Join("|", _site.Rows("SELECT EmpTitle, EmpPensionPerc FROM Employee WHERE EmployeeID='E110'")))
+    End Sub
+
+    <Fact>
+    Public Sub An_open_employee_keeps_its_id_locked_until_cancelled()
+        Dim b As Browser = _site.LoggedInToNewDataFile()
+        b.Get("Employee/Employee.aspx")
+        b.Post(Fields("txtEmpID", "E120", "txtEmpFName", "Cal", "txtEmpLName", "Fox", "txtEmpBR", "100", "txtEmpCR", "50"), "lnkSave")
+        b.SelectRow("gridEmp", "E120")
+        b.Post(Fields("txtEmpTitle", "Clerk"), "lnkUpdate")
+        Assert.Matches("<input[^>]*name=""txtEmpID""[^>]*disabled", b.Html)
+        b.Post(Nothing, "lnkCancel")
+        Assert.DoesNotMatch("<input[^>]*name=""txtEmpID""[^>]*disabled", b.Html)
+    End Sub
+
+    <Fact>
     Public Sub An_employee_needs_both_rates_and_an_unused_id()
         Dim b As Browser = _site.LoggedInToNewDataFile()
         b.Get("Employee/Employee.aspx")
@@ -280,6 +302,23 @@ Public Class PeopleTests
         b.Get("Employee/EmployeeGroup.aspx")
         Assert.True(IsTicked(b, "gridGroup", "chkSel", "EG2"))
         Assert.False(IsTicked(b, "gridGroup", "chkSel", "EG1"))
+    End Sub
+
+    <Fact>
+    Public Sub The_group_page_shows_and_saves_the_groups_of_the_employee_picked_on_it()
+        Dim b As Browser = _site.LoggedInToNewDataFile()
+        _site.Execute("INSERT INTO EmployeeGroup(EGID, EGName, IsVendorGroup, IsInActive) VALUES('EG1','One',0,0),('EG2','Two',0,0)")
+        b.Get("Employee/Employee.aspx")
+        b.Post(Fields("txtEmpID", "E510", "txtEmpFName", "Ed", "txtEmpLName", "Po", "txtEmpBR", "100", "txtEmpCR", "50"), "lnkSave")
+        b.Post(Nothing, "lnkNew")
+        b.Post(Fields("txtEmpID", "E520", "txtEmpFName", "Flo", "txtEmpLName", "Qi", "txtEmpBR", "100", "txtEmpCR", "50"), "lnkSave")
+        _site.Execute("INSERT INTO EmployeeGroupDetail(EGDetailID, EmployeeID, EGID) VALUES('D1','E510','EG1'),('D2','E520','EG2')")
+        b.SelectRow("gridEmp", "E510")
+        b.Get("Employee/EmployeeGroup.aspx")
+        b.Post(Fields("txtEmpGrp", "E520"), "txtEmpGrp")
+        Assert.False(IsTicked(b, "gridGroup", "chkSel", "EG1"))
+        b.Post(Nothing, "lnkSave")
+        Assert.Equal("EG2", _site.Scalar("SELECT group_concat(EGID) FROM EmployeeGroupDetail WHERE EmployeeID='E520' AND EGID LIKE 'EG%'"))
     End Sub
 
     <Fact>
