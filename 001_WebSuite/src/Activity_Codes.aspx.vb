@@ -833,7 +833,7 @@ Public Class ActivityCodes
         Catch ex As Exception
         Finally
             ocmdTemp.Dispose()
-            orstemp.Close()
+            If orstemp IsNot Nothing Then orstemp.Close()
         End Try
 
     End Function
