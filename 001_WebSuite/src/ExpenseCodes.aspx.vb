@@ -218,7 +218,7 @@ Partial Class ExpenseCodes
             End While
         Catch ex As Exception
         Finally
-            lrdrData.Close()
+            If lrdrData IsNot Nothing Then lrdrData.Close()
             lrdrData = Nothing
             cmd.Dispose()
             cmd = Nothing
