@@ -377,7 +377,7 @@ Public Class ExpenseGroup
             End If
         Catch ex As Exception
         Finally
-            Sage_Reader.Close()
+            If Not Sage_Reader Is Nothing Then Sage_Reader.Close()
             Sage_Reader = Nothing
             strSQL = Nothing
             Sage_Read.Dispose()
