@@ -193,9 +193,9 @@ Partial Class GlobalSettings
                 ddLDOYDay.Text = dtSecondSplit(1)
                 ddLDOYYear.Text = dtSecondSplit(2)
             Else
-                ddLDOYMonth.SelectedItem.Text = "MM"
-                ddLDOYDay.SelectedItem.Text = "DD"
-                ddLDOYYear.SelectedItem.Text = "YYYY"
+                ddLDOYMonth.SelectedIndex = ddLDOYMonth.Items.IndexOf(ddLDOYMonth.Items.FindByText("MM"))
+                ddLDOYDay.SelectedIndex = ddLDOYDay.Items.IndexOf(ddLDOYDay.Items.FindByText("DD"))
+                ddLDOYYear.SelectedIndex = ddLDOYYear.Items.IndexOf(ddLDOYYear.Items.FindByText("YYYY"))
             End If
         Catch
         End Try
