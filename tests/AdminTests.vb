@@ -170,6 +170,12 @@ Public Class AdminTests
         b.ClickImage("cmdSave", Fields("gridGroup$ctl02$chkSel", "on"))
         b.Get("ExpenseGroup.aspx")
         Assert.Matches("name=""gridGroup\$ctl02\$chkSel"" checked=""checked""", b.Html)
+        ' A sort shows the code's own ticks, so saving after it keeps the code in its group.
+        Dim sortByName As Match = Regex.Match(b.Html, "__doPostBack\(&#39;(gridGroup\$ctl\d+\$ctl\d+)&#39;,&#39;&#39;\)"">Group name<")
+        Assert.True(sortByName.Success)
+        b.Post(Nothing, sortByName.Groups(1).Value)
+        b.ClickImage("cmdSave")
+        Assert.Equal("TRAVEL", _site.Scalar("SELECT XGID FROM ExpenseGroupDetail WHERE ExpID = 'MIL:01'"))
     End Sub
 
     <Fact>
