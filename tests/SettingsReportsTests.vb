@@ -223,6 +223,16 @@ Public Class SettingsReportsTests
     End Sub
 
     <Fact>
+    Public Sub Applying_time_entry_auto_posting_with_its_box_cleared_leaves_pending_time_unposted()
+        Dim b As Browser = _site.LoggedInToNewDataFile()
+        _site.Insert("TimeEntry", "TEID", Guid.NewGuid().ToString(), "EmployeeID", "SUPERVISOR", "TEDate", Today, "TEHours", 1, "TEDescription", "Pending")
+        b.Get("GlobalSettings.aspx")
+        b.ClickImage("cmdApplyAutoApproveTE")
+        Assert.Contains("Update was successful!", b.Alerts())
+        Assert.Equal("0", _site.Scalar("SELECT TEPosted FROM TimeEntry WHERE TEDescription = 'Pending'").ToString())
+    End Sub
+
+    <Fact>
     Public Sub Global_settings_refuse_a_request_without_a_login()
         Dim b As Browser = _site.Browser()
         Dim html As String = b.Get("GlobalSettings.aspx")
