@@ -868,6 +868,7 @@ Public Class ActivityCodes
                 End If
             Else
                 strSortExpression = e.SortExpression.ToString() & " ASC"
+                Session("fs_LastSortOrder_AC") = "ASC"
             End If
             Session("SortField_AC") = e.SortExpression.ToString()
             fp_ChangeButtonCaption(Session("SortField_AC"))
