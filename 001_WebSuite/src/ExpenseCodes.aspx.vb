@@ -1020,6 +1020,7 @@ Partial Class ExpenseCodes
                 End If
             Else
                 lsSortOrder = e.SortExpression.ToString & " ASC"
+                Session("fs_ExpLastSortOrder") = "ASC"
             End If
             Session("ExpSortField") = e.SortExpression.ToString
             Select Case CStr(Session("ExpSortField"))
