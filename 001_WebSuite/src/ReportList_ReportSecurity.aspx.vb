@@ -155,6 +155,7 @@ Partial Class ReportList_ReportSecurity
             Else
                 'No Sort toggle here
                 sf_SortOrder = e.SortExpression.ToString() + " ASC"
+                Session("fs_LastSortOrder_RepSecurity") = "ASC"
             End If
 
             'SET THE NAME OF THE SELECTED FIELD AS THE SORT ORDER IN THE PAGE LEVEL VARIABLE
