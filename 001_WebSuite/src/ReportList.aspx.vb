@@ -601,7 +601,7 @@ Public Class ReportList
         Try
             Dim ls_Order As String
             ' Clicking the same column again flips the direction. A different column always starts
-            ' ascending, and fs_ReportListLastSortOrder is left as it was.
+            ' ascending, and fs_ReportListLastSortOrder is reset to ASC.
             If Session("fs_ReportListSortField") = e.SortExpression.ToString Then
 
                 If Session("fs_ReportListLastSortOrder") = "ASC" Then
@@ -613,6 +613,7 @@ Public Class ReportList
                 End If
             Else
                 ls_Order = e.SortExpression.ToString & " ASC"
+                Session("fs_ReportListLastSortOrder") = "ASC"
             End If
             Session("fs_ReportListOrderBy") = " ORDER BY " & ls_Order
             ' The filter from fs_ReportListWhere applies only here. fp_fillReportListGrid builds
