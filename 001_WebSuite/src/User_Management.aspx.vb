@@ -160,6 +160,7 @@ Partial Public Class UserManagement : Inherits System.Web.UI.Page
             End If
         Else
             strNewSortOrder = e.SortExpression.ToString() & " ASC"
+            Session("UMLastSortOrder") = "ASC"
         End If
 
         fp_RefreshPage(strNewSortOrder)
