@@ -68,7 +68,7 @@ Partial Public Module mdlGProc
         m_ds = New DataSet
         m_dt = New DataTable
 
-        mpCurrentStartRow = pCurrentPage * pPageSize
+        mpCurrentStartRow = CInt(pCurrentPage) * pPageSize
 
         Try
             m_ds.EnforceConstraints = False
