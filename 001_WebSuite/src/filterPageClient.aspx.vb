@@ -206,6 +206,7 @@ Public Class filterPageClient
 
         Else
             strSortExp = e.SortExpression.ToString & " ASC"
+            Session("fs_LastSortOrder") = "ASC"
         End If
         Session("fs_LastSortField") = e.SortExpression.ToString
 
