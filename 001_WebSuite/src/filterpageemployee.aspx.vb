@@ -219,6 +219,7 @@ Public Class filterpageemployee
             End If
         Else
             sSortOrder = e.SortExpression.ToString & " ASC"
+            Session("fs_LastSortOrder") = "ASC"
         End If
 
         Session("fs_LastSortField") = e.SortExpression.ToString
