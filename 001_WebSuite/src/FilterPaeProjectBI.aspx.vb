@@ -276,6 +276,7 @@ Partial Class FilterPaeProjectBI
             End If
         Else
             lsDirection = e.SortExpression.ToString & " ASC"
+            Session("fs_LastSortOrder") = "ASC"
         End If
 
         Session("fs_LastSortField") = e.SortExpression.ToString
