@@ -156,7 +156,7 @@ Public Class filterPageClient
             Me.MaintainScrollPositionOnPostBack = False
             If Session("FilterCalledFrom") = "Navigator" Then
                 Session("FilterCalledFrom") = ""
-                Page.ClientScript.RegisterClientScriptBlock(GetType(filterPageClient), "1", "<script language=Javascript>window.opener.status='" & Session("showStatus") & "'; window.close()</script>")
+                Page.ClientScript.RegisterClientScriptBlock(GetType(filterPageClient), "1", "<script language=Javascript>window.opener.status='" & fp_JsEncode(Convert.ToString(Session("showStatus"))) & "'; window.close()</script>")
             Else
                 Response.Redirect(Session("ReturnURL"))
             End If
@@ -171,7 +171,7 @@ Public Class filterPageClient
             Me.MaintainScrollPositionOnPostBack = False
             If Session("FilterCalledFrom") = "Navigator" Then
                 Session("FilterCalledFrom") = ""
-                Page.ClientScript.RegisterClientScriptBlock(GetType(filterPageClient), "1", "<script language=Javascript> window.opener.status='" & Session("showStatus") & "'; window.close()</script>")
+                Page.ClientScript.RegisterClientScriptBlock(GetType(filterPageClient), "1", "<script language=Javascript> window.opener.status='" & fp_JsEncode(Convert.ToString(Session("showStatus"))) & "'; window.close()</script>")
             Else
                 Response.Redirect(Session("ReturnURL"))
             End If
@@ -179,6 +179,10 @@ Public Class filterPageClient
             Page.ClientScript.RegisterClientScriptBlock(GetType(filterPageClient), "2", "<script language=Javascript>window.close();</script>")
         End Try
     End Sub
+
+    Private Function fp_JsEncode(ByVal sText As String) As String
+        Return sText.Replace("\", "\\").Replace("'", "\'").Replace(vbCr, "\r").Replace(vbLf, "\n").Replace("<", "\x3c")
+    End Function
 
 
     Private Sub gridClient_SortCommand(ByVal source As Object, ByVal e As System.Web.UI.WebControls.DataGridSortCommandEventArgs) Handles gridClient.SortCommand
