@@ -124,7 +124,7 @@ Public Class filterpageemployee
             If Session("FilterCalledFrom") = "Navigator" Then
                 Session("FilterCalledFrom") = ""
                 Page.ClientScript.RegisterClientScriptBlock( _
-                 GetType(filterpageemployee), "1", "<script language=Javascript>window.opener.status='" & Session("showStatus") & "'; window.close()</script>")
+                 GetType(filterpageemployee), "1", "<script language=Javascript>window.opener.status='" & fp_JsEncode(Convert.ToString(Session("showStatus"))) & "'; window.close()</script>")
             Else
                 Response.Redirect(Session("ReturnURL"))
             End If
@@ -194,7 +194,7 @@ Public Class filterpageemployee
             If Session("FilterCalledFrom") = "Navigator" Then
                 Session("FilterCalledFrom") = ""
                 Page.ClientScript.RegisterClientScriptBlock( _
-                 GetType(filterpageemployee), "1", "<script language=Javascript> window.opener.status='" & Session("showStatus") & "';window.close()</script>")
+                 GetType(filterpageemployee), "1", "<script language=Javascript> window.opener.status='" & fp_JsEncode(Convert.ToString(Session("showStatus"))) & "';window.close()</script>")
             Else
                 Response.Redirect(Session("ReturnURL"))
             End If
@@ -203,6 +203,10 @@ Public Class filterpageemployee
                  GetType(filterpageemployee), "2", "<script language=Javascript>window.close();</script>")
         End Try
     End Sub
+
+    Private Function fp_JsEncode(ByVal sText As String) As String
+        Return sText.Replace("\", "\\").Replace("'", "\'").Replace(vbCr, "\r").Replace(vbLf, "\n").Replace("<", "\x3c")
+    End Function
 
     Private Sub gridEmployee_SortCommand(ByVal source As Object, ByVal e As System.Web.UI.WebControls.DataGridSortCommandEventArgs) Handles gridEmployee.SortCommand
         Dim ds As New DataTable
