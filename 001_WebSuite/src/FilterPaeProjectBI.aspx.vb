@@ -86,7 +86,7 @@ Partial Class FilterPaeProjectBI
 
             If Session("FilterCalledFrom") = "Navigator" Then
                 Session("FilterCalledFrom") = ""
-                Me.Page.ClientScript.RegisterClientScriptBlock(GetType(FilterPaeProjectBI), "1", "<script language=Javascript>window.opener.status='" & Session("showStatus") & "'; window.close()</script>")
+                Me.Page.ClientScript.RegisterClientScriptBlock(GetType(FilterPaeProjectBI), "1", "<script language=Javascript>window.opener.status='" & fp_JsEncode(Convert.ToString(Session("showStatus"))) & "'; window.close()</script>")
             Else
                 Response.Redirect(Session("ReturnURL"))
             End If
@@ -100,7 +100,7 @@ Partial Class FilterPaeProjectBI
             Me.MaintainScrollPositionOnPostBack = False
             If Session("FilterCalledFrom") = "Navigator" Then
                 Session("FilterCalledFrom") = ""
-                Me.Page.ClientScript.RegisterClientScriptBlock(GetType(FilterPaeProjectBI), "1", "<script language=Javascript>window.opener.status='" & Session("showStatus") & "';window.close()</script>")
+                Me.Page.ClientScript.RegisterClientScriptBlock(GetType(FilterPaeProjectBI), "1", "<script language=Javascript>window.opener.status='" & fp_JsEncode(Convert.ToString(Session("showStatus"))) & "';window.close()</script>")
             Else
                 Response.Redirect(Session("ReturnURL"))
             End If
@@ -108,6 +108,10 @@ Partial Class FilterPaeProjectBI
             Me.Page.ClientScript.RegisterClientScriptBlock(GetType(FilterPaeProjectBI), "2", "<script language=Javascript>window.close();</script>")
         End Try
     End Sub
+
+    Private Function fp_JsEncode(ByVal sText As String) As String
+        Return sText.Replace("\", "\\").Replace("'", "\'").Replace(vbCr, "\r").Replace(vbLf, "\n").Replace("<", "\x3c")
+    End Function
 
 
 #Region "PROJECT FILTER"
