@@ -238,11 +238,11 @@ Partial Class Project
                     End Try
                 End If
                 Dim strTxtInvoice As String
-                ' A message over 255 characters is cut to its first 254, so 300 characters become
-                ' 254. One of exactly 255 is kept whole.
+                ' A message over 255 characters is cut to its first 255, so 300 characters become
+                ' 255. One of exactly 255 is kept whole.
                 If txtMenoOnInvoice.Text.Length > 255 Then
                     strTxtInvoice = txtMenoOnInvoice.Text
-                    txtMenoOnInvoice.Text = strTxtInvoice.Substring(0, 254)
+                    txtMenoOnInvoice.Text = strTxtInvoice.Substring(0, 255)
 
                 End If
                 drRecord("MessageOnInvoice") = txtMenoOnInvoice.Text
