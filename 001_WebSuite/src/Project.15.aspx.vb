@@ -136,7 +136,7 @@ Partial Public Class Project
             lsSQL = lsSQL + (mdlGProc.gf_AppendSQLUpdateString("EmployeeID", txtMangr.Text, "String", "JET") & ",")
             If txtMenoOnInvoice.Text.Length > 255 Then
                 Dim lsMemoOnInvText As String = txtMenoOnInvoice.Text
-                txtMenoOnInvoice.Text = lsMemoOnInvText.Substring(0, 254)
+                txtMenoOnInvoice.Text = lsMemoOnInvText.Substring(0, 255)
             End If
             lsSQL = lsSQL + (mdlGProc.gf_AppendSQLUpdateString("MessageOnInvoice", txtMenoOnInvoice.Text, "String", "JET") & ",")
             lsSQL = lsSQL + (mdlGProc.gf_AppendSQLUpdateString("DelayFSTriggerType", ddlTriggerType.SelectedIndex, "String", "JET") & ",")
