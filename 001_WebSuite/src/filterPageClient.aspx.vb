@@ -356,7 +356,7 @@ Public Class filterPageClient
             End If
 
         Catch ex As Exception
-
+            Throw
         End Try
 
     End Sub
