@@ -328,7 +328,7 @@ Partial Class ProjectAddNewClient
             End If
 
         Catch ex As Exception
-
+            Throw
         End Try
     End Sub
 
