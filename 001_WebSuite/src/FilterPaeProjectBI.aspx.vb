@@ -431,6 +431,7 @@ Partial Class FilterPaeProjectBI
                 End If
             End If
         Catch ex As Exception
+            Throw
         End Try
 
     End Sub
