@@ -204,6 +204,8 @@ Public Class TimeExpenseTests
         b.SelectRow("gridEL", "Unflagged")
         Assert.Equal("Unflagged", b.FormFields()("txtELDescription"))
         Assert.False(b.FormFields().ContainsKey("chkBillable"))
+        ' Today's entries share the reviewer's first page (Entries_are_submitted_then_approved_by_the_reviewer).
+        _site.Execute("DELETE FROM ExpenseLog WHERE ELDescription IN ('Flagged', 'Unflagged')")
     End Sub
 
     <Fact>
@@ -278,6 +280,8 @@ Public Class TimeExpenseTests
         b.Post(Nothing, "lnkNew")
         b.Post(Fields("txtEmpProj", "E1", "txtEmpProj2", "PF", "txtActivity", "DES", "txtTEDescription", "Fee work", "txtTEHours", "2", "txtaHours", "2"), "lnkSave")
         Assert.Equal({"2|0|0|150|40|0|0"}, Entries("Fee work"))
+        ' Today's entries share the reviewer's first page (Entries_are_submitted_then_approved_by_the_reviewer).
+        _site.Execute("DELETE FROM TimeEntry WHERE TEDescription='Fee work'")
     End Sub
 
     <Fact>
@@ -288,6 +292,8 @@ Public Class TimeExpenseTests
         b.Post(Nothing, "lnkNew")
         b.Post(Fields("txtEmpProj", "E1", "txtEmpProj2", "PX", "txtActivity", "DES", "txtTEDescription", "Open work", "txtTEHours", "2", "txtaHours", "2", "chkBillable", "on"), "lnkSave")
         Assert.Equal({"2|-1"}, _site.Rows("SELECT TEHours, TEBill FROM TimeEntry WHERE TEDescription='Open work'"))
+        ' Today's entries share the reviewer's first page (Entries_are_submitted_then_approved_by_the_reviewer).
+        _site.Execute("DELETE FROM TimeEntry WHERE TEDescription='Open work'")
     End Sub
 
     <Fact>
