@@ -369,20 +369,6 @@ Partial Public Class EmployeeGroup
                         End If
                     Next
                 End While
-            Else
-                For sCount = 0 To l_intRecordCount
-                    If sCount < 7 Then
-                        l_str = "0" & CStr(sCount + 2)
-                    Else
-                        l_str = CStr(sCount + 2)
-                    End If
-
-                    l_chkInnerBox = CType(Me.FindControl("gridGroup$ctl" & l_str & "$chkSel"), CheckBox)
-
-                    If l_chkInnerBox IsNot Nothing Then
-                        l_chkInnerBox.Checked = False
-                    End If
-                Next
             End If
 
         Catch ex As Exception
