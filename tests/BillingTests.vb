@@ -119,15 +119,7 @@ Public Class BillingTests
 
     <Fact>
     Public Sub A_manual_invoice_is_saved_with_its_lines_total()
-        Dim b As Browser = _site.LoggedIn()
-        SeedProject("CMI", "PMI")
-        b.Get("Billing/ManualInvoice.aspx")
-        b.Post(Nothing, "lnkNew")
-        b.Post(Fields("txtProjectID", "PMI"), "txtProjectID")
-        Dim edit As String = b.SelectTarget("grdManualInv", "", "Edit")
-        b.Post(Nothing, edit)
-        Dim row As String = RowPrefix(b.Html, "grdManualInv", "txtEditAmount")
-        b.Post(Fields(row & "txtEditDescription", "Survey", row & "txtEditAmount", "400", row & "txtEditTaxPerc", "0"), edit)
+        Dim b As Browser = ManualInvoiceWithASurveyLine("CMI", "PMI")
         Assert.True(b.FormFields().ContainsKey("Hidden1"), "the process confirm has no Hidden1 field to fill")
         b.Post(Fields("Hidden1", "false"), "lnkProcess")
         Assert.Equal("400", _site.Scalar("SELECT TransactionInvBillAmt FROM TransactionTable WHERE ProjectID='PMI' AND TransactionManInv=-1").ToString())
@@ -136,15 +128,7 @@ Public Class BillingTests
 
     <Fact>
     Public Sub A_manual_invoice_dated_on_a_day_its_month_lacks_is_not_saved_and_the_user_is_told()
-        Dim b As Browser = _site.LoggedIn()
-        SeedProject("CMD", "PMD")
-        b.Get("Billing/ManualInvoice.aspx")
-        b.Post(Nothing, "lnkNew")
-        b.Post(Fields("txtProjectID", "PMD"), "txtProjectID")
-        Dim edit As String = b.SelectTarget("grdManualInv", "", "Edit")
-        b.Post(Nothing, edit)
-        Dim row As String = RowPrefix(b.Html, "grdManualInv", "txtEditAmount")
-        b.Post(Fields(row & "txtEditDescription", "Survey", row & "txtEditAmount", "400", row & "txtEditTaxPerc", "0"), edit)
+        Dim b As Browser = ManualInvoiceWithASurveyLine("CMD", "PMD")
         b.Post(Fields("Hidden1", "false", "ddday", "31", "ddMonth", "4"), "lnkProcess")
         Assert.Contains("The invoice could not be processed.", b.Alerts())
         Assert.Equal("0", _site.Scalar("SELECT COUNT(*) FROM TransactionTable WHERE ProjectID='PMD'").ToString())
@@ -443,6 +427,20 @@ Public Class BillingTests
     End Sub
 
     ' --- helpers ---
+
+    ''' <summary>A new manual invoice for the project, with one edited line: Survey, 400, no tax.</summary>
+    Private Function ManualInvoiceWithASurveyLine(ByVal client As String, ByVal project As String) As Browser
+        Dim b As Browser = _site.LoggedIn()
+        SeedProject(client, project)
+        b.Get("Billing/ManualInvoice.aspx")
+        b.Post(Nothing, "lnkNew")
+        b.Post(Fields("txtProjectID", project), "txtProjectID")
+        Dim edit As String = b.SelectTarget("grdManualInv", "", "Edit")
+        b.Post(Nothing, edit)
+        Dim row As String = RowPrefix(b.Html, "grdManualInv", "txtEditAmount")
+        b.Post(Fields(row & "txtEditDescription", "Survey", row & "txtEditAmount", "400", row & "txtEditTaxPerc", "0"), edit)
+        Return b
+    End Function
 
     ''' <summary>A client (unless blank) and a T&E project of the given (or that) client.</summary>
     Private Sub SeedProject(ByVal client As String, ByVal project As String, Optional ByVal ofClient As String = "")
