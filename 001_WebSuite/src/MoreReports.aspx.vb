@@ -96,7 +96,12 @@ Partial Public Class MoreReports
             End If
 
         Catch ex As Exception
-
+            If Session("gb_SecurityOn") = True Then
+                Session("AllowToUse_MoreReport") = False
+                Session("AllowUpdate_MoreReport") = False
+                Session("AllowDelete_MoreReport") = False
+                Session("AllowAddNew_MoreReport") = False
+            End If
         End Try
 
     End Sub
@@ -570,6 +575,7 @@ Partial Public Class MoreReports
         rtcode = 0
         Dim dt As DataTable = CType(Session("cnGlobal"), OleDbConnection).GetSchema("Tables")
         For intindex = 0 To rReportDoc.Database.Tables.Count - 1
+            fileExists = False
             For ii = 0 To dt.Rows.Count - 1
                 If rReportDoc.Database.Tables(intindex).Name = dt.Rows(ii).Item(2) Then
                     fileExists = True
@@ -667,6 +673,7 @@ NextFilter:
 
 Err_Handler:
 
+        If rReportDoc IsNot Nothing Then rReportDoc.Close()
         Dim strMessage As String
         If rtcode = 504 Then
             strMessage = " BillQuick could not locate the following file" & ControlChars.Lf & ControlChars.Lf
@@ -684,6 +691,7 @@ Err_Handler:
             strMessage = strMessage + New String(errDesc)
             strMessage = strMessage & ".Please ask your system administrator to contact technical support immediately."
         End If
+        Page.ClientScript.RegisterClientScriptBlock(GetType(MoreReports), "Alert Message", "<script language=Javascript> alert('" & strMessage.Replace("\", "\\").Replace("'", "\'").Replace(ControlChars.Lf, "\n") & "' ); </script>")
 
     End Sub
 
@@ -986,7 +994,7 @@ Err_Handler:
                 ls_MSG = "Status"
                 LMinidx = 0
                 LMaxIdx = 0
-            Case "Time Entry Extra Work", "Time Expense is Vendor", "Time Expense Extra", "Time Expense Memo Exists", "Activity Active", "Expense Billable"
+            Case "Time Entry Extra Work", "Time Expense is Vendor", "Time Expense Extra", "Time Expense Memo Exists", "Activity Active", "Expense Billable", "Expense Active"
                 recordsetArray.Columns.Add("BoolText")
                 recordsetArray.Columns.Add("BoolDBvalue")
                 Dim dr As DataRow = recordsetArray.NewRow()
@@ -1651,7 +1659,7 @@ ExitSub:
                     Filter = Filter & ")"
                 Else
                     If Filter = "" Then Filter = Filter & "("
-                    Filter = Filter & ls_ReportFieldName & " >= '" & RvalueFrom & " '"
+                    Filter = Filter & ls_ReportFieldName & " >= " & RvalueFrom & " "
                     Filter = Filter & "AND " & ls_ReportFieldName & " <= " & RvalueTo & ""
                     Filter = Filter & ")"
                 End If
@@ -1706,6 +1714,7 @@ ExitSub:
 
 
         rptDoc = New CrystalDecisions.CrystalReports.Engine.ReportDocument
+        Try
         rptDoc.Load(ReportFile)
         rptConn = rptDoc.ReportClientDocument
 
@@ -1730,7 +1739,9 @@ ExitSub:
 
         End If
 
-        rptDoc.Close()
+        Finally
+            rptDoc.Close()
+        End Try
         rptDoc = Nothing
         Return IsInReport
 
