@@ -71,6 +71,7 @@ Partial Public Class NSS
         If l_user.ToString.ToUpper = "SUPERVISOR" Then Exit Sub
 
         Dim cmd As New System.Data.OleDb.OleDbCommand
+        Dim dr As OleDb.OleDbDataReader = Nothing
         Try
             Dim DbConnection1 As New System.Data.OleDb.OleDbConnection
             Dim lsSQL As String
@@ -79,7 +80,7 @@ Partial Public Class NSS
             lsSQL = "SELECT SecurityTable.* FROM SecurityTable WHERE EmployeeID=?;"
             cmd.CommandText = lsSQL
             cmd.Parameters.AddWithValue("@EmployeeID", l_user)
-            Dim dr As OleDb.OleDbDataReader = cmd.ExecuteReader()
+            dr = cmd.ExecuteReader()
 
             lsSQL = "SELECT EmpSecurityTemplate.* FROM EmpSecurityTemplate"
             Dim DA As New OleDb.OleDbDataAdapter(lsSQL, CType(Session("CnGlobal"), OleDb.OleDbConnection))
@@ -104,7 +105,9 @@ Partial Public Class NSS
             End While
             DA.Update(Tb)
         Catch exp As Exception
+            Page.ClientScript.RegisterClientScriptBlock(GetType(NSS), "Alert Message", "<script language=Javascript> alert('Unable to save the Security Template.'); </script>")
         Finally
+            If dr IsNot Nothing Then dr.Close()
         End Try
     End Sub
 
@@ -126,6 +129,7 @@ Partial Public Class NSS
             MaintainScrollPositionOnPostBack = False
             Page.ClientScript.RegisterClientScriptBlock(GetType(NSS), "Alert Message", "<script language=Javascript> LogoutNavigator(); </script>")
         Else
+            Dim dr As OleDb.OleDbDataReader = Nothing
             Try
                 Dim DbConnection1 As New System.Data.OleDb.OleDbConnection
                 Dim l_Sql As String
@@ -134,7 +138,7 @@ Partial Public Class NSS
                 cmd.CommandText = l_Sql
                 cmd.Parameters.AddWithValue("@SettingName", cmdTemplate.Text)
                 l_Sql = String.Empty
-                Dim dr As OleDb.OleDbDataReader = cmd.ExecuteReader()
+                dr = cmd.ExecuteReader()
 
                 l_Sql = "SELECT SecurityTable.* FROM SecurityTable"
                 Dim DA As New OleDb.OleDbDataAdapter(l_Sql, CType(Session("CnGlobal"), OleDb.OleDbConnection))
@@ -179,7 +183,10 @@ Partial Public Class NSS
                 cmd.Parameters.AddWithValue("@EmployeeID", l_user)
                 cmd.ExecuteNonQuery()
             Catch exp As Exception
+                Page.ClientScript.RegisterClientScriptBlock(GetType(NSS), "Alert Message", "<script language=Javascript> alert('Unable to load the Security Template.'); </script>")
+                Exit Sub
             Finally
+                If dr IsNot Nothing Then dr.Close()
             End Try
             MaintainScrollPositionOnPostBack = False
             Page.ClientScript.RegisterClientScriptBlock(GetType(NSS), "MyWin", "<script language=Javascript>window.close(); try{window.opener.RefreshOpener()}catch(e){window.close();};</script>")
@@ -264,6 +271,7 @@ Partial Public Class NSS
             cmd.Parameters.AddWithValue("@OldEmpNSS", cmdTemplate.Text)
             cmd.ExecuteNonQuery()
         Catch exp As Exception
+            Page.ClientScript.RegisterClientScriptBlock(GetType(NSS), "Alert Message", "<script language=Javascript> alert('Unable to delete the Security Template.'); </script>")
         Finally
             DA = Nothing
             Tb.Dispose()
