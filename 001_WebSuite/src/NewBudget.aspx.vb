@@ -179,6 +179,8 @@ Public Class NewBudget
         "<script language=Javascript>window.close(); try{window.opener.RefreshOpener()}catch(e){window.close();};</script>")
             Session("NewBudgetID") = txtNewID.Text.Trim
         Catch ex As Exception
+            Page.ClientScript.RegisterClientScriptBlock(GetType(NewBudget), "Alert Message", _
+         "<script language=Javascript> alert('Status: The " & Session("Budget_CustomLabel") & " could not be saved completely. Please check it and try again.') </script>")
 
         Finally
             ' This runs whether the insert succeeded or failed, so the form always comes back with
@@ -230,7 +232,7 @@ Public Class NewBudget
             cmd = New OleDbCommand(sSql, Session("cnGlobal"))
             cmd.Parameters.AddWithValue("@BudgetID", lv_NewId)
             ' The count comes back as an object and is compared late-bound under Option Strict
-            ' Off. If the query throws, the function returns False and the save goes on.
+            ' Off. If the query throws, the function shows an alert and returns True so the save stops.
             If cmd.ExecuteScalar > 0 Then
                 Page.ClientScript.RegisterClientScriptBlock(GetType(NewBudget), "Alert Message", _
         "<script language=Javascript> alert('You have entered a duplicate  " & Session("Budget_CustomLabel") & " ID.  " & Session("Budget_CustomLabel") & " ID must be a unique value.'); </script>")
@@ -239,6 +241,9 @@ Public Class NewBudget
                 Return False
             End If
         Catch ex As Exception
+            Page.ClientScript.RegisterClientScriptBlock(GetType(NewBudget), "Alert Message", _
+        "<script language=Javascript> alert('Status: The " & Session("Budget_CustomLabel") & " ID could not be checked. Please try again.'); </script>")
+            Return True
 
         Finally
             cmd.Dispose()
