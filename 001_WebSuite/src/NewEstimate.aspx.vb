@@ -108,6 +108,8 @@ Partial Class NewEstimate
             Session("NewEstimateID") = txtID.Text.Trim
 
         Catch ex As Exception
+            Me.Page.ClientScript.RegisterClientScriptBlock(GetType(NewEstimate), "Alert Message", _
+            "<script language=Javascript> alert('Status: Unable to save the " & Session("Estimate_CustomLabel") & "." & "') </script>")
         Finally
             ' The form is cleared whether the save succeeded or failed.
             cmd.Dispose()
@@ -160,6 +162,9 @@ Partial Class NewEstimate
             End If
 
         Catch ex As Exception
+            Me.Page.ClientScript.RegisterClientScriptBlock(GetType(NewEstimate), "Alert Message", _
+                       "<script language=Javascript> alert('Status: Unable to check the " & Session("Estimate_CustomLabel") & " ID." & "') </script>")
+            Return True
         Finally
             cmd.Dispose()
             cmd = Nothing
