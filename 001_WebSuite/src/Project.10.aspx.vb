@@ -50,9 +50,9 @@ Partial Public Class Project
         cmdUpdate.Attributes.Remove("onclick")
         lnkUpdate.Attributes.Remove("onclick")
         If Session("AllowGroupToUse_Proj") = True Then
-            Me.Page.ClientScript.RegisterClientScriptBlock(GetType(Project), "Alert Message", "<script language=Javascript document.getElementById('cmdGroup').disabled = false> </script>")
+            Me.Page.ClientScript.RegisterStartupScript(GetType(Project), "Group State", "<script language=Javascript> document.getElementById('cmdGroup').disabled = false; </script>")
         Else
-            Me.Page.ClientScript.RegisterClientScriptBlock(GetType(Project), "Alert Message", "<script language=Javascript document.getElementById('cmdGroup').disabled =true> </script>")
+            Me.Page.ClientScript.RegisterStartupScript(GetType(Project), "Group State", "<script language=Javascript> document.getElementById('cmdGroup').disabled = true; </script>")
         End If
         ' Both group controls follow the same session permission on the server side.
         cmdGroup.Enabled = Session("AllowGroupToUse_Proj")
@@ -81,6 +81,7 @@ Partial Public Class Project
     End Sub
 
     Private Sub lnkPrint_Click(sender As Object, e As EventArgs) Handles lnkPrint.Click
+        Session("ProjectMode") = ""
         gp_OpenReport("Project Master File (Details)", Session, Page, True, False)
     End Sub
 
@@ -226,9 +227,9 @@ Partial Public Class Project
                 Return True
 
             ElseIf (Trim(cmbContractType.SelectedItem.Text) = "Percentage" Or Trim(cmbContractType.SelectedItem.Text) = "Recurring With Cap" Or Trim(cmbContractType.SelectedItem.Text) = "Hourly Not to Exceed") Then
-                ' Val reads the leading number and CInt rounds it, so 0.4 counts as 0 and is
-                ' refused, while 0.6 becomes 1 and passes.
-                If CInt(Val(txtContractAmt.Text)) <= 0 Then
+                ' The amount is read as the decimal already normalised above, so any
+                ' positive value passes.
+                If CDec(txtContractAmt.Text) <= 0 Then
                     Me.Page.ClientScript.RegisterClientScriptBlock(GetType(Project), "Alert Message", "<script language=Javascript> alert('You need to specify a contract amount greater than zero.'); </script>")
                     Return True
                 End If
