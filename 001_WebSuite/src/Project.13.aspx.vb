@@ -29,14 +29,10 @@ Partial Public Class Project
         ' The settings lookup defaults to "2" when the setting is absent.
         Dim sPlaces As Int16 = gf_GetSettings(CType(Session("cnGlobal"), OleDb.OleDbConnection), "MODULE_MISC_DECIMAL_PLACES", "2", False, "")
 
-        ' Nothing for an Int16 is 0, so a stored setting of 0 also falls back to 2 decimal places.
+        ' A stored setting of 0 is kept, so amounts are then shown without decimals.
         ' This runs before the empty-ID exit, so the session value is refreshed even when no
         ' project is selected.
-        If sPlaces <> Nothing Then
-            Session("Decimal_Places") = sPlaces
-        Else
-            Session("Decimal_Places") = 2
-        End If
+        Session("Decimal_Places") = sPlaces
 
         If sProjectID = "" Then
             Exit Sub
@@ -77,7 +73,7 @@ Partial Public Class Project
         Dim dblTotLbrBillAmt As Double
         Dim dblTotAmtBillable As Double
 
-        ' The empty Catch swallows every error. Labels set before a failure keep their new values,
+        ' The Catch passes every error on to the caller. Labels set before a failure keep their new values,
         ' and later ones keep the old ones.
         Try
 
@@ -458,8 +454,8 @@ Partial Public Class Project
             Me.lblTotAmtBillable.Text = FormatCurrency(CDec(dblTotAmtBillable), CInt(Session("Decimal_Places")))
             Me.lblTotAmtBilled.Text = FormatCurrency(CDec(amtBilledTotal), CInt(Session("Decimal_Places")))
 
-            Me.LblTotalAHours.Text = FormatCurrency(CDec(dTotalAdjHours), CInt(Session("Decimal_Places")))
-            Me.LblTotalBHours.Text = FormatCurrency(CDec(dTotalLaborHours), CInt(Session("Decimal_Places")))
+            Me.LblTotalAHours.Text = FormatNumber(CDec(dTotalAdjHours), CInt(Session("Decimal_Places")))
+            Me.LblTotalBHours.Text = FormatNumber(CDec(dTotalLaborHours), CInt(Session("Decimal_Places")))
 
             Me.lblTotAmtPaid.Text = FormatCurrency(CDec(amtPaidTotal), CInt(Session("Decimal_Places")))
             Me.lblRetainerPaid.Text = FormatCurrency(CDec(dRetainerPaid), CInt(Session("Decimal_Places")))
@@ -469,6 +465,7 @@ Partial Public Class Project
             fp_CopySessionVariables()
 
         Catch ex As System.Exception
+            Throw
         Finally
             sProjectID = Nothing
             strSQL = Nothing
