@@ -153,6 +153,7 @@ Partial Public Class Project
         ElseIf cmbStatus.Text = "Archived" Then
 
             Dim sMsg As String = "Cannot change status to archive manually. This is automatically done by Archive utility."
+            Page.ClientScript.RegisterClientScriptBlock(GetType(Project), "Alert Message", "<script language=Javascript> alert('" & sMsg & "'); </script>")
           
 
             ' Archived returns False, so focus goes back to the status list.
