@@ -217,14 +217,14 @@ Partial Public Class Project
         cmdUpdate.Enabled = Session("AllowUpdate_Proj")
         lnkUpdate.Enabled = Session("AllowUpdate_Proj")
 
-        ' Both branches register under the same type and key. Only one block is emitted per
-        ' request, and a second registration with that key is ignored.
+        ' Both branches register under the same type and key. The startup script runs after the
+        ' form's controls, so cmdGroup exists when it is set.
         If Session("AllowGroupToUse_Proj") = True Then
             ' For Group
-            Me.Page.ClientScript.RegisterClientScriptBlock(GetType(Project), "Alert Message", "<script language=Javascript document.getElementById('cmdGroup').disabled = false> </script>")
+            Me.Page.ClientScript.RegisterStartupScript(GetType(Project), "Group Controls", "<script language=Javascript>document.getElementById('cmdGroup').disabled = false;</script>")
         Else
             ' For Group
-            Me.Page.ClientScript.RegisterClientScriptBlock(GetType(Project), "Alert Message", "<script language=Javascript document.getElementById('cmdGroup').disabled = true> </script>")
+            Me.Page.ClientScript.RegisterStartupScript(GetType(Project), "Group Controls", "<script language=Javascript>document.getElementById('cmdGroup').disabled = true;</script>")
         End If
 
         ' A missing session value converts to False, so a user with no stored permission gets
