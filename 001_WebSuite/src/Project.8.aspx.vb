@@ -19,9 +19,9 @@ Partial Public Class Project
         lnkClone.Enabled = Session("AllowAddNew_Proj")
 
         If Session("AllowGroupToUse_Proj") = True Then
-            Me.Page.ClientScript.RegisterClientScriptBlock(GetType(Project), "Alert Message", "<script language=Javascript document.getElementById('cmdGroup').disabled = false> </script>")
+            Me.Page.ClientScript.RegisterStartupScript(GetType(Project), "Group Button", "<script language=Javascript> document.getElementById('cmdGroup').disabled = false; </script>")
         Else
-            Me.Page.ClientScript.RegisterClientScriptBlock(GetType(Project), "Alert Message", "<script language=Javascript document.getElementById('cmdGroup').disabled = true> </script>")
+            Me.Page.ClientScript.RegisterStartupScript(GetType(Project), "Group Button", "<script language=Javascript> document.getElementById('cmdGroup').disabled = true; </script>")
         End If
         cmdGroup.Enabled = Session("AllowGroupToUse_Proj")
         lnkGroup.Enabled = Session("AllowGroupToUse_Proj")
@@ -64,7 +64,7 @@ Partial Public Class Project
         lblNetLaborBillAmt.Text = "Refresh"
         lblExtraLaborAmt.Text = "Refresh"
         lblTotLbrBillAmt.Text = "Refresh"
-        lblNonReimbExpCost.Text = "Refresh" & Chr(34)
+        lblNonReimbExpCost.Text = "Refresh"
         lblReimbExpCost.Text = "Refresh"
         lblTotExpCostAmt.Text = "Refresh"
         lblTotalCost.Text = "Refresh"
@@ -146,7 +146,9 @@ Partial Public Class Project
             oCmd.Dispose()
 
             iReturn = gf_DeleteRecord(Session("ProjectID"), "ProjectID", "Project", Session("gs_DataProvider"), CType(Session("cnGlobal"), OleDbConnection))
-            iReturn = gf_DeleteRecord(Session("ProjectID"), "ProjectID", "ProjectGroupDetail", Session("gs_DataProvider"), CType(Session("cnGlobal"), OleDbConnection))
+            If iReturn = 0 Then
+                iReturn = gf_DeleteRecord(Session("ProjectID"), "ProjectID", "ProjectGroupDetail", Session("gs_DataProvider"), CType(Session("cnGlobal"), OleDbConnection))
+            End If
 
             If iReturn = 0 Then
                 fp_PopulateProjectGrid(0)
@@ -163,8 +165,11 @@ Partial Public Class Project
             Exit Sub
 
         Catch ex As Exception
+            Me.Page.ClientScript.RegisterClientScriptBlock(GetType(Project), "Alert Message", "<script language=Javascript> alert('Status: The record could not be deleted.'); </script>")
+            Session("ProjectMode") = ""
             Exit Sub
         Finally
+            If oCmd IsNot Nothing Then oCmd.Dispose()
             oCmd = Nothing
             iReturn = 0
             sSQL = Nothing
@@ -289,7 +294,7 @@ Partial Public Class Project
             oCmd.Dispose()
             oCmd = Nothing
         Catch ex As Exception
-
+            Me.Page.ClientScript.RegisterClientScriptBlock(GetType(Project), "Alert Message", "<script language=Javascript> alert('Status: The search could not be completed.'); </script>")
         End Try
     End Sub
 #End Region
