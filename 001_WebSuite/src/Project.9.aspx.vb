@@ -94,11 +94,11 @@ Partial Public Class Project
 
 
                 mskRecurring.Text = 0D
-                If cmbFreq.SelectedValue = "" Then
+                If cmbFreq.SelectedValue <> "" Then
                     ' The helper receives lo_name and the result is written back to the field, so
                     ' whatever control it leaves in lo_name becomes cmbFreq.
                     lo_name = cmbFreq
-                    gf_HandleMissingComboItem(lo_name, cmbFreq.SelectedValue)
+                    gf_HandleMissingComboItem(lo_name, "")
                     cmbFreq = lo_name
                 End If
                 cmbBudget.SelectedValue = ""
@@ -178,12 +178,12 @@ Partial Public Class Project
                 ' not set to "Edit".
                 While lo_reader.Read
                     Session("ProjectMode") = "Edit"
-                    Session("ProjectID") = txtCode.Text & ":" & txtPhase.Text
                     ' Concatenating with "" turns a DBNull column into an empty string, which lets
                     ' a text box take a null column.
                     lblID.Text = lo_reader("ProjectID") & ""
                     txtCode.Text = lo_reader("ProjectCode") & ""
                     txtPhase.Text = lo_reader("ProjectPhase") & ""
+                    Session("ProjectID") = txtCode.Text & ":" & txtPhase.Text
                     txtName.Text = lo_reader("ProjectName") & ""
                     txtStreet.Text = lo_reader("ProjectStreet") & ""
                     txtStreet2.Text = lo_reader("ProjectStreet2") & ""
@@ -198,7 +198,7 @@ Partial Public Class Project
                     txtClientAjax.Text = lo_reader("ClientID") & ""
                     Session("pClientID") = txtClientAjax.Text
 
-                    If lo_reader("ProjectConType") <> "" Then
+                    If lo_reader("ProjectConType") & "" <> "" Then
                         lo_name = cmbContractType
                         gf_HandleMissingComboItem(lo_name, lo_reader("ProjectConType"))
                         cmbContractType = lo_name
@@ -230,7 +230,7 @@ Partial Public Class Project
 
                     txtMangr.Text = lo_reader("EmployeeID") & ""
 
-                    If lo_reader("ProjectStatus") <> "" Then
+                    If lo_reader("ProjectStatus") & "" <> "" Then
                         lo_name = cmbStatus
                         gf_HandleMissingComboItem(lo_name, lo_reader("ProjectStatus"))
                         cmbStatus = lo_name
@@ -317,7 +317,7 @@ Partial Public Class Project
                         ls_temp = lcmd_SQL.ExecuteScalar()
                         ' The term list is selected by the looked-up Name, so its item values must
                         ' be term names, not IDs.
-                        ddProjectTerm.SelectedValue = ls_temp.ToString
+                        ddProjectTerm.SelectedValue = ls_temp & ""
                     Else
                         ddProjectTerm.SelectedValue = ""
                     End If
@@ -527,7 +527,7 @@ Partial Public Class Project
                     Else
                         chkCtrlUnits.Checked = False
                     End If
-                    chkTaxExempted.Checked = CBool(lo_reader("NoTax") & "")
+                    chkTaxExempted.Checked = Not IsDBNull(lo_reader("NoTax")) AndAlso CBool(lo_reader("NoTax"))
                     ' This is reset to "0" for every loaded row, whatever the stored project
                     ' holds.
                     Session("CheckSameAsClient") = "0"
@@ -539,6 +539,7 @@ Partial Public Class Project
                 lo_reader = Nothing
             Catch ex As Exception
             Finally
+                If lo_reader IsNot Nothing Then lo_reader.Close()
                 lcmd_SQL.Dispose()
                 lcmd_SQL = Nothing
 
