@@ -149,7 +149,7 @@ Public Class ProjectClone
                 dtView.Rows.Add(lrsClone)
                 daView.Update(dtView)
 
-                gp_UpdateGroupTables(CType(Session("cnGlobal"), OleDbConnection), txtCloneID.Text, "Project", CType(Session("gs_DataProvider"), String), "")
+                gp_UpdateGroupTables(CType(Session("cnGlobal"), OleDbConnection), lsNewParentID, "Project", CType(Session("gs_DataProvider"), String), "")
                 lsSQL = "SELECT * FROM Project" & " WHERE (ParentProjectID = ? And ProjectIsPhase = -1) "
                 dtView.Clear()
                 daView.SelectCommand.CommandText = lsSQL
@@ -161,13 +161,13 @@ Public Class ProjectClone
                 For liRow = 0 To CType(dtView.Rows.Count - 1, Int16)
                     lrsClone = dtView.NewRow
                     lrsClone.ItemArray = dtView.Rows(liRow).ItemArray
-                    lrsClone.Item(0) = txtCloneCode.Text & ":" & CType(liRow, String)
+                    lrsClone.Item(0) = txtCloneCode.Text & ":" & lrsClone.Item("ProjectPhase").ToString
                     lrsClone.Item(1) = txtCloneCode.Text
                     lrsClone.Item("ParentProjectID") = txtCloneCode.Text & ":"
                     dtView.Rows.Add(lrsClone)
 
                     ' update group tables
-                    gp_UpdateGroupTables(CType(Session("cnGlobal"), OleDbConnection), txtCloneCode.Text & ":" & CType(liRow, String), "Project", CType(Session("gs_DataProvider"), String), "")
+                    gp_UpdateGroupTables(CType(Session("cnGlobal"), OleDbConnection), CType(lrsClone.Item(0), String), "Project", CType(Session("gs_DataProvider"), String), "")
                 Next
 
                 'MAKE SURE DATAADAPTER DATATABLE ROW STATES R MODIFIED
@@ -201,15 +201,14 @@ Public Class ProjectClone
 
             End If
             Page.ClientScript.RegisterClientScriptBlock(GetType(ProjectClone), "MyWin", "<script language=Javascript>window.close(); try{window.opener.RefreshOpener()}catch(e){window.close();};</script>")
-
-        Catch ex As Exception
-            Page.ClientScript.RegisterClientScriptBlock(GetType(ProjectClone), "Alert Message", "<script language=Javascript> alert('Status: Record used for Cloning is not available in the BillQuick Database. It may be deleted by another user.') </script>")
-        Finally
             txtCloneID.Text = ""
             txtCloneCode.Text = ""
             txtClonePhase.Text = ""
             txtCloneCode.Text = ""
             txtCloneDescrpt.Text = ""
+
+        Catch ex As Exception
+            Page.ClientScript.RegisterClientScriptBlock(GetType(ProjectClone), "Alert Message", "<script language=Javascript> alert('Status: Record used for Cloning is not available in the BillQuick Database. It may be deleted by another user.') </script>")
         End Try
     End Sub
 
@@ -225,6 +224,7 @@ Public Class ProjectClone
                 Return False
             End If
         Catch Excep As Exception
+            Throw
         Finally
             IsDupProject.Dispose()
         End Try
