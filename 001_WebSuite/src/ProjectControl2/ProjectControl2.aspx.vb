@@ -19,6 +19,10 @@ Partial Class Project_ProjectControl2
     End Property
 
     Protected Sub btnSave_Click(ByVal sender As Object, ByVal e As System.Web.UI.ImageClickEventArgs) Handles btnSave.Click
+        If (Not txtControlHours.Text.Trim.Equals(String.Empty) AndAlso Not IsNumeric(txtControlHours.Text)) OrElse (Not txtControlUnits.Text.Trim.Equals(String.Empty) AndAlso Not IsNumeric(txtControlUnits.Text)) Then
+            Page.ClientScript.RegisterStartupScript(Me.Page.GetType(), "Alert1Message", "<script language=Javascript>alert('Please enter a numeric value.') </script>")
+            Exit Sub
+        End If
         Obj_ProjCtrl2.EmployeeID = txtEmployee.Text
         Obj_ProjCtrl2.ProjectID = txtProject.Text
         Obj_ProjCtrl2.ExpenseID = txtExpense.Text
@@ -41,6 +45,10 @@ Partial Class Project_ProjectControl2
 
     End Sub
     Protected Sub lnkSave_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles lnkSave.Click
+        If (Not txtControlHours.Text.Trim.Equals(String.Empty) AndAlso Not IsNumeric(txtControlHours.Text)) OrElse (Not txtControlUnits.Text.Trim.Equals(String.Empty) AndAlso Not IsNumeric(txtControlUnits.Text)) Then
+            Page.ClientScript.RegisterStartupScript(Me.Page.GetType(), "Alert1Message", "<script language=Javascript>alert('Please enter a numeric value.') </script>")
+            Exit Sub
+        End If
         Obj_ProjCtrl2.EmployeeID = txtEmployee.Text
         Obj_ProjCtrl2.ProjectID = txtProject.Text
         Obj_ProjCtrl2.ExpenseID = txtExpense.Text
@@ -87,6 +95,12 @@ Partial Class Project_ProjectControl2
             Response.Write("<center><font face=Arial><b>You don't have VelroVio Permissions to access this page.<br>Please contact your System Administrator.<br>Thank You!")
             Response.End()
         End If
+        If Page.IsPostBack AndAlso Session.Item("gb_SecurityOn") = True Then
+            If Session.Item("PCSecurity")(0) = 0 Then
+                Response.Write("<left><font face=Arial><b>You don't have VelroVio Permissions to access this page.<br>Please contact your System Administrator.<br>Thank You!")
+                Response.End()
+            End If
+        End If
         If Obj_ProjCtrl2 Is Nothing Then
             If Session.Item("gs_DataProvider").ToUpper = "JET" Then
                 Obj_ProjCtrl2 = New GALNOREX_EmployeeProjectData.EmployeeProjectData(Session.Item("cnGlobal"), BQENUMS.DORVEDOR_DataBaseType.MSAccess)
@@ -115,7 +129,7 @@ Partial Class Project_ProjectControl2
         End With
 
 
-        If Session.Item("ProjIdSelecte") <> "" Then
+        If Not Page.IsPostBack AndAlso Session.Item("ProjIdSelecte") <> "" Then
             If Session.Item("Viewby") = Session.Item("gs_Project_CusLabels_0") Then
                 txtProject.Text = CType(Session.Item("ProjIdSelecte"), String)
             ElseIf Session.Item("Viewby") = Session.Item("gs_Employee_CusLabels_0") Then
@@ -269,7 +283,7 @@ Partial Class Project_ProjectControl2
             gridEmpControlData.DataSource = dataview1
             gridEmpControlData.DataBind()
         Catch ex As Exception
-
+            Page.ClientScript.RegisterStartupScript(Me.Page.GetType(), "GridErrorMessage", "<script language=Javascript>alert('Unable to display the data.') </script>")
         End Try
 
         Dim UserManager As New UserManagement
