@@ -8,9 +8,9 @@ Public Class ProjectHistory
     ''' </summary>
     Dim sortField As String = String.Empty
     ''' <summary>
-    ''' Because it is Shared, one value is kept for the whole application, not per user or per page.
+    ''' It is saved in ViewState between postbacks, so each page keeps its own value.
     ''' </summary>
-    Shared toggle As Boolean
+    Dim toggle As Boolean
 
     Private Sub Page_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         ' The check passes only when Session("ID") matches this session's ID. Otherwise a plain
@@ -152,7 +152,7 @@ Public Class ProjectHistory
                 Next
             Else
                 l_cnGlobal = Session("cnGlobal")
-                tblHist = mdlGProc.gf_GetDataTable(l_cnGlobal, ls_SQL, PageNumber, l_intPageSize, 10, False)
+                tblHist = mdlGProc.gf_GetDataTable(l_cnGlobal, ls_SQL, 0, l_intPageSize, 10, False)
             End If
             If tblHist IsNot Nothing Then
                 Dim objView As New DataView(tblHist)
@@ -160,13 +160,17 @@ Public Class ProjectHistory
                 objView.Sort = "Invoice, TranDate"
                 ' sortField is empty on every request except one raised by a header sort.
                 If sortField <> "" Then
+                    toggle = (ViewState("toggle") IsNot Nothing AndAlso CBool(ViewState("toggle")))
                     If toggle Then
-                        objView.Sort = sortField
+                        objView.Sort = sortField & " DESC"
                     Else
                         objView.Sort = sortField
                     End If
                     toggle = Not toggle
+                    ViewState("toggle") = toggle
                 End If
+                ' The grid pages the sorted rows itself, so every page comes from the same sorted list.
+                grdProjectHistory.AllowCustomPaging = False
                 grdProjectHistory.DataSource = objView
                 grdProjectHistory.DataBind()
             End If
@@ -199,7 +203,7 @@ Public Class ProjectHistory
     End Sub
     Protected Sub grdProjectHistory_PageIndexChanged(ByVal source As Object, ByVal e As System.Web.UI.WebControls.DataGridPageChangedEventArgs) Handles grdProjectHistory.PageIndexChanged
         grdProjectHistory.CurrentPageIndex = e.NewPageIndex
-        fp_FillHistoryGrid()
+        fp_FillHistoryGrid(grdProjectHistory.CurrentPageIndex)
     End Sub
 
     Protected Sub grdProjectHistory_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles grdProjectHistory.SelectedIndexChanged
