@@ -76,7 +76,7 @@ Partial Public Class Report_View
                 .Item("Use Encryption for Data") = "0"
             End With
 
-            With crReportConnectionInfos.Item(0).Attributes
+            With crReportConnectionInfos.Item(lInd).Attributes
                 ' QE_DatabaseName follows the same archive rule as Initial Catalog, so both name
                 ' the same catalog.
                 If fs_ArchiveConnectString = "" Then
@@ -206,7 +206,7 @@ Partial Public Class Report_View
                         ' it is searched for one folder deep under Reports, and if that fails
                         ' Report_Name holds the error message text, because no File.Exists
                         ' fallback follows.
-                        Session("Report_Name") = CheckFileExists(Request.PhysicalApplicationPath & "\Invoices\Fixed Invoice.rpc")
+                        Session("Report_Name") = CheckFileExists(Request.PhysicalApplicationPath & "\Invoices\Fixed Invoices\Fixed Invoice.rpc")
                     End If
                 ElseIf Session("IR_ContractType") = "JOINT" Then
                     'check to see if project is using custom invoice file
@@ -362,9 +362,9 @@ Partial Public Class Report_View
 
         Dim FileToReturn As String
         Try
-            ' EndsWith is case-sensitive here, so "Fixed(sql).rpc" becomes "Fixed(sql)(SQL).rpc".
+            ' EndsWith ignores case here, so "Fixed(sql).rpc" is left as is.
             ' "Fixed.rpc" becomes "Fixed(SQL).rpc", and "Fixed(SQL).rpc" is left as is.
-            If Not Path.GetFileNameWithoutExtension(pReportFileWithPath).EndsWith("(SQL)") Then
+            If Not Path.GetFileNameWithoutExtension(pReportFileWithPath).EndsWith("(SQL)", StringComparison.OrdinalIgnoreCase) Then
                 FileToReturn = Path.GetDirectoryName(pReportFileWithPath) & "\" & _
                                Path.GetFileNameWithoutExtension(pReportFileWithPath) & _
                                "(SQL)" & Path.GetExtension(pReportFileWithPath)
