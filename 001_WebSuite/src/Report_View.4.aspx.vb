@@ -131,8 +131,8 @@ Partial Public Class Report_View
 
             Sel_Formula = Sel_Formula.Replace(" or ", " OR ")
             Sel_Formula = Sel_Formula.Replace(" Or ", " OR ")
-            Sel_Formula = Sel_Formula.Replace(")or ", ") AND ")
-            Sel_Formula = Sel_Formula.Replace(")Or ", ") AND ")
+            Sel_Formula = Sel_Formula.Replace(")or ", ") OR ")
+            Sel_Formula = Sel_Formula.Replace(")Or ", ") OR ")
 
             Sel_Formula = Sel_Formula.Replace(" in ", " IN ")
             Sel_Formula = Sel_Formula.Replace(" In ", " IN ")
@@ -146,8 +146,8 @@ Partial Public Class Report_View
 
             Sel_Formula = Sel_Formula.Replace(" to ", " TO ")
             Sel_Formula = Sel_Formula.Replace(" To ", " TO ")
-            Sel_Formula = Sel_Formula.Replace(")to ", ") AND ")
-            Sel_Formula = Sel_Formula.Replace(")To ", ") AND ")
+            Sel_Formula = Sel_Formula.Replace(")to ", ") TO ")
+            Sel_Formula = Sel_Formula.Replace(")To ", ") TO ")
 
             Sel_Formula = Sel_Formula.Replace("   AND  ", " AND ")
             Sel_Formula = Sel_Formula.Replace("  AND ", " AND ")
@@ -301,7 +301,8 @@ Partial Public Class Report_View
             While count < Sel_Formula.Length - 1
                 If Sel_Formula.Substring(count, 2) = ">=" Or Sel_Formula.Substring(count, 2) = "<=" Then
                     If Not Sel_Formula.Substring(count - 1, 1) = " " Then
-                        Sel_Formula.Insert(count, " ")
+                        Sel_Formula = Sel_Formula.Insert(count, " ")
+                        count = count + 1
                     End If
                     If Not Sel_Formula.Substring(count + 2, 1) = " " Then
                         Sel_Formula = Sel_Formula.Insert(count + 2, " ")
@@ -368,7 +369,7 @@ Partial Public Class Report_View
                         End If
 
 
-                        If Not Field_name_arr(count).Length - Field_name_arr(count).IndexOf(" <= DATE ") - 9 = 0 Then
+                        If Field_name_arr(count).IndexOf(" <= DATE ") >= 0 AndAlso Not Field_name_arr(count).Length - Field_name_arr(count).IndexOf(" <= DATE ") - 9 = 0 Then
                             tempDateVal_l = Field_name_arr(count).Substring(Field_name_arr(count).IndexOf(" <= DATE ") + 9, Field_name_arr(count).Length - Field_name_arr(count).IndexOf(" <= DATE ") - 9)
                         End If
 
