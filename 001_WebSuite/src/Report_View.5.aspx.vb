@@ -165,13 +165,13 @@ Partial Public Class Report_View
             ElseIf strFilterName = "ParentProjectID".ToUpper Then
                 strFilterNewName = "Parent Project ID"
             ElseIf strFilterName = "EmpOther1".ToUpper Or strFilterName = "EmpOther2".ToUpper Or strFilterName = "EmpOther3".ToUpper Or strFilterName = "EmpOther4".ToUpper Or strFilterName = "EmpOther5".ToUpper Then
-                ' The digit is the last character of FilterName as passed, not of the trimmed
-                ' copy, so "EmpOther3" gives "Employee Other 3".
-                strFilterNewName = "Employee Other " & FilterName.Substring(FilterName.Length - 1, 1)
+                ' The digit is the last character of the trimmed copy, so "EmpOther3" gives
+                ' "Employee Other 3".
+                strFilterNewName = "Employee Other " & strFilterName.Substring(strFilterName.Length - 1, 1)
             ElseIf strFilterName = "ClientOther1".ToUpper Or strFilterName = "ClientOther2".ToUpper Or strFilterName = "ClientOther3".ToUpper Or strFilterName = "ClientOther4".ToUpper Or strFilterName = "ClientOther5".ToUpper Then
-                strFilterNewName = "Client Other " & FilterName.Substring(FilterName.Length - 1, 1)
+                strFilterNewName = "Client Other " & strFilterName.Substring(strFilterName.Length - 1, 1)
             ElseIf strFilterName = "ProjectOther1".ToUpper Or strFilterName = "ProjectOther2".ToUpper Or strFilterName = "ProjectOther3".ToUpper Or strFilterName = "ProjectOther4".ToUpper Or strFilterName = "ProjectOther5".ToUpper Or strFilterName = "ProjectOther6".ToUpper Or strFilterName = "ProjectOther7".ToUpper Then
-                strFilterNewName = "Project Other " & FilterName.Substring(FilterName.Length - 1, 1)
+                strFilterNewName = "Project Other " & strFilterName.Substring(strFilterName.Length - 1, 1)
             ElseIf strFilterName = "PayMethod".ToUpper Then
                 strFilterNewName = "Payment Method"
             Else
