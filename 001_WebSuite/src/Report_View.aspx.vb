@@ -106,7 +106,7 @@ Partial Public Class Report_View
                 Session("CalledFrom") = "Billing\InvReview.aspx"
                 ' Nothing concatenated with "" gives "", so a missing session value counts as no
                 ' selection.
-                If Session("IR_ContractType") & "".Trim = "" Then
+                If (Session("IR_ContractType") & "").Trim = "" Then
                     Label1.Visible = True
                     Label1.Text = "Please select an Invoice before printing"
                     CrystalReportViewer1.Visible = False
@@ -148,7 +148,7 @@ Partial Public Class Report_View
 
             ElseIf Session("Report_Name") = "BR" Then
                 Session("CalledFrom") = "Billing\BReview.aspx"
-                If Session("BR_TEDProjectID") & "".Trim = "" Then
+                If (Session("BR_TEDProjectID") & "").Trim = "" Then
                     Label1.Visible = True
                     Label1.Text = "Please select a Bill before printing"
                     CrystalReportViewer1.Visible = False
