@@ -6,7 +6,7 @@ Partial Public Class Reviewer
 #Region "Global Variables"
     Private fs_MaxRecords As Integer
     Dim dt As New DataTable
-    Shared bToggle As Boolean
+    Dim bToggle As Boolean
     Dim sortField As String = String.Empty
     Dim ls_tempdatefrom As String
     Dim ls_tempdateto As String
@@ -24,6 +24,7 @@ Partial Public Class Reviewer
             Response.Write("<center><font face=Arial><b>Session has been expired<br>Please login again.")
             Response.End()
         End If
+        fs_MaxRecords = gf_GetSettings(CType(Session("cnGlobal"), OleDb.OleDbConnection), "MAX_RECORDS", Session("MaximumRecords"), False, "")
         If Not Page.IsPostBack Then
             Call fp_GetTimeCardUserSecurity(Session("gs_UserID"))
             Call fp_GetExpenseLogUserSecurity(Session("gs_UserID"))
@@ -55,7 +56,6 @@ Partial Public Class Reviewer
             imgListTo.Attributes.Add("onmouseover", "javascript:btn_onmouseover(this,'../imagesButton2007/ListGlow.gif')")
             imgListTo.Attributes.Add("onmouseout", "javascript:btn_onmouseout(this,'../imagesButton2007/List.gif')")
         End If
-        fs_MaxRecords = gf_GetSettings(CType(Session("cnGlobal"), OleDb.OleDbConnection), "MAX_RECORDS", Session("MaximumRecords"), False, "")
     End Sub
 #End Region
 #Region "Fill Combo Boxes"
@@ -523,6 +523,11 @@ Partial Public Class Reviewer
         'Replacing two bars with placeholders
         ls_Security = ls_Security.Replace("||", "|1|").Replace("||", "|1|").Replace("||", "|1|")
 
+        'Checking if the first character contains a bar. If it does remove it.
+        If Left(ls_Security, 1) = "|" Then
+            ls_Security = Mid(ls_Security, 2, ls_Security.Length - 2)
+        End If
+
         'Populate Array
         Dim li_Counter As Short
         li_SecCounter = 0
@@ -589,9 +594,9 @@ Partial Public Class Reviewer
 
             If Session("TEAllowRead") = True And Session("ELAllowRead") = True Then
                 ls_Query = ff_getTEQuery() & " UNION " & ff_getELQuery()
-            ElseIf Session("TEAllowRead") = False Then
+            ElseIf Session("TEAllowRead") = False And Session("ELAllowRead") = True Then
                 ls_Query = ff_getELQuery()
-            ElseIf Session("ELAllowRead") = False Then
+            ElseIf Session("ELAllowRead") = False And Session("TEAllowRead") = True Then
                 ls_Query = ff_getTEQuery()
             End If
 
@@ -615,6 +620,7 @@ Partial Public Class Reviewer
 
             If sortField <> "" Then
                 dv.Sort = ""
+                bToggle = CBool(ViewState("bToggle"))
                 If bToggle Then
                     dv.Sort = sortField & " DESC "
                 Else
@@ -623,6 +629,7 @@ Partial Public Class Reviewer
 
                 'Simply toggle the bToggle search flag
                 bToggle = Not bToggle
+                ViewState("bToggle") = bToggle
             End If
 
             grdReviewer.DataSource = Nothing
@@ -1142,6 +1149,7 @@ Partial Public Class Reviewer
             gf_ExecuteQuery(CType(Session("cnGlobal"), OleDb.OleDbConnection), ls_SelectedApproveList)
 
         Catch ex As Exception
+            Page.ClientScript.RegisterClientScriptBlock(GetType(Reviewer), "Approve Message", "<script language=Javascript> alert('The selected records could not be approved.'); </script>")
         End Try
 
         Call fp_PopulateTEReviewerGrid(grdReviewer.CurrentPageIndex, True)
