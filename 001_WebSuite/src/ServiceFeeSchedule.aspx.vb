@@ -12,12 +12,12 @@ Public Class ServiceFeeSchedule : Inherits System.Web.UI.Page
     '*********************************************************************************
 
     Dim con As New OleDbConnection
-    Private Shared b_AllowRead As Boolean
-    Private Shared b_AllowUpdate As Boolean
-    Private Shared b_AllowDeleteSFS As Boolean
-    Private Shared b_AllowDeleteSFS_Row As Boolean
-    Private Shared b_AllowAddNew As Boolean
-    Private Shared b_AllowPrint As Boolean
+    Private b_AllowRead As Boolean
+    Private b_AllowUpdate As Boolean
+    Private b_AllowDeleteSFS As Boolean
+    Private b_AllowDeleteSFS_Row As Boolean
+    Private b_AllowAddNew As Boolean
+    Private b_AllowPrint As Boolean
     Protected UserResponse As String
 
 #Region " Web Form Designer Generated Code "
@@ -360,8 +360,14 @@ Public Class ServiceFeeSchedule : Inherits System.Web.UI.Page
         Session("BRvalue") = txtNewBillRate.Text
         Session("CRvalue") = txtNewCostRate.Text
         If txtEmp.Text <> "" Then
-            Session("OrgBR") = fp_GetRateforEmp(strEmp, "BR")
-            Session("orgCR") = fp_GetRateforEmp(strEmp, "CR")
+            Try
+                Session("OrgBR") = fp_GetRateforEmp(strEmp, "BR")
+                Session("orgCR") = fp_GetRateforEmp(strEmp, "CR")
+            Catch ex As Exception
+                Session("OrgBR") = ""
+                Session("orgCR") = ""
+                Page.ClientScript.RegisterClientScriptBlock(GetType(ServiceFeeSchedule), "Alert Message", "<script language=Javascript> alert('Employee rates could not be read.' ); </script>")
+            End Try
         End If
     End Sub
 
@@ -842,6 +848,7 @@ Public Class ServiceFeeSchedule : Inherits System.Web.UI.Page
                 SFSGrid.DataBind()
             End If
         Catch ex As Exception
+            Page.ClientScript.RegisterClientScriptBlock(GetType(ServiceFeeSchedule), "Alert Message", "<script language=Javascript> alert('Your search could not be completed.' ); </script>")
         End Try
     End Sub
     Private Sub CheckFindMode()
@@ -1159,6 +1166,7 @@ Public Class ServiceFeeSchedule : Inherits System.Web.UI.Page
             End If
 
         Catch ex As Exception
+            Throw
         End Try
 
     End Function
