@@ -62,7 +62,7 @@ Partial Public Class SettingsNavigator
 
             ' This cuts the request URL at its last slash, so a request for
             ' .../app/SettingsNavigator.aspx gives .../app.
-            Dim strWebAppPath As String = Request.Url.OriginalString.Substring(0, Request.Url.OriginalString.LastIndexOf("/"))
+            Dim strWebAppPath As String = Request.Url.GetLeftPart(UriPartial.Path).Substring(0, Request.Url.GetLeftPart(UriPartial.Path).LastIndexOf("/")).Replace("'", "%27")
             Dim strAbsWebAppPath As String = strWebAppPath + "/default.aspx"
             ' Backslashes in the physical folder path become forward slashes so that they are
             ' not read as escapes inside the JavaScript string below.
