@@ -490,6 +490,7 @@ Public Class SubmitForm
             dr = Nothing
         Catch ex As Exception
             Dim se As String = ex.Message
+            Throw
         End Try
     End Sub
 
