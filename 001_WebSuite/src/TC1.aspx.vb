@@ -77,7 +77,6 @@ Partial Class TC1_AJAX
             Session("IGNORE_OTRatesFor_COMP_VAC_SICK_HOL") = True
             IGNORE_OTRatesFor_COMP_VAC_SICK_HOL = True
         Else
-            Session("IGNORE_OTRatesFor_COMP_VAC_SICK_HOL") = False
             IGNORE_OTRatesFor_COMP_VAC_SICK_HOL = False
         End If
 
@@ -111,7 +110,9 @@ Partial Class TC1_AJAX
             If txtTETax3.Text <> "" Then aTimeEntries.Tax3 = CType(txtTETax3.Text, Double)
             aTimeEntries.ActivityTable = gf_GetDataTable(CType(Session("cnGlobal"), OleDb.OleDbConnection), "Select * FROM Activity WHERE ActivityID='" & txtActivity.Text.Replace("'", "''") & "'", 0, 10, 10, False)
         Else
-            aTimeEntries.ActivityTable = gf_GetDataTable(CType(Session("cnGlobal"), OleDb.OleDbConnection), "Select * FROM Activity WHERE ActivityID='" & txtActivity.Text.Replace("'", "''") & "'", 0, 10, 10, False)
+            Dim dtActivity As DataTable = gf_GetDataTable(CType(Session("cnGlobal"), OleDb.OleDbConnection), "Select * FROM Activity WHERE ActivityID='" & txtActivity.Text.Replace("'", "''") & "'", 0, 10, 10, False)
+            If dtActivity.Rows.Count = 0 Then Return False
+            aTimeEntries.ActivityTable = dtActivity
 
             If Not IsDBNull(aTimeEntries.ActivityTable.Rows(0)("Tax1_Rate")) Then
                 aTimeEntries.Tax1 = aTimeEntries.ActivityTable.Rows(0)("Tax1_Rate")
@@ -162,7 +163,7 @@ Partial Class TC1_AJAX
 
         If txtTEBillRate.Text <> "" Then aTimeEntries.BillRate = CType(txtTEBillRate.Text, Double)
         If txtTECostRate.Text <> "" Then aTimeEntries.CostRate = CType(txtTECostRate.Text, Double)
-        aTimeEntries.IGNORE_OTRatesFor_COMP_VAC_SICK_HOL = CType(Session("IGNORE_OTRatesFor_COMP_VAC_SICK_HOL"), Boolean)
+        aTimeEntries.IGNORE_OTRatesFor_COMP_VAC_SICK_HOL = IGNORE_OTRatesFor_COMP_VAC_SICK_HOL
 
         If txtaHours.Text <> "" Then aTimeEntries.aHours = CType(txtaHours.Text, Double)
         If txtTEHours.Text <> "" Then aTimeEntries.TEHours = CType(txtTEHours.Text, Double)
