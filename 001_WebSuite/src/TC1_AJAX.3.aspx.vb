@@ -299,7 +299,9 @@ Partial Public Class TC1_AJAX
 
         ' After saving, Save is disabled and the grid is refreshed. In add-new mode a blank entry
         ' opens; otherwise the form is covered and only New stays enabled.
+        Dim blnMissing As Boolean = txtActivity.Text.Trim.Equals(String.Empty) Or txtEmpProj.Text.Trim.Equals(String.Empty) Or txtEmpProj2.Text.Trim.Equals(String.Empty)
         fp_Save()
+        If blnMissing Then Exit Sub
         cmdSave.Enabled = False
         lnkSave.Enabled = False
         fp_Refresh(0)
@@ -321,7 +323,9 @@ Partial Public Class TC1_AJAX
     End Sub
     Private Sub cmdSave_Click(ByVal sender As System.Object, ByVal e As System.Web.UI.ImageClickEventArgs) Handles cmdSave.Click
 
+        Dim blnMissing As Boolean = txtActivity.Text.Trim.Equals(String.Empty) Or txtEmpProj.Text.Trim.Equals(String.Empty) Or txtEmpProj2.Text.Trim.Equals(String.Empty)
         fp_Save()
+        If blnMissing Then Exit Sub
         cmdSave.Enabled = False
         lnkSave.Enabled = False
         fp_Refresh(0)
