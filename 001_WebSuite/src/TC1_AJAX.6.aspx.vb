@@ -200,9 +200,11 @@ Partial Public Class TC1_AJAX
             ls_hrs = "0"
         End If
 
-        ' CInt rounds to a whole number using banker's rounding, so "37.5" becomes 38 and "38.5"
-        ' becomes 38. Fractional standard hours are not kept.
-        ln_EmplHrs = CInt(ls_hrs)
+        ' CSng keeps fractional standard hours, so "37.5" stays 37.5.
+        ln_EmplHrs = CSng(ls_hrs)
+        If ls_AutoOTCheck = "" Then
+            ls_AutoOTCheck = "False"
+        End If
         ' Daily and weekly overtime checks run only when the employee's AutoOTCheck value is true.
         If CBool(ls_AutoOTCheck) = True Then
             sSQLCmd = "SELECT StandardDayHours FROM Employee " & _
@@ -213,7 +215,7 @@ Partial Public Class TC1_AJAX
                 ls_hrs = "0"
             End If
 
-            ln_Hrs = CInt(ls_hrs)
+            ln_Hrs = CSng(ls_hrs)
             ' A blank or zero daily standard skips the daily check.
             If ln_Hrs > 0 Then
                 'OT check. See if more than X hrs a day
@@ -224,12 +226,12 @@ Partial Public Class TC1_AJAX
                     sSQLCmd = "SELECT SUM(TimeEntry.aHours) " & _
                             "FROM TimeEntry " & _
                             "WHERE EmployeeID = '" & ls_EmployeeID & _
-                            "' AND TimeEntry.TEDate = '" & ldtWeekLastDate & "';"
+                            "' AND TimeEntry.TEDate = '" & ldtWeekLastDate.ToString("yyyy-MM-dd'T'HH:mm:ss", System.Globalization.CultureInfo.InvariantCulture) & "';"
                 Else
                     sSQLCmd = "SELECT SUM(TimeEntry.aHours) " & _
                             "FROM TimeEntry " & _
                             "WHERE EmployeeID = '" & ls_EmployeeID & _
-                            "' AND TimeEntry.TEDate = #" & ldtWeekLastDate & "#;"
+                            "' AND TimeEntry.TEDate = #" & ldtWeekLastDate.ToString("MM/dd/yyyy HH:mm:ss", System.Globalization.CultureInfo.InvariantCulture) & "#;"
                 End If
                 cmdQuery.CommandText = sSQLCmd
                 ' SUM returns DBNull when no rows match. In that case the variable keeps its
@@ -297,6 +299,8 @@ Partial Public Class TC1_AJAX
                 cmdQuery.CommandText = sSQLCmd
                 If Not IsDBNull(cmdQuery.ExecuteScalar) Then
                     sngSumHrsWeekTE = cmdQuery.ExecuteScalar
+                Else
+                    sngSumHrsWeekTE = 0
                 End If
 
                 sngSumHrsWeekTE2 = sngSumHrsWeekTE
@@ -349,6 +353,8 @@ Partial Public Class TC1_AJAX
             cmdQuery.CommandText = sSQLCmd
             If Not IsDBNull(cmdQuery.ExecuteScalar) Then
                 sngSumHrsWeekTE = cmdQuery.ExecuteScalar
+            Else
+                sngSumHrsWeekTE = 0
             End If
 
             sngSumHrsWeekTE2 = sngSumHrsWeekTE
