@@ -291,7 +291,9 @@ Partial Public Class TC1_AJAX
 			obj_GetDataTable.CurrentEmployeeID = txtEmpProj2.Text
 			obj_GetDataTable.CurrentProjectID = txtEmpProj.Text
 
-			If CType(sender, TextBox).ID = "txtEmpProj" Then
+			If sender Is Nothing Then
+
+			ElseIf CType(sender, TextBox).ID = "txtEmpProj" Then
 				Session("gs_TC1FocusID") = "txtEmpProj2"
 			Else
 				Session("gs_TC1FocusID") = "txtActivity"
