@@ -221,6 +221,7 @@ Partial Public Class TC2
             Label1.Visible = False
             Label2.Visible = False
 
+            On Error GoTo 0
             ' When security is on, cmdNew is enabled only if giTEAllowAddNew is set. The handler
             ' is called directly with Nothing for e, so it must not read its EventArgs.
             If cmdNew.Enabled = True Then
@@ -231,10 +232,12 @@ Partial Public Class TC2
             mdlGProc.gp_SetDDmonthDDdayLocation(ddMonth, ddDay)
             mdlGProc.gp_SetDDmonthDDdayLocation(ddMonth2, ddDay2)
         Else 'postback
-            ' ASP.NET does not load posted values into a ReadOnly TextBox, and setSecurity can
-            ' make the description read-only, so the posted text is copied back here by hand.
+            ' ASP.NET does not load posted values into a ReadOnly TextBox, so the posted text is
+            ' copied back here by hand. The description is copied only when setSecurity left it editable.
             txtProjectName.Text = Request.Form("txtProjectName")
-            txtTEDescription.Text = Request.Form("txtTEDescription")
+            If Not txtTEDescription.ReadOnly Then
+                txtTEDescription.Text = Request.Form("txtTEDescription")
+            End If
         End If
     End Sub
 
