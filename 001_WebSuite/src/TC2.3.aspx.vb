@@ -81,7 +81,7 @@ Partial Public Class TC2
             IGNORE_OTRatesFor_COMP_VAC_SICK_HOL = True
         Else
             IGNORE_OTRatesFor_COMP_VAC_SICK_HOL = False
-            Session("IGNORE_OTRatesFor_COMP_VAC_SICK_HOL") = False
+            'The session-wide setting is kept as configured for later entries
         End If
 
         Dim TE As GALNOREX_TimeEntry.TimeEntry
@@ -128,10 +128,11 @@ Partial Public Class TC2
                     rdrBudget.Close()
                     sSQL = "SELECT EmployeeGroupDetail.EmployeeID FROM BudgetActivity INNER JOIN EmployeeGroupDetail "
                     sSQL &= "ON BudgetActivity.EGID = EmployeeGroupDetail.EGID WHERE "
-                    sSQL &= "((BudgetActivity.BudgetID = ?));"
+                    sSQL &= "((BudgetActivity.BudgetID = ?) AND (EmployeeGroupDetail.EmployeeID = ?));"
                     cmdBudget.CommandText = sSQL
                     cmdBudget.Parameters.Clear()
                     cmdBudget.Parameters.AddWithValue("@BudgetID", strBudget)
+                    cmdBudget.Parameters.AddWithValue("@EmployeeID", TE.EmployeeID & "")
                     rdrBudget = cmdBudget.ExecuteReader()
 
                     If Not rdrBudget.Read() Then
