@@ -74,7 +74,7 @@ Partial Class TC2
 skip:
         ' Leaves with the default False and shows no message, so the entry is not saved.
         If Me.Session("AllowNegTE") = False And _
-            (CDbl(txtaHours.Text.Trim) < 0 Or CDbl(txtTEHours.Text.Trim) < 0) Then
+            ((txtaHours.Text.Trim <> "" AndAlso CDbl(txtaHours.Text.Trim) < 0) Or (txtTEHours.Text.Trim <> "" AndAlso CDbl(txtTEHours.Text.Trim) < 0)) Then
             'User is not allowed to insert negative time entries
             Exit Function
         End If
@@ -380,7 +380,7 @@ skip:
 
             End If
             If Not IsDBNull(objTimeEntry.StopTime) Then
-                mystartitem = Me.ddStartTime.Items.FindByValue(objTimeEntry.StopTime.ToShortTimeString)
+                mystartitem = Me.ddStopTime.Items.FindByValue(objTimeEntry.StopTime.ToShortTimeString)
                 If Not mystartitem Is Nothing Then
                     ddStopTime.SelectedValue = mystartitem.ToString
                 End If
