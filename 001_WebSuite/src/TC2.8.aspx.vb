@@ -317,7 +317,7 @@ Partial Public Class TC2
       lsUser = UCase(Session("gs_UserID"))
       'TC WEEKVIEW
       Session("TCWV_EmployeeListSortField") = (gf_GetSettings(Session("cnGlobal"), "TCWV_EMP_SORTFLD", "EmployeeID", True, lsUser))
-      strSelectOrder = gf_GetSettings(Session("cnGlobal"), "TCWV_GRD_SORTFLD", "ASC", True, Session(""))
+      strSelectOrder = gf_GetSettings(Session("cnGlobal"), "TCWV_GRD_SORTFLD", "ASC", True, lsUser)
       Session("TCWV_GridSortOrder") = strSelectOrder
       Session("TCWV_ProjectListSortField") = (gf_GetSettings(Session("cnGlobal"), "TCWV_PROJ_SORTFLD", "ProjectID", True, lsUser))
       Session("TCWV_ActivityListSortField") = (gf_GetSettings(Session("cnGlobal"), "TCWV_ACTIVITY_SORTFLD", "ActivityID", True, lsUser))
