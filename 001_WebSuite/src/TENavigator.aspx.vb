@@ -96,6 +96,9 @@ Partial Class TENavigator
         imgTimer.Enabled = Session("MainSecurity_TIMER")
         lblTimer.Enabled = Session("MainSecurity_TIMER")
         lnkSearchRec.Enabled = Session("MainSecurity_SEARCH")
+        If Not lnkSearchRec.Enabled Then
+            lnkSearchRec.Attributes.Remove("href")
+        End If
         imgSimpleTE.Enabled = Session("MainSecurity_TC")
         lblSimpleTE.Enabled = Session("MainSecurity_TC")
 
@@ -229,7 +232,7 @@ Partial Class TENavigator
         DataReader = Command.ExecuteReader
         Dim LItms As ListItem
         Try
-            ' If a read fails, the error is swallowed and rows added so far stay in the list.
+            ' If a read fails, rows added so far stay in the list and an alert is shown.
             While DataReader.Read
                 LItms = New ListItem
                 LItms.Text = DataReader("EmpName") & " - " & DataReader("CountOfELID") & " Expense Entries."
@@ -239,7 +242,8 @@ Partial Class TENavigator
                 Me.TEList.Items.Add(LItms)
             End While
         Catch ex As Exception
-            'Do nothing. Error in Query Issue.
+            'Error in Query Issue. Tell the user the list may be incomplete.
+            ClientScript.RegisterClientScriptBlock(GetType(TENavigator), "List Error", "<script language=Javascript> alert('The pending list could not be loaded completely.'); </script>")
         Finally
             If Not DataReader Is Nothing Then
                 DataReader.Close()
@@ -281,7 +285,8 @@ Partial Class TENavigator
                 Me.TEList.Items.Add(LItms)
             End While
         Catch ex As Exception
-            'Do nothing. Error in Query Issue.
+            'Error in Query Issue. Tell the user the list may be incomplete.
+            ClientScript.RegisterClientScriptBlock(GetType(TENavigator), "List Error", "<script language=Javascript> alert('The pending list could not be loaded completely.'); </script>")
         Finally
             If Not DataReader_TE Is Nothing Then
                 DataReader_TE.Close()
