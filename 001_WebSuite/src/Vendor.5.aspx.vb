@@ -78,7 +78,11 @@ Partial Public Class Vendor_Vendor
             If Session("txtOverHeadMult") = "0" Then
                 Session("txtOverHeadMult") = "1"
             End If
-            lstr_sql = lstr_sql + "OverheadFactor = " & Math.Abs(CDbl(IIf(txtOverHeadMult.Text.Trim.Equals(String.Empty), 0.0, txtOverHeadMult.Text.Trim))) & ", "
+            Dim ldbl_OverHeadMult As Double = Math.Abs(CDbl(IIf(txtOverHeadMult.Text.Trim.Equals(String.Empty), 0.0, txtOverHeadMult.Text.Trim)))
+            If ldbl_OverHeadMult = 0 Then
+                ldbl_OverHeadMult = 1
+            End If
+            lstr_sql = lstr_sql + "OverheadFactor = " & ldbl_OverHeadMult & ", "
 
             If ddHireMonth.SelectedValue = "MM" Or ddHireDay.SelectedValue = "DD" Or ddHireYear.SelectedValue = "YYYY" Then
                 ls_empHireDate = gf_ConvertDateToString(System.DateTime.Today.Day, System.DateTime.Today.Month, System.DateTime.Today.Year)
@@ -299,7 +303,7 @@ Partial Public Class Vendor_Vendor
             fp_PopulateEmpGrid(gridEmp.CurrentPageIndex)
 
         Catch lexpt_ErrorHandler As Exception
-
+            Page.ClientScript.RegisterClientScriptBlock(GetType(Vendor_Vendor), "Alert Message", "<script language=Javascript> alert('Error! Ocurred while converting to Employee.' ); </script>")
         End Try
 
 
