@@ -215,7 +215,9 @@ Partial Public Class Vendor_Vendor
                 WriteToEventLogFile(Session("gs_UserID").ToString(), "Vendor", "Save", txtEmpID.Text.Trim + " ")
             Catch ex As Exception
             End Try
+            Return True
         Catch Exp As System.Exception
+            Page.ClientScript.RegisterClientScriptBlock(GetType(Vendor_Vendor), "Save Error", "<script language=Javascript> alert('The vendor record could not be saved completely.'); </script>")
         Finally
             ls_sql = Nothing
             Dim ls_ As String = Nothing
@@ -309,8 +311,11 @@ Partial Public Class Vendor_Vendor
                 Next
 
             Catch Exp As System.Exception
+                Page.ClientScript.RegisterClientScriptBlock(GetType(Vendor_Vendor), "Security Error", "<script language=Javascript> alert('The security settings for this vendor could not be copied completely.'); </script>")
             Finally
-                objDAdpTemp.Dispose()
+                If objDAdpTemp IsNot Nothing Then
+                    objDAdpTemp.Dispose()
+                End If
                 objDAdpTemp = Nothing
                 objDTblTemp.Dispose()
                 objDTblTemp = Nothing
