@@ -641,11 +641,11 @@ Public Partial Class Wbfrm_Find
 
         Select Case tablewanted
             Case "Activity"
-                FieldSelect = "SELECT ActivityID, ActivityDescription, "
+                FieldSelect = "SELECT ActivityID, ActivityDescription, AC_CostRate, "
                 FieldSelect = FieldSelect & "AC_BillRate FROM Activity WHERE 1=2;"
 
             Case "Expense"
-                FieldSelect = "SELECT ExpID, ExpDescription, "
+                FieldSelect = "SELECT ExpID, ExpDescription, ExpCost, "
                 FieldSelect = FieldSelect & "ExpMarkup FROM Expense WHERE 1=2;"
             Case "Client"
                 FieldSelect = "SELECT ClientID, ClientCompany, ClientFName, ClientLName, "
@@ -654,7 +654,7 @@ Public Partial Class Wbfrm_Find
                 FieldSelect = FieldSelect & "ClientZip FROM Client WHERE 1=2;"
             Case "ExpenseLog"
                 FieldSelect = "SELECT ELDate, ExpID, EmployeeID, ProjectID, ELUnits, "
-                FieldSelect = FieldSelect & "ELChgAmt,ELDescription FROM ExpenseLog WHERE 1=2;"
+                FieldSelect = FieldSelect & "ELChgAmt,ELCost,ELDescription FROM ExpenseLog WHERE 1=2;"
             Case "Project"
                 FieldSelect = "SELECT Project.ProjectID, Project.ProjectName, Project.ProjectStreet, Project.ProjectCity, "
                 FieldSelect = FieldSelect & "Project.ProjectState, Project.ProjectZip, Project.ClientID, Project.EmployeeID, "
@@ -728,7 +728,7 @@ Public Partial Class Wbfrm_Find
                                         ' column. For example, a stored value of 12.50 matches
                                         ' ExpMarkup = 12.5, whereas its char(20) text "12.50"
                                         ' would not equal '12.5'.
-                                        If coltype Is Type.GetType("System.Decimal") AndAlso IsNumeric(ValToFind) Then
+                                        If coltype Is Type.GetType("System.Decimal") AndAlso Decimal.TryParse(ValToFind, System.Globalization.NumberStyles.AllowLeadingWhite Or System.Globalization.NumberStyles.AllowTrailingWhite Or System.Globalization.NumberStyles.AllowLeadingSign Or System.Globalization.NumberStyles.AllowDecimalPoint, System.Globalization.CultureInfo.InvariantCulture, Nothing) Then
                                             FieldText = FieldText & " = " & ValToFind & ""
                                         Else
                                             FieldText = "CONVERT(char(20),[" & Trim(FieldText) & "])"
