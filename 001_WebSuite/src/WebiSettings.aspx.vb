@@ -122,8 +122,8 @@ Public Class WebiSettings
 
         If chkAutoIncrProjCode.Checked = True Then
 
-            If txtAutoIncrProjCode.Text <> "" Then
-                strTest = txtAutoIncrProjCode.Text
+            strTest = txtAutoIncrProjCode.Text
+            If strTest <> "" Then
 
                 If strTest.IndexOf("{") < 0 Then
                     Page.ClientScript.RegisterClientScriptBlock(GetType(WebiSettings), "Alert Message", "<script language=Javascript> alert('Please enclose the numerical part in curly brackets.'); </script>")
