@@ -79,11 +79,13 @@ Partial Public Class changePwd
             ls_concatEncSettings = ls_EncSettings + ls_OtherSettings
             Dim strsql3 As String
             strsql3 = "UPDATE SecurityTable SET Settings='" & ls_concatEncSettings.Replace("'", "''") & "' WHERE ModuleID=0 AND EmployeeID=" & "'" & ls_empid.Replace("'", "''") & "';"
-            gf_ExecuteQuery(CType(Session("cnGlobal"), OleDbConnection), strsql3)
+            ' gf_ExecuteQuery returns -1 when the update fails.
+            If gf_ExecuteQuery(CType(Session("cnGlobal"), OleDbConnection), strsql3) < 0 Then Throw New ApplicationException("The password could not be changed.")
             lblStatus.Text = "Password changed successfully."
             lblStatus.ForeColor = Drawing.Color.Blue
         Catch ex As Exception
-
+            lblStatus.Text = "Password could not be changed. Please try again"
+            lblStatus.ForeColor = Drawing.Color.Red
         End Try
     End Sub
     Protected Sub cmdSave_Click(ByVal sender As Object, ByVal e As System.Web.UI.ImageClickEventArgs) Handles cmdSave.Click
@@ -91,7 +93,7 @@ Partial Public Class changePwd
             If fp_ValidateNewPassword() Then
                 'Code to change password of employee here'
                 lp_ChangePassword()
-                Page.ClientScript.RegisterClientScriptBlock(GetType(changePwd), "MyWin", "<script language=Javascript>window.close();</script>")
+                If lblStatus.ForeColor = Drawing.Color.Blue Then Page.ClientScript.RegisterClientScriptBlock(GetType(changePwd), "MyWin", "<script language=Javascript>window.close();</script>")
             End If
         End If
 
@@ -102,7 +104,7 @@ Partial Public Class changePwd
             If fp_ValidateNewPassword() Then
                 'Code to change password of employee here'
                 lp_ChangePassword()
-                Page.ClientScript.RegisterClientScriptBlock(GetType(changePwd), "MyWin", "<script language=Javascript>window.close();</script>")
+                If lblStatus.ForeColor = Drawing.Color.Blue Then Page.ClientScript.RegisterClientScriptBlock(GetType(changePwd), "MyWin", "<script language=Javascript>window.close();</script>")
             End If
         End If
     End Sub
