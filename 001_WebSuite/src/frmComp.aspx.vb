@@ -99,7 +99,7 @@ Partial Class frmComp
 
             'Catching any exception
         Catch ex As Exception
-
+            Page.ClientScript.RegisterClientScriptBlock(GetType(frmComp), "Load Error", "<script language=Javascript> alert('The company data could not be loaded completely.'); </script>")
         End Try
 
 
@@ -491,9 +491,10 @@ Partial Class frmComp
 
         Try
 
-            mdlGProc.gf_ExecuteQuery(CType(Session("cnGlobal"), OleDb.OleDbConnection), strSQLQuery)
+            ' gf_ExecuteQuery returns -1 when the statement fails.
+            If mdlGProc.gf_ExecuteQuery(CType(Session("cnGlobal"), OleDb.OleDbConnection), strSQLQuery) < 0 Then Throw New ApplicationException("The company data could not be saved.")
         Catch ex As Exception
-
+            Page.ClientScript.RegisterClientScriptBlock(GetType(frmComp), "Save Error", "<script language=Javascript> alert('The company data could not be saved.'); </script>")
         End Try
 
         'EndCode
