@@ -86,7 +86,7 @@ Partial Class wbFrmLogin
                 Session("NOOFAJAXRECORDS") = 29
             End If
 
-            Dim sBaseURL As String = Request.Url.OriginalString.Substring(0, Request.Url.OriginalString.LastIndexOf("/"))
+            Dim sBaseURL As String = Request.Url.GetLeftPart(UriPartial.Authority) & Request.FilePath.Substring(0, Request.FilePath.LastIndexOf("/"))
             Dim sReturnURL As String = sBaseURL & "/default.aspx"
             Dim sQuery As String = "ReturnURL=" & sReturnURL & "&ReturnPath=" & Server.MapPath(".").Replace("\", "/")
             Dim sAdminPage As String = sBaseURL & "/Admin/frmStartupOptions.aspx?" & sQuery
@@ -153,8 +153,9 @@ Partial Class wbFrmLogin
                             End If
                         End If
                     End If
-                    mdlGProc.gp_cnGlobal(False)
                 Catch ex As Exception
+                Finally
+                    If Session("cnGlobal") IsNot Nothing Then CType(Session("cnGlobal"), OleDbConnection).Close()
                 End Try
                 txtMessage.Text = mdlGProc.gp_GetUpdates(True)
             End If
@@ -212,7 +213,7 @@ Partial Class wbFrmLogin
                 End If
 
                 Try
-                    mdlGProc.WriteToEventLogFile(Session("gs_UserID").ToString, "Security", "Login Failed", "Some one tried to login with User ID : " & txtID.Text.Trim)
+                    mdlGProc.WriteToEventLogFile(Session("gs_UserID") & "", "Security", "Login Failed", "Some one tried to login with User ID : " & txtID.Text.Trim)
                 Catch ex As Exception
                 End Try
 
