@@ -96,8 +96,8 @@ Partial Public Class Vendor_Vendor
                 lsSQL = "SELECT * FROM Employee WHERE EmployeeID = ?;"
                 Dim myCommand As New Data.OleDb.OleDbCommand(lsSQL, CType(Session("CnGlobal"), Data.OleDb.OleDbConnection))
                 myCommand.Parameters.AddWithValue("@EmployeeID", pID)
+                Dim objReader As Data.OleDb.OleDbDataReader = Nothing
                 Try
-                    Dim objReader As Data.OleDb.OleDbDataReader
                     objReader = myCommand.ExecuteReader()
 
                     ' EmpMode becomes "Edit" only when a row is found. If no row is found, the
@@ -151,8 +151,16 @@ Partial Public Class Vendor_Vendor
                         Session("ddEmpSecurity") = ddEmpSecurity.Text
 
                         ' manage EmpRole
-                        ddEmpRole.SelectedIndex = objReader.Item("EmpRole") & ""
-                        ddSubmitTo.SelectedIndex = objReader.Item("SubmitTo") & ""
+                        If IsNumeric(objReader.Item("EmpRole") & "") Then
+                            ddEmpRole.SelectedIndex = objReader.Item("EmpRole") & ""
+                        ElseIf ddEmpRole.Items.FindByValue(objReader.Item("EmpRole") & "") IsNot Nothing Then
+                            ddEmpRole.SelectedValue = objReader.Item("EmpRole") & ""
+                        End If
+                        If IsNumeric(objReader.Item("SubmitTo") & "") Then
+                            ddSubmitTo.SelectedIndex = objReader.Item("SubmitTo") & ""
+                        ElseIf ddSubmitTo.Items.FindByValue(objReader.Item("SubmitTo") & "") IsNot Nothing Then
+                            ddSubmitTo.SelectedValue = objReader.Item("SubmitTo") & ""
+                        End If
 
                         ' The value is converted to Boolean, then to text, then back. A null
                         ' leaves the checkbox in its current state.
@@ -239,8 +247,10 @@ Partial Public Class Vendor_Vendor
                     myCommand = Nothing
 
                 Catch excpt As Exception
-                    ' Do Nothing     
+                    ' Tell the user the record could not be loaded completely.
+                    Page.ClientScript.RegisterClientScriptBlock(GetType(Vendor_Vendor), "Load Error", "<script language=Javascript> alert('The record could not be loaded completely.'); </script>")
                 Finally
+                    If objReader IsNot Nothing AndAlso Not objReader.IsClosed Then objReader.Close()
                     lsSQL = Nothing
                 End Try
             End If
