@@ -69,8 +69,8 @@ Partial Public Module mdlGProc
     End Sub
 
     Public Function gf_AutoIncrement(ByVal Session As HttpSessionState, ByVal passedValue As String, ByVal ParamName As String, ByVal ReducebyOne As Boolean, ByVal moduleName As String) As String
-        ' With On Error Resume Next a failed step, such as CInt on non-digit text between the
-        ' braces, does not raise; execution carries on at the next statement.
+        ' With On Error Resume Next a failed step does not raise; execution carries on at the next
+        ' statement. Non-digit text between the braces returns the passed value unchanged.
         On Error Resume Next
         'The passed value as a string might have zero or more occurances of a number increment designator such as {b99}. 
         'An occurance of the designator within a pair of { } indicates the presence of a numeric string whose value
@@ -165,11 +165,13 @@ Partial Public Module mdlGProc
                     numlength = numberStr.Length
                     Dim incrmdNum As Integer
                     Dim incrmdStr As String
+                    Err.Clear()
                     If ReducebyOne Then
                         incrmdNum = CInt(numberStr) - 1
                     Else
                         incrmdNum = CInt(numberStr) + 1
                     End If
+                    If Err.Number <> 0 Then Exit Function
                     ' Pads with zeros back to the width between the braces, e.g. {0099} becomes
                     ' {0100} and, with ReducebyOne, {0100} becomes {0099}. A wider result, such as
                     ' {99} to {100}, is kept at full width.
@@ -536,7 +538,7 @@ Partial Public Module mdlGProc
                 End Try
 
                 'compare versions and return the result
-                If CInt(sLatestVersion) >= CInt(nCurrentVersion_Major) And CInt(nLatestVersion_Minor) >= CInt(nCurrentVersion_Minor) And CInt(nLatestVersion_BuildRevision) > CInt(nCurrentVersion_BuildRevision) Then
+                If CInt(sLatestVersion) > CInt(nCurrentVersion_Major) OrElse (CInt(sLatestVersion) = CInt(nCurrentVersion_Major) AndAlso (CInt(nLatestVersion_Minor) > CInt(nCurrentVersion_Minor) OrElse (CInt(nLatestVersion_Minor) = CInt(nCurrentVersion_Minor) AndAlso CInt(nLatestVersion_BuildRevision) > CInt(nCurrentVersion_BuildRevision)))) Then
                     ' "1" in the download-default line suppresses the message.
                     If sLatestDownloadDefault <> "1" Then
                         MyUpdateTxt = ""
@@ -602,7 +604,7 @@ Partial Public Module mdlGProc
                 'dummy code - nor progress bar use the code that shows progress. Let's just get the webdoc.
             Else
                 Dim SRead As StreamReader
-                SRead = New StreamReader(vResponse.GetResponseStream, System.Text.Encoding.UTF7)
+                SRead = New StreamReader(vResponse.GetResponseStream, System.Text.Encoding.UTF8)
                 s_Value = SRead.ReadToEnd()
                 SRead.Close()
             End If
