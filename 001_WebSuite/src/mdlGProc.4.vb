@@ -227,7 +227,7 @@ Partial Public Module mdlGProc
             Dim objSqlCmd As New OleDbCommand(strSql, session("cnGlobal"))
             ' Each ExecuteScalar call runs the query again, so the check and the read are two
             ' separate round trips.
-            If Not IsDBNull(objSqlCmd.ExecuteScalar) Then
+            If Not IsDBNull(objSqlCmd.ExecuteScalar) AndAlso Not (objSqlCmd.ExecuteScalar Is Nothing) Then
                 ControlHoursUnitsPresent = True
                 ControlHoursUnits = objSqlCmd.ExecuteScalar
                 If IsActivity = 0 Then
@@ -247,7 +247,7 @@ Partial Public Module mdlGProc
                 End If
                 objSqlCmd = New OleDbCommand(strSql, session("cnGlobal"))
                 If strTEELID.Trim.Length > 0 Then
-                    HoursUnitsAlreadyLogged = objSqlCmd.ExecuteScalar
+                    HoursUnitsAlreadyLogged = IIf(IsDBNull(objSqlCmd.ExecuteScalar), 0, objSqlCmd.ExecuteScalar)
                 Else
                     ' With no matching rows SUM returns NULL, which is read as 0 here. When
                     ' strTEELID is empty the filter becomes <> '{}', which leaves every row in the
