@@ -94,6 +94,7 @@ Partial Public Module mdlGProc
                         Dim cnGlobal As New OleDb.OleDbConnection(Current.Session("gs_ConnectString"))
                         Try
                             cnGlobal.Open()
+                            CType(Current.Session("cnGlobal"), OleDbConnection).Close()
                             Current.Session("cnGlobal") = cnGlobal
                         Catch objOleExp As OleDb.OleDbException
                             strErrMsg = "Web Suite encountered problem when trying to open your database.<BR><BR>"
@@ -236,7 +237,7 @@ Partial Public Module mdlGProc
             Return dblRetainerBalance
             'Modify 5.2.2.1 - End
         Catch objExcept As Exception
-
+            Throw
         End Try
     End Function
 
@@ -422,7 +423,7 @@ Partial Public Module mdlGProc
             cmdTemp = Nothing
         Catch ex As Exception
             strErrMsg = ex.Message & vbCrLf & "(" & ex.StackTrace & ")" & vbCrLf
-            gf_setSecuritySettings = 1
+            iRetCode = 1
         Finally
             If drTemp IsNot Nothing Then drTemp.Close()
             If cmdTemp IsNot Nothing Then cmdTemp.Dispose()
