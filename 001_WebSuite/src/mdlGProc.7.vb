@@ -207,7 +207,7 @@ Partial Public Module mdlGProc
                 Else
                     ' Two decimals, no grouping and no leading zero, so 1234.567 gives 1234.57 and
                     ' 0.5 gives .50.
-                    pstrvalue = FormatNumber(CDec(pstrvalue), 2, TriState.False, TriState.False, TriState.False)
+                    pstrvalue = Decimal.Parse(pstrvalue, System.Globalization.NumberStyles.Any, System.Globalization.CultureInfo.InvariantCulture).ToString("#.00", System.Globalization.CultureInfo.InvariantCulture)
                 End If
 
             Case "date"
@@ -271,7 +271,7 @@ Partial Public Module mdlGProc
                 If pstrvalue = "" Then
                     pstrvalue = "NULL"
                 Else
-                    pstrvalue = FormatNumber(CDec(pstrvalue), 2, TriState.False, TriState.False, TriState.False)
+                    pstrvalue = Decimal.Parse(pstrvalue, System.Globalization.NumberStyles.Any, System.Globalization.CultureInfo.InvariantCulture).ToString("#.00", System.Globalization.CultureInfo.InvariantCulture)
                 End If
             Case "date", "date2"
                 If pstrvalue = "" Then
