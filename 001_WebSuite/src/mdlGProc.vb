@@ -156,14 +156,15 @@ m1:
 
         gs_DecimalSeperator = sDecChar
 
-        gs_NumberFormat = "0" & sDecChar
+        Dim sNumFmt As String = "0" & sDecChar
 
 
         For ncount As Int16 = 0 To gs_DecimalPlaces - 1
-            gs_NumberFormat = gs_NumberFormat & "0"
+            sNumFmt = sNumFmt & "0"
         Next
 
-        gs_CurrencyFormat = System.Globalization.CultureInfo.CurrentCulture.NumberFormat.CurrencySymbol & gs_NumberFormat
+        gs_NumberFormat = sNumFmt
+        gs_CurrencyFormat = System.Globalization.CultureInfo.CurrentCulture.NumberFormat.CurrencySymbol & sNumFmt
         gs_BQNumberFormatInfo = System.Globalization.CultureInfo.CurrentCulture.NumberFormat.Clone
 
         gs_BQNumberFormatInfo.NumberDecimalDigits = gs_DecimalPlaces
@@ -178,7 +179,7 @@ m1:
         Dim iBracketCount As Int16
         Dim C As String = String.Empty
         Dim s As String = String.Empty
-        Dim iLen As Int16 = sRTF.Length
+        Dim iLen As Integer = sRTF.Length
         '
         Dim bDoAdd As Boolean
         '
@@ -272,7 +273,8 @@ m1:
 
         Try
 
-            strSettings = gf_ExecuteQueryScalar(strSQL, Conn)
+            If Conn.State = ConnectionState.Closed Then Conn.Open()
+            strSettings = Convert.ToString(New OleDbCommand(strSQL, Conn).ExecuteScalar())
             If strSettings Is Nothing Then
                 strSettings = ""
             End If
