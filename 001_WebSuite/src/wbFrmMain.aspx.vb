@@ -120,7 +120,7 @@ Public Class wbFrmMain
         If Not CType(Session("cnGlobal"), OleDbConnection) Is Nothing Then
             With CType(Session("cnGlobal"), OleDbConnection)
                 If .State = ConnectionState.Open Then
-                    If Err.Number <> 0 Then .Close()
+                    .Close()
                 End If
             End With
         End If
