@@ -210,9 +210,9 @@ Namespace AJAXEngine
 				ElseIf Not BudgetID.Length = 0 And UsefromBudgetOnly Then
 					Dim EmpSQL As String
 					If pCallingPage = DORVEDOR_CallingPage.TimeCardPage Then
-						EmpSQL = " AND (EmployeeID IN(SELECT DISTINCT EmployeeID FROM BudgetActivity WHERE BudgetID = '" & SqlText(BudgetID) & "')) OR (EmployeeID IN(SELECT EmployeeGroupDetail.EmployeeID FROM BudgetActivity INNER JOIN EmployeeGroupDetail ON BudgetActivity.EGID = EmployeeGroupDetail.EGID WHERE BudgetActivity.BudgetID = '" & SqlText(BudgetID) & "')) "
+						EmpSQL = " AND ((EmployeeID IN(SELECT DISTINCT EmployeeID FROM BudgetActivity WHERE BudgetID = '" & SqlText(BudgetID) & "')) OR (EmployeeID IN(SELECT EmployeeGroupDetail.EmployeeID FROM BudgetActivity INNER JOIN EmployeeGroupDetail ON BudgetActivity.EGID = EmployeeGroupDetail.EGID WHERE BudgetActivity.BudgetID = '" & SqlText(BudgetID) & "'))) "
 					Else
-						EmpSQL = " AND (EmployeeID IN(SELECT DISTINCT EmployeeID FROM BudgetExpense WHERE BudgetID = '" & SqlText(BudgetID) & "')) OR (EmployeeID IN(SELECT EmployeeGroupDetail.EmployeeID FROM BudgetExpense INNER JOIN EmployeeGroupDetail ON BudgetExpense.EGID = EmployeeGroupDetail.EGID WHERE BudgetExpense.BudgetID = '" & SqlText(BudgetID) & "')) "
+						EmpSQL = " AND ((EmployeeID IN(SELECT DISTINCT EmployeeID FROM BudgetExpense WHERE BudgetID = '" & SqlText(BudgetID) & "')) OR (EmployeeID IN(SELECT EmployeeGroupDetail.EmployeeID FROM BudgetExpense INNER JOIN EmployeeGroupDetail ON BudgetExpense.EGID = EmployeeGroupDetail.EGID WHERE BudgetExpense.BudgetID = '" & SqlText(BudgetID) & "'))) "
 					End If
 					_ssql += EmpSQL
 				End If
@@ -247,6 +247,8 @@ Namespace AJAXEngine
 				sSql = "SELECT " & _FieldNames & " AS ID FROM PROJECT WHERE "
 				If _Status = DORVEDOR_Status.Active Then
 					sSql += " (ProjectStatus = 'Active')  AND (PreventTEEL <> -1)"
+				ElseIf _Status = DORVEDOR_Status.InActive Then
+					sSql += "  (ProjectStatus = 'InActive') AND (PreventTEEL <> -1)"
 				ElseIf _Status = DORVEDOR_Status.All Then
 					sSql += " (PreventTEEL <> -1)"
 				End If
@@ -323,7 +325,7 @@ Namespace AJAXEngine
 			End If
 
 			If ProjectControlCount = 0 And (Not BudgetID.Length = 0) And UsefromBudgetOnly Then
-				Dim ExpSQL As String = "AND (ExpID IN (SELECT DISTINCT ExpID FROM BudgetExpense WHERE BudgetID = '" & SqlText(BudgetID) & "')) OR (ExpID IN(SELECT ExpenseGroupDetail.ExpID FROM BudgetExpense INNER JOIN ExpenseGroupDetail ON BudgetExpense.ExpID = ExpenseGroupDetail.ExpID WHERE BudgetExpense.BudgetID = '" & SqlText(BudgetID) & "'))"
+				Dim ExpSQL As String = "AND ((ExpID IN (SELECT DISTINCT ExpID FROM BudgetExpense WHERE BudgetID = '" & SqlText(BudgetID) & "')) OR (ExpID IN(SELECT ExpenseGroupDetail.ExpID FROM BudgetExpense INNER JOIN ExpenseGroupDetail ON BudgetExpense.XGID = ExpenseGroupDetail.XGID WHERE BudgetExpense.BudgetID = '" & SqlText(BudgetID) & "')))"
 				_ssql += ExpSQL
 			Else
 				If ProjectControlCount = 0 And _FiltersONOFF = True Then
@@ -367,7 +369,7 @@ Namespace AJAXEngine
 			End If
 
 			If ProjectControlCount = "0" And Not BudgetID Is String.Empty And UsefromBudgetOnly = True Then
-				Dim ActSQL As String = " AND (ActivityID IN(SELECT DISTINCT ActivityID FROM BudgetActivity WHERE BudgetID = '" & SqlText(BudgetID) & "')) OR (ActivityID IN(SELECT ActivityGroupDetail.ActivityID FROM BudgetActivity INNER JOIN ActivityGroupDetail ON BudgetActivity.AGID = ActivityGroupDetail.AGID WHERE BudgetActivity.BudgetID = '" & SqlText(BudgetID) & "'))"
+				Dim ActSQL As String = " AND ((ActivityID IN(SELECT DISTINCT ActivityID FROM BudgetActivity WHERE BudgetID = '" & SqlText(BudgetID) & "')) OR (ActivityID IN(SELECT ActivityGroupDetail.ActivityID FROM BudgetActivity INNER JOIN ActivityGroupDetail ON BudgetActivity.AGID = ActivityGroupDetail.AGID WHERE BudgetActivity.BudgetID = '" & SqlText(BudgetID) & "')))"
 				_ssql += ActSQL
 			ElseIf ProjectControlCount = "0" And _FiltersONOFF Then
 				_FilterList = gf_GetSettings(_Connection, "ACTIVITY_FILTERS", "", True, _CurrentUserLoggedIn)
