@@ -102,6 +102,7 @@ Namespace BQWebSuite_ProjectControl
             ElseIf ControlType = BQENUMS.DORVEDOR_ProjectControlType.Expense Then
                 SaveExpensesIntoProjectControl(AssignedListItems, UnAssignedListItems)
             End If
+            Return True
 
         End Function
 
@@ -210,12 +211,12 @@ Namespace BQWebSuite_ProjectControl
                 End If
 
             Else
-                ' This branch tests _ShowOnlyAssigned = False first, so it runs the all-items
-                ' query whenever that flag is off.
-                If (_ShowOnlyAssigned = False) Then
+                ' This branch runs the all-items query only when neither the assigned nor the
+                ' unassigned flag is set.
+                If Not (_ShowOnlyAssigned Or _ShowOnlyUnAssigned) Then
                     _SqlQuery = "SELECT DISTINCT Activity.ActivityID as ItemID, Activity.ActivityDescription as Item1, (SELECT -1 From ProjectCOntrol WHERE ProjectID='" & SqlValue(_ProjectID) & "' AND Activity.ActivityID=ProjectControl.ControlID ) AS IsAssigned FROM ProjectControl RIGHT JOIN Activity ON ProjectControl.ControlID = Activity.ActivityID WHERE ACTIVITY.IsInActive=0"
 
-                ElseIf (_ShowOnlyUnAssigned) Then
+                ElseIf (_ShowOnlyUnAssigned And Not _ShowOnlyAssigned) Then
                     _SqlQuery = "SELECT Activity.ActivityID as ItemID, Activity.ActivityDescription as Item1, (CASE WHEN ACTIVITY.IsInActive=0 THEN 0 ELSE 0 END) AS IsAssigned " & _
                                 "FROM  Activity " & _
                                      "where Activity.ActivityID  NOT IN (select  ProjectControl.ControlID from ProjectControl WHERE ( ProjectControl.ProjectID='" & SqlValue(_ProjectID) & "'  AND ProjectControl.ControlType=2 ) and ACTIVITY.IsInActive=0)"
@@ -276,7 +277,7 @@ Namespace BQWebSuite_ProjectControl
             ReDim strItemToRemove(UnAssignedEmp.Length - 1)
             ' This reads only the type-1 rows for the current project, i.e. the employee
             ' assignments this method may delete.
-            _UnAssignedEmp = _obj_DL_ProjCtrl.GetDataTable(GetConnection, "SELECT * FROM ProjectControl WHERE (ControlType=1 AND ProjectID='" & SqlValue(_ProjectID) & "')", CurrentPage, PageSize, GetAllRows)
+            _UnAssignedEmp = _obj_DL_ProjCtrl.GetDataTable(GetConnection, "SELECT * FROM ProjectControl WHERE (ControlType=1 AND ProjectID='" & SqlValue(_ProjectID) & "')", CurrentPage, PageSize, True)
 
             ' Each stored row marks at most one unchecked item, because of the Exit For. The array
             ' is sized to the unchecked count, so this relies on each ControlID having no more
@@ -472,13 +473,13 @@ Namespace BQWebSuite_ProjectControl
             _EmployeeControl.EControlType = BQENUMS.DORVEDOR_EmployeeControlType.Activity
 
             If ((strItemToRemove.Length = 1) And strItemToRemove.Length > 0) Then
-                _EmployeeControl.EmployeeControlID = strItemToRemove(0)
+                _EmployeeControl.ControlID = strItemToRemove(0)
                 _EmployeeControl.DeleteECItem()
             ElseIf strItemToRemove.Length = 0 Then
             Else
                 For k = 0 To strItemToRemove.Length - 1
                     _SqlQuery += "'" & strItemToRemove(k) & "',"
-                    _EmployeeControl.EmployeeControlID = strItemToRemove(k)
+                    _EmployeeControl.ControlID = strItemToRemove(k)
                     _EmployeeControl.DeleteECItem()
                 Next
             End If
@@ -603,6 +604,16 @@ Namespace BQWebSuite_ProjectControl
                               " FROM EmployeeControl RIGHT JOIN Project ON EmployeeControl.ControlID = Project.ProjectID WHERE (Project.ProjectStatus='Active' "
                 Else
                     _SqlQuery = "SELECT  Project.ProjectID AS ITEMID,Project.ProjectName as Item1, IIf((EmployeeControl.EmployeeID='" & SqlValue(_EmployeeID) & "' AND EmployeeControl.ControlType=1 ),True,False) AS IsAssigned " & _
+                                       "FROM  EmployeeControl RIGHT JOIN Project ON EmployeeControl.ControlID = Project.ProjectID " & _
+                                           "WHERE  (EmployeeControl.EmployeeID='" & SqlValue(_EmployeeID) & "' OR EmployeeControl.EmployeeID IS NULL AND EmployeeControl.ControlType=1) AND (Project.STATUS='Active' "
+                End If
+            Else
+                If _ShowOnlyAssigned = False Then
+                    _SqlQuery = "SELECT DISTINCT Project.ProjectID AS ITEMID,Project.ProjectName AS Item1" & _
+                                ", (SELECT -1 From EmployeeControl WHERE EmployeeID='" & SqlValue(_EmployeeID) & "' AND Project.ProjectID=EmployeeControl.ControlID ) AS IsAssigned" & _
+                              " FROM EmployeeControl RIGHT JOIN Project ON EmployeeControl.ControlID = Project.ProjectID WHERE (Project.ProjectStatus='Active' "
+                Else
+                    _SqlQuery = "SELECT  Project.ProjectID AS ITEMID,Project.ProjectName as Item1, (CASE WHEN (EmployeeControl.EmployeeID='" & SqlValue(_EmployeeID) & "' AND EmployeeControl.ControlType=1 ) THEN - 1 ELSE 0 END) AS IsAssigned " & _
                                        "FROM  EmployeeControl RIGHT JOIN Project ON EmployeeControl.ControlID = Project.ProjectID " & _
                                            "WHERE  (EmployeeControl.EmployeeID='" & SqlValue(_EmployeeID) & "' OR EmployeeControl.EmployeeID IS NULL AND EmployeeControl.ControlType=1) AND (Project.STATUS='Active' "
                 End If
