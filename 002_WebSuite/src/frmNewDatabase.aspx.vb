@@ -146,6 +146,7 @@ Public Class frmNewdatabase
                     strMsg = fp_checkValidDB(oCon)
                     If strMsg <> "" Then
                         txtMessage.Text = strMsg
+                        oCon.Close()
                         Exit Sub
                     End If
                 Catch ex As OleDbException
@@ -226,6 +227,8 @@ Public Class frmNewdatabase
 
                             End Try
                         Catch ex As Exception
+                            txtMessage.Text = ex.Message
+                            Exit Sub
                         End Try
                     Else
                         txtMessage.Text = "The specified data file path does not exists. or you do not have proper permission to this data path. Please select a correct data file name and path or check permissions."
@@ -264,6 +267,7 @@ Public Class frmNewdatabase
                         strMsg = fp_checkValidDB(oCon)
                         If strMsg <> "" Then
                             txtMessage.Text = strMsg
+                            oCon.Close()
                             Exit Sub
                         End If
                     Catch ex As OleDbException
@@ -289,6 +293,13 @@ Public Class frmNewdatabase
                                     Response.Redirect("frmNewdatabase.aspx?Mode=OPEN&DataProviderType=JET&PWDMODE=ON")
                                 End If
                             End Try
+                            If oCon.State = ConnectionState.Open Then
+                                strMsg = fp_checkValidDB(oCon)
+                                If strMsg = "" Then Exit Try
+                                txtMessage.Text = strMsg
+                                oCon.Close()
+                                Exit Sub
+                            End If
                         End If
                         strMsg = "Web Suite encountered problem when trying to open your database.<BR><BR>"
                         strMsg += "Database Connection String : " & _
@@ -428,16 +439,16 @@ Public Class frmNewdatabase
 #Region "Public Procedures"
 
     Public Sub gp_ImportReportList()
+        Dim oDBCon As OleDb.OleDbConnection = Nothing
         Try
             Dim sqlstr_delete As String = "DELETE FROM ReportList WHERE isSystemReport = -1;"
-            Call WebSuite.mdlGProc.gf_ExecuteQuery(CType(Session("cnGlobal"), OleDbConnection), sqlstr_delete)
 
             Dim ds As New DataSet
             Dim DBFilePath As String = Server.MapPath(".") & "\Setting\Activity.cdb"
             Dim strCon As String = "Provider=Microsoft.Jet.OLEDB.4.0;" + _
                      "Data Source=" & DBFilePath & ""
 
-            Dim oDBCon As New OleDb.OleDbConnection(strCon)
+            oDBCon = New OleDb.OleDbConnection(strCon)
             oDBCon.Open()
 
             Dim sqlstr_select As String = "SELECT ReportList.* FROM ReportList;"
@@ -463,12 +474,15 @@ Public Class frmNewdatabase
             End While
 
             myReader.Close()
+            Call WebSuite.mdlGProc.gf_ExecuteQuery(CType(Session("cnGlobal"), OleDbConnection), sqlstr_delete)
             da.Update(ds.Tables("ReportList"))
             cmd.Dispose()
             oDBCon.Close()
             da.Dispose()
             cb.Dispose()
         Catch ex As Exception
+            If oDBCon IsNot Nothing Then oDBCon.Close()
+            txtMessage.Text = ex.Message
         End Try
     End Sub
 
