@@ -26,13 +26,14 @@ Partial Public Class frmStartupOptions
                 Dim ls_ReturnURL As String
                 Dim ls_ReturnPath As String
                 Dim ls_key As String
-                ls_ReturnURL = Request.QueryString.Item("ReturnURL").ToString
-                ls_ReturnPath = Request.QueryString.Item("ReturnPath").ToString
+                ls_ReturnURL = Request.QueryString.Item("ReturnURL") & ""
+                ls_ReturnPath = Request.QueryString.Item("ReturnPath") & ""
                 Session("strRequestReturnURL") = ls_ReturnURL
                 Session("strRequestReturnPath") = ls_ReturnPath.Replace("/", "\")
 
                 If Session("gs_SettingPath") Is Nothing Then
                     ls_key = Session("strRequestReturnPath") & "\Setting\" & "BQWEBIS2008.ini"
+                    If ls_ReturnPath = "" Then ls_key = Server.MapPath(".") & "\Setting\BQWEBIS2008.ini"
                     Session("gs_SettingPath") = ls_key
                 End If
                 Dim ls_BQAppmode As String
@@ -184,6 +185,8 @@ Partial Public Class frmStartupOptions
                         System.IO.File.Copy(ls_sourceFile, ls_DestFile + "\Sample_Datafile2008.mdb")
                         ls_filename = ls_DestFile + "\Sample_Datafile2008.mdb"
                     Catch ex As Exception
+                        txtMessage.Text = "Sample Data file could not be copied: " & ex.Message
+                        Exit Sub
                     End Try
                 Else
                     txtMessage.Text = "Installed Sample Data file could not be located."
@@ -223,6 +226,7 @@ Partial Public Class frmStartupOptions
             objConnection.Open()
             Dim ls_Msg As String = fp_checkValidDB(objConnection)
             If ls_Msg <> "" Then
+                objConnection.Close()
                 HttpContext.Current.Response.Write(gf_BuildHTMLErrMsg(ls_Msg, "", ""))
                 HttpContext.Current.Response.End()
                 Exit Sub
@@ -285,7 +289,7 @@ Partial Public Class frmStartupOptions
 
         Dim url As String
         url = Session("strRequestReturnURL") & ""
-        If url.Length > 0 Then
+        If url.LastIndexOf("/") >= 0 Then
             url = url.Substring(0, url.LastIndexOf("/"))
             Response.Redirect(url + "/default.aspx", True)
         End If
