@@ -1120,8 +1120,9 @@ Public Class TimeExpense_SimpleTE
                     rdrBudget.Close()
                     strBudgetSQL = "SELECT EmployeeGroupDetail.EmployeeID FROM BudgetActivity INNER JOIN EmployeeGroupDetail "
                     strBudgetSQL = strBudgetSQL & "ON BudgetActivity.EGID = EmployeeGroupDetail.EGID WHERE "
-                    strBudgetSQL = strBudgetSQL & "((BudgetActivity.BudgetID = '" & fp_SqlText(strBudgetID) & "'));"
+                    strBudgetSQL = strBudgetSQL & "((BudgetActivity.BudgetID = '" & fp_SqlText(strBudgetID) & "') AND (EmployeeGroupDetail.EmployeeID = ?));"
                     cmdBudget.CommandText = strBudgetSQL
+                    cmdBudget.Parameters.AddWithValue("EmployeeID", objTimeEntryInsert.EmployeeID & "")
                     rdrBudget = cmdBudget.ExecuteReader()
                     If rdrBudget.Read() = False Then
                         If rdrBudget.IsClosed = False Then rdrBudget.Close()
