@@ -214,9 +214,8 @@ Partial Public Class TC1_AJAX
             'TODAY'S DATE BASED ON USER'S PREFERRED CULTURE.
             'Format the current date.
             On Error Resume Next
-            ' On Error Resume Next above stays in effect for the rest of Page_Load. A value
-            ' missing from a date list is skipped silently, and so is any later error in this
-            ' procedure.
+            ' On Error Resume Next above stays in effect only for the date and calendar settings
+            ' below. A value missing from a date list is skipped silently.
             ddMonth2.SelectedValue = Month(Now())
             ddDay2.SelectedValue = Day(Now())
 
@@ -225,6 +224,7 @@ Partial Public Class TC1_AJAX
             ' The stored setting is 1-based, and "0" keeps the calendar default. For example,
             ' "1" becomes Sunday (0) and "2" becomes Monday (1).
             If Session("FirstDayOfWeek") <> "0" Then Calendar1.FirstDayOfWeek = CType(CInt(Session("FirstDayOfWeek")) - 1, System.Web.UI.WebControls.FirstDayOfWeek)
+            On Error GoTo 0
 
             'Set these buttons to enabled
 
