@@ -276,7 +276,6 @@ Partial Public Class TC1_AJAX
         Else
 
             IGNORE_OTRatesFor_COMP_VAC_SICK_HOL = False
-            Session("IGNORE_OTRatesFor_COMP_VAC_SICK_HOL") = False
         End If
 
         Dim objTimeEntry As GALNOREX_TimeEntry.TimeEntry
