@@ -325,10 +325,11 @@ Partial Public Class TC1_AJAX
                     drP.Close()
                     strSQLcheck = "SELECT EmployeeGroupDetail.EmployeeID FROM BudgetActivity INNER JOIN EmployeeGroupDetail "
                     strSQLcheck = strSQLcheck & "ON BudgetActivity.EGID = EmployeeGroupDetail.EGID WHERE "
-                    strSQLcheck = strSQLcheck & "((BudgetActivity.BudgetID = ?));"
+                    strSQLcheck = strSQLcheck & "((BudgetActivity.BudgetID = ?) AND (EmployeeGroupDetail.EmployeeID = ?));"
                     cmdP.CommandText = strSQLcheck
                     cmdP.Parameters.Clear()
                     cmdP.Parameters.AddWithValue("BudgetID", strBudgetID)
+                    cmdP.Parameters.AddWithValue("EmployeeID", objTimeEntry.EmployeeID & "")
                     drP = cmdP.ExecuteReader
                     If drP.Read() = False Then
                         If drP.IsClosed = False Then
