@@ -103,8 +103,7 @@ skip:
         Session("gs_DefaultGENCOMP") = gf_GetSettings(Me.Session("cnGlobal"), "ACTIVITY_COMP", "GEN:COMP", False, "")
 
         ' The flag stays True only when the activity is one of the four leave types, overtime is
-        ' checked and the session flag is already True. Every other case clears it, and this
-        ' method never turns it back on once it is False.
+        ' checked and the session setting is True. The session setting itself is left as it is.
         If (strActivityID = Session("gs_DefaultGENVAC") Or strActivityID = Session("gs_DefaultGENSICK") _
             Or strActivityID = Session("gs_DefaultGENHOL") Or strActivityID = Session("gs_DefaultGENCOMP")) _
             And chkOT.Checked = True And Session("IGNORE_OTRatesFor_COMP_VAC_SICK_HOL") = True Then
@@ -112,7 +111,6 @@ skip:
             Session("IGNORE_OTRatesFor_COMP_VAC_SICK_HOL") = True
             IGNORE_OTRatesFor_COMP_VAC_SICK_HOL = True
         Else
-            Session("IGNORE_OTRatesFor_COMP_VAC_SICK_HOL") = False
             IGNORE_OTRatesFor_COMP_VAC_SICK_HOL = False
         End If
 
@@ -253,7 +251,7 @@ skip:
         If Not txtTECostRate.Text = "" Then
             objTimeEntry.CostRate = CDbl(txtTECostRate.Text)
         End If
-        objTimeEntry.IGNORE_OTRatesFor_COMP_VAC_SICK_HOL = Session("IGNORE_OTRatesFor_COMP_VAC_SICK_HOL")
+        objTimeEntry.IGNORE_OTRatesFor_COMP_VAC_SICK_HOL = IGNORE_OTRatesFor_COMP_VAC_SICK_HOL
         If Not txtaHours.Text = "" Then
             objTimeEntry.aHours = CDbl(txtaHours.Text)
         End If
