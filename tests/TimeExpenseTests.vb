@@ -375,4 +375,20 @@ Public Class TimeExpenseTests
         Dim functions As String = _site.Browser().Get("Script/TimeExpense.js")
         Assert.Contains("function PickListItem(id)", functions)
     End Sub
+
+    <Fact>
+    Public Sub Leave_on_overtime_keeps_regular_rates_after_an_ordinary_entry_when_overtime_rates_are_ignored()
+        _site.Insert("BQSTable", "ParamName", "FRMTIMECARD_IGNORE_OT", "ParamValue", "1")
+        Try
+            Dim b As Browser = _site.LoggedIn()
+            EnterTime(b, "TC2.aspx", "E1", "1", "Plain before leave")
+            b.Post(Nothing, "lnkNew")
+            b.Post(Fields("txtEmpProj", "E1", "txtEmpProj2", "P1", "txtActivity", "GEN:VAC", "txtTEDescription", "Leave on overtime", "txtTEHours", "2", "txtaHours", "2", "chkOT", "on"), "lnkSave")
+            Assert.Equal({"2|-1|0|100|40|0|0"}, Entries("Leave on overtime"))
+        Finally
+            _site.Execute("DELETE FROM BQSTable WHERE ParamName='FRMTIMECARD_IGNORE_OT'")
+            ' Today's entries share the reviewer's first page (Entries_are_submitted_then_approved_by_the_reviewer).
+            _site.Execute("DELETE FROM TimeEntry WHERE TEDescription IN ('Plain before leave', 'Leave on overtime')")
+        End Try
+    End Sub
 End Class
