@@ -391,4 +391,20 @@ Public Class TimeExpenseTests
             _site.Execute("DELETE FROM TimeEntry WHERE TEDescription IN ('Plain before leave', 'Leave on overtime')")
         End Try
     End Sub
+
+    <Fact>
+    Public Sub An_employee_outside_the_budgets_group_may_not_record_time_on_a_project_kept_to_its_budget()
+        _site.Insert("Project", "ProjectID", "PB", "ClientID", "C1", "ProjectName", "Budget Project", "ProjectStatus", "Active", "ProjectConType", "Hourly", "BudgetID", "B1", "Use_EmpfromBudgetOnly", -1)
+        _site.Insert("Budget", "BudgetID", "B1", "BudgetGroupDesc", "Budget One")
+        _site.Insert("BudgetActivity", "BAID", Guid.NewGuid().ToString(), "BudgetID", "B1", "EGID", "G1", "ActivityID", "DES")
+        _site.Insert("EmployeeGroupDetail", "EGDetailID", Guid.NewGuid().ToString(), "EmployeeID", "E2", "EGID", "G1")
+        Dim b As Browser = _site.LoggedIn()
+        b.Get("TimeExpense/TC2.aspx")
+        b.Post(Nothing, "lnkNew")
+        b.Post(Fields("txtEmpProj", "E1", "txtEmpProj2", "PB", "txtActivity", "DES", "txtTEDescription", "Outside budget", "txtTEHours", "1", "txtaHours", "1"), "lnkSave")
+        Assert.Contains("You are not allowed to record time against this", b.Alerts())
+        Assert.Empty(Entries("Outside budget"))
+        ' Today's entries share the reviewer's first page (Entries_are_submitted_then_approved_by_the_reviewer).
+        _site.Execute("DELETE FROM TimeEntry WHERE TEDescription='Outside budget'")
+    End Sub
 End Class
