@@ -407,4 +407,16 @@ Public Class TimeExpenseTests
         ' Today's entries share the reviewer's first page (Entries_are_submitted_then_approved_by_the_reviewer).
         _site.Execute("DELETE FROM TimeEntry WHERE TEDescription='Outside budget'")
     End Sub
+
+    <Fact>
+    Public Sub An_update_naming_an_unknown_activity_leaves_the_entry_as_it_was()
+        Dim b As Browser = _site.LoggedIn()
+        EnterTime(b, "TC1_AJAX.aspx", "E1", "3", "Unknown activity")
+        b.SelectRow("gridTE", "Unknown activity")
+        b.Post(Fields("txtActivity", "NOSUCH", "txtTEHours", "5", "txtaHours", "5"), "lnkUpdate")
+        Assert.NotNull(b.GridRow("gridTE", "Unknown activity"))
+        Assert.Equal({"DES|3"}, _site.Rows("SELECT ActivityID, TEHours FROM TimeEntry WHERE TEDescription='Unknown activity'"))
+        ' Today's entries share the reviewer's first page (Entries_are_submitted_then_approved_by_the_reviewer).
+        _site.Execute("DELETE FROM TimeEntry WHERE TEDescription='Unknown activity'")
+    End Sub
 End Class
