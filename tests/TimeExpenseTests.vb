@@ -419,4 +419,17 @@ Public Class TimeExpenseTests
         ' Today's entries share the reviewer's first page (Entries_are_submitted_then_approved_by_the_reviewer).
         _site.Execute("DELETE FROM TimeEntry WHERE TEDescription='Unknown activity'")
     End Sub
+
+    <Fact>
+    Public Sub Save_stays_open_after_a_required_field_is_missed_on_the_timecard()
+        Dim b As Browser = _site.LoggedIn()
+        b.Get("TimeExpense/TC1_AJAX.aspx")
+        b.Post(Nothing, "lnkNew")
+        b.Post(Fields("txtEmpProj", "E1", "txtEmpProj2", "P1", "txtTEDescription", "Retried save", "txtTEHours", "1", "txtaHours", "1"), "lnkSave")
+        Assert.Contains("Please enter required fields.", b.Alerts())
+        b.Post(Fields("txtActivity", "DES"), "lnkSave")
+        Assert.Equal({"1|0|0|100|40|0|0"}, Entries("Retried save"))
+        ' Today's entries share the reviewer's first page (Entries_are_submitted_then_approved_by_the_reviewer).
+        _site.Execute("DELETE FROM TimeEntry WHERE TEDescription='Retried save'")
+    End Sub
 End Class
