@@ -38,7 +38,7 @@ Partial Public Class Project
         lnkClone.Enabled = False
         cmdUpdate.Enabled = False
         lnkUpdate.Enabled = False
-        Me.Page.ClientScript.RegisterClientScriptBlock(GetType(Project), "Alert Message", "<script language=Javascript document.getElementById('cmdGroup').disabled =true ></script>")
+        Me.Page.ClientScript.RegisterStartupScript(GetType(Project), "Group Cancel", "<script language=Javascript> document.getElementById('cmdGroup').disabled = true; </script>")
         cmdGroup.Enabled = False
         lnkGroup.Enabled = False
 
@@ -231,9 +231,9 @@ Partial Public Class Project
         cmdClone.Enabled = Session("AllowAddNew_Proj")
         lnkClone.Enabled = Session("AllowAddNew_Proj")
         If Session("AllowGroupToUse_Proj") = True Then
-            Me.Page.ClientScript.RegisterClientScriptBlock(GetType(Project), "Alert Message", "<script language=Javascript document.getElementById('cmdGroup').disabled = false> </script>")
+            Me.Page.ClientScript.RegisterStartupScript(GetType(Project), "Group Link", "<script language=Javascript> document.getElementById('cmdGroup').disabled = false; </script>")
         Else
-            Me.Page.ClientScript.RegisterClientScriptBlock(GetType(Project), "Alert Message", "<script language=Javascript document.getElementById('cmdGroup').disabled = true> </script>")
+            Me.Page.ClientScript.RegisterStartupScript(GetType(Project), "Group Link", "<script language=Javascript> document.getElementById('cmdGroup').disabled = true; </script>")
         End If
         cmdGroup.Enabled = Session("AllowGroupToUse_Proj")
         lnkGroup.Enabled = Session("AllowGroupToUse_Proj")
