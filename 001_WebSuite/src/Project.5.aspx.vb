@@ -268,9 +268,9 @@ Partial Public Class Project
         lnkClone.Enabled = CBool(Session("AllowAddNew_Proj"))
 
         If (Session("AllowGroupToUse_Proj") = True) Then
-            Page.ClientScript.RegisterClientScriptBlock(GetType(Project), "Alert Message", "<script language=Javascript document.getElementById('cmdGroup').disabled = false> </script>")
+            Page.ClientScript.RegisterStartupScript(GetType(Project), "Group Security", "<script language=Javascript> document.getElementById('cmdGroup').disabled = false; </script>")
         Else
-            Page.ClientScript.RegisterClientScriptBlock(GetType(Project), "Alert Message", "<script language=Javascript document.getElementById('cmdGroup').disabled = true> </script>")
+            Page.ClientScript.RegisterStartupScript(GetType(Project), "Group Security", "<script language=Javascript> document.getElementById('cmdGroup').disabled = true; </script>")
         End If
         Me.cmdGroup.Enabled = CBool(Session("AllowGroupToUse_Proj"))
         lnkGroup.Enabled = CBool(Session("AllowGroupToUse_Proj"))
