@@ -345,6 +345,7 @@ Partial Public Class Project
         Try
             fp_RefreshProjectTotals()
         Catch exp As Exception
+            Page.ClientScript.RegisterClientScriptBlock(GetType(Project), "Totals Error", "<script language=Javascript> alert('Project totals could not be loaded.'); </script>")
         End Try
         ' The server-side rule matches settlementVis(), which the contract-type combo fires on
         ' the client: recurring contracts have no settlement amount.
@@ -377,15 +378,18 @@ Partial Public Class Project
             ' The client ID comes from the session and has its single quotes doubled.
             strSQL += " FROM ClientContact WHERE ClientID = '" & Replace(CStr(Session("pClientID")), "'", "''") & "' ORDER BY CliConID;"
 
-            cmbContact2.DataSource = gf_GetDataTable(Session("cnGlobal"), strSQL, 0, 10, 1000, True)
-            cmbContact2.DataBind()
             cmbContact2.DataValueField = "CliConID"
             cmbContact2.DataTextField = "myText"
+            cmbContact2.DataSource = gf_GetDataTable(Session("cnGlobal"), strSQL, 0, 10, 1000, True)
+            ' gf_GetDataTable returns Nothing when the query fails.
+            If cmbContact2.DataSource Is Nothing Then Throw New Exception("Contacts could not be loaded.")
+            cmbContact2.DataBind()
 
             ' The blank entry goes on after binding, so it sits at the end and stands for no
             ' contact.
             cmbContact2.Items.Add("")
         Catch exp As Exception
+            Page.ClientScript.RegisterClientScriptBlock(GetType(Project), "Contact Error", "<script language=Javascript> alert('Contacts could not be loaded.'); </script>")
         End Try
     End Sub
 
