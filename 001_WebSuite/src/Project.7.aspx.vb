@@ -309,11 +309,9 @@ Partial Public Class Project
         lnkNew.Enabled = Session("AllowAddNew_Proj")
 
         If Session("AllowGroupToUse_Proj") = True Then
-            ' This uses the same type and key as fp_NavigateToHome, and a block with a key
-            ' already registered in the request is ignored.
-            Page.ClientScript.RegisterClientScriptBlock(GetType(Project), "Alert Message", "<script language=Javascript document.getElementById('cmdGroup').disabled = false > </script>")
+            Page.ClientScript.RegisterStartupScript(GetType(Project), "Group Select", "<script language=Javascript> document.getElementById('cmdGroup').disabled = false; </script>")
         Else
-            Page.ClientScript.RegisterClientScriptBlock(GetType(Project), "Alert Message", "<script language=Javascript document.getElementById('cmdGroup').disabled = true > </script>")
+            Page.ClientScript.RegisterStartupScript(GetType(Project), "Group Select", "<script language=Javascript> document.getElementById('cmdGroup').disabled = true; </script>")
         End If
         cmdGroup.Enabled = Session("AllowGroupToUse_Proj")
         lnkGroup.Enabled = Session("AllowGroupToUse_Proj")
