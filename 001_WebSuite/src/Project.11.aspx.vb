@@ -80,7 +80,7 @@ Partial Class Project
                    cmbContractType.SelectedValue = "Recurring With Cap" Or _
                    cmbContractType.SelectedValue = "Recurring + Expense") And (mskRecurring.Text = "0" Or mskRecurring.Text = "") Then
                     ' ASP.NET keeps only the first script block registered for a given type and
-                    ' key. This alert, the Main notice and the error alert all use "Alert
+                    ' key. This alert and the error alert both use "Alert
                     ' Message", so only the first one registered in a request reaches the browser.
                     Page.ClientScript.RegisterClientScriptBlock(GetType(Project), "Alert Message", "<script language=Javascript> alert('The contract type selected is Recurring type. Please select the recurring amount and frequency at which you like to bill on the billing tab.' ); </script>")
                     Exit Sub
@@ -94,7 +94,7 @@ Partial Class Project
                     strMsg = "If you assign the status Main to a " & Session("gs_Project_CusLabels" & "_0") & ", you will"
                     strMsg = strMsg & " not be able to record time and expenses against this " & Session("gs_Project_CusLabels" & "_0") & " ID."
                     strMsg = strMsg & " See help file for more information for phased " & Session("gs_Project_CusLabels" & "_0") & "s."
-                    Page.ClientScript.RegisterClientScriptBlock(GetType(Project), "Alert Message", "<script language=Javascript> alert('" & strMsg & "'); </script>")
+                    Page.ClientScript.RegisterClientScriptBlock(GetType(Project), "Main Status Message", "<script language=Javascript> alert('" & strMsg & "'); </script>")
                 End If
 
                 Dim strCmd As String
@@ -135,14 +135,14 @@ Partial Class Project
                 Catch
                 Finally
                     ' Read errors are swallowed above, so the tax fields keep what was entered.
-                    ' The command is disposed only when a reader was created.
+                    ' The command is always disposed.
                     If Not objRead Is Nothing Then
                         If objRead.IsClosed = False Then
                             objRead.Close()
                         End If
                         objRead = Nothing
-                        objCmd.Dispose()
                     End If
+                    objCmd.Dispose()
                 End Try
 
                 ' Auto-approve and skip-evaluation boxes are always overwritten from company
