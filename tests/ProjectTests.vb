@@ -449,4 +449,17 @@ Public Class ProjectTests
         b.ClickImage("cmdDeletEstimate")
         Assert.DoesNotContain("EJOB", Regex.Match(b.Html, "<select[^>]*ddEstimateId.*?</select>", RegexOptions.Singleline).Value)
     End Sub
+
+    <Fact>
+    Public Sub A_new_project_after_viewing_one_starts_without_its_billing_frequency()
+        Dim b As Browser = _site.LoggedIn()
+        NewClient(b)
+        b.Get("Project/Project.aspx")
+        b.ClickImage("cmdNew")
+        b.ClickImage("cmdSave", Fields("txtCode", "P730", "txtPhase", "01", "txtName", "Monthly job", "txtClientAjax", "C1", "txtMangr", "supervisor", "cmbContractType", "Hourly", "cmbFreq", "Monthly"))
+        SelectProject(b, "P730:01")
+        Assert.Equal("Monthly", b.FormFields()("cmbFreq"))
+        b.ClickImage("cmdNew")
+        Assert.Equal("", b.FormFields()("cmbFreq"))
+    End Sub
 End Class
