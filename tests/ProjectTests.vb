@@ -462,4 +462,15 @@ Public Class ProjectTests
         b.ClickImage("cmdNew")
         Assert.Equal("", b.FormFields()("cmbFreq"))
     End Sub
+
+    <Fact>
+    Public Sub A_percentage_project_is_saved_with_a_contract_amount_below_one()
+        Dim b As Browser = _site.LoggedIn()
+        NewClient(b)
+        b.Get("Project/Project.aspx")
+        b.ClickImage("cmdNew")
+        b.ClickImage("cmdSave", Fields("txtCode", "P731", "txtPhase", "01", "txtName", "Share", "txtClientAjax", "C1", "txtMangr", "supervisor", "cmbContractType", "Percentage", "txtContractAmt", "0.4"))
+        Assert.DoesNotContain("greater than zero", b.Alerts())
+        Assert.Equal(1L, _site.Scalar("SELECT COUNT(*) FROM Project WHERE ProjectID='P731:01'"))
+    End Sub
 End Class
