@@ -473,4 +473,13 @@ Public Class ProjectTests
         Assert.DoesNotContain("greater than zero", b.Alerts())
         Assert.Equal(1L, _site.Scalar("SELECT COUNT(*) FROM Project WHERE ProjectID='P731:01'"))
     End Sub
+
+    <Fact>
+    Public Sub A_project_without_a_stored_contract_type_loads_its_other_fields()
+        Dim b As Browser = _site.LoggedIn()
+        NewProject(b, "P733", "Untyped")
+        _site.Execute("UPDATE Project SET ProjectConType = NULL WHERE ProjectID = 'P733:01'")
+        SelectProject(b, "P733:01")
+        Assert.Equal("supervisor", b.FormFields()("txtMangr"))
+    End Sub
 End Class
