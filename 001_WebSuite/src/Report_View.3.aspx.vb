@@ -243,9 +243,9 @@ Partial Public Class Report_View
                 End If
             End If
         Else
-            ' A missing session value concatenates to an empty string, so an absent ID also stops
-            ' here. Trim applies to the empty literal, not to the ID.
-            If Session("BR_TEDProjectID") & "".Trim = "" Then
+            ' A missing session value concatenates to an empty string, so an absent or blank ID
+            ' also stops here.
+            If (Session("BR_TEDProjectID") & "").Trim = "" Then
                 Label1.Text = "Please select a Bill before printing"
                 CrystalReportViewer1.Visible = False
                 Return False
