@@ -125,12 +125,12 @@ cmdProcess_Click_Error:
         Dim ls_InvoiceNum As String
         Try
 
-            ' Starts as True, so a blank number or any exception in the lookup is reported as
-            ' a duplicate.
+            ' Starts as True, so a blank number is reported as a duplicate. An exception in
+            ' the lookup is passed on to the caller.
             ff_DupeInv = True
 
-            ' This must be an open connection. ExecuteScalar fails on a closed one, the Catch
-            ' swallows the error, and the result stays True.
+            ' This must be an open connection. ExecuteScalar fails on a closed one, and the
+            ' Catch passes the error on to the caller.
             Cmd1.Connection = Session("cnGlobal")
             Cmd1.CommandType = CommandType.Text
 
@@ -180,7 +180,7 @@ cmdProcess_Click_Error:
             Exit Function
 
         Catch ex As Exception
-
+            Throw
         Finally
 
             Cmd1.Dispose()
