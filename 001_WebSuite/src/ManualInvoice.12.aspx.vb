@@ -202,7 +202,7 @@ Partial Public Class ManualInvoice
 
             gp_OpenReport("Manual Invoice", Session, Me.Page, True, False)
         Catch ex As Exception
-
+            Me.Page.ClientScript.RegisterClientScriptBlock(GetType(ManualInvoice), "ProcessError", "<script language=Javascript> alert('The invoice could not be processed. " & ff_JsEncode(ex.Message) & "'); </script>")
         End Try
     End Sub
     Private Shared Function ff_JsEncode(ByVal value As String) As String
