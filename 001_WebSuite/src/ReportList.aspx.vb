@@ -492,6 +492,7 @@ Public Class ReportList
             fp_ClickNew()
 
         Catch ex As Exception
+            Page.ClientScript.RegisterClientScriptBlock(GetType(ReportList), "Alert Message", "<script language=Javascript> alert('The report could not be saved.'); </script>")
         Finally
             da.Dispose()
             da = Nothing
@@ -546,6 +547,8 @@ Public Class ReportList
             cmd_Update.Parameters.AddWithValue("@ReportFileName", gf_CleanString(IIf(Textbox1.Text = "", txtReportFile.Text, Textbox1.Text.Trim)))
             cmd_Update.Parameters.AddWithValue("@ReportGroup", gf_CleanString(txtGroupName.Text))
             If cmd_Update.ExecuteNonQuery > 0 Then
+            Else
+                Page.ClientScript.RegisterClientScriptBlock(GetType(ReportList), "Alert Message", "<script language=Javascript> alert('The report was not updated.'); </script>")
             End If
 
             Try
@@ -560,6 +563,7 @@ Public Class ReportList
             cmd_Update = Nothing
 
         Catch ex As Exception
+            Page.ClientScript.RegisterClientScriptBlock(GetType(ReportList), "Alert Message", "<script language=Javascript> alert('The report was not updated.'); </script>")
         Finally
             ls_sql = Nothing
         End Try
