@@ -192,7 +192,7 @@ Partial Class ReportList_ReportSecurity
 
 
         Catch ex As Exception
-
+            Me.Page.ClientScript.RegisterClientScriptBlock(GetType(ReportList_ReportSecurity), "Alert Message", "<script language=Javascript> alert('The report list could not be sorted.'); </script>")
         End Try
 
     End Sub
@@ -296,13 +296,13 @@ Partial Class ReportList_ReportSecurity
                 'MAKE NECESSARY CHANGES TO DTABLE
                 fp_UpdateDtableFields(DtReports)
             Catch ex As Exception
-
+                Me.Page.ClientScript.RegisterClientScriptBlock(GetType(ReportList_ReportSecurity), "Alert Message", "<script language=Javascript> alert('The report list could not be loaded.'); </script>")
             Finally
                 ssql = Nothing
                 RowCount = 0
             End Try
         Catch ex As Exception
-
+            Me.Page.ClientScript.RegisterClientScriptBlock(GetType(ReportList_ReportSecurity), "Alert Message", "<script language=Javascript> alert('The report list could not be loaded.'); </script>")
         End Try
 
     End Sub
@@ -311,6 +311,7 @@ Partial Class ReportList_ReportSecurity
 
         Dim StrReportID As String = String.Empty
         Dim RptId As String = String.Empty
+        Dim tx As OleDbTransaction = Nothing
         Try
             If txtEmpID.Text.ToUpper = "SUPERVISOR" Then
                 Exit Sub
@@ -336,7 +337,10 @@ Partial Class ReportList_ReportSecurity
                 sSQL += " AND ReportID IN(" & StrReportID & ");"
             End If
 
-            gf_ExecuteQuery(Session("cnGlobal"), sSQL)
+            tx = CType(Session("cnGlobal"), OleDbConnection).BeginTransaction()
+            Dim cmd As New OleDbCommand(sSQL, Session("cnGlobal"))
+            cmd.Transaction = tx
+            If sSQL <> "" Then cmd.ExecuteNonQuery()
 
             NewGrid = gridReportSecurity.Items.Count
 
@@ -351,21 +355,25 @@ Partial Class ReportList_ReportSecurity
                             sSQL = "INSERT INTO ReportControl(ReportControlID,ReportID,EmployeeID, LastUpdated) VALUES "
                             sSQL = sSQL & " ( '{" & Guid.NewGuid.ToString & "}','{" & gridReportSecurity.Items.Item(i).Cells(0).Text.ToString & "}',"
                             sSQL = sSQL & "'" & fp_SqlText(txtEmpID.Text.Trim) & "', '" & MakeUSDATE(System.TimeZone.CurrentTimeZone.ToUniversalTime(Now), True) & "');"
-                            gf_ExecuteQuery(Session("cnGlobal"), (sSQL))
+                            cmd.CommandText = sSQL
+                            cmd.ExecuteNonQuery()
 
                         Else
                             sSQL = "INSERT INTO ReportControl (ReportControlID,ReportID,EmployeeID, LastUpdated)  VALUES  "
                             sSQL = sSQL & " ('{" & Guid.NewGuid.ToString & "}','{" & gridReportSecurity.Items.Item(i).Cells(0).Text.ToString & "}',"
                             sSQL = sSQL & "'" & fp_SqlText(txtEmpID.Text.Trim) & "', #" & MakeUSDATE(System.TimeZone.CurrentTimeZone.ToUniversalTime(Now), True) & "#);"
-                            gf_ExecuteQuery(Session("cnGlobal"), (sSQL))
+                            cmd.CommandText = sSQL
+                            cmd.ExecuteNonQuery()
                         End If
 
                     End If
                 End If
             Next
+            tx.Commit()
 
         Catch ex As Exception
-
+            If tx IsNot Nothing Then tx.Rollback()
+            Me.Page.ClientScript.RegisterClientScriptBlock(GetType(ReportList_ReportSecurity), "Alert Message", "<script language=Javascript> alert('The report security could not be saved.'); </script>")
         End Try
 
     End Sub
