@@ -133,6 +133,7 @@ Partial Class ReportList_ReportSecurity
             'MAKE NECESSARY CHANGES TO DTABLE
             Me.fp_UpdateDtableFields(Me.dt)
         Catch ex As Exception
+            Me.Page.ClientScript.RegisterClientScriptBlock(GetType(ReportList_ReportSecurity), "Alert Message", "<script language=Javascript> alert('The report list could not be loaded.'); </script>")
         End Try
 
     End Sub
