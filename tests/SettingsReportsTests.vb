@@ -320,4 +320,20 @@ Public Class SettingsReportsTests
         Assert.Contains("<th>Selection formula</th><td>{TransactionTable.TransactionID} = '" & id & "'</td>", ViewerTable(b))
     End Sub
 
+    <Fact>
+    Public Sub A_fixed_fee_invoice_prints_with_the_fixed_invoice_template_of_its_folder()
+        Directory.CreateDirectory(Path.Combine(_site.Root, "Invoices", "Fixed Invoices"))
+        IO.File.WriteAllText(Path.Combine(_site.Root, "Invoices", "Fixed Invoices", "Fixed Invoice.rpc"), "")
+        Dim b As Browser = _site.LoggedInToNewDataFile()
+        ' A standard invoice type with a file name still kept from an earlier custom choice.
+        _site.Insert("Client", "ClientID", "CFX", "ClientCompany", "Fixed Co", "Status", -1)
+        _site.Insert("Project", "ProjectID", "PFX", "ProjectName", "Fixed job", "ClientID", "CFX", "ProjectConType", "Fixed", "EmployeeID", "SUPERVISOR", "Status", -1, "ProjectStatus", "Active", "ProjectInvoiceType", "Standard", "ProjectInvoiceFile", "Old Custom.rpc")
+        _site.Insert("TransactionTable", "TransactionID", Guid.NewGuid().ToString(), "TransactionInvNum", "8101", "ProjectID", "PFX", "ClientID", "CFX", "InvoiceDate", Today, "TransactionDate", Today, "TransactionInvBillAmt", 500, "TransactionInvSendBillFlag", "L", "CurrentMultiplier", 1, "EmployeeID", "SUPERVISOR")
+        b.Get("Billing/InvReview.aspx")
+        b.Post(Fields("chkProj", "on", "txtProj", "PFX"), "lnkRefresh")
+        b.SelectRow("gridIR", "PFX")
+        b.Post(Nothing, "lnkPrint")
+        Assert.Matches("<th>Report</th><td>[^<]*Invoices.Fixed Invoices.Fixed Invoice.rpc</td>", ViewerTable(b))
+    End Sub
+
 End Class
