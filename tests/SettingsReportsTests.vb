@@ -336,4 +336,19 @@ Public Class SettingsReportsTests
         Assert.Matches("<th>Report</th><td>[^<]*Invoices.Fixed Invoices.Fixed Invoice.rpc</td>", ViewerTable(b))
     End Sub
 
+    <Fact>
+    Public Sub Updating_a_report_that_another_user_deleted_says_it_was_not_updated()
+        Dim b As Browser = _site.LoggedInToNewDataFile()
+        b.Get("ReportList/ReportList.aspx")
+        b.Post(Nothing, "lnkNew")
+        b.Post(Fields("txtReportName", "Gone Report", "txtReportFile", "Gone.rpt", "txtGroupName", "Billing"), "lnkSave")
+        b.SelectRow("gridReportList", "Gone Report")
+        b.Post(Fields("txtReportName", "Gone Report 2"), "lnkUpdate")
+        Assert.Equal("", b.Alerts())
+        Assert.Equal(1L, _site.Scalar("SELECT COUNT(*) FROM ReportList WHERE ReportName = 'Gone Report 2'"))
+        _site.Execute("DELETE FROM ReportList WHERE ReportName = 'Gone Report 2'")
+        b.Post(Fields("txtReportName", "Renamed Report"), "lnkUpdate")
+        Assert.Contains("The report was not updated.", b.Alerts())
+    End Sub
+
 End Class
