@@ -71,10 +71,10 @@ Partial Public Class Project
                 lsWarning = "If you assign the status Main to a " & Session("gs_Project_CusLabels_0") & ", you will"
                 lsWarning = lsWarning & " not be able to record time and expenses against this " & Session("gs_Project_CusLabels_0") & " ID."
                 lsWarning = lsWarning & " See help file for more information for phased " & Session("gs_Project_CusLabels_0") & "s."
-                Me.Page.ClientScript.RegisterClientScriptBlock(GetType(Project), "Alert Message", "<script language=Javascript> alert('" & lsWarning & "'); </script>")
+                Me.Page.ClientScript.RegisterClientScriptBlock(GetType(Project), "Alert Message Main", "<script language=Javascript> alert('" & lsWarning & "'); </script>")
             End If
-            If (cmbContractType.SelectedValue = "Recurring" Or cmbContractType.SelectedValue = "Recurring With Cap" Or cmbContractType.SelectedValue = "Recurring + Expense") And (Val(mskRecurring.Text) < 0.0 Or cmbFreq.SelectedValue = "") Then
-                Me.Page.ClientScript.RegisterClientScriptBlock(GetType(Project), "Alert Message", "<script language=Javascript> alert('The contract type selected is Recurring type. " _
+            If (cmbContractType.SelectedValue = "Recurring" Or cmbContractType.SelectedValue = "Recurring With Cap" Or cmbContractType.SelectedValue = "Recurring + Expense") And (Val(mskRecurring.Text) <= 0.0 Or cmbFreq.SelectedValue = "") Then
+                Me.Page.ClientScript.RegisterClientScriptBlock(GetType(Project), "Alert Message Recurring", "<script language=Javascript> alert('The contract type selected is Recurring type. " _
                                        & "Please select the recurring amount and frequency at which you like to bill on the billing tab.' ); </script>")
             End If
             If ddProjectTerm.SelectedValue.ToString <> "" Then
@@ -94,7 +94,11 @@ Partial Public Class Project
             If chkProjectIsPhase.Checked = True Then
                 If txtProjPhase.Text <> "" And txtPhasePercent.Text.Trim <> "" Then
                     If CDbl(txtPhasePercent.Text.Trim) <> 0.0# Then
-                        txtContractAmt.Text = CStr(Val(txtPhasePercent.Text.Trim) / Val(txtContractAmt.Text.Trim) * 100.0#)
+                        Dim lo_PhaseCmd As New OleDbCommand("SELECT ProjectConAmt FROM Project WHERE ProjectID = ?", Session("cnGlobal"))
+                        lo_PhaseCmd.Parameters.AddWithValue("ProjectID", txtProjPhase.Text)
+                        Dim lo_PhaseAmt As Object = lo_PhaseCmd.ExecuteScalar
+                        lo_PhaseCmd.Dispose()
+                        If lo_PhaseAmt IsNot Nothing AndAlso Not IsDBNull(lo_PhaseAmt) Then txtContractAmt.Text = CStr(Decimal.Round(CDec(Val(txtPhasePercent.Text.Trim) * CDbl(lo_PhaseAmt) / 100.0#), 2))
                     End If
                 End If
             End If
@@ -222,16 +226,16 @@ Partial Public Class Project
                 Dim lswarning As String
                 lswarning = "Change detected to a marketing / overhead type " & Session("gs_Project_CusLabels_0") & ". "
                 lswarning = lswarning & " Time entries will automatically marked as Billable for this " & Session("gs_Project_CusLabels_0") & ""
-                Me.Page.ClientScript.RegisterClientScriptBlock(GetType(Project), "Alert Message", "<script language=Javascript>alert('" & lswarning & "' ); </script>")
+                Me.Page.ClientScript.RegisterClientScriptBlock(GetType(Project), "Alert Message Type", "<script language=Javascript>alert('" & lswarning & "' ); </script>")
                 fp_MarkTEasBillable(True)
             End If
 
             If Session("ls_ConType") <> cmbContractType.SelectedValue _
-                And (Session("ls_ConType") = "Fixed" And cmbContractType.SelectedValue = "Overhead" Or cmbContractType.SelectedValue = "Marketing") Then
+                And (Session("ls_ConType") = "Fixed" And (cmbContractType.SelectedValue = "Overhead" Or cmbContractType.SelectedValue = "Marketing")) Then
                 Dim lswarning As String
                 lswarning = "Change detected to a marketing / overhead type " & Session("gs_Project_CusLabels_0") & ". "
                 lswarning = lswarning & " Time entries will automatically marked as NonBillable for this " & Session("gs_Project_CusLabels_0") & ""
-                Me.Page.ClientScript.RegisterClientScriptBlock(GetType(Project), "Alert Message", "<script language=Javascript>alert('" & lswarning & "' ); </script>")
+                Me.Page.ClientScript.RegisterClientScriptBlock(GetType(Project), "Alert Message Type", "<script language=Javascript>alert('" & lswarning & "' ); </script>")
                 fp_MarkTEasBillable(False)
             End If
 
@@ -242,7 +246,8 @@ Partial Public Class Project
                 lo_Cmd2.ExecuteNonQuery()
 
             Catch Exp As Exception
-
+                Me.Page.ClientScript.RegisterClientScriptBlock(GetType(Project), "Save Error", "<script language=Javascript> alert('Error! Ocurred while saving data.' ); </script>")
+                Exit Sub
             End Try
 
             Try
