@@ -43,6 +43,7 @@ Partial Class ProjectAddNewClient
             End If
             Return False
         Catch ex As Exception
+            Throw
         Finally
             cmdClient.Dispose()
         End Try
@@ -160,19 +161,20 @@ Partial Class ProjectAddNewClient
 
             sSQL = sSQL & ") VALUES(" & sVALUES & ");"
 
-            Dim cmdClient As New OleDbCommand(sSQL, CType(Session("cnGlobal"), OleDbConnection))
-            cmdClient.Parameters.AddWithValue("?", txtCliID.Text.Trim)
-            cmdClient.Parameters.AddWithValue("?", txtMangr.Text.Trim)
-            cmdClient.ExecuteNonQuery()
+            Using cmdClient As New OleDbCommand(sSQL, CType(Session("cnGlobal"), OleDbConnection))
+                cmdClient.Parameters.AddWithValue("?", txtCliID.Text.Trim)
+                cmdClient.Parameters.AddWithValue("?", txtMangr.Text.Trim)
+                cmdClient.ExecuteNonQuery()
+            End Using
 
             Dim sSQLGroupDetailID As String = String.Empty
             Dim g As Guid = System.Guid.NewGuid
 
             sSQLGroupDetailID = "INSERT INTO ClientGroupDetail(CGDetailID, ClientID, CGID) VALUES('" + g.ToString + "' , ?,'ALL');"
-            Dim cmdClientGroupDetail As New OleDbCommand(sSQLGroupDetailID, CType(Session("cnGlobal"), OleDbConnection))
-            cmdClientGroupDetail.Parameters.AddWithValue("?", txtCliID.Text.Trim.ToString)
-            cmdClientGroupDetail.ExecuteNonQuery()
-            cmdClientGroupDetail.Dispose()
+            Using cmdClientGroupDetail As New OleDbCommand(sSQLGroupDetailID, CType(Session("cnGlobal"), OleDbConnection))
+                cmdClientGroupDetail.Parameters.AddWithValue("?", txtCliID.Text.Trim.ToString)
+                cmdClientGroupDetail.ExecuteNonQuery()
+            End Using
 
             txtCliID.Text = ""
             txtCliCom.Text = ""
