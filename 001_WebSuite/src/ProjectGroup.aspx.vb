@@ -70,7 +70,7 @@ Partial Class ProjectGroup
 
     Private Sub fp_GridRecords()
         Dim intNoOfProjectGroup As Integer
-        Dim cmdCountorders As New OleDbCommand("Select COUNT(PGID) FROM ProjectGroupDetail;", Session("cnGlobal"))
+        Dim cmdCountorders As New OleDbCommand("Select COUNT(PGID) FROM ProjectGroup where IsInActive=0;", Session("cnGlobal"))
         If Not IsDBNull(cmdCountorders.ExecuteScalar()) Then
             intNoOfProjectGroup = cmdCountorders.ExecuteScalar()
         Else
@@ -153,6 +153,8 @@ Partial Class ProjectGroup
     End Sub
 
     Private Sub gridProject_PageIndexChanged(ByVal sender As Object, ByVal e As System.Web.UI.WebControls.DataGridPageChangedEventArgs) Handles gridProject.PageIndexChanged
+        gridProject.CurrentPageIndex = e.NewPageIndex
+        fp_GridRecords()
         fp_LoadGroups(True, gridProject.CurrentPageIndex)
     End Sub
 
@@ -182,7 +184,7 @@ Partial Class ProjectGroup
         End If
 
         If strGroupstring <> "" Then
-            For intCount = 1 To intLastItem
+            For intCount = 0 To intLastItem
                 If intCount < 7 Then
                     intNum = 0 & CStr(intCount + 2)
                 Else
@@ -321,7 +323,8 @@ Partial Class ProjectGroup
         Dim SelectCommand As OleDbCommand
         SelectCommand = New OleDbCommand(strQuery, Session("cnGlobal"))
         SelectCommand.Parameters.AddWithValue("@ProjectId", ProjID)
-        Dim rdoData As OleDbDataReader
+        Dim rdoData As OleDbDataReader = Nothing
+        Try
         rdoData = SelectCommand.ExecuteReader
         While rdoData.Read
             'Find the 2nd and 3rd lables
@@ -351,7 +354,10 @@ Partial Class ProjectGroup
                 End If
             Next
         End While
-        rdoData.Close()
+        Finally
+            If rdoData IsNot Nothing Then rdoData.Close()
+            SelectCommand.Dispose()
+        End Try
         fp_RefreshGrid(ProjID)
     End Sub
 
@@ -385,7 +391,7 @@ Partial Class ProjectGroup
         Dim myArray As String()
         Dim myArray1 As String()
         myArray = Split(strCheck, ",")
-        myArray1 = Split(strUncheck, ",")
+        myArray1 = Split(strUncheck & strCheck, ",")
 
         Dim intUpperBound As Integer = myArray1.Length() - 1
         If intUpperBound >= 1 Then
