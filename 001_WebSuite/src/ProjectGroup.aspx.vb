@@ -252,7 +252,8 @@ Partial Class ProjectGroup
         Dim SelectCommand As OleDbCommand
         SelectCommand = New OleDbCommand(strQuery, Session("cnGlobal"))
         SelectCommand.Parameters.AddWithValue("@ProjectID", pID)
-        Dim rdoData As OleDbDataReader
+        Dim rdoData As OleDbDataReader = Nothing
+        Try
         rdoData = SelectCommand.ExecuteReader
         Dim chkGroups As CheckBox
         Dim i As Int16
@@ -285,8 +286,10 @@ Partial Class ProjectGroup
                 End If
             Next
         End If
-        rdoData.Close()
-        SelectCommand.Dispose()
+        Finally
+            If rdoData IsNot Nothing Then rdoData.Close()
+            SelectCommand.Dispose()
+        End Try
     End Sub
 
     Private Sub fp_clearAll()
