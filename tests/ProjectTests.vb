@@ -482,4 +482,13 @@ Public Class ProjectTests
         SelectProject(b, "P733:01")
         Assert.Equal("supervisor", b.FormFields()("txtMangr"))
     End Sub
+
+    <Fact>
+    Public Sub A_projects_hour_totals_show_as_hours_not_money()
+        Dim b As Browser = _site.LoggedIn()
+        NewProject(b, "P860", "Hours")
+        SelectProject(b, "P860:01")
+        Assert.Equal("0.00", b.FormFields()("LblTotalAHours"))
+        Assert.Equal("0.00", b.FormFields()("LblTotalBHours"))
+    End Sub
 End Class
