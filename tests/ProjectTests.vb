@@ -491,4 +491,19 @@ Public Class ProjectTests
         Assert.Equal("0.00", b.FormFields()("LblTotalAHours"))
         Assert.Equal("0.00", b.FormFields()("LblTotalBHours"))
     End Sub
+
+    <Fact>
+    Public Sub A_phase_takes_its_percent_of_the_main_projects_contract_amount_on_each_update()
+        Dim b As Browser = _site.LoggedIn()
+        NewProject(b, "P870", "Main")
+        NewProject(b, "P871", "Phase")
+        _site.Execute("UPDATE Project SET ProjectConAmt = 1000 WHERE ProjectID = 'P870:01'")
+        SelectProject(b, "P871:01")
+        b.ClickImage("cmdUpdate", Fields("chkProjectIsPhase", "on", "txtProjPhase", "P870:01", "txtPhasePercent", "50", "txtContractAmt", "200"))
+        Assert.Equal(500.0, CDbl(_site.Scalar("SELECT ProjectConAmt FROM Project WHERE ProjectID = 'P871:01'")))
+        b.Get("Project/Project.aspx")
+        SelectProject(b, "P871:01")
+        b.ClickImage("cmdUpdate")
+        Assert.Equal(500.0, CDbl(_site.Scalar("SELECT ProjectConAmt FROM Project WHERE ProjectID = 'P871:01'")))
+    End Sub
 End Class
