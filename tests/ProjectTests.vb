@@ -506,4 +506,16 @@ Public Class ProjectTests
         b.ClickImage("cmdUpdate")
         Assert.Equal(500.0, CDbl(_site.Scalar("SELECT ProjectConAmt FROM Project WHERE ProjectID = 'P871:01'")))
     End Sub
+
+    <Fact>
+    Public Sub A_clone_with_phases_puts_the_new_main_project_in_the_all_projects_group()
+        Dim b As Browser = _site.LoggedIn()
+        NewProject(b, "P880", "Main to clone")
+        _site.Execute("UPDATE Project SET ProjectStatus = 'Main' WHERE ProjectID = 'P880:01'")
+        SelectProject(b, "P880:01")
+        b.Get("Project/ProjectClone.aspx")
+        b.ClickImage("cmdSave", Fields("chkClonePhase", "on", "txtCloneCode", "P881", "txtClonePhase", "01"))
+        Assert.Equal(1L, _site.Scalar("SELECT COUNT(*) FROM Project WHERE ProjectID = 'P881:'"))
+        Assert.Equal(1L, _site.Scalar("SELECT COUNT(*) FROM ProjectGroupDetail WHERE ProjectID = 'P881:' AND PGID = 'ALL'"))
+    End Sub
 End Class
