@@ -518,4 +518,23 @@ Public Class ProjectTests
         Assert.Equal(1L, _site.Scalar("SELECT COUNT(*) FROM Project WHERE ProjectID = 'P881:'"))
         Assert.Equal(1L, _site.Scalar("SELECT COUNT(*) FROM ProjectGroupDetail WHERE ProjectID = 'P881:' AND PGID = 'ALL'"))
     End Sub
+
+    <Fact>
+    Public Sub Saving_a_projects_groups_twice_keeps_one_entry_per_group()
+        Dim b As Browser = _site.LoggedIn()
+        NewProject(b, "P890", "Grouped twice")
+        _site.Execute("INSERT INTO ProjectGroup (PGID, PGName, IsInActive) VALUES ('PG890', 'Twice saved', 0)")
+        SelectProject(b, "P890:01")
+        b.Get("Project/ProjectGroup.aspx")
+        Dim box As String = b.CheckBoxName("gridProject", "chkSel", "PG890")
+        b.ClickImage("cmdSave", Fields(box, "on"))
+        b.ClickImage("cmdSave", Fields(box, "on"))
+        Assert.Equal(1L, _site.Scalar("SELECT COUNT(*) FROM ProjectGroupDetail WHERE ProjectID = 'P890:01' AND PGID = 'PG890'"))
+        Assert.Equal(1L, _site.Scalar("SELECT COUNT(*) FROM ProjectGroupDetail WHERE ProjectID = 'P890:01' AND PGID = 'ALL'"))
+    End Sub
+
+    ''' <summary>The postback target of the project history grid's link (a header, or &gt; for the next page) showing this text.</summary>
+    Private Shared Function HistoryLink(ByVal b As Browser, ByVal text As String) As String
+        Return Regex.Match(b.Html, "__doPostBack\((?:&#39;|')(grdProjectHistory\$ctl\d+\$ctl\d+)(?:&#39;|')[^>]*>" & text & "<").Groups(1).Value
+    End Function
 End Class
