@@ -537,4 +537,19 @@ Public Class ProjectTests
     Private Shared Function HistoryLink(ByVal b As Browser, ByVal text As String) As String
         Return Regex.Match(b.Html, "__doPostBack\((?:&#39;|')(grdProjectHistory\$ctl\d+\$ctl\d+)(?:&#39;|')[^>]*>" & text & "<").Groups(1).Value
     End Function
+
+    <Fact>
+    Public Sub Project_history_sorts_a_column_the_other_way_on_a_second_click()
+        Dim b As Browser = _site.LoggedIn()
+        NewProject(b, "P900", "Sorted")
+        For Each inv As String In {"INV901", "INV902"}
+            _site.Execute("INSERT INTO TransactionTable (TransactionID, ProjectID, InvoiceDate, TransactionInvNum, TransactionInvBillAmt) VALUES ('" & Guid.NewGuid().ToString() & "', 'P900:01', '12/01/2026', '" & inv & "', 100)")
+        Next
+        SelectProject(b, "P900:01")
+        b.Get("Project/ProjectHistory.aspx")
+        b.Post(Nothing, HistoryLink(b, "Invoice"))
+        Assert.True(b.Html.IndexOf(">INV901<") < b.Html.IndexOf(">INV902<"))
+        b.Post(Nothing, HistoryLink(b, "Invoice"))
+        Assert.True(b.Html.IndexOf(">INV902<") < b.Html.IndexOf(">INV901<"))
+    End Sub
 End Class
