@@ -552,4 +552,22 @@ Public Class ProjectTests
         b.Post(Nothing, HistoryLink(b, "Invoice"))
         Assert.True(b.Html.IndexOf(">INV902<") < b.Html.IndexOf(">INV901<"))
     End Sub
+
+    <Fact>
+    Public Sub Project_history_shows_the_second_page_of_invoices()
+        Dim b As Browser = _site.LoggedIn()
+        NewProject(b, "P910", "Paged")
+        For i As Integer = 1 To 12
+            _site.Execute("INSERT INTO TransactionTable (TransactionID, ProjectID, InvoiceDate, TransactionInvNum, TransactionInvBillAmt) VALUES ('" & Guid.NewGuid().ToString() & "', 'P910:01', '12/01/2026', 'INV9" & i.ToString("00") & "', 10)")
+        Next
+        SelectProject(b, "P910:01")
+        b.Get("Project/ProjectHistory.aspx")
+        Assert.Contains(">INV901<", b.Html)
+        Assert.DoesNotContain(">INV911<", b.Html)
+        b.Post(Nothing, HistoryLink(b, "&gt;"))
+        Assert.Contains(">INV911<", b.Html)
+        Assert.Contains(">INV912<", b.Html)
+        Assert.DoesNotContain(">INV901<", b.Html)
+        Assert.Equal("Total: $120.00", b.Text("lblTotAmt"))
+    End Sub
 End Class
