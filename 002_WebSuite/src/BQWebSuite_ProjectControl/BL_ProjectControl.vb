@@ -136,6 +136,7 @@ Namespace BQWebSuite_ProjectControl
             ElseIf ControlType = BQENUMS.DORVEDOR_EmployeeControlType.Expense Then
                 SaveExpensesIntoEmployeeControl(AssignedListItems, UnAssignedListItems)
             End If
+            Return True
 
         End Function
 
@@ -345,7 +346,7 @@ Namespace BQWebSuite_ProjectControl
             ReDim strItemToRemove(UnAssignedEmp.Length - 1)
             ' This reads only the type-1 rows for the current employee, i.e. the project
             ' assignments this method may delete.
-            _UnAssignedEmp = _obj_DL_EmpCtrl.GetDataTable(GetConnection, "SELECT * FROM EmployeeControl WHERE (ControlType=1 AND EmployeeID='" & SqlValue(_EmployeeID) & "')", CurrentPage, PageSize, GetAllRows)
+            _UnAssignedEmp = _obj_DL_EmpCtrl.GetDataTable(GetConnection, "SELECT * FROM EmployeeControl WHERE (ControlType=1 AND EmployeeID='" & SqlValue(_EmployeeID) & "')", CurrentPage, PageSize, True)
 
             For Each dr As DataRow In _UnAssignedEmp.Rows
                 For k = 0 To UnAssignedEmp.Length - 1
@@ -396,7 +397,7 @@ Namespace BQWebSuite_ProjectControl
 
             ReDim strItemToRemove(UnAssignedActivities.Length - 1)
             ' Type 2 marks activity rows, matching the ControlType=2 filter in ActivityQuery.
-            _UnAssignedActivities = _obj_DL_ProjCtrl.GetDataTable(GetConnection, "SELECT * FROM ProjectControl WHERE (ControlType=2 AND ProjectID='" & SqlValue(_ProjectID) & "')", CurrentPage, PageSize, GetAllRows)
+            _UnAssignedActivities = _obj_DL_ProjCtrl.GetDataTable(GetConnection, "SELECT * FROM ProjectControl WHERE (ControlType=2 AND ProjectID='" & SqlValue(_ProjectID) & "')", CurrentPage, PageSize, True)
 
             For Each dr As DataRow In _UnAssignedActivities.Rows
                 For k = 0 To UnAssignedActivities.Length - 1
@@ -449,7 +450,7 @@ Namespace BQWebSuite_ProjectControl
             ReDim strItemToRemove(UnAssignedActivities.Length - 1)
             ' This reads the employee's type-2 (activity) rows, which are the only ones that
             ' unchecked items here can remove.
-            _UnAssignedActivities = _obj_DL_EmpCtrl.GetDataTable(GetConnection, "SELECT * FROM EmployeeControl WHERE (ControlType=2 AND EmployeeID='" & SqlValue(_EmployeeID) & "')", CurrentPage, PageSize, GetAllRows)
+            _UnAssignedActivities = _obj_DL_EmpCtrl.GetDataTable(GetConnection, "SELECT * FROM EmployeeControl WHERE (ControlType=2 AND EmployeeID='" & SqlValue(_EmployeeID) & "')", CurrentPage, PageSize, True)
 
             For Each dr As DataRow In _UnAssignedActivities.Rows
                 For k = 0 To UnAssignedActivities.Length - 1
@@ -500,7 +501,7 @@ Namespace BQWebSuite_ProjectControl
 
             ReDim strItemToRemove(UnAssignedExp.Length - 1)
             ' Type 3 marks expense rows, matching the ControlType=3 filter in ExpenseQuery.
-            _UnAssignedExpenses = _obj_DL_ProjCtrl.GetDataTable(GetConnection, "SELECT * FROM ProjectControl WHERE (ControlType=3 AND ProjectID='" & SqlValue(_ProjectID) & "')", CurrentPage, PageSize, GetAllRows)
+            _UnAssignedExpenses = _obj_DL_ProjCtrl.GetDataTable(GetConnection, "SELECT * FROM ProjectControl WHERE (ControlType=3 AND ProjectID='" & SqlValue(_ProjectID) & "')", CurrentPage, PageSize, True)
 
             For Each dr As DataRow In _UnAssignedExpenses.Rows
                 For k = 0 To UnAssignedExp.Length - 1
@@ -550,7 +551,7 @@ Namespace BQWebSuite_ProjectControl
             ReDim strItemToRemove(UnAssignedExp.Length - 1)
             ' This reads the employee's type-3 (expense) rows, which are the only ones that
             ' unchecked items here can remove.
-            _UnAssignedExpenses = _obj_DL_EmpCtrl.GetDataTable(GetConnection, "SELECT * FROM EmployeeControl WHERE (ControlType=3 AND EmployeeID='" & SqlValue(_EmployeeID) & "')", CurrentPage, PageSize, GetAllRows)
+            _UnAssignedExpenses = _obj_DL_EmpCtrl.GetDataTable(GetConnection, "SELECT * FROM EmployeeControl WHERE (ControlType=3 AND EmployeeID='" & SqlValue(_EmployeeID) & "')", CurrentPage, PageSize, True)
 
             For Each dr As DataRow In _UnAssignedExpenses.Rows
                 For k = 0 To UnAssignedExp.Length - 1
