@@ -351,6 +351,10 @@ Partial Class Project_ProjectControl2
     End Sub
 
     Protected Sub cmdUpdate_Click(ByVal sender As Object, ByVal e As System.Web.UI.ImageClickEventArgs) Handles cmdUpdate.Click
+        If (Not txtControlHours.Text.Trim.Equals(String.Empty) AndAlso Not IsNumeric(txtControlHours.Text)) OrElse (Not txtControlUnits.Text.Trim.Equals(String.Empty) AndAlso Not IsNumeric(txtControlUnits.Text)) Then
+            Page.ClientScript.RegisterStartupScript(Me.Page.GetType(), "Alert1Message", "<script language=Javascript>alert('Please enter a numeric value.') </script>")
+            Exit Sub
+        End If
         If lineid.Value.Length = 0 Then
             Exit Sub
         End If
@@ -379,6 +383,10 @@ Partial Class Project_ProjectControl2
 
 
     Protected Sub lnkUpdate_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles lnkUpdate.Click
+        If (Not txtControlHours.Text.Trim.Equals(String.Empty) AndAlso Not IsNumeric(txtControlHours.Text)) OrElse (Not txtControlUnits.Text.Trim.Equals(String.Empty) AndAlso Not IsNumeric(txtControlUnits.Text)) Then
+            Page.ClientScript.RegisterStartupScript(Me.Page.GetType(), "Alert1Message", "<script language=Javascript>alert('Please enter a numeric value.') </script>")
+            Exit Sub
+        End If
         If lineid.Value.Length = 0 Then
             Exit Sub
         End If
