@@ -110,6 +110,7 @@ Namespace BQWebSuite_ProjectControl
                 ' Saving the Expenses of Project
                 Call SaveExpensesIntoProjectControl(AssignedItemKeys, UnAssignedItemKeys)
             End If
+            Return True
         End Function
         ''' <summary>
         ''' To save the checked and unchecked Items
@@ -150,6 +151,7 @@ Namespace BQWebSuite_ProjectControl
                 ' Saving the Expenses of Employee
                 Call SaveExpensesIntoEmployeeControl(AssignedItemKeys, UnAssignedItemKeys)
             End If
+            Return True
         End Function
         ''' <summary>
         ''' Function to Query the Employees of Project
@@ -496,9 +498,9 @@ Namespace BQWebSuite_ProjectControl
             ' ItemCounter after the match loop.
             ReDim strItemToRemove(UnAssignedEmp.Length - 1)
             ' Only unchecked keys that are already stored for this project as ControlType 1 are
-            ' deleted. Unchecked keys with no stored row are ignored. This lookup gets the same
-            ' paging arguments as the grid fill.
-            PC_DS = _obj_DL_ProjCtrl.GetDataTable(GetConnection, "SELECT * FROM ProjectControl WHERE (ControlType=1 AND ProjectID='" & SqlText(_ProjectID) & "')", CurrentPage, PageSize, GetAllRows)
+            ' deleted. Unchecked keys with no stored row are ignored. This lookup reads every stored
+            ' row, whatever page the grid shows.
+            PC_DS = _obj_DL_ProjCtrl.GetDataTable(GetConnection, "SELECT * FROM ProjectControl WHERE (ControlType=1 AND ProjectID='" & SqlText(_ProjectID) & "')", CurrentPage, PageSize, True)
             For Each EmpItem In PC_DS.Rows()
                 For ItemCode = 0 To UnAssignedEmp.Length - 1
                     ' The grid text is compared with ControlID as stored, with no trimming. Each
@@ -563,7 +565,7 @@ Namespace BQWebSuite_ProjectControl
             ReDim strItemToRemove(UnAssignedEmp.Length - 1)
             ' As in SaveEmployeeIntoProjectControl, only unchecked keys already stored for this
             ' employee as ControlType 1 are deleted, and every checked key is inserted.
-            EC_DS = _obj_DL_EmpCtrl.GetDataTable(GetConnection, "SELECT * FROM EmployeeControl WHERE (ControlType=1 AND EmployeeID='" & SqlText(_EmployeeID) & "')", CurrentPage, PageSize, GetAllRows)
+            EC_DS = _obj_DL_EmpCtrl.GetDataTable(GetConnection, "SELECT * FROM EmployeeControl WHERE (ControlType=1 AND EmployeeID='" & SqlText(_EmployeeID) & "')", CurrentPage, PageSize, True)
             For Each EmpItem In EC_DS.Rows()
                 For ItemCode = 0 To UnAssignedEmp.Length - 1
                     If UnAssignedEmp(ItemCode) = EmpItem("ControlID") Then
@@ -615,7 +617,7 @@ Namespace BQWebSuite_ProjectControl
             ReDim strItemToRemove(UnAssignedActivities.Length - 1)
             ' Only unchecked activity keys already stored for this project as ControlType 2 are
             ' deleted, and every checked key is inserted.
-            PC_DS = _obj_DL_ProjCtrl.GetDataTable(GetConnection, "SELECT * FROM ProjectControl WHERE (ControlType=2 AND ProjectID='" & SqlText(_ProjectID) & "')", CurrentPage, PageSize, GetAllRows)
+            PC_DS = _obj_DL_ProjCtrl.GetDataTable(GetConnection, "SELECT * FROM ProjectControl WHERE (ControlType=2 AND ProjectID='" & SqlText(_ProjectID) & "')", CurrentPage, PageSize, True)
             For Each EmpItem In PC_DS.Rows()
                 For ItemCode = 0 To UnAssignedActivities.Length - 1
                     If UnAssignedActivities(ItemCode) = EmpItem("ControlID") Then
@@ -667,7 +669,7 @@ Namespace BQWebSuite_ProjectControl
             ReDim strItemToRemove(UnAssignedActivities.Length - 1)
             ' Only unchecked activity keys already stored for this employee as ControlType 2 are
             ' deleted, and every checked key is inserted.
-            EC_DS = _obj_DL_EmpCtrl.GetDataTable(GetConnection, "SELECT * FROM EmployeeControl WHERE (ControlType=2 AND EmployeeID='" & SqlText(_EmployeeID) & "')", CurrentPage, PageSize, GetAllRows)
+            EC_DS = _obj_DL_EmpCtrl.GetDataTable(GetConnection, "SELECT * FROM EmployeeControl WHERE (ControlType=2 AND EmployeeID='" & SqlText(_EmployeeID) & "')", CurrentPage, PageSize, True)
             For Each EmpItem In EC_DS.Rows()
                 For ItemCode = 0 To UnAssignedActivities.Length - 1
                     If UnAssignedActivities(ItemCode) = EmpItem("ControlID") Then
@@ -719,7 +721,7 @@ Namespace BQWebSuite_ProjectControl
             ReDim strItemToRemove(UnAssignedExp.Length - 1)
             ' Only unchecked expense keys already stored for this project as ControlType 3 are
             ' deleted, and every checked key is inserted.
-            PC_DS = _obj_DL_ProjCtrl.GetDataTable(GetConnection, "SELECT * FROM ProjectControl WHERE (ControlType=3 AND ProjectID='" & SqlText(_ProjectID) & "')", CurrentPage, PageSize, GetAllRows)
+            PC_DS = _obj_DL_ProjCtrl.GetDataTable(GetConnection, "SELECT * FROM ProjectControl WHERE (ControlType=3 AND ProjectID='" & SqlText(_ProjectID) & "')", CurrentPage, PageSize, True)
             For Each EmpItem In PC_DS.Rows()
                 For ItemCode = 0 To UnAssignedExp.Length - 1
                     If UnAssignedExp(ItemCode) = EmpItem("ControlID") Then
@@ -770,7 +772,7 @@ Namespace BQWebSuite_ProjectControl
             ReDim strItemToRemove(UnAssignedExp.Length - 1)
             ' Only unchecked expense keys already stored for this employee as ControlType 3 are
             ' deleted, and every checked key is inserted.
-            EC_DS = _obj_DL_EmpCtrl.GetDataTable(GetConnection, "SELECT * FROM EmployeeControl WHERE (ControlType=3 AND EmployeeID='" & SqlText(_EmployeeID) & "')", CurrentPage, PageSize, GetAllRows)
+            EC_DS = _obj_DL_EmpCtrl.GetDataTable(GetConnection, "SELECT * FROM EmployeeControl WHERE (ControlType=3 AND EmployeeID='" & SqlText(_EmployeeID) & "')", CurrentPage, PageSize, True)
             For Each EmpItem In EC_DS.Rows()
                 For ItemCode = 0 To UnAssignedExp.Length - 1
                     If UnAssignedExp(ItemCode) = EmpItem("ControlID") Then
