@@ -422,7 +422,7 @@ Public Class frmNewdatabase
 
 
             Dim strRetURL As String = Session("strRequestReturnURL") & ""
-            If strRetURL.Length > 0 Then
+            If strRetURL.LastIndexOf("/") >= 0 Then
                 strRetURL = strRetURL.Substring(0, strRetURL.LastIndexOf("/"))
                 If Session("DBMode") = "NEW" Then
                     Response.Redirect(strRetURL + "/default.aspx?DBMode=NEW", True)
