@@ -130,4 +130,13 @@ Public Class StartTests
         Assert.Equal("", b.Get("AJAXEngine/GetItems.aspx?key=TcSVEmployeeTableAJAX&text=sue&any=0"))
         Assert.Equal("STONE;. Sue Stone", b.Get("AJAXEngine/GetItems.aspx?key=TcSVEmployeeTableAJAX&text=sue&any=1"))
     End Sub
+
+    <Fact>
+    Public Sub The_startup_options_open_without_a_return_url_or_path_and_go_on_to_the_data_file_page()
+        Dim b As Browser = _site.Browser()
+        b.Get("")
+        b.Get("Admin/frmStartupOptions.aspx?OpenAs=OPEN")
+        b.Click("cmdOK")
+        Assert.EndsWith("/Admin/frmNewdatabase.aspx", New Uri(b.Url).AbsolutePath, StringComparison.OrdinalIgnoreCase)
+    End Sub
 End Class
