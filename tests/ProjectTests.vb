@@ -570,4 +570,15 @@ Public Class ProjectTests
         Assert.DoesNotContain(">INV901<", b.Html)
         Assert.Equal("Total: $120.00", b.Text("lblTotAmt"))
     End Sub
+
+    <Fact>
+    Public Sub ProjectControl2_refuses_non_numeric_hours_with_a_message()
+        Dim b As Browser = _site.LoggedIn()
+        NewProject(b, "P860", "Hours")
+        NewEmployee(b, "E860")
+        OpenProjectControl2(b, "P860:01")
+        b.Post(Fields("txtEmployee", "E860", "txtActivity", "GEN:HOL", "txtControlHours", "five"), "lnkSave")
+        Assert.Contains("Please enter a numeric value.", b.Alerts())
+        Assert.Equal(0L, _site.Scalar("SELECT COUNT(*) FROM EmployeeProjectData WHERE ProjectID='P860:01'"))
+    End Sub
 End Class
