@@ -581,4 +581,18 @@ Public Class ProjectTests
         Assert.Contains("Please enter a numeric value.", b.Alerts())
         Assert.Equal(0L, _site.Scalar("SELECT COUNT(*) FROM EmployeeProjectData WHERE ProjectID='P860:01'"))
     End Sub
+
+    <Fact>
+    Public Sub ProjectControl2_saves_a_line_for_the_project_the_user_typed()
+        Dim b As Browser = _site.LoggedIn()
+        NewProject(b, "P870", "Opened")
+        NewProject(b, "P871", "Typed")
+        NewEmployee(b, "E870")
+        OpenProjectControl2(b, "P870:01")
+        b.Post(Fields("txtProject", "P871:01"), "txtProject")
+        b.Post(Fields("txtEmployee", "E870", "txtActivity", "GEN:HOL", "txtControlHours", "5"), "lnkSave")
+        Assert.Contains("Data saved successfully.", b.Alerts())
+        Assert.Equal(1L, _site.Scalar("SELECT COUNT(*) FROM EmployeeProjectData WHERE ProjectID='P871:01' AND EmployeeID='E870'"))
+        Assert.Equal(0L, _site.Scalar("SELECT COUNT(*) FROM EmployeeProjectData WHERE ProjectID='P870:01'"))
+    End Sub
 End Class
