@@ -84,7 +84,7 @@ Public Class wbfrmPrintEL
 
                 End If
 
-                Dim sSQL As String = Session("EL_Where") & Session("fs_OrderByEL")
+                Dim sSQL As String = Session("EL_Where")
                 If sViewBy = sEmployeeLabel Or sViewBy = sVendorLabel Then
                     sSQL = "SELECT ELDate, ProjectID as ID, ExpID, ELDescription, ELUnits, ELCost, (-1*Reimbursable*Elunits*ELcost*ABS(1-ABS(ELPaid))) as ELReimbAmt, ELMarkUp, ELchgAmt FROM ExpenseLog " & sSQL
                 Else
@@ -93,7 +93,7 @@ Public Class wbfrmPrintEL
 
                 If Session("giELReadAllEmpData") = False Then Session("gs_EmpFilter") = "AND (EmployeeID = '" & Replace(Session("gs_UserID") & "", "'", "''") & "') " Else Session("gs_EmpFilter") = ""
                 sEmpFilter = Session("gs_EmpFilter")
-                sSQL += Session("gs_EmpFilter") & ";" 'Limits it by security even when is from DII or Invoicin module.
+                sSQL += Session("gs_EmpFilter") & Session("fs_OrderByEL") & ";" 'Limits it by security even when is from DII or Invoicin module.
 
                 Dim dt As New DataTable
                 Dim cnGlobal As OleDbConnection = Session("cnGlobal")
