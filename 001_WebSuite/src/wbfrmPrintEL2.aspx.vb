@@ -90,7 +90,7 @@ Public Class wbfrmPrintEL2
                 End Try
 
 
-                Dim LSQL As String = Session("EL_Where") & Session("fs_OrderByEL")
+                Dim LSQL As String = Session("EL_Where")
                 If ViewBy = Employee_CusLabels_0 Or ViewBy = VNDRCustonLabel Then
                     LSQL = "SELECT ELDate, ProjectID as ID, ExpID, ELDescription, ELUnits, ELCost, (-1*Reimbursable*Elunits*ELcost*ABS(1-ABS(ELPaid))) as ELReimbAmt, ELMarkUp, ELchgAmt, ELMemo FROM ExpenseLog " & LSQL
                 Else
@@ -103,7 +103,7 @@ Public Class wbfrmPrintEL2
                     Session("gs_EmpFilter") = ""
                 End If
                 WhereSub = Session("gs_EmpFilter")
-                LSQL = LSQL + (Session("gs_EmpFilter") & ";")
+                LSQL = LSQL + (Session("gs_EmpFilter") & Session("fs_OrderByEL") & ";")
 
                 Dim ldt As New DataTable
                 ldt = gf_GetDataTable(CType(Session("cnGlobal"), OleDbConnection), LSQL, 0, 10, Session("MaximumRecords"), True)
