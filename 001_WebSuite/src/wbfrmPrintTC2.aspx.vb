@@ -183,7 +183,7 @@ Public Class wbfrmPrintTC2
                            Session("TC_Where") & s_Enterprise & ";"
                     ls_Length = gf_ExecuteQueryScalar(ls_ID, Session("cnGlobal"))
 
-                    If ls_Descr <> "" Then
+                    If ls_Length <> "" Then
                         r.Item("TEHours") = ls_Length
                     End If
 
@@ -270,6 +270,8 @@ Public Class wbfrmPrintTC2
         Dim s_ViewEnt As String = Session("ViewBy")
         Dim s_lblempproj As String = Session("gs_Employee_CusLabels_0")
         Dim s_lblprojctlbl As String = Session("gs_Project_CusLabels_0")
+        Dim s_VndrLbl As String = Session("VNDRCustonLabel")
+        Dim Show As String = Request.QueryString("Show")
         Dim s_Enterprise As String = ""
 
         Dim SortString As String = String.Empty
@@ -278,7 +280,7 @@ Public Class wbfrmPrintTC2
         ' The grid's "ID" alias is mapped back to the underlying column name before it is used in
         ' ORDER BY.
         If SortString = "ID" Then
-            If s_ViewEnt = s_lblempproj Then
+            If s_ViewEnt = s_lblempproj Or s_ViewEnt = s_VndrLbl Then
                 SortString = "ProjectID"
             Else
                 SortString = "EmployeeID"
@@ -315,12 +317,15 @@ Public Class wbfrmPrintTC2
 
         Session("fs_LastSortField") = SortString
 
-        If s_ViewEnt = s_lblempproj Then
+        If s_ViewEnt = s_lblempproj Or s_ViewEnt = s_VndrLbl Then
             ls_ID = "SELECT TEDate, ProjectID as ID, ProjectName, ActivityID, TEDescription," & _
             "aHours, TEOT, TEHours, TEMemo"
             'Added 7/8/
             If Session("HasCustomField1") = "True" Then
                 ls_ID &= ", TEOther1 "
+            End If
+            If Show = "Time" Then
+                ls_ID &= ", StartTime as StartTime, StopTime as StopTime "
             End If
             ls_ID += "  FROM TimeEntry " & Session("TC_Where") & _
                 " ORDER BY " & SortSequ & ";"
@@ -338,11 +343,14 @@ Public Class wbfrmPrintTC2
                 Session("gs_EmpFilter") = ""
             End If
             s_Enterprise = Session("gs_EmpFilter")
+            If Show = "Time" Then
+                ls_ID &= ", StartTime as StartTime, StopTime as StopTime "
+            End If
             ls_ID += "  FROM TimeEntry " & Session("TC_Where") & s_Enterprise & _
                             " ORDER BY " & SortSequ & ";"
 
             gridTEPrint.Columns(2).SortExpression = "EmployeeID"
-            gridTEPrint.Columns(5).Visible = False
+            gridTEPrint.Columns(7).Visible = False
         End If
 
         Dim dt As New DataTable
@@ -357,6 +365,12 @@ Public Class wbfrmPrintTC2
             ls_Length = FormatNumber(ls_Length, CInt(Session("No_Decimals")), TriState.UseDefault, TriState.UseDefault, TriState.UseDefault)
             Dim r As DataRow = dt.NewRow
             r.Item("aHours") = ls_Length
+            ls_ID = "SELECT SUM(TimeEntry.TEHours) FROM TimeEntry " & _
+                   Session("TC_Where") & s_Enterprise & ";"
+            Dim ls_TEHours As String = gf_ExecuteQueryScalar(ls_ID, Session("cnGlobal"))
+            If ls_TEHours <> "" Then
+                r.Item("TEHours") = ls_TEHours
+            End If
             dt.Rows.Add(r)
             lblTotalHrs.Text = ls_Length
 
@@ -385,6 +399,20 @@ Public Class wbfrmPrintTC2
             Col.DataField = "TEOther1"
             Col.Visible = True
             gridTEPrint.Columns.Add(Col)
+        End If
+        If Show = "Time" Then
+            Dim Col2 As New BoundColumn
+            Dim Col3 As New BoundColumn
+            Col2.HeaderText = "Start"
+            Col2.DataField = "StartTime"
+            Col2.ItemStyle.Width = Unit.Pixel(50)
+            Col2.Visible = True
+            gridTEPrint.Columns.Add(Col2)
+            Col3.HeaderText = "End"
+            Col3.DataField = "StopTime"
+            Col3.ItemStyle.Width = Unit.Pixel(50)
+            Col3.Visible = True
+            gridTEPrint.Columns.Add(Col3)
         End If
 
         gridTEPrint.DataSource = dt
@@ -454,8 +482,10 @@ Public Class wbfrmPrintTC2
         strMinute = TimeStr - (strHour * 60)
         If strHour = 0 Then
             ConvertToTimeFormat = Format(CInt(12), "00") & ":" & Format(CInt(strMinute), "00") & " AM"
-        ElseIf strHour >= 1 And strHour <= 12 Then
+        ElseIf strHour >= 1 And strHour < 12 Then
             ConvertToTimeFormat = Format(CInt(strHour), "00") & ":" & Format(CInt(strMinute), "00") & " AM"
+        ElseIf strHour = 12 Then
+            ConvertToTimeFormat = Format(CInt(strHour), "00") & ":" & Format(CInt(strMinute), "00") & " PM"
         ElseIf strHour > 12 And strHour <= 23 Then
             ConvertToTimeFormat = Format(CInt(strHour - 12), "00") & ":" & Format(CInt(strMinute), "00") & " PM"
         Else
