@@ -432,4 +432,24 @@ Public Class TimeExpenseTests
         ' Today's entries share the reviewer's first page (Entries_are_submitted_then_approved_by_the_reviewer).
         _site.Execute("DELETE FROM TimeEntry WHERE TEDescription='Retried save'")
     End Sub
+
+    <Fact>
+    Public Sub The_printed_timecard_with_times_shows_noon_as_PM_and_keeps_the_times_after_a_sort()
+        _site.Insert("Employee", "EmployeeID", "PN1", "EmpFName", "Nora", "EmpLName", "Noon", "EmpBillRate", 100, "EmpCostRate", 40, "OverheadFactor", 1)
+        _site.Insert("TimeEntry", "TEID", Guid.NewGuid().ToString(), "EmployeeID", "PN1", "ProjectID", "P1", "ActivityID", "DES", "TEDate", Today, "TEHours", 1, "aHours", 1, "StartTime", 750, "StopTime", 810, "WUD", 1, "TEDescription", "Noon work")
+        Try
+            Dim b As Browser = _site.LoggedIn()
+            b.Get("TimeExpense/TC1_AJAX.aspx")
+            b.Post(Fields("txtEmpProj", "PN1"), "lnkRefresh")
+            b.Get("TimeExpense/wbfrmPrintTC2.aspx?Show=Time")
+            Assert.DoesNotContain("An error occured", b.Html)
+            Assert.Contains(">12:30 PM<", b.Html)
+            b.Post(Nothing, b.SelectTarget("gridTEPrint", "", "Date"))
+            Assert.Contains(">12:30 PM<", b.Html)
+            Assert.Contains(">01:30 PM<", b.Html)
+        Finally
+            ' Today's entries share the reviewer's first page (Entries_are_submitted_then_approved_by_the_reviewer).
+            _site.Execute("DELETE FROM TimeEntry WHERE TEDescription='Noon work'")
+        End Try
+    End Sub
 End Class
