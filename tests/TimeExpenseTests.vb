@@ -452,4 +452,26 @@ Public Class TimeExpenseTests
             _site.Execute("DELETE FROM TimeEntry WHERE TEDescription='Noon work'")
         End Try
     End Sub
+
+    ''' <summary>Security is on for this test (a new web user's default rights leave out the search) and off again after it.</summary>
+    <Fact>
+    Public Sub The_navigator_search_link_opens_no_find_screen_for_a_user_without_the_search_right()
+        _site.Insert("Employee", "EmployeeID", "NS1", "EmpFName", "Nat", "EmpLName", "Search", "EmpBillRate", 100, "EmpCostRate", 40, "OverheadFactor", 1)
+        Dim general As String = "SELECT Settings FROM SecurityTable WHERE ModuleID=0 AND EmployeeID='SUPERVISOR'"
+        Dim securityOff As Object = _site.Scalar(general)
+        Dim b As Browser = _site.LoggedIn()
+        b.Get("TENavigator.aspx")
+        Assert.Matches("<a[^>]*id=""lnkSearchRec""[^>]*Wbfrm_Find\.aspx", b.Html)
+        b.Get("Security/FrmSecurity.aspx")
+        b.Post(Fields("ddlEmployee", "SUPERVISOR"), "ddlEmployee")
+        b.Click("cmdSave", Fields("rptModules$ctl00$chkFlags$0", "on"))
+        Try
+            Dim employee As Browser = LoggedInAs("NS1")
+            employee.Get("TENavigator.aspx")
+            Assert.Matches("<a[^>]*id=""lnkSearchRec""", employee.Html)
+            Assert.DoesNotMatch("<a[^>]*id=""lnkSearchRec""[^>]*Wbfrm_Find\.aspx", employee.Html)
+        Finally
+            _site.Execute("UPDATE SecurityTable SET Settings=? WHERE ModuleID=0 AND EmployeeID='SUPERVISOR'", securityOff)
+        End Try
+    End Sub
 End Class
