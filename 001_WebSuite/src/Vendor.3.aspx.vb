@@ -209,7 +209,7 @@ Partial Public Class Vendor_Vendor
         txtEmpCity.Attributes.Add("onblur", "javascript:RemoveInvalidChrs(this)")
         txtEmpState.Attributes.Add("onblur", "javascript:RemoveInvalidChrs(this)")
         txtEmpCountry.Attributes.Add("onblur", "javascript:RemoveInvalidChrs(this)")
-        txtEmpEmail.Attributes.Add("onblur", "javascript:RemoveInvalidChrs(this)")
+        txtEmpEmail.Attributes.Add("onblur", "javascript:RemoveInvalidChrs(this);validateEmail(this,false)")
         txtEmpOther1.Attributes.Add("onblur", "javascript:RemoveInvalidChrs(this)")
         txtEmpOther2.Attributes.Add("onblur", "javascript:RemoveInvalidChrs(this)")
 
