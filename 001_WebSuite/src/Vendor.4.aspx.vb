@@ -24,6 +24,8 @@ Partial Public Class Vendor_Vendor
             If intStatus = 0 Then
                 fp_PopulateEmpGrid(gridEmp.CurrentPageIndex)
                 gridEmp.SelectedIndex = -1
+            Else
+                Exit Sub
             End If
 
             'Delete employee from table WebUsers as well
@@ -48,7 +50,7 @@ Partial Public Class Vendor_Vendor
             End Try
 
         Catch ex As Exception
-
+            Page.ClientScript.RegisterClientScriptBlock(GetType(Vendor_Vendor), "Delete Error", "<script language=Javascript> alert('The record could not be deleted completely.'); </script>")
         Finally
             intStatus = 0
             fp_CancelCP()
@@ -159,6 +161,9 @@ Partial Public Class Vendor_Vendor
             cntCmd.Dispose()
             cntCmd = Nothing
         Catch ex As Exception
+            Page.ClientScript.RegisterClientScriptBlock(GetType(Vendor_Vendor), "Search Error", "<script language=Javascript> alert('The search could not be completed.'); </script>")
+        Finally
+            If cntCmd IsNot Nothing Then cntCmd.Dispose()
         End Try
 
     End Sub
@@ -365,20 +370,18 @@ Partial Public Class Vendor_Vendor
 
         cmdCancel.Enabled = True
         lnkCancel.Enabled = True
-        cmdNew.Enabled = False
-        lnkNew.Enabled = False
-        txtEmpID.Enabled = True
+        If Session("EmpMode") <> "Edit" Then
+            cmdNew.Enabled = False
+            lnkNew.Enabled = False
+            txtEmpID.Enabled = True
+        End If
 
         If Request.Form("Hidden3") <> 1 Then
             txtEmpID.Focus()
         End If
 
         Dim intDecPlaces As Short = CShort(gf_GetSettings(CType(Session("cnGlobal"), System.Data.OleDb.OleDbConnection), "MODULE_MISC_DECIMAL_PLACES", "2", False, ""))
-        If intDecPlaces <> Nothing Then
-            Session("Decimal_Places") = intDecPlaces
-        Else
-            Session("Decimal_Places") = 2
-        End If
+        Session("Decimal_Places") = intDecPlaces
 
     End Sub
 

@@ -26,6 +26,7 @@ Partial Public Class Vendor_Vendor
 
         If pDoReset = True Then
             Session("EmpMode") = "New"
+            txtEmpID.Enabled = True
 
             txtEmpID.Text = ""
             txtEmpSS.Text = ""
@@ -497,8 +498,7 @@ Partial Public Class Vendor_Vendor
         Session("EmpMode") = "New"
         Session("txtEmpID") = ""
 
-        ' This is the only place where the ID box is enabled. Cancel leaves its enabled state
-        ' unchanged.
+        ' The reset above has already enabled the ID box; this repeats it.
         txtEmpID.Enabled = True
         txtEmpID.Focus()
         txtEmpID.BackColor = Color.White
