@@ -73,8 +73,8 @@ Partial Class Employee_Employee
                 Session("NewECloneID") = ""
             End If
         End If
-        ' These assignments run on every request, and the later ones win. The New buttons always
-        ' end disabled and txtEmpID ends enabled outside Edit mode, whatever AllowAddNew_Emp holds.
+        ' These assignments run on every request, and the later ones win. Outside Edit mode the New
+        ' buttons end disabled and txtEmpID ends enabled, whatever AllowAddNew_Emp holds.
         cmdNew.Enabled = Session("AllowAddNew_Emp")
         lnkNew.Enabled = Session("AllowAddNew_Emp")
         lnkSave.Enabled = Session("AllowAddNew_Emp")
@@ -88,8 +88,10 @@ Partial Class Employee_Employee
         End If
         cmdCancel.Enabled = True
         lnkCancel.Enabled = True
-        cmdNew.Enabled = False
-        lnkNew.Enabled = False
+        If Session("EmpMode") <> "Edit" Then
+            cmdNew.Enabled = False
+            lnkNew.Enabled = False
+        End If
         txtEmpID.Enabled = (Session("EmpMode") <> "Edit")
         ' When Hidden3 posts 1, focus is left where it was instead of moving to the ID box.
         If Request.Form("Hidden3") <> 1 Then txtEmpID.Focus()
