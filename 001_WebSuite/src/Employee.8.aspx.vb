@@ -72,7 +72,9 @@ Partial Class Employee_Employee
                 Session("txtOverHeadMult") = "1"
             End If
 
-            ls_Update = ls_Update & "OverheadFactor = " & Math.Abs(CDbl(IIf(txtOverHeadMult.Text.Trim().Equals(String.Empty), 0, txtOverHeadMult.Text.Trim()))) & ", "
+            Dim ldbl_OverHeadMult As Double = Math.Abs(CDbl(IIf(txtOverHeadMult.Text.Trim().Equals(String.Empty), 0, txtOverHeadMult.Text.Trim())))
+            If ldbl_OverHeadMult = 0 Then ldbl_OverHeadMult = 1
+            ls_Update = ls_Update & "OverheadFactor = " & ldbl_OverHeadMult & ", "
             ls_Update = ls_Update & "EPPayPeriod = '" & gf_CleanString(txtEmpPayPeriod.Text) & "', "
             ls_Update = ls_Update & "EPSalary = " & gf_ConvertNumToUSDecimal(CStr(Math.Abs(CDbl(IIf(txtEmpPayAmt.Text.Trim().Equals(String.Empty), 0, txtEmpPayAmt.Text.Trim()))))) & ", "
             ls_Update = ls_Update & "EmpAutoDeposit = " & CInt(chkEmpAutoDep.Checked) & ", "
