@@ -105,7 +105,7 @@ Partial Public Class EmployeeClone
                 Return False
             End If
         Catch ex As Exception
-
+            Throw
         Finally
             cmChkForID.Dispose()
             cmChkForID = Nothing
