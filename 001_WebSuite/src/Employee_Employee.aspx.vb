@@ -219,8 +219,9 @@ Partial Public Class Employee_Employee
                         ' Role and submit-to are stored as list positions, not values. Reordering
                         ' the items in ddEmpRole or ddSubmitTo changes which entry a saved record
                         ' selects.
-                        ddEmpRole.SelectedIndex = dr.Item("EmpRole") & ""
-                        ddSubmitTo.SelectedIndex = dr.Item("SubmitTo") & ""
+                        ' A null role or submit-to keeps the list's current selection.
+                        If IsNumeric(dr.Item("EmpRole") & "") Then ddEmpRole.SelectedIndex = dr.Item("EmpRole") & ""
+                        If IsNumeric(dr.Item("SubmitTo") & "") Then ddSubmitTo.SelectedIndex = dr.Item("SubmitTo") & ""
 
                         If Not IsDBNull(dr.Item("BQUser")) Then
                             ' A null flag leaves the checkbox as it was, which is False when the
@@ -606,7 +607,9 @@ Partial Public Class Employee_Employee
                     cmd = Nothing
 
                 Catch myException As Exception
+                    Page.ClientScript.RegisterClientScriptBlock(GetType(Employee_Employee), "Load Error", "<script language=Javascript> alert('The record could not be loaded completely.'); </script>")
                 Finally
+                    If dr IsNot Nothing AndAlso Not dr.IsClosed Then dr.Close()
                     sSQL = Nothing
                     lsEmpMemoText = Nothing
                 End Try
