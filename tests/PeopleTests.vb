@@ -337,6 +337,16 @@ Public Class PeopleTests
     End Sub
 
     <Fact>
+    Public Sub A_vendor_updated_with_its_overhead_box_cleared_keeps_an_overhead_of_one()
+        Dim b As Browser = _site.LoggedInToNewDataFile()
+        b.Get("Vendor/Vendor.aspx")
+        b.Post(Fields("txtEmpID", "V600", "txtEmpFName", "Vi", "txtEmpLName", "Lo", "txtEmpBR", "1", "txtEmpCR", "1"), "lnkSave")
+        b.SelectRow("gridEmp", "V600")
+        b.Post(Fields("txtOverHeadMult", "", "txtEmpTitle", "Supplier"), "lnkUpdate")
+        Assert.Equal("Supplier|1", String.Join("|", _site.Rows("SELECT EmpTitle, OverheadFactor FROM Employee WHERE EmployeeID='V600'")))
+    End Sub
+
+    <Fact>
     Public Sub A_vendor_is_converted_to_an_employee()
         Dim b As Browser = _site.LoggedInToNewDataFile()
         b.Get("Vendor/Vendor.aspx")
