@@ -347,6 +347,16 @@ Public Class PeopleTests
     End Sub
 
     <Fact>
+    Public Sub A_vendor_stored_without_a_role_opens_with_its_rates()
+        Dim b As Browser = _site.LoggedInToNewDataFile()
+        b.Get("Vendor/Vendor.aspx")
+        b.Post(Fields("txtEmpID", "V610", "txtEmpFName", "Vi", "txtEmpLName", "Lo", "txtEmpBR", "12", "txtEmpCR", "7"), "lnkSave")
+        _site.Execute("UPDATE Employee SET EmpRole = NULL, SubmitTo = NULL WHERE EmployeeID='V610'")
+        b.SelectRow("gridEmp", "V610")
+        Assert.Equal({"12", "7"}, {Value(b, "txtEmpBR"), Value(b, "txtEmpCR")})
+    End Sub
+
+    <Fact>
     Public Sub A_vendor_is_converted_to_an_employee()
         Dim b As Browser = _site.LoggedInToNewDataFile()
         b.Get("Vendor/Vendor.aspx")
