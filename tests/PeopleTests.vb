@@ -357,6 +357,18 @@ Public Class PeopleTests
     End Sub
 
     <Fact>
+    Public Sub An_open_vendor_keeps_its_id_locked_after_an_update_until_cancelled()
+        Dim b As Browser = _site.LoggedInToNewDataFile()
+        b.Get("Vendor/Vendor.aspx")
+        b.Post(Fields("txtEmpID", "V620", "txtEmpFName", "Vi", "txtEmpLName", "Lo", "txtEmpBR", "1", "txtEmpCR", "1"), "lnkSave")
+        b.SelectRow("gridEmp", "V620")
+        b.Post(Fields("txtEmpTitle", "Supplier"), "lnkUpdate")
+        Assert.Matches("<input[^>]*name=""txtEmpID""[^>]*disabled", b.Html)
+        b.Post(Nothing, "lnkCancel")
+        Assert.DoesNotMatch("<input[^>]*name=""txtEmpID""[^>]*disabled", b.Html)
+    End Sub
+
+    <Fact>
     Public Sub A_vendor_is_converted_to_an_employee()
         Dim b As Browser = _site.LoggedInToNewDataFile()
         b.Get("Vendor/Vendor.aspx")
