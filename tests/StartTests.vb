@@ -81,6 +81,20 @@ Public Class StartTests
     End Sub
 
     <Fact>
+    Public Sub A_wrong_password_in_a_new_session_is_written_to_the_security_log()
+        Dim ini As String = Path.Combine(_site.Root, "Setting", "BQWEBIS2008.ini")
+        _site.NewDataFile("Failed Login Co")
+        If Not File.ReadAllText(ini).Contains("LogEvents=1") Then File.AppendAllText(ini, "LogEvents=1" & vbCrLf)
+        Dim b As Browser = _site.Browser()
+        b.Get("default.aspx")
+        _site.LogIn(b, "wrong")
+        Assert.Equal("Login Denied: Not a Valid Password.", b.Text("lblStatus"))
+        b = _site.LoggedIn()
+        b.Get("Logviewer/Logviewer.aspx")
+        Assert.Contains("<td>Security</td><td>Login Failed</td>", b.Html)
+    End Sub
+
+    <Fact>
     Public Sub The_licence_page_refuses_blank_fields_and_any_keys()
         Dim b As Browser = _site.NewDataFile("Licence Co")
         _site.LogIn(b)
