@@ -84,6 +84,18 @@ Public Class SettingsReportsTests
     End Sub
 
     <Fact>
+    Public Sub Web_settings_saved_in_a_new_session_keep_the_last_project_code()
+        Dim b As Browser = _site.LoggedInToNewDataFile()
+        b.Get("WebiSettings.aspx")
+        b.Post(Fields("chkAutoIncrProjCode", "on", "txtAutoIncrProjCode", "P{100}"), "lnkSave")
+        Assert.Equal("P{100}", _site.Scalar("SELECT ParamValue FROM BQSTable WHERE ParamName='LAST_PROJECTID'"))
+        b = _site.LoggedIn()
+        b.Get("WebiSettings.aspx")
+        b.Post(Fields("itxtMaxRecords", "300"), "lnkSave")
+        Assert.Equal("P{100}", _site.Scalar("SELECT ParamValue FROM BQSTable WHERE ParamName='LAST_PROJECTID'"))
+    End Sub
+
+    <Fact>
     Public Sub An_employee_is_made_a_web_user_and_removed_again()
         Dim b As Browser = _site.LoggedInToNewDataFile()
         For Each id As String In {"E100", "E101"}
