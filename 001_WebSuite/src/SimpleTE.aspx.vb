@@ -783,7 +783,7 @@ Public Class TimeExpense_SimpleTE
 
         'Get sort settings
         Session("TCWV_EmployeeListSortField") = gf_GetSettings(DirectCast(Session("cnGlobal"), OleDbConnection), "TCWV_EMP_SORTFLD", "EmployeeID", True, strUserID)
-        sEmployeeSortOrderSetting = gf_GetSettings(DirectCast(Session("cnGlobal"), OleDbConnection), "TCWV_GRD_SORTFLD", "ASC", True, Session(""))
+        sEmployeeSortOrderSetting = gf_GetSettings(DirectCast(Session("cnGlobal"), OleDbConnection), "TCWV_GRD_SORTFLD", "ASC", True, strUserID)
         Session("TCWV_GridSortOrder") = sEmployeeSortOrderSetting
         Session("TCWV_ProjectListSortField") = gf_GetSettings(DirectCast(Session("cnGlobal"), OleDbConnection), "TCWV_PROJ_SORTFLD", "ProjectID", True, strUserID)
         Session("TCWV_ActivityListSortField") = gf_GetSettings(DirectCast(Session("cnGlobal"), OleDbConnection), "TCWV_ACTIVITY_SORTFLD", "ActivityID", True, strUserID)
