@@ -114,6 +114,9 @@ Partial Public Class ListNavigator
         lblEC.Enabled = Session("MainSecurity_EC")
         lblAC.Enabled = Session("MainSecurity_AC")
         lnkSearchRec.Enabled = Session("MainSecurity_SEARCH")
+        If Not lnkSearchRec.Enabled Then
+            lnkSearchRec.Attributes.Remove("href")
+        End If
 
         If Session("MainSecurity_REPORTS") = False Or Session("giAllowRead") = False Or Session("giCompanyReports") = False Then
             Exit Sub
