@@ -150,7 +150,6 @@ Partial Public Module mdlGProc
         oCmd.Parameters.AddWithValue("?", ls_ActualParamName)
 
         'store the count in a variable
-        On Error Resume Next
         ParamsCount = oCmd.ExecuteScalar
         oCmd.Cancel()
         Err.Clear()
@@ -262,6 +261,7 @@ Partial Public Module mdlGProc
         oCmd = New OleDbCommand(sSql, pcnGlobal)
         oCmd.Parameters.AddWithValue("?", ls_ActualParamName)
         'execute the command and assign the result to the value
+        On Error GoTo 0
         lsTemp = oCmd.ExecuteScalar & ""
 
 
@@ -514,9 +514,12 @@ Partial Public Module mdlGProc
                 Case "Integer"
                     Dim ls_IntValue As String = Long.Parse(ls_KeyValue, CultureInfo.InvariantCulture).ToString(CultureInfo.InvariantCulture)
                     lsSQLDelete = lsSQLDelete & "WHERE " & ls_KeyName & " = " & ls_IntValue & ";"
+                Case Else
+                    lsSQLDelete = lsSQLDelete & "WHERE " & ls_KeyName & " = ?;"
             End Select
             'execute the delete query and return success value
             oComm = New OleDbCommand(lsSQLDelete, pCN)
+            If ls_KeyType <> "GUID" AndAlso ls_KeyType <> "Integer" Then oComm.Parameters.AddWithValue("?", ls_KeyValue)
             oComm.ExecuteNonQuery()
             gf_DeleteRecord = 0
         End If
@@ -574,7 +577,7 @@ Partial Public Module mdlGProc
 
 L1:
 
-        If dtreature1.IsClosed = False Then dtreature1.Close()
+        If dtreature1 IsNot Nothing AndAlso dtreature1.IsClosed = False Then dtreature1.Close()
         myConnection.Close()
         myConnection = Nothing
         myCommand1 = Nothing
@@ -593,8 +596,11 @@ L1:
             'exam 900 max
             Return Format$(12, "00") & ":" & Format$(intMinutes, "00") & " AM"
 
-        ElseIf intHours >= 1 And intHours <= 12 Then
+        ElseIf intHours >= 1 And intHours <= 11 Then
             Return Format$(intHours, "00") & ":" & Format$(intMinutes, "00") & " AM"
+
+        ElseIf intHours = 12 Then
+            Return Format$(intHours, "00") & ":" & Format$(intMinutes, "00") & " PM"
 
         ElseIf intHours > 12 And intHours <= 23 Then
             Return Format$(intHours - 12, "00") & ":" & Format$(intMinutes, "00") & " PM"
