@@ -416,6 +416,7 @@ Partial Public Module mdlGProc
         oCmd = New OleDbCommand(sSql, pcnGlobal)
         oCmd.Parameters.AddWithValue("?", ls_ActualParamName)
         'execute the command and assign the result to the value
+        On Error GoTo 0
         lsTemp = oCmd.ExecuteScalar & ""
 
 
