@@ -165,10 +165,11 @@ m1:
 
         gs_NumberFormat = sNumFmt
         gs_CurrencyFormat = System.Globalization.CultureInfo.CurrentCulture.NumberFormat.CurrencySymbol & sNumFmt
-        gs_BQNumberFormatInfo = System.Globalization.CultureInfo.CurrentCulture.NumberFormat.Clone
+        Dim oNumFmtInfo As System.Globalization.NumberFormatInfo = System.Globalization.CultureInfo.CurrentCulture.NumberFormat.Clone
 
-        gs_BQNumberFormatInfo.NumberDecimalDigits = gs_DecimalPlaces
-        gs_BQNumberFormatInfo.CurrencyDecimalDigits = gs_DecimalPlaces
+        oNumFmtInfo.NumberDecimalDigits = gs_DecimalPlaces
+        oNumFmtInfo.CurrencyDecimalDigits = gs_DecimalPlaces
+        gs_BQNumberFormatInfo = oNumFmtInfo
 
     End Sub
 
