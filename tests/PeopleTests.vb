@@ -440,4 +440,16 @@ Public Class PeopleTests
         Assert.EndsWith("/Wbfrm_Find.aspx", New Uri(b.Url).AbsolutePath)
         Assert.Equal("Please select filters to search the data.", b.Text("lblStatus1"))
     End Sub
+
+    <Fact>
+    Public Sub A_client_memo_longer_than_32767_characters_shows_when_the_client_is_opened()
+        Dim b As Browser = _site.LoggedInToNewDataFile()
+        Dim memo As String = String.Join(" ", Enumerable.Repeat("Site visit notes, week by week.", 1100))
+        b.Get("Client/Client.aspx")
+        b.Post(Fields("txtCliID", "C330", "txtCliCo", "Long Memo Ltd", "txtCliMemo", memo), "lnkSave")
+        Assert.Contains("Data Saved Successfully", b.Html)
+        b.Get("Client/Client.aspx")
+        b.SelectRow("gridClient", "C330")
+        Assert.Equal(memo, Value(b, "txtCliMemo"))
+    End Sub
 End Class
