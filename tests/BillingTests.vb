@@ -426,6 +426,24 @@ Public Class BillingTests
         End Try
     End Sub
 
+    <Fact>
+    Public Sub Reversing_the_last_invoice_keeps_a_last_number_template_with_letters_between_its_braces()
+        Dim before As Object = _site.Scalar("SELECT LastInvNum FROM Miscellaneous")
+        _site.Execute("UPDATE Miscellaneous SET LastInvNum = 'INV-{A7}'")
+        Try
+            Dim b As Browser = _site.LoggedIn()
+            SeedProject("CLT", "PLT")
+            SeedInvoice("PLT", "CLT", "INV-A7", 90)
+            InvoiceReviewOf(b, "PLT")
+            b.SelectRow("gridIR", "PLT")
+            b.Post(Nothing, "lnkReverse")
+            Assert.Contains("Selected Invoice(s) were Reversed Successfully!", b.Alerts())
+            Assert.Equal("INV-{A7}", _site.Scalar("SELECT LastInvNum FROM Miscellaneous").ToString())
+        Finally
+            _site.Execute("UPDATE Miscellaneous SET LastInvNum = ?", before)
+        End Try
+    End Sub
+
     ' --- helpers ---
 
     ''' <summary>A new manual invoice for the project, with one edited line: Survey, 400, no tax.</summary>
