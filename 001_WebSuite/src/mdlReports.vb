@@ -982,8 +982,8 @@ Err_PrintReportNET:
             Sel_Formula = Sel_Formula.Replace(")And ", ") AND ")
             Sel_Formula = Sel_Formula.Replace(" or ", " OR ")
             Sel_Formula = Sel_Formula.Replace(" Or ", " OR ")
-            Sel_Formula = Sel_Formula.Replace(")or ", ") AND ")
-            Sel_Formula = Sel_Formula.Replace(")Or ", ") AND ")
+            Sel_Formula = Sel_Formula.Replace(")or ", ") OR ")
+            Sel_Formula = Sel_Formula.Replace(")Or ", ") OR ")
             Sel_Formula = Sel_Formula.Replace(" in ", " IN ")
             Sel_Formula = Sel_Formula.Replace(" In ", " IN ")
             Sel_Formula = Sel_Formula.Replace(")in ", " IN ")
@@ -994,8 +994,8 @@ Err_PrintReportNET:
             Sel_Formula = Sel_Formula.Replace("Date(", " DATE(")
             Sel_Formula = Sel_Formula.Replace(" to ", " TO ")
             Sel_Formula = Sel_Formula.Replace(" To ", " TO ")
-            Sel_Formula = Sel_Formula.Replace(")to ", ") AND ")
-            Sel_Formula = Sel_Formula.Replace(")To ", ") AND ")
+            Sel_Formula = Sel_Formula.Replace(")to ", ") TO ")
+            Sel_Formula = Sel_Formula.Replace(")To ", ") TO ")
 
             '3. remove multiple an's
             Sel_Formula = Sel_Formula.Replace("   AND  ", " AND ")
@@ -1111,7 +1111,8 @@ Err_PrintReportNET:
 
                     If Sel_Formula.Substring(li_CntChar, 2) = ">=" Or Sel_Formula.Substring(li_CntChar, 2) = "<=" Then
                         If Sel_Formula.Substring(li_CntChar - 1, 1) <> " " Then
-                            Sel_Formula.Insert(li_CntChar, " ")
+                            Sel_Formula = Sel_Formula.Insert(li_CntChar, " ")
+                            li_CntChar = li_CntChar + 1
                         End If
                         If Sel_Formula.Substring(li_CntChar + 2, 1) <> " " Then
                             Sel_Formula = Sel_Formula.Insert(li_CntChar + 2, " ")
@@ -1166,7 +1167,7 @@ Err_PrintReportNET:
                             ldate = laSelClauses(li_CntChar).Substring(laSelClauses(li_CntChar).IndexOf(" DATE ") + 6, laSelClauses(li_CntChar).IndexOf(" AND ") _
                              - laSelClauses(li_CntChar).IndexOf(" DATE ") - 6)
                         End If
-                        If (laSelClauses(li_CntChar).Length - laSelClauses(li_CntChar).IndexOf(" <= DATE ") - 9) <> 0 Then
+                        If laSelClauses(li_CntChar).IndexOf(" <= DATE ") >= 0 AndAlso (laSelClauses(li_CntChar).Length - laSelClauses(li_CntChar).IndexOf(" <= DATE ") - 9) <> 0 Then
                             ldate_end = laSelClauses(li_CntChar).Substring(laSelClauses(li_CntChar).IndexOf(" <= DATE ") + 9, laSelClauses(li_CntChar).Length - laSelClauses(li_CntChar).IndexOf(" <= DATE ") - 9)
                         End If
 
