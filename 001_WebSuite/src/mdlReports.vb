@@ -702,7 +702,7 @@ Err_PrintReportNET:
 
             Dim fm_PropBag_Old As DataDefModel.PropertyBag
 
-            fm_PropBag_Old = fm_existingConnInfos.Item(0).Attributes
+            fm_PropBag_Old = fm_existingConnInfos.Item(i).Attributes
             With fm_PropBag_Old
                 If fs_ArchiveConnectString = "" Then
                     .Item("QE_DatabaseName") = Current.Session("gs_InitialCatalog")
