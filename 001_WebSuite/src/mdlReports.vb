@@ -1371,11 +1371,11 @@ Err_PrintReportNET:
                 Case "PayID".ToUpper : ls_Result = "Transaction Pay ID"
                 Case "ParentProjectID".ToUpper : ls_Result = "Parent Project ID"
                 Case "EmpOther1".ToUpper, "EmpOther2".ToUpper, "EmpOther3".ToUpper, "EmpOther4".ToUpper, "EmpOther5".ToUpper
-                    ls_Result = "Employee Other " & FilterName.Substring(FilterName.Length - 1, 1)
+                    ls_Result = "Employee Other " & fields.Substring(fields.Length - 1, 1)
                 Case "ClientOther1".ToUpper, "ClientOther2".ToUpper, "ClientOther3".ToUpper, "ClientOther4".ToUpper, "ClientOther5".ToUpper
-                    ls_Result = "Client Other " & FilterName.Substring(FilterName.Length - 1, 1)
+                    ls_Result = "Client Other " & fields.Substring(fields.Length - 1, 1)
                 Case "ProjectOther1".ToUpper, "ProjectOther2".ToUpper, "ProjectOther3".ToUpper, "ProjectOther4".ToUpper, "ProjectOther5".ToUpper, "ProjectOther6".ToUpper, "ProjectOther7".ToUpper
-                    ls_Result = "Project Other " & FilterName.Substring(FilterName.Length - 1, 1)
+                    ls_Result = "Project Other " & fields.Substring(fields.Length - 1, 1)
                 Case "PayMethod".ToUpper : ls_Result = "Payment Method"
                 Case Else
                     ls_Result = FilterName
