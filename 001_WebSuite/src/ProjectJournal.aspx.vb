@@ -78,7 +78,7 @@ Public Class ProjectJournal
     Private fs_MaxRecords As Integer
 
     Dim sortField As String = String.Empty
-    Private Shared bToggle As Boolean
+    Dim bToggle As Boolean
     Private Shared fb_isNew As Boolean
     Private Shared fb_isNewUpdate As Boolean
     Dim ls_tempdatefrom, ls_tempdateto As String
@@ -604,12 +604,14 @@ Private Sub Page_Load(ByVal sender As System.Object, ByVal e As System.EventArgs
 
             If Not sortField = "" Then
                 dvProjectJournal.Sort = ""
+                bToggle = CBool(ViewState("bToggle"))
                 If (bToggle) Then
                     dvProjectJournal.Sort = sortField & " DESC "
                 Else
                     dvProjectJournal.Sort = sortField & " ASC "
                 End If
                 bToggle = Not bToggle
+                ViewState("bToggle") = bToggle
             End If
 
 
