@@ -416,6 +416,7 @@ Partial Public Class ManualInvoice
             grdManualInv.PageSize = CInt(ddRows.SelectedValue)
             Dim dv As DataView = myTable.DefaultView
             If sortField <> "" Then
+                bToggle = CBool(ViewState("bToggle"))
                 If bToggle Then
                     dv.Sort = sortField & " DESC "
                 Else
@@ -424,6 +425,7 @@ Partial Public Class ManualInvoice
                 ' The direction flips on every call while a sort field is set, so two binds in a
                 ' row reverse the order.
                 bToggle = Not bToggle
+                ViewState("bToggle") = bToggle
             End If
             grdManualInv.DataSource = dv
             grdManualInv.DataBind()

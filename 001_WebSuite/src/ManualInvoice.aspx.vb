@@ -130,12 +130,12 @@ Partial Public Class ManualInvoice
     Dim dtEstimate As New DataTable
     Dim dtInvoice As New DataTable
     Dim dtitems As New DataTable
+    Dim bToggle As Boolean
     ''' <summary>
     ''' Every Private Shared field below holds one value per application domain, used by all users
     ''' and requests alike. It keeps its value across postbacks and is lost when the application
     ''' restarts.
     ''' </summary>
-    Private Shared bToggle As Boolean
     Private Const MAXROWS As Integer = 200
     ''' <summary>
     ''' Starts as DateTime.MinValue until assigned. Of the Shared fields that follow, the Guids
