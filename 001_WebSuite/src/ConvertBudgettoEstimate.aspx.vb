@@ -395,6 +395,8 @@ Public Partial Class ConvertBudgettoEstimate
             End If
             Return False
         Catch
+            Page.ClientScript.RegisterClientScriptBlock(GetType(ConvertBudgettoEstimate), "Alert Message", "<script language=Javascript> alert('Status: The " & Session.Item("Estimate_CustomLabel") & " ID could not be checked. Please try again.'); </script>")
+            Return True
         Finally
             cmd.Dispose()
             cmd = Nothing
