@@ -74,15 +74,14 @@ Partial Class Project
                 'Default Client Tax Expense if exist
                 fp_UseClientTaxExp()
 
-                ' A recurring contract type needs a recurring amount. Only "0" or a blank blocks
-                ' the save; "0.00" passes.
+                ' A recurring contract type needs a recurring amount above zero; "0", "0.00" or a
+                ' blank blocks the save.
                 If (cmbContractType.SelectedValue = "Recurring" Or _
                    cmbContractType.SelectedValue = "Recurring With Cap" Or _
-                   cmbContractType.SelectedValue = "Recurring + Expense") And (mskRecurring.Text = "0" Or mskRecurring.Text = "") Then
+                   cmbContractType.SelectedValue = "Recurring + Expense") And Val(mskRecurring.Text) <= 0.0 Then
                     ' ASP.NET keeps only the first script block registered for a given type and
-                    ' key. This alert and the error alert both use "Alert
-                    ' Message", so only the first one registered in a request reaches the browser.
-                    Page.ClientScript.RegisterClientScriptBlock(GetType(Project), "Alert Message", "<script language=Javascript> alert('The contract type selected is Recurring type. Please select the recurring amount and frequency at which you like to bill on the billing tab.' ); </script>")
+                    ' key, so this alert and the error alert each have their own key.
+                    Page.ClientScript.RegisterClientScriptBlock(GetType(Project), "Alert Message Recurring", "<script language=Javascript> alert('The contract type selected is Recurring type. Please select the recurring amount and frequency at which you like to bill on the billing tab.' ); </script>")
                     Exit Sub
                 End If
 
@@ -592,7 +591,7 @@ Partial Class Project
         Catch ex As Exception
             ' Every exception not caught earlier ends here with the same message, including one
             ' thrown after the row was inserted.
-            Page.ClientScript.RegisterClientScriptBlock(GetType(Project), "Alert Message", "<script language=Javascript> alert('Error! Ocurred while saving data.' ); </script>")
+            Page.ClientScript.RegisterClientScriptBlock(GetType(Project), "Save Error", "<script language=Javascript> alert('Error! Ocurred while saving data.' ); </script>")
         End Try
 
     End Sub
