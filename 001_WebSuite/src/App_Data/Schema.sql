@@ -358,6 +358,7 @@ CREATE TABLE AccountTypeList (
 -- Projects, budgets and estimates
 CREATE TABLE Project (
   ProjectID TEXT COLLATE NOCASE PRIMARY KEY,
+  ProjectCode TEXT COLLATE NOCASE,
   ACRateSwitch INTEGER DEFAULT 0,
   AlwaysInBR INTEGER DEFAULT 0,
   AutoApproveEL INTEGER DEFAULT 0,
@@ -410,7 +411,6 @@ CREATE TABLE Project (
   ProjectBillSchedFreq TEXT COLLATE NOCASE,
   ProjectBillSchedRecurrAmt DOUBLE,
   ProjectCity TEXT COLLATE NOCASE,
-  ProjectCode TEXT COLLATE NOCASE,
   ProjectConAmt DOUBLE,
   ProjectConRetainer DOUBLE,
   ProjectConSettlementPercent DOUBLE,
