@@ -508,15 +508,17 @@ Public Class ProjectTests
     End Sub
 
     <Fact>
-    Public Sub A_clone_with_phases_puts_the_new_main_project_in_the_all_projects_group()
+    Public Sub A_clone_with_phases_puts_the_new_main_project_in_the_all_projects_group_and_copies_each_phase_under_the_new_code()
         Dim b As Browser = _site.LoggedIn()
-        NewProject(b, "P880", "Main to clone")
-        _site.Execute("UPDATE Project SET ProjectStatus = 'Main' WHERE ProjectID = 'P880:01'")
-        SelectProject(b, "P880:01")
+        NewProject(b, "P920", "Main with a phase")
+        NewProject(b, "P921", "Its phase")
+        _site.Execute("UPDATE Project SET ProjectStatus = 'Main' WHERE ProjectID = 'P920:01'")
+        _site.Execute("UPDATE Project SET ParentProjectID = 'P920:01', ProjectIsPhase = -1, ProjectPhase = '02' WHERE ProjectID = 'P921:01'")
+        SelectProject(b, "P920:01")
         b.Get("Project/ProjectClone.aspx")
-        b.ClickImage("cmdSave", Fields("chkClonePhase", "on", "txtCloneCode", "P881", "txtClonePhase", "01"))
-        Assert.Equal(1L, _site.Scalar("SELECT COUNT(*) FROM Project WHERE ProjectID = 'P881:'"))
-        Assert.Equal(1L, _site.Scalar("SELECT COUNT(*) FROM ProjectGroupDetail WHERE ProjectID = 'P881:' AND PGID = 'ALL'"))
+        b.ClickImage("cmdSave", Fields("chkClonePhase", "on", "txtCloneCode", "P922", "txtClonePhase", "01"))
+        Assert.Equal(1L, _site.Scalar("SELECT COUNT(*) FROM ProjectGroupDetail WHERE ProjectID = 'P922:' AND PGID = 'ALL'"))
+        Assert.Equal("P922", _site.Scalar("SELECT ProjectCode FROM Project WHERE ProjectID = 'P922:02'"))
     End Sub
 
     <Fact>
