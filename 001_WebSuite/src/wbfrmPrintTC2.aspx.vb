@@ -236,23 +236,7 @@ Public Class wbfrmPrintTC2
                     gridTEPrint.Columns.Add(Col1)
                 End If
                 'Added 07/20
-                If Show = "Time" Then
-                    ' These header texts must stay "Start" and "End", because ItemDataBound finds
-                    ' the time cells by matching them.
-                    Dim Col2 As New BoundColumn
-                    Dim Col3 As New BoundColumn
-                    Col2.HeaderText = "Start"
-                    Col2.DataField = "StartTime"
-                    Col2.ItemStyle.Width = Unit.Pixel(50)
-
-                    Col2.Visible = True
-                    gridTEPrint.Columns.Add(Col2)
-                    Col3.HeaderText = "End"
-                    Col3.DataField = "StopTime"
-                    Col3.ItemStyle.Width = Unit.Pixel(50)
-                    Col3.Visible = True
-                    gridTEPrint.Columns.Add(Col3)
-                End If
+                If Show = "Time" Then fp_AddTimeColumns()
                 gridTEPrint.DataSource = dt
 
                 gridTEPrint.DataBind()
@@ -400,24 +384,29 @@ Public Class wbfrmPrintTC2
             Col.Visible = True
             gridTEPrint.Columns.Add(Col)
         End If
-        If Show = "Time" Then
-            Dim Col2 As New BoundColumn
-            Dim Col3 As New BoundColumn
-            Col2.HeaderText = "Start"
-            Col2.DataField = "StartTime"
-            Col2.ItemStyle.Width = Unit.Pixel(50)
-            Col2.Visible = True
-            gridTEPrint.Columns.Add(Col2)
-            Col3.HeaderText = "End"
-            Col3.DataField = "StopTime"
-            Col3.ItemStyle.Width = Unit.Pixel(50)
-            Col3.Visible = True
-            gridTEPrint.Columns.Add(Col3)
-        End If
+        If Show = "Time" Then fp_AddTimeColumns()
 
         gridTEPrint.DataSource = dt
 
         gridTEPrint.DataBind()
+    End Sub
+
+    Private Sub fp_AddTimeColumns()
+        ' These header texts must stay "Start" and "End", because ItemDataBound finds
+        ' the time cells by matching them.
+        Dim Col2 As New BoundColumn
+        Dim Col3 As New BoundColumn
+        Col2.HeaderText = "Start"
+        Col2.DataField = "StartTime"
+        Col2.ItemStyle.Width = Unit.Pixel(50)
+
+        Col2.Visible = True
+        gridTEPrint.Columns.Add(Col2)
+        Col3.HeaderText = "End"
+        Col3.DataField = "StopTime"
+        Col3.ItemStyle.Width = Unit.Pixel(50)
+        Col3.Visible = True
+        gridTEPrint.Columns.Add(Col3)
     End Sub
 
     Private Function IsGridSortExpression(ByVal expr As String) As Boolean
