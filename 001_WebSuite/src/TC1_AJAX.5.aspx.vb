@@ -277,18 +277,7 @@ Partial Public Class TC1_AJAX
         'Read the Users saved info and set the screen
         On Error Resume Next
         Dim sSavedValues As String = gf_GetSettings(Session("cnGlobal"), "TCSV_DisplaySettings", "0", True, UCase(CStr(Session("gs_UserID"))))
-        Dim sSplit() As String = Split(sSavedValues, ",")
-        If UBound(sSplit) > 8 Then
-            '* Rejoin the employee/project text when it contains commas
-            Dim iExtra As Integer = UBound(sSplit) - 8
-            Dim aFixed(8) As String
-            aFixed(0) = sSplit(0)
-            aFixed(1) = String.Join(",", sSplit, 1, iExtra + 1)
-            For i As Integer = 2 To 8
-                aFixed(i) = sSplit(i + iExtra)
-            Next
-            sSplit = aFixed
-        End If
+        Dim sSplit() As String = gf_SplitDisplaySettings(sSavedValues)
         If UBound(sSplit) > 2 Then
             cmbViewBy.Items(0).Text = Session("gs_Employee_CusLabels_0")
             cmbViewBy.Items(1).Text = Session("gs_Project_CusLabels_0")

@@ -296,18 +296,7 @@ Partial Class TC2
         sKey = UCase(Session("gs_UserID"))
         '* Read User Profile 
         sValues = gf_GetSettings(CType(Session("cnGlobal"), OleDbConnection), "TCWV_DisplaySettings", "0", True, sKey)
-        aValues = Split(sValues, ",")
-        If UBound(aValues) > 8 Then
-            '* Rejoin the employee/project text when it contains commas
-            Dim iExtra As Integer = UBound(aValues) - 8
-            Dim aFixed(8) As String
-            aFixed(0) = aValues(0)
-            aFixed(1) = String.Join(",", aValues, 1, iExtra + 1)
-            For i As Integer = 2 To 8
-                aFixed(i) = aValues(i + iExtra)
-            Next
-            aValues = aFixed
-        End If
+        aValues = gf_SplitDisplaySettings(sValues)
         If UBound(aValues) > 2 Then
             cmbViewBy.SelectedIndex = CInt(aValues(0))
             If Session("giTERUDNUrTEs") = False Then

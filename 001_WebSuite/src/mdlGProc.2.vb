@@ -276,6 +276,26 @@ Partial Public Module mdlGProc
 
     End Function
 
+    ''' <summary>
+    ''' Splits a timecard's saved display settings (view, employee/project text, then seven
+    ''' values) at their commas, rejoining an employee/project text that holds commas.
+    ''' </summary>
+    Public Function gf_SplitDisplaySettings(ByVal sValues As String) As String()
+        Dim aValues() As String = Split(sValues, ",")
+        If UBound(aValues) > 8 Then
+            '* Rejoin the employee/project text when it contains commas
+            Dim iExtra As Integer = UBound(aValues) - 8
+            Dim aFixed(8) As String
+            aFixed(0) = aValues(0)
+            aFixed(1) = String.Join(",", aValues, 1, iExtra + 1)
+            For i As Integer = 2 To 8
+                aFixed(i) = aValues(i + iExtra)
+            Next
+            aValues = aFixed
+        End If
+        Return aValues
+    End Function
+
     Public Function gf_ExecuteQuery(ByRef pcnGlobal As OleDbConnection, ByVal pString As String) As Int32
         'Executes a Query
         Dim cmd As OleDbCommand ' our very important query engine
