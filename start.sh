@@ -1,15 +1,15 @@
 #!/usr/bin/env bash
 # Builds WebSuite and serves the site on http://127.0.0.1:PORT/ (8080 unless given) through nginx in
 # front of fastcgi-mono-server4, both on 127.0.0.1. Stops both on Ctrl-C.
-# Usage: ./start.sh [--no-build] [PORT] [WEB_ROOT]   (WEB_ROOT defaults to 001_WebSuite/src)
+# Usage: ./start.sh [--no-build] [PORT] [WEB_ROOT]   (WEB_ROOT defaults to WebSuite)
 set -euo pipefail
 here=$(cd "$(dirname "$0")" && pwd)
 build=1
 if [ "${1:-}" = "--no-build" ]; then build=0; shift; fi
 port=${1:-8080}
-root=$(cd "${2:-$here/001_WebSuite/src}" && pwd)
+root=$(cd "${2:-$here/WebSuite}" && pwd)
 if [ $build = 1 ]; then
-    dotnet build "$here/001_WebSuite/src/WebSuite.vbproj" -nologo -v q
+    dotnet build "$here/WebSuite/WebSuite.vbproj" -nologo -v q
 fi
 if [ "$port" -lt 50000 ]; then fcgi=$((port + 10000)); else fcgi=$((port - 10000)); fi
 run=$(mktemp -d /tmp/websuite-host.XXXXXX)

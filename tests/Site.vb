@@ -14,7 +14,7 @@ Public Class Site
     Public Sub New()
         Dim repo As String = RepoRoot()
         Root = Path.Combine(Path.GetTempPath(), "websuite-site-" & Guid.NewGuid().ToString("N"))
-        CopyTree(Path.Combine(repo, "001_WebSuite", "src"), Root)
+        CopyTree(Path.Combine(repo, "WebSuite"), Root)
         Dim port As Integer = FreePort()
         BaseUrl = "http://127.0.0.1:" & port & "/"
         Dim info As New ProcessStartInfo("bash", """" & Path.Combine(repo, "start.sh") & """ --no-build " & port & " """ & Root & """")

@@ -9,7 +9,7 @@ Public Class StartTests
 
     <Fact>
     Public Sub A_fresh_install_is_sent_from_the_login_page_to_the_startup_options()
-        File.Copy(Path.Combine(Site.RepoRoot(), "001_WebSuite", "src", "Setting", "BQWEBIS2008.ini"), Path.Combine(_site.Root, "Setting", "BQWEBIS2008.ini"), True)
+        File.Copy(Path.Combine(Site.RepoRoot(), "WebSuite", "Setting", "BQWEBIS2008.ini"), Path.Combine(_site.Root, "Setting", "BQWEBIS2008.ini"), True)
         Dim b As Browser = _site.Browser()
         b.Get("")
         Assert.EndsWith("/Admin/frmStartupOptions.aspx", New Uri(b.Url).AbsolutePath, StringComparison.OrdinalIgnoreCase)

@@ -3,7 +3,7 @@
 # 'N passed, N failed'. Usage: bash tests/run.sh [xunit.console options, e.g. -class StartTests]
 set -uo pipefail
 here=$(cd "$(dirname "$0")/.." && pwd)
-dotnet build "$here/001_WebSuite/src/WebSuite.vbproj" -nologo -v q || exit 1
+dotnet build "$here/WebSuite/WebSuite.vbproj" -nologo -v q || exit 1
 dotnet build "$here/tests/WebSuite.Tests.vbproj" -nologo -v q || exit 1
 packages=$(dotnet nuget locals global-packages -l | sed 's/^global-packages: //')
 out=$(mktemp)
