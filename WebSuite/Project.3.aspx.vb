@@ -1,4 +1,0 @@
-Partial Public Class Project
-    Inherits System.Web.UI.Page
-
-End Class
