@@ -36,7 +36,7 @@ Partial Public Class Project_Assign
             fp_FillViewByCombo()
             fp_FillSFSAjaxTable()
             fp_SetControlSizes()
-            fp_ImpementCutombels()
+            fp_ImplementCustomLabels()
             gridAssignFS.DataSource = ""
             gridAssignFS.DataBind()
             gridAssignFS.Enabled = False
@@ -529,7 +529,7 @@ Partial Public Class Project_Assign
 #Region "Impement Cutom Labels"
 
 
-    Private Sub fp_ImpementCutombels()
+    Private Sub fp_ImplementCustomLabels()
         gridAssignFS.Columns.Item(0).HeaderText = (Session("gs_Project_CusLabels_0").ToString)
         gridAssignFS.Columns.Item(1).HeaderText = (Session("gs_Project_CusLabels_0").ToString & " Name")
         gridAssignFS.Columns.Item(2).HeaderText = (Session("Client_CustomLabel").ToString & " Name")

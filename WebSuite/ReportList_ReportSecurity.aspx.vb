@@ -242,7 +242,7 @@ Partial Class ReportList_ReportSecurity
 
     End Sub
 
-    Private Sub fp_ImpementCutombels()
+    Private Sub fp_ImplementCustomLabels()
 
     End Sub
 
