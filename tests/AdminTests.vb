@@ -1,4 +1,4 @@
-''' <summary>Codes, groups, the chart of accounts, fee schedules and the lists navigator (issue 8).</summary>
+''' <summary>Codes, groups, the chart of accounts, fee schedules and the lists navigator.</summary>
 Public Class AdminTests
     Implements IClassFixture(Of Site)
 

@@ -1,4 +1,4 @@
-''' <summary>Billing pages (issue 5): bill review, write-up, invoice review and memo, manual invoices, payments.</summary>
+''' <summary>Billing pages: bill review, write-up, invoice review and memo, manual invoices, payments.</summary>
 Public Class BillingTests
     Implements IClassFixture(Of SiteWithDataFile)
 

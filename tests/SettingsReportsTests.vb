@@ -1,4 +1,4 @@
-''' <summary>Settings, users, the event log, management navigators and reports (issue 9).</summary>
+''' <summary>Settings, users, the event log, management navigators and reports.</summary>
 Public Class SettingsReportsTests
     Implements IClassFixture(Of Site)
 
