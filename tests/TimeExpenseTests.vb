@@ -110,8 +110,7 @@ Public Class TimeExpenseTests
         b.Post(Fields("txtEmpProj", "E1"), "txtEmpProj")
         Dim row As String = b.FormFields().First(Function(kv) kv.Key.EndsWith("$txtProjectID") AndAlso kv.Value = "").Key.Replace("$txtProjectID", "")
         b.Post(Fields(row & "$txtProjectID", "P1", row & "$txtActivityID", "DES", row & "$txtTEDescription", "Simple work", row & "$H3", "5"), "lnkSave")
-        Dim saved As List(Of String) = _site.Rows("SELECT TEHours, strftime('%w', TEDate) FROM TimeEntry WHERE TEDescription='Simple work'")
-        Assert.Equal({"5|3"}, saved)
+        Assert.Equal({"5|3"}, _site.Rows("SELECT TEHours, strftime('%w', TEDate) FROM TimeEntry WHERE TEDescription='Simple work'"))
     End Sub
 
     <Fact>
