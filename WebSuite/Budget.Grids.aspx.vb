@@ -1,5 +1,5 @@
-' The lists, the budget details, the grids and the handlers that the other Budget parts call and
-' that no part held, written from their callers after the matching Estimate methods.
+' The Budget page's lists, budget details, service and expense grids, and the handlers of its
+' budget list, grids and update and close buttons.
 Partial Public Class Budget
     Inherits System.Web.UI.Page
 
@@ -123,7 +123,7 @@ Partial Public Class Budget
         End Try
     End Sub
 
-    ' Binds one page of the budget's lines and returns the total of all of them.
+    ' Binds one page of the budget's lines and returns all of them, for the totals.
     Private Function fp_FillGrid(ByVal grid As DataGrid, ByVal sTable As String, ByVal sColumns As String, ByVal sSqlKey As String, ByVal sOrderKey As String, ByVal sTableKey As String) As DataTable
         Dim sWhere As String = " from " & sTable & " where BudgetID ='" & ddBudgetId.SelectedValue.Replace("'", "''") & "'"
         Dim rCount As New OleDbCommand("Select COUNT(*)" & sWhere, Session("cnGlobal"))
