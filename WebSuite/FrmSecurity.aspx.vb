@@ -44,7 +44,7 @@ Partial Public Class FrmSecurity
         Dim moduleID As Integer = CInt(row("ModuleID"))
         Dim s As String = row("Settings") & ""
         ' Module 0: the flags follow the password field (as gf_GetSecuritySettings removes it).
-        If moduleID = 0 Then s = If(s.IndexOf("|") < 0, "", s.Substring(s.IndexOf("|") + 1))
+        If moduleID = ToolbarButtons.GEN Then s = If(s.IndexOf("|") < 0, "", s.Substring(s.IndexOf("|") + 1))
         If s.EndsWith("|") Then s = s.Substring(0, s.Length - 1)
         CType(e.Item.FindControl("hidModule"), HiddenField).Value = CStr(moduleID)
         CType(e.Item.FindControl("lblModule"), Label).Text = If([Enum].GetName(GetType(ToolbarButtons), moduleID), CStr(moduleID))
@@ -67,7 +67,7 @@ Partial Public Class FrmSecurity
             If chk.Items.Count = 0 OrElse rows.Length = 0 Then Continue For
             Dim s As String = String.Empty
             ' Module 0 keeps its stored password field (up to the first "|") as CopyTo and NSS do.
-            If moduleID = 0 Then s = CStr(rows(0)("Settings")).Substring(0, CStr(rows(0)("Settings")).IndexOf("|") + 1)
+            If moduleID = ToolbarButtons.GEN Then s = CStr(rows(0)("Settings")).Substring(0, CStr(rows(0)("Settings")).IndexOf("|") + 1)
             ' Mono's CheckBoxList does not take the posted ticks back, so they are read from the form.
             For i As Integer = 0 To chk.Items.Count - 1
                 s &= If(String.IsNullOrEmpty(Request.Form(chk.UniqueID & "$" & i)), "0", "1") & "|"
