@@ -73,7 +73,7 @@ Partial Public Class GlobalSettings
 
         If chkAutoIncrProjCode.Checked = True Then
             'Save the Next project code only if the Auto-increment checkbox is ON
-            iStr = CStr(txtAutoIncrProjCode.Text)
+            iStr = txtAutoIncrProjCode.Text
             If Not (txtAutoIncrProjCode.Text = "") Then
 
                 ' The project code follows the same curly-bracket rule as the invoice number.
