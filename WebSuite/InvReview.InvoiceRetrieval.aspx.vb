@@ -344,8 +344,6 @@ ExecuteStoredProcedure:
         ' ExecuteReader needs Session("cnGlobal") to already be open.
         lcmd = New OleDbCommand(ls_SQL, Session("cnGlobal"))
         lrd_Fill = lcmd.ExecuteReader
-        ' From here on, errors are still sent to LocalError, which closes the reader.
-        On Error GoTo LocalError
 
         Dim lidr_DataRow As DataRow
         Dim hold1 As DataRow
