@@ -540,7 +540,7 @@ Partial Public Class WriteUpPage
     Private Function ff_GetTemplateCellValue(ByVal rowID As Integer, ByVal controlName As String) As Boolean
         Dim ctlID As String
 
-        ' The checkbox is found in grid item rowID itself.
+        ' The checkbox is looked up in the grid item at index rowID.
         If rowID + 2 <= 9 Then
             ctlID = "0" & rowID + 2
         Else

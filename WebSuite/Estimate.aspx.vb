@@ -663,7 +663,7 @@ Public Class Estimate
 
     Private Sub fp_SetTemplateCellValue(ByVal gridname As String, ByVal rowID As Integer, ByVal controlName As String, ByVal value As Double)
         Dim tbx_ControlRef As TextBox
-        ' The row is found by position, not by the generated control names (the host names grid rows from ctl02).
+        ' The row is found by its index in the grid, as the numbering of generated control names depends on the host.
         tbx_ControlRef = CType(FindControl(gridname), DataGrid).Items(rowID).FindControl(controlName)
         If tbx_ControlRef IsNot Nothing Then
             tbx_ControlRef.Text = FormatCurrency(value, CInt(Session("No_Decimals")))
