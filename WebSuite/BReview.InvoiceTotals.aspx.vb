@@ -309,7 +309,7 @@ Partial Public Class BReview
             calcAmtOwedToDate = calcAmtBilledtoDate - (calcAmtPaidtoDate + calcAmtCreditedtoDate + calcAmtWriteOfftoDate)
 
             ' Every scalar below passes through this Double, so hours and amounts keep their
-            ' fractions when they are stored: 7.5 stays 7.5 and 6.5 stays 6.5.
+            ' fractions when they are stored.
             ' Above it, billed 1000 less paid 600, credited 50 and written off 100 leaves 250
             ' owed; the retainer total is kept apart and not subtracted.
             Dim calcHoursWorkedtoDate As Double = 0
