@@ -173,8 +173,7 @@ Public Class DL_Payments : Inherits DL_Payment_Variables
             Return True
         Catch ex As Exception
             m_dt_Transaction.RejectChanges()
-            Dim x As String = ex.Message
-            _rtnMessage = x
+            _rtnMessage = ex.Message
         End Try
     End Function
 
