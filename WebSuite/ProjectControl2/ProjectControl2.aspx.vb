@@ -145,14 +145,14 @@ Partial Class Project_ProjectControl2
     ''' control flags (an empty flag counts as 1).
     ''' </summary>
     Private Sub fp_GetPCSecurity(ByVal UID As String)
-        Dim kj() As Byte = {1, 1, 1}
+        Dim rights() As Byte = {1, 1, 1}
         If UID <> "SUPERVISOR" AndAlso Session("gb_SecurityOn") = True Then
             Dim flags() As String = Split(gf_GetSecuritySettings(ToolbarButtons.PROJECTCONTROL, UID, Session("cnGlobal"), True), "|")
             For k As Integer = 0 To Math.Min(2, flags.Length - 1)
-                If flags(k) = "0" Then kj(k) = 0
+                If flags(k) = "0" Then rights(k) = 0
             Next
         End If
-        Session("PCSecurity") = kj
+        Session("PCSecurity") = rights
     End Sub
 
     Private Sub ControlAttributes()
