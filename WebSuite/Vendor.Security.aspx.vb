@@ -58,7 +58,7 @@ Partial Class Vendor_Vendor
 
         If Session("gb_SecurityOn") = True Then
             'build permissions from user and their defined group
-            s_Security = gf_GetSecuritySettings(29, UID, Session("cnGlobal"), True)
+            s_Security = gf_GetSecuritySettings(ToolbarButtons.VENDOR, UID, Session("cnGlobal"), True)
 
             ' A single Replace skips overlapping pairs, so "|||" becomes "|1||" after one pass and
             ' "|1|1|" after two. Each empty field is read as 1 (allowed).
