@@ -271,6 +271,17 @@ Public Class TimeExpenseTests
     End Sub
 
     <Fact>
+    Public Sub Hours_on_a_day_already_past_the_employees_day_are_all_overtime_and_not_comp_time()
+        _site.Insert("Employee", "EmployeeID", "OD1", "EmpFName", "Olga", "EmpLName", "Over", "EmpBillRate", 100, "EmpCostRate", 40, "EmpOTBillRate", 150, "EmpOTCostRate", 60, "OverheadFactor", 1, "AutoOTCheck", -1, "StandardDayHours", "8", "CompTimeHours", 9, "CompTimeFreq", 0)
+        Dim b As Browser = _site.LoggedIn()
+        EnterTime(b, "TC1_AJAX.aspx", "OD1", "10", "Day before the evening")
+        EnterTime(b, "TC1_AJAX.aspx", "OD1", "2", "Evening after the day")
+        Assert.Equal({"2|-1|0|150|60|0|0"}, Entries("Evening after the day"))
+        ' Today's entries share the reviewer's first page (Entries_are_submitted_then_approved_by_the_reviewer).
+        _site.Execute("DELETE FROM TimeEntry WHERE EmployeeID='OD1'")
+    End Sub
+
+    <Fact>
     Public Sub A_fee_schedule_row_naming_the_employee_marks_up_the_employees_own_rates()
         _site.Insert("Project", "ProjectID", "PF", "ClientID", "C1", "ProjectName", "Fee Project", "ProjectStatus", "Active", "ProjectConType", "Hourly", "FSID", "FS1")
         _site.Insert("FeeScheduleDetail", "FSCounter", Guid.NewGuid().ToString(), "FSID", "FS1", "ActivityID", "DES", "EmployeeID", "E1", "FSBillRate", DBNull.Value, "FSBRMarkup", 1.5, "FSCostRate", 0)

@@ -405,8 +405,8 @@ Public Class CalculateCompTimeOverTime
             If (_aHours + _AlreadyLoggedHoursDay) <= _PerDayHours Or _PerDayHours = 0.0 Then
             ElseIf _AlreadyLoggedHoursDay > _PerDayHours Then
                 _IsOTEntry = True
-                OTHour = _aHours
-                ExtraOTHours = 0.0
+                ExtraOTHours = _aHours
+                OTHour = 0.0
             Else
                 ' Example: 8 standard day hours, 6 already logged and 5 entered give 2 regular and
                 ' 3 extra.
