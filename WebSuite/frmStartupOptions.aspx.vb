@@ -28,6 +28,8 @@ Partial Public Class frmStartupOptions
                 Dim ls_key As String
                 ls_ReturnURL = Request.QueryString.Item("ReturnURL") & ""
                 ls_ReturnPath = Request.QueryString.Item("ReturnPath") & ""
+                ' The return path must be the site's own folder or one inside it; any other path is taken as missing.
+                If ls_ReturnPath <> "" AndAlso Not (Path.GetFullPath(ls_ReturnPath.Replace("\", "/")).Replace("\", "/").TrimEnd("/"c) & "/").StartsWith(Request.PhysicalApplicationPath.Replace("\", "/").TrimEnd("/"c) & "/", StringComparison.Ordinal) Then ls_ReturnPath = ""
                 Session("strRequestReturnURL") = ls_ReturnURL
                 Session("strRequestReturnPath") = ls_ReturnPath.Replace("/", "\")
 

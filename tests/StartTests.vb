@@ -146,6 +146,20 @@ Public Class StartTests
     End Sub
 
     <Fact>
+    Public Sub The_startup_options_leave_the_settings_file_of_a_return_path_outside_the_site_alone()
+        Dim other As String = Path.Combine(Path.GetTempPath(), "websuite-other-" & Guid.NewGuid().ToString("N"))
+        Dim ini As String = Path.Combine(other, "Setting", "BQWEBIS2008.ini")
+        Directory.CreateDirectory(Path.GetDirectoryName(ini))
+        File.WriteAllText(ini, "[APPSETTINGS]" & vbCrLf)
+        Try
+            _site.Browser().Get("Admin/frmStartupOptions.aspx?ReturnURL=" & _site.BaseUrl & "default.aspx&ReturnPath=" & other & "&OpenAs=NEW")
+            Assert.Equal("[APPSETTINGS]" & vbCrLf, File.ReadAllText(ini))
+        Finally
+            Directory.Delete(other, True)
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub The_startup_options_open_without_a_return_url_or_path_and_go_on_to_the_data_file_page()
         Dim b As Browser = _site.Browser()
         b.Get("")
