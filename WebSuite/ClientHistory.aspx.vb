@@ -211,6 +211,7 @@ Partial Class ClientHistory
             grdClientHistory.DataSource = view
             grdClientHistory.DataBind()
         Catch ex As Exception
+            Page.ClientScript.RegisterClientScriptBlock(GetType(ClientHistory), "Alert Message", "<script language=Javascript> alert('Error! Ocurred while loading data.' ); </script>")
         End Try
     End Sub
 

@@ -246,6 +246,17 @@ Public Class PeopleTests
     End Sub
 
     <Fact>
+    Public Sub A_client_history_that_fails_to_load_says_so()
+        Dim b As Browser = _site.LoggedInToNewDataFile()
+        b.Get("Client/Client.aspx")
+        b.Post(Fields("txtCliID", "C710", "txtCliCo", "Hotel Two"), "lnkSave")
+        _site.Execute("INSERT INTO TransactionTable(TransactionID, ClientID, ProjectID, TransactionInvNum, InvoiceDate) VALUES('{11111111-1111-1111-1111-111111111171}','C710','P1','INV71','2026-01-05')")
+        b.SelectRow("gridClient", "C710")
+        b.Get("Client/ClientHistory.aspx")
+        Assert.Equal("Error! Ocurred while loading data.", b.Alerts())
+    End Sub
+
+    <Fact>
     Public Sub A_contact_is_cloned_to_its_client_and_an_id_in_use_is_refused()
         Dim b As Browser = _site.LoggedInToNewDataFile()
         b.Get("Client/Client.aspx")
