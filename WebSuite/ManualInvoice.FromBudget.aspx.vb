@@ -8,7 +8,7 @@ Partial Public Class ManualInvoice
     ''' <summary>
     ''' Fills the grid in a fixed order: a SERVICES: heading and the budget activities, then an
     ''' EXPENSES: heading and the budget expenses, then a Less Amount Billed row. Each grid row's
-    ''' ArrayNum equals its index in the shared lists.
+    ''' ArrayNum equals its index in the page's line lists.
     ''' </summary>
     Private Sub fp_CreateInvFromBudget(ByVal pstrBudgetID As String)
         '-----------------------------------------------------------------------------

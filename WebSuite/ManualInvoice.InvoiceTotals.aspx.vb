@@ -488,7 +488,7 @@ Partial Public Class ManualInvoice
             Dim dtNew As DataTable = Session("MInvdtProject")
 
             ' The lookup uses the project table cached in the session as "MInvdtProject". If
-            ' nothing matches, the client info and the shared counters keep their old values.
+            ' nothing matches, the client info and the processed counters keep their old values.
             foundRows = dtNew.Select("ProjectID = '" & Replace(Trim(txtProjectID.Text), "'", "''") & "'")
             If foundRows.Length > 0 Then
                 fp_GetClientInfo(Trim(foundRows(0)("ClientID")), "")

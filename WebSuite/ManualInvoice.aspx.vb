@@ -132,38 +132,39 @@ Partial Public Class ManualInvoice
     Dim dtitems As New DataTable
     Dim bToggle As Boolean
     ''' <summary>
-    ''' Every Private Shared field below holds one value per application domain, used by all users
-    ''' and requests alike. It keeps its value across postbacks and is lost when the application
-    ''' restarts.
+    ''' The Private fields below from fg_TermID to fb_WarningDisplayed hold the invoice of this
+    ''' page: SaveViewState (ManualInvoice.SharedState.aspx.vb) keeps them across its postbacks,
+    ''' so each user's page has its own. f_dtLastRefreshed is Shared: one value per application
+    ''' domain, used by all users and requests alike.
     ''' </summary>
     Private Const MAXROWS As Integer = 200
     ''' <summary>
-    ''' Starts as DateTime.MinValue until assigned. Of the Shared fields that follow, the Guids
-    ''' start as Guid.Empty, the Booleans as False and the Integers and Double as 0.
+    ''' Starts as DateTime.MinValue until assigned. On a page opened anew, the fields that follow
+    ''' start as Guid.Empty (the Guids), False (the Booleans) and 0 (the Integers and Double).
     ''' </summary>
     Private Shared f_dtLastRefreshed As System.DateTime
-    Private Shared fg_TermID As Guid
-    Private Shared fg_CurID As Guid
-    Private Shared fg_CurrTransID As Guid
-    Private Shared fi_RowNum As Integer
-    Private Shared fi_LastRowNum As Integer
-    Private Shared fs_CurrTaxAmt As String
-    Private Shared fs_CurrTotal As String
-    Private Shared fi_CurrTEProcessed As Integer
-    Private Shared fi_CurrExpProcessed As Integer
-    Private Shared fs_CurrClientID As String
-    Private Shared fs_CurrCliConID As String
-    Private Shared fb_IsInvByEstimate As Boolean
-    Private Shared fb_IsInvByBudget As Boolean
-    Private Shared fb_TEDetailsClicked As Boolean
-    Private Shared fb_ELDetailsClicked As Boolean
+    Private fg_TermID As Guid
+    Private fg_CurID As Guid
+    Private fg_CurrTransID As Guid
+    Private fi_RowNum As Integer
+    Private fi_LastRowNum As Integer
+    Private fs_CurrTaxAmt As String
+    Private fs_CurrTotal As String
+    Private fi_CurrTEProcessed As Integer
+    Private fi_CurrExpProcessed As Integer
+    Private fs_CurrClientID As String
+    Private fs_CurrCliConID As String
+    Private fb_IsInvByEstimate As Boolean
+    Private fb_IsInvByBudget As Boolean
+    Private fb_TEDetailsClicked As Boolean
+    Private fb_ELDetailsClicked As Boolean
     ''' <summary>
     ''' Held as Double, so an amount such as 0.1 is stored as a binary approximation. A sum of many
     ''' cents can differ from the decimal total in the last places.
     ''' </summary>
-    Private Shared li_RetAvail As Double
-    Private Shared fb_DeleteJournalEntries As Boolean
-    Private Shared fb_WarningDisplayed As Boolean
+    Private li_RetAvail As Double
+    Private fb_DeleteJournalEntries As Boolean
+    Private fb_WarningDisplayed As Boolean
     Dim fb_flag As Boolean
     Dim sortField As String = String.Empty
     ''' <summary>

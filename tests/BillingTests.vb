@@ -135,6 +135,14 @@ Public Class BillingTests
     End Sub
 
     <Fact>
+    Public Sub A_manual_invoice_keeps_its_lines_when_another_user_opens_a_new_one()
+        Dim b As Browser = ManualInvoiceWithASurveyLine("CMU", "PMU")
+        _site.LoggedIn().Get("Billing/ManualInvoice.aspx")
+        b.Post(Fields("Hidden1", "false"), "lnkProcess")
+        Assert.Equal("CMU|Survey", String.Join("|", _site.Rows("SELECT ClientID, ManInvDetailDesc FROM ManInvDetail INNER JOIN TransactionTable ON ManInvDetail.TransactionID = TransactionTable.TransactionID WHERE ProjectID='PMU' AND ManInvDetailAmt IS NOT NULL")))
+    End Sub
+
+    <Fact>
     Public Sub A_manual_invoice_from_an_estimate_keeps_its_less_amount_billed_line()
         Dim b As Browser = _site.LoggedIn()
         SeedProject("CMEST", "PMEST")
