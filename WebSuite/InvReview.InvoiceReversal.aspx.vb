@@ -188,6 +188,7 @@ Partial Class InvReview
 		Dim strSQL As String = String.Empty
 		Dim rsPayments As OleDb.OleDbDataReader = Nothing
 		Dim cmdSQL As OleDb.OleDbCommand = Nothing
+		Dim tx As OleDb.OleDbTransaction = Nothing
 		ff_Reverse = False
 
 		strSQL = "SELECT TransactionTable.PayID FROM TRansactionTable "
@@ -286,6 +287,13 @@ Partial Class InvReview
 
 		End If
 
+		' The deletes and updates below run in one transaction, so a failure midway leaves the
+		' invoice as it was. The setting is read first, as a command outside the transaction
+		' cannot run while it is pending.
+		Dim blnReverseWUD As Boolean = CBool(gf_GetSettings(CType(Session.Item("cnGlobal"), OleDb.OleDbConnection), "FRMINVREV_REVERSE_WUD", "0", False, "")) <> "0"
+		tx = CType(Session.Item("cnGlobal"), OleDb.OleDbConnection).BeginTransaction()
+		cmdSQL.Transaction = tx
+
 		strSQL = "DELETE FROM TransactionTable "
 		strSQL = strSQL & strWhere & ";"
 
@@ -325,7 +333,7 @@ Partial Class InvReview
 			strSQL = "UPDATE TimeEntry "
 			strSQL = strSQL & " SET TEBillStatus = 'N', TransactionID = NULL "
 
-			If CBool(gf_GetSettings(CType(Session.Item("cnGlobal"), OleDb.OleDbConnection), "FRMINVREV_REVERSE_WUD", "0", False, "")) <> "0" Then
+			If blnReverseWUD Then
 				If lngUsedWUD = False Then
 					strSQL = strSQL & ",WUD=1 "
 				End If
@@ -339,6 +347,7 @@ Partial Class InvReview
 		strSQL = "UPDATE ProjectJournal Set LinkID='REV-" & InvNum.Trim.Replace("'", "''") & "' WHERE LinkID='" & InvNum.Replace("'", "''") & "'"
 		cmdSQL.CommandText = strSQL
 		cmdSQL.ExecuteNonQuery()
+		tx.Commit()
 
 		Dim lstring As String
 		lstring = Replace(Replace(Session.Item("LastInvNum").ToString(), "{", ""), "}", "")
@@ -354,9 +363,11 @@ Partial Class InvReview
 
 ErrorHandler:
 		On Error Resume Next
-		If rsPayments.IsClosed = False Then
+		If Not rsPayments Is Nothing AndAlso rsPayments.IsClosed = False Then
 			rsPayments.Close()
 		End If
+		If Not tx Is Nothing Then tx.Rollback()
+		Page.ClientScript.RegisterClientScriptBlock(GetType(InvReview), "Alert Message", "<script language=Javascript> alert('" & HttpUtility.JavaScriptStringEncode("Invoice #:" & InvNum.Trim & " could not be reversed.") & "'); </script>")
 
 		Exit Function
 
