@@ -264,6 +264,7 @@ Partial Public Class ManualInvoice
         Dim r As OleDb.OleDbDataReader
         Dim RevCmd As OleDb.OleDbCommand
         Dim Success As Boolean = False
+        Dim tx As OleDb.OleDbTransaction = Nothing
 
         On Error GoTo ReverseError
         ' CHECK and make sure there are no payments associated with this invoice
@@ -316,6 +317,10 @@ Partial Public Class ManualInvoice
             Str1 = " WHERE (TransactionTable.TransactionInvNum = '" & Trim(InvNum) & "' "
             Str1 += " AND (TransactionTable.PayID is Null))"
         End If
+        ' The deletes and updates below run in one transaction, so a failure midway leaves the
+        ' invoice as it was.
+        tx = CType(Session("cnGlobal"), OleDb.OleDbConnection).BeginTransaction()
+        RevCmd.Transaction = tx
         If IsManualInv = True Then
             ' Every statement filters on InvWhereStr, built from IDs read before any delete.
             ' Removing the transaction rows first therefore does not stop the later updates from
@@ -353,6 +358,7 @@ Partial Public Class ManualInvoice
         SQLString = "UPDATE ProjectJournal Set LinkID='REV-" & InvNum.Trim.Replace("'", "''") & "' WHERE LinkID='" & Replace(InvNum, "'", "''") & "'"
         RevCmd.CommandText = SQLString
         RevCmd.ExecuteNonQuery()
+        tx.Commit()
 
 
         ' gf_AutoIncrement is called only when the reversed number matches LastInvNum, with braces
@@ -368,10 +374,13 @@ Partial Public Class ManualInvoice
 
 ReverseError:
         On Error Resume Next
-        ' r may already be Nothing here; Resume Next lets the handler continue and return False.
-        If r.IsClosed = False Then
+        ' r may already be Nothing here. An error raised inside this handler is not resumed but
+        ' passed to the caller, so r is tested first.
+        If Not r Is Nothing AndAlso r.IsClosed = False Then
             r.Close()
         End If
+        If Not tx Is Nothing Then tx.Rollback()
+        Me.Page.ClientScript.RegisterClientScriptBlock(GetType(ManualInvoice), "Alert Message", "<script language=Javascript> alert('Invoice #:" & ff_JsEncode(InvNum.Trim) & " could not be reversed to be saved again.'); </script>")
         Success = False
         Return Success
 
