@@ -1565,7 +1565,7 @@ Public Class Estimate
 
     Protected Sub cmdConbudget_Click(ByVal sender As System.Object, ByVal e As System.Web.UI.ImageClickEventArgs) Handles cmdConbudget.Click
         If ddEstimateId.SelectedValue <> "" Then
-            Page.ClientScript.RegisterClientScriptBlock(GetType(Estimate), "Alert Message", "<script language=Javascript> var Nwnd= window.open('../Estimate/ConvertEstimateToBudget.aspx?Estimateid=" & ddEstimateId.SelectedValue & "','CreateNewEstimateFromBudget','status=0,top=300,left=250,toolbar=0,height=275,scrollbars=0,resizable=0, width=405');Nwnd.focus(); </script>")
+            Page.ClientScript.RegisterClientScriptBlock(GetType(Estimate), "Alert Message", "<script language=Javascript> var Nwnd= window.open('../Estimate/ConvertEstimateToBudget.aspx?Estimateid=" & HttpUtility.JavaScriptStringEncode(HttpUtility.UrlEncode(ddEstimateId.SelectedValue)) & "','CreateNewEstimateFromBudget','status=0,top=300,left=250,toolbar=0,height=275,scrollbars=0,resizable=0, width=405');Nwnd.focus(); </script>")
         Else
             Page.ClientScript.RegisterClientScriptBlock(GetType(Estimate), "Alert Message", "<script language=Javascript>alert('No Estimate to convert'); </script>")
         End If
@@ -1573,7 +1573,7 @@ Public Class Estimate
 
     Protected Sub lnkCreatebudget_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles lnkCreatebudget.Click
         If ddEstimateId.SelectedValue <> "" Then
-            Page.ClientScript.RegisterClientScriptBlock(GetType(Estimate), "Alert Message", "<script language=Javascript> var Nwnd=window.open('../Estimate/ConvertEstimateToBudget.aspx?Estimateid=" & ddEstimateId.SelectedValue & "','CreateNewEstimateFromBudget','status=0,top=300,left=250,toolbar=0,height=275,scrollbars=0,resizable=0, width=405');Nwnd.focus(); </script>")
+            Page.ClientScript.RegisterClientScriptBlock(GetType(Estimate), "Alert Message", "<script language=Javascript> var Nwnd=window.open('../Estimate/ConvertEstimateToBudget.aspx?Estimateid=" & HttpUtility.JavaScriptStringEncode(HttpUtility.UrlEncode(ddEstimateId.SelectedValue)) & "','CreateNewEstimateFromBudget','status=0,top=300,left=250,toolbar=0,height=275,scrollbars=0,resizable=0, width=405');Nwnd.focus(); </script>")
         Else
             Page.ClientScript.RegisterClientScriptBlock(GetType(Estimate), "Alert Message", "<script language=Javascript>alert('No Estimate to convert'); </script>")
         End If
@@ -1610,10 +1610,10 @@ Public Class Estimate
             cmdInvoice.Enabled = True
             cmdAssign.Enabled = True
             lnkAssign.Enabled = True
-            lnkInvoice.Attributes.Add("href", "JavaScript:var Nwnd= window.open('../Billing/ManualInvoice.aspx?EstimateID=" & ddEstimateId.SelectedValue.Trim() & "','CreateInvoice','status=0,top=100,left=50,toolbar=0,scrollbars=1,resizable=1,width=900');Nwnd.focus();")
-            cmdInvoice.Attributes.Add("onclick", "JavaScript:var Nwnd= window.open('../Billing/ManualInvoice.aspx?EstimateID=" & ddEstimateId.SelectedValue.Trim() & "','CreateInvoice','status=0,top=100,left=50,toolbar=0,scrollbars=1,resizable=1,width=900');Nwnd.focus();return false;")
-            cmdAssign.Attributes.Add("onclick", "JavaScript:var Nwnd= window.open('../Project/Assign.aspx?VWBY=Estimate&SchdlID=" & ddEstimateId.SelectedValue.Trim() & "','Assign','status=0,top=100,left=50,toolbar=0,height=410,scrollbars=1,resizable=1,width=840');Nwnd.focus();return false;")
-            lnkAssign.Attributes.Add("href", "JavaScript:var Nwnd= window.open('../Project/Assign.aspx?VWBY=Estimate&SchdlID=" & ddEstimateId.SelectedValue.Trim() & "','Assign','status=0,top=100,left=50,toolbar=0,height=410,scrollbars=1,resizable=1,width=840');Nwnd.focus();")
+            lnkInvoice.Attributes.Add("href", "JavaScript:var Nwnd= window.open('../Billing/ManualInvoice.aspx?EstimateID=" & HttpUtility.JavaScriptStringEncode(HttpUtility.UrlEncode(ddEstimateId.SelectedValue.Trim())) & "','CreateInvoice','status=0,top=100,left=50,toolbar=0,scrollbars=1,resizable=1,width=900');Nwnd.focus();")
+            cmdInvoice.Attributes.Add("onclick", "JavaScript:var Nwnd= window.open('../Billing/ManualInvoice.aspx?EstimateID=" & HttpUtility.JavaScriptStringEncode(HttpUtility.UrlEncode(ddEstimateId.SelectedValue.Trim())) & "','CreateInvoice','status=0,top=100,left=50,toolbar=0,scrollbars=1,resizable=1,width=900');Nwnd.focus();return false;")
+            cmdAssign.Attributes.Add("onclick", "JavaScript:var Nwnd= window.open('../Project/Assign.aspx?VWBY=Estimate&SchdlID=" & HttpUtility.JavaScriptStringEncode(HttpUtility.UrlEncode(ddEstimateId.SelectedValue.Trim())) & "','Assign','status=0,top=100,left=50,toolbar=0,height=410,scrollbars=1,resizable=1,width=840');Nwnd.focus();return false;")
+            lnkAssign.Attributes.Add("href", "JavaScript:var Nwnd= window.open('../Project/Assign.aspx?VWBY=Estimate&SchdlID=" & HttpUtility.JavaScriptStringEncode(HttpUtility.UrlEncode(ddEstimateId.SelectedValue.Trim())) & "','Assign','status=0,top=100,left=50,toolbar=0,height=410,scrollbars=1,resizable=1,width=840');Nwnd.focus();")
         Else
             lnkInvoice.Enabled = False
             cmdInvoice.Enabled = False

@@ -451,6 +451,18 @@ Public Class ProjectTests
     End Sub
 
     <Fact>
+    Public Sub An_estimate_whose_id_has_an_apostrophe_opens_the_budget_conversion_for_it()
+        Dim b As Browser = _site.LoggedIn()
+        b.Get("Estimate/NewEstimate.aspx")
+        b.ClickImage("cmdNewOk", Fields("txtID", "O'Neil", "txtDesc", "estimate"))
+        b.Get("Estimate/Estimate.aspx")
+        b.Post(Fields("ddEstimateId", "O'Neil"), "ddEstimateId")
+        b.ClickImage("cmdConbudget")
+        Dim url As String = Regex.Unescape(Regex.Match(b.Html, "window\.open\('((?:[^'\\]|\\.)*)','CreateNewEstimateFromBudget'").Groups(1).Value)
+        Assert.Equal("O'Neil", WebUtility.UrlDecode(Regex.Match(url, "Estimateid=([^&]*)").Groups(1).Value))
+    End Sub
+
+    <Fact>
     Public Sub A_new_project_after_viewing_one_starts_without_its_billing_frequency()
         Dim b As Browser = _site.LoggedIn()
         NewClient(b)
