@@ -1036,7 +1036,7 @@ Public Class Estimate
 
         End If
         lnkAddNewAct.Enabled = False
-        lnkAddNewExp.Enabled = CBool(Session("AllowUpdate_Estimate"))
+        lnkAddNewExp.Enabled = CBool(Session("AllowUpdate_Estimate")) And chkApprove.Enabled
         lnkservices.Enabled = False
         lnkExpenses.Enabled = True
         imgaddAct.Enabled = False
@@ -1046,8 +1046,8 @@ Public Class Estimate
         cmdCancel.Enabled = True
         lnkCancel.Enabled = True
         Session("EstimateMode") = "New Activity"
-        cmdSave.Enabled = CBool(Session("AllowUpdate_Estimate"))
-        lnkSave.Enabled = CBool(Session("AllowUpdate_Estimate"))
+        cmdSave.Enabled = CBool(Session("AllowUpdate_Estimate")) And chkApprove.Enabled
+        lnkSave.Enabled = CBool(Session("AllowUpdate_Estimate")) And chkApprove.Enabled
         fp_ShowHideControls()
         fp_FillServiceGrid()
     End Sub
@@ -1069,7 +1069,7 @@ Public Class Estimate
             txtTax3.Text = ""
 
         End If
-        lnkAddNewAct.Enabled = CBool(Session("AllowUpdate_Estimate"))
+        lnkAddNewAct.Enabled = CBool(Session("AllowUpdate_Estimate")) And chkApprove.Enabled
         lnkAddNewExp.Enabled = False
         imgaddAct.Enabled = CBool(Session("AllowUpdate_Estimate"))
         imgaddExp.Enabled = False
@@ -1078,8 +1078,8 @@ Public Class Estimate
         cmdCancel.Enabled = True
         lnkCancel.Enabled = True
         Session("EstimateMode") = "New Expense"
-        cmdSave.Enabled = CBool(Session("AllowUpdate_Estimate"))
-        lnkSave.Enabled = CBool(Session("AllowUpdate_Estimate"))
+        cmdSave.Enabled = CBool(Session("AllowUpdate_Estimate")) And chkApprove.Enabled
+        lnkSave.Enabled = CBool(Session("AllowUpdate_Estimate")) And chkApprove.Enabled
         fp_ShowHideControls()
         fp_FillExpenseGrid()
     End Sub

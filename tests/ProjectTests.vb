@@ -462,6 +462,27 @@ Public Class ProjectTests
         Assert.Equal("O'Neil", WebUtility.UrlDecode(Regex.Match(url, "Estimateid=([^&]*)").Groups(1).Value))
     End Sub
 
+    ''' <summary>Security is on for this test (estimates: no right to update approved ones) and off again after it.</summary>
+    <Fact>
+    Public Sub An_approved_estimate_gets_no_line_from_a_user_without_the_right_to_update_approved_estimates()
+        Dim general As String = "SELECT Settings FROM SecurityTable WHERE ModuleID=0 AND EmployeeID='SUPERVISOR'"
+        Dim securityOff As String = CStr(_site.Scalar(general))
+        _site.Execute("INSERT INTO Budget (BudgetID, BudgetGroupDesc, Status, IsEstimate, IsLocked) VALUES ('ELOCK', 'Approved', 'Active', -1, -1)")
+        _site.Insert("SecurityTable", "ModuleID", 33, "EmployeeID", "SUPERVISOR", "Settings", "1|1|1|1|1|1|1|0|1|")
+        _site.Execute("UPDATE SecurityTable SET Settings=? WHERE ModuleID=0 AND EmployeeID='SUPERVISOR'", Regex.Replace(securityOff, "^([^|]*)\|0\|", "$1|1|"))
+        Try
+            Dim b As Browser = _site.LoggedIn()
+            b.Get("Estimate/Estimate.aspx")
+            b.Post(Fields("ddEstimateId", "ELOCK"), "ddEstimateId")
+            b.Post(Fields("txtact", "DESIGN"), "txtact")
+            b.ClickImage("cmdSave", Fields("txtHrs", "4", "txtRate", "25"))
+            Assert.Equal(0L, _site.Scalar("SELECT COUNT(*) FROM BudgetActivity WHERE BudgetID='ELOCK'"))
+        Finally
+            _site.Execute("UPDATE SecurityTable SET Settings=? WHERE ModuleID=0 AND EmployeeID='SUPERVISOR'", securityOff)
+            _site.Execute("DELETE FROM SecurityTable WHERE ModuleID=33 AND EmployeeID='SUPERVISOR'")
+        End Try
+    End Sub
+
     <Fact>
     Public Sub A_new_project_after_viewing_one_starts_without_its_billing_frequency()
         Dim b As Browser = _site.LoggedIn()
