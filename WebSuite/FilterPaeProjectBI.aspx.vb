@@ -180,6 +180,7 @@ Partial Class FilterPaeProjectBI
     Private Sub fp_SaveFilters(Optional ByVal IsSession As Boolean = False, Optional ByVal PageNumber As String = "")
         Try
             Dim lsFilterStr As String = String.Empty
+            Dim lsShownStr As String = String.Empty
             Dim lsChkBoxSuffix As String = String.Empty
             Dim li_Count As Integer = gridProject.Items.Count
             For li_Loop As Integer = 0 To li_Count - 1
@@ -193,6 +194,7 @@ Partial Class FilterPaeProjectBI
                 If lschkSelect IsNot Nothing AndAlso lschkSelect.Checked Then
                     lsFilterStr &= "'" & gridProject.Items(li_Loop).Cells(1).Text & "',"
                 End If
+                lsShownStr &= "'" & gridProject.Items(li_Loop).Cells(1).Text & "',"
             Next
             If lsFilterStr <> "" Then
                 lsFilterStr = lsFilterStr.TrimEnd(",")
@@ -202,6 +204,7 @@ Partial Class FilterPaeProjectBI
                 PageNumber = gridProject.CurrentPageIndex
             End If
             Session("ProjFilter_" + PageNumber) = lsFilterStr
+            Session("ProjShown_" + PageNumber) = lsShownStr
             If Session("FilterPageList") <> "" Then
                 If Session("FilterPageList").IndexOf(PageNumber) >= 0 Then
                 Else
@@ -213,6 +216,7 @@ Partial Class FilterPaeProjectBI
 
             If IsSession = False Then
                 Dim lsFilterResult As String = String.Empty
+                Dim lsShown As String = String.Empty
                 Dim lsPageList() As String = Split(Session("FilterPageList"), ";")
                 For ls_Index As Int16 = 0 To UBound(lsPageList)
                     If lsFilterResult IsNot Nothing Then
@@ -223,6 +227,13 @@ Partial Class FilterPaeProjectBI
                         If Session("ProjFilter_" + lsPageList(ls_Index)) IsNot Nothing Then
                             lsFilterResult += Session("ProjFilter_" + lsPageList(ls_Index))
                         End If
+                    End If
+                    lsShown &= Session("ProjShown_" + lsPageList(ls_Index))
+                Next
+                ' Stored selections of projects on pages not shown in this visit are kept.
+                For Each lsStored As String In Split(gf_GetSettings(Session("cnGlobal"), "PROJ_FILTERS", "", True, UCase(Session("gs_UserID"))), ",")
+                    If lsStored <> "" AndAlso lsShown.IndexOf(lsStored & ",") < 0 Then
+                        lsFilterResult += lsStored & ","
                     End If
                 Next
                 lsFilterResult = lsFilterResult.TrimEnd(",")

@@ -95,6 +95,30 @@ Public Class SettingsReportsTests
         Assert.Equal("P{100}", _site.Scalar("SELECT ParamValue FROM BQSTable WHERE ParamName='LAST_PROJECTID'"))
     End Sub
 
+    ''' <summary>105 projects fill the project filter's first page of 100 and part of a second.</summary>
+    Private Function ProjectFilterOfTwoPages() As Browser
+        Dim b As Browser = _site.LoggedInToNewDataFile()
+        _site.Execute("INSERT INTO Project(ProjectID, ProjectName, ProjectStatus) VALUES " & String.Join(",", Enumerable.Range(1, 105).Select(Function(i) "('F" & i.ToString("000") & "','x','Active')")))
+        b.Get("FilterPageProjectBI.aspx")
+        Return b
+    End Function
+
+    Private Shared Sub NextProjectFilterPage(ByVal b As Browser)
+        b.Post(Nothing, Regex.Match(b.Html, "__doPostBack\(&#39;(gridProject\$ctl\d+\$ctl\d+)&#39;,&#39;&#39;\)"">&gt;<").Groups(1).Value)
+    End Sub
+
+    <Fact>
+    Public Sub Saving_project_filters_keeps_those_ticked_on_a_page_not_opened_this_time()
+        Dim b As Browser = ProjectFilterOfTwoPages()
+        NextProjectFilterPage(b)
+        b.Post(Fields(b.CheckBoxName("gridProject", "chkProj", "F105"), "on"), "lnkSaveProjFilters")
+        b.Get("FilterPageProjectBI.aspx")
+        b.Post(Fields(b.CheckBoxName("gridProject", "chkProj", "F002"), "on"), "lnkSaveProjFilters")
+        b.Get("FilterPageProjectBI.aspx")
+        NextProjectFilterPage(b)
+        Assert.Matches("name=""" & Regex.Escape(b.CheckBoxName("gridProject", "chkProj", "F105")) & """[^>]*checked", b.Html)
+    End Sub
+
     <Fact>
     Public Sub An_employee_is_made_a_web_user_and_removed_again()
         Dim b As Browser = _site.LoggedInToNewDataFile()
