@@ -14,7 +14,7 @@
 <asp:LinkButton ID="lnkSaveProjFilters" runat="server" Text="Save filters" /><br />
 <asp:ImageButton ID="cmdSaveProjFilters" runat="server" AlternateText="Save filters" /><br />
 <asp:Panel ID="Panel1" runat="server"></asp:Panel>
-<asp:DataGrid ID="gridProject" runat="server" AutoGenerateColumns="False" AllowPaging="True" AllowCustomPaging="True" AllowSorting="True"><Columns><asp:TemplateColumn><HeaderTemplate><asp:CheckBox ID="chkHeader" runat="server" Text="All" /></HeaderTemplate><ItemTemplate><asp:CheckBox ID="chkProj" runat="server" /></ItemTemplate></asp:TemplateColumn><asp:BoundColumn DataField="ProjectID" HeaderText="Project ID" SortExpression="ProjectID" /><asp:BoundColumn DataField="ProjectName" HeaderText="Name" SortExpression="ProjectName" /></Columns></asp:DataGrid>
+<asp:DataGrid ID="gridProject" runat="server" AutoGenerateColumns="False" AllowPaging="True" PageSize="100" AllowCustomPaging="True" AllowSorting="True"><Columns><asp:TemplateColumn><HeaderTemplate><asp:CheckBox ID="chkHeader" runat="server" Text="All" /></HeaderTemplate><ItemTemplate><asp:CheckBox ID="chkProj" runat="server" /></ItemTemplate></asp:TemplateColumn><asp:BoundColumn DataField="ProjectID" HeaderText="Project ID" SortExpression="ProjectID" /><asp:BoundColumn DataField="ProjectName" HeaderText="Name" SortExpression="ProjectName" /></Columns></asp:DataGrid>
 </form>
 </body>
 </html>

@@ -108,6 +108,14 @@ Public Class SettingsReportsTests
     End Sub
 
     <Fact>
+    Public Sub The_project_filter_pages_by_the_hundred_projects_it_reads()
+        Dim b As Browser = ProjectFilterOfTwoPages()
+        Assert.NotNull(b.CheckBoxName("gridProject", "chkProj", "F100"))
+        NextProjectFilterPage(b)
+        Assert.NotNull(b.CheckBoxName("gridProject", "chkProj", "F101"))
+    End Sub
+
+    <Fact>
     Public Sub Saving_project_filters_keeps_those_ticked_on_a_page_not_opened_this_time()
         Dim b As Browser = ProjectFilterOfTwoPages()
         NextProjectFilterPage(b)
