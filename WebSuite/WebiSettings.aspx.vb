@@ -97,7 +97,13 @@ Public Class WebiSettings
             Exit Sub
         End If
 
-        strTest = strTest.Substring(strTest.IndexOf("{") + 1, strTest.IndexOf("}", strTest.IndexOf("{") + 1) - strTest.IndexOf("{") - 1)
+        ' A field code such as {CLIENTNAME} may come before the numerical part, so the first pair
+        ' holding only digits is taken when there is one.
+        If Regex.IsMatch(strTest, "\{\d+\}") Then
+            strTest = Regex.Match(strTest, "\{(\d+)\}").Groups(1).Value
+        Else
+            strTest = strTest.Substring(strTest.IndexOf("{") + 1, strTest.IndexOf("}", strTest.IndexOf("{") + 1) - strTest.IndexOf("{") - 1)
+        End If
 
         Try
             ' A value above 2147483647 throws here and is reported as an invalid number. A signed
@@ -579,9 +585,8 @@ Public Class WebiSettings
             Select Case strList
 
                 Case Session("Client_CustomLabel").ToString.ToUpper & " ID"
-                    ' When a form name is given, ID and CODE use square brackets. A "{...}" token
-                    ' in the invoice format would be taken by fp_SaveSettings as its numerical
-                    ' part.
+                    ' When a form name is given, ID and CODE use square brackets. fp_SaveSettings
+                    ' takes the first "{...}" pair holding only digits as the numerical part.
                     If FormName <> "" Then
                         strToInsert = "[CLIENTID]"
                     Else

@@ -84,6 +84,16 @@ Public Class SettingsReportsTests
     End Sub
 
     <Fact>
+    Public Sub An_invoice_number_format_with_a_name_field_before_its_number_is_saved()
+        Dim b As Browser = _site.LoggedInToNewDataFile()
+        b.Get("WebiSettings.aspx")
+        b.Post(Fields("ddAvailableFields", "CLIENT Name", "itxtLastPrintInvoice", ""), "ddAvailableFields")
+        b.Post(Fields("itxtLastPrintInvoice", b.FormFields()("itxtLastPrintInvoice") & "-{1000}"), "lnkSave")
+        Assert.Equal("", b.Alerts())
+        Assert.Equal("{CLIENTNAME}-{1000}", _site.Scalar("SELECT LastInvNum FROM Miscellaneous"))
+    End Sub
+
+    <Fact>
     Public Sub Web_settings_saved_in_a_new_session_keep_the_last_project_code()
         Dim b As Browser = _site.LoggedInToNewDataFile()
         b.Get("WebiSettings.aspx")
