@@ -150,6 +150,9 @@ Partial Public Module mdlGProc
 
             'code to increment the designated letter(s)
             pos1 = passedValue.IndexOf("{")
+            ' A field code such as {CLIENTNAME} may come first, so the first pair holding only digits is
+            ' the number when there is one.
+            If Regex.IsMatch(passedValue, "\{\d+\}") Then pos1 = Regex.Match(passedValue, "\{\d+\}").Index
             If pos1 >= 0 Then
                 ' The closing brace is searched for after the opening one, so a "}" earlier in the
                 ' string is ignored; with no closing brace the value is returned unchanged.
@@ -158,7 +161,7 @@ Partial Public Module mdlGProc
                     'found a good prefix and numeric string. 
                     Dim prefix As String = passedValue.Substring(0, pos1)
                     ' For "FDS-{0099}-A" this gives prefix "FDS-", numberStr "0099" and overflow
-                    ' "-A". Only the first brace pair is changed; later pairs pass through in
+                    ' "-A". Only that brace pair is changed; later pairs pass through in
                     ' overflow.
                     Dim numberStr As String = passedValue.Substring(pos1 + 1, pos2 - pos1 - 1)
                     Dim overflow As String = passedValue.Substring(pos2 + 1)

@@ -91,6 +91,9 @@ Public Class SettingsReportsTests
         b.Post(Fields("itxtLastPrintInvoice", b.FormFields()("itxtLastPrintInvoice") & "-{1000}"), "lnkSave")
         Assert.Equal("", b.Alerts())
         Assert.Equal("{CLIENTNAME}-{1000}", _site.Scalar("SELECT LastInvNum FROM Miscellaneous"))
+        b = _site.LoggedIn()
+        b.Get("Billing/ManualInvoice.aspx")
+        Assert.Equal("CLIENTNAME-1001", b.FormFields()("txtInv"))
     End Sub
 
     <Fact>
