@@ -282,7 +282,7 @@ Partial Public Class Budget
         Dim strscript1 As String = ""
         If ddBudgetId.SelectedValue <> "" Then
             strscript1 = "<script language=Javascript>" & _
-                                                              "var Nwnd= window.open('../Budget/ConvertBudgettoEstimate.aspx?Budgetid=" & ddBudgetId.SelectedValue & "','CreateNewEstimateFromBudget','status=0,top=300,left=250,toolbar=0,height=170,scrollbars=0,resizable=0, width=358')" & _
+                                                              "var Nwnd= window.open('../Budget/ConvertBudgettoEstimate.aspx?Budgetid=" & HttpUtility.JavaScriptStringEncode(HttpUtility.UrlEncode(ddBudgetId.SelectedValue)) & "','CreateNewEstimateFromBudget','status=0,top=300,left=250,toolbar=0,height=170,scrollbars=0,resizable=0, width=358')" & _
                                                                    ";Nwnd.focus(); " & _
                                                         "</script>"
         Else
@@ -299,7 +299,7 @@ Partial Public Class Budget
         Dim strscript1 As String = ""
         If ddBudgetId.SelectedValue <> "" Then
             strscript1 = "<script language=Javascript>" & _
-                         " var Nwnd=window.open('../Budget/ConvertBudgettoEstimate.aspx?Budgetid=" & ddBudgetId.SelectedValue & "','CreateNewEstimateFromBudget','status=0,top=300,left=250,toolbar=0,height=170,scrollbars=0,resizable=0, width=358')" & _
+                         " var Nwnd=window.open('../Budget/ConvertBudgettoEstimate.aspx?Budgetid=" & HttpUtility.JavaScriptStringEncode(HttpUtility.UrlEncode(ddBudgetId.SelectedValue)) & "','CreateNewEstimateFromBudget','status=0,top=300,left=250,toolbar=0,height=170,scrollbars=0,resizable=0, width=358')" & _
                          ";Nwnd.focus();" & _
                          "</script>"
         Else

@@ -248,6 +248,15 @@ Public Class AdminTests
     End Sub
 
     <Fact>
+    Public Sub A_service_fee_schedule_whose_id_has_an_apostrophe_is_assigned_under_that_id()
+        Dim b As Browser = _site.LoggedInToNewDataFile()
+        _site.Insert("FeeSchedule", "FSID", "O'Hara", "FSName", "Site work", "Status", "Active")
+        b.Get("FeeSchedule/ServiceFeeSchedule.aspx")
+        Dim url As String = Regex.Unescape(Regex.Match(WebUtility.HtmlDecode(b.Html), "id=""cmdAssign""[^>]*window\.open\('((?:[^'\\]|\\.)*)'").Groups(1).Value)
+        Assert.Equal("O'Hara", WebUtility.UrlDecode(Regex.Match(url, "SchdlID=([^&]*)").Groups(1).Value))
+    End Sub
+
+    <Fact>
     Public Sub The_expense_fee_schedule_sorts_its_own_lines_after_a_find_on_the_service_fee_schedule()
         Dim b As Browser = ExpenseFeeScheduleOfThreeLines()
         b.Get("FeeSchedule/ServiceFeeSchedule.aspx")

@@ -62,6 +62,17 @@ Public Class ProjectTests
     End Sub
 
     <Fact>
+    Public Sub A_budget_whose_id_has_an_apostrophe_opens_the_estimate_conversion_for_it()
+        Dim b As Browser = _site.LoggedIn()
+        NewBudget(b, "O'Hara")
+        b.Get("Budget/Budget.aspx")
+        b.Post(Fields("ddBudgetId", "O'Hara"), "ddBudgetId")
+        b.ClickImage("cmdEstimate")
+        Dim url As String = Regex.Unescape(Regex.Match(b.Html, "window\.open\('((?:[^'\\]|\\.)*)','CreateNewEstimateFromBudget'").Groups(1).Value)
+        Assert.Equal("O'Hara", WebUtility.UrlDecode(Regex.Match(url, "Budgetid=([^&]*)").Groups(1).Value))
+    End Sub
+
+    <Fact>
     Public Sub A_budget_line_needs_an_employee_or_group()
         Dim b As Browser = _site.LoggedIn()
         NewBudget(b, "BEMP")
