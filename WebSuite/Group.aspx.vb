@@ -189,6 +189,7 @@ Public Class Groups
             Case "Employee"
                 fp_GetSecurity(9, 5, 6, 7, 8)
             Case "Vendor"
+                fp_GetSecurity(9, 5, 6, 7, 8)
             Case "Project"
                 fp_GetSecurity(16, 5, 6, 7, 8)
             Case "Activity"

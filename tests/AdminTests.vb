@@ -140,6 +140,36 @@ Public Class AdminTests
         Assert.Contains("<td class=""aspNetDisabled"">ALL</td>", b.Html)
     End Sub
 
+    ''' <summary>On a new data file: employee E900, a web user with the default rights, and security turned on.</summary>
+    Private Sub NewDataFileWithSecurityOnAndWebUserE900()
+        Dim b As Browser = _site.LoggedInToNewDataFile()
+        b.Get("Employee/Employee.aspx")
+        b.Post(Fields("txtEmpID", "E900", "txtEmpFName", "Ann", "txtEmpLName", "Lee", "txtEmpBR", "100", "txtEmpCR", "50"), "lnkSave")
+        b.Get("UserManagement.aspx")
+        b.Post(Fields(b.CheckBoxName("igridWebUsers", "ichkWebUsers", "E900"), "on"), "ilnkbtnSave")
+        b.Get("Security/FrmSecurity.aspx")
+        b.Post(Fields("ddlEmployee", "SUPERVISOR"), "ddlEmployee")
+        b.Click("cmdSave", Fields("rptModules$ctl00$chkFlags$0", "on"))
+    End Sub
+
+    ''' <summary>A browser logged in as E900 (password: its ID).</summary>
+    Private Function LoggedInAsE900() As Browser
+        Dim employee As Browser = _site.Browser()
+        employee.Get("default.aspx")
+        employee.Click("cmdOK", Fields("txtID", "E900", "txtPW", "E900"))
+        Return employee
+    End Function
+
+    <Fact>
+    Public Sub Vendor_groups_are_refused_to_an_employee_without_the_group_right()
+        NewDataFileWithSecurityOnAndWebUserE900()
+        ' The employee module's sixth flag (group use) is off.
+        Assert.Equal(1, _site.Execute("UPDATE SecurityTable SET Settings='1|1|1|1|1|0|1|1|1|1|1|1|1|1|' WHERE ModuleID=9 AND EmployeeID='E900'"))
+        Dim employee As Browser = LoggedInAsE900()
+        employee.Get("Groups.aspx?VWBY=Vendor")
+        Assert.Contains("You don't have Websuite permissions to access this page.", employee.Html)
+    End Sub
+
     <Fact>
     Public Sub An_expense_code_is_added_changed_deleted_and_needs_code_and_description()
         Dim b As Browser = _site.LoggedInToNewDataFile()
