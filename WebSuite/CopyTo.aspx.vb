@@ -30,6 +30,11 @@ Public Class CopyTo
             Response.Write("<center><font face=Arial><b>Session has been expired<br>Please login again.")
             Response.End()
         End If
+        If Session("MainSecurity_SECURITY") = False Then
+            Me.MaintainScrollPositionOnPostBack = False
+            Response.Write("<center><font face=Arial><b>You don't have Websuite permissions to access this page<br>Please contact your System Administrator.<br>Thank You!")
+            Response.End()
+        End If
         fp_PopulateCopyTo()
         txtEmpClone.Style.Add("width", "266")
         txtCloneID.Style.Add("width", "266")

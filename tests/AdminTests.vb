@@ -171,6 +171,23 @@ Public Class AdminTests
     End Sub
 
     <Fact>
+    Public Sub CopyTo_is_refused_to_an_employee_without_the_security_right_and_kept_for_the_supervisor()
+        NewDataFileWithSecurityOnAndWebUserE900()
+        Dim general As String = "SELECT Settings FROM SecurityTable WHERE ModuleID=0 AND EmployeeID='E900'"
+        ' A general row with a flag for each toolbar button (up to 45); the fourth (security) is off.
+        Dim before As String = CStr(_site.Scalar(general)).Split("|"c)(0) & "|1|1|1|0|" & String.Concat(Enumerable.Repeat("1|", 42))
+        _site.Execute("UPDATE SecurityTable SET Settings=? WHERE ModuleID=0 AND EmployeeID='E900'", before)
+        Dim employee As Browser = LoggedInAsE900()
+        employee.Get("Security/CopyTo.aspx")
+        employee.ClickImage("cmbSave", Fields("txtEmpClone", "SUPERVISOR", "txtCloneID", "E900"))
+        Assert.Equal(before, CStr(_site.Scalar(general)))
+        Dim b As Browser = _site.LoggedIn()
+        b.Get("Security/CopyTo.aspx")
+        b.ClickImage("cmbSave", Fields("txtEmpClone", "SUPERVISOR", "txtCloneID", "E900"))
+        Assert.NotEqual(before, CStr(_site.Scalar(general)))
+    End Sub
+
+    <Fact>
     Public Sub An_expense_code_is_added_changed_deleted_and_needs_code_and_description()
         Dim b As Browser = _site.LoggedInToNewDataFile()
         b.Get("ExpenseCode.aspx")
