@@ -344,7 +344,7 @@ Private Sub Page_Load(ByVal sender As System.Object, ByVal e As System.EventArgs
         Dim ls_searchSql As String
         Dim Ji_Type As Integer = CInt(Jtype)
         ls_searchSql = String.Empty
-        Me.txtProjID.Text = ls_ProjectID
+        Me.txtProjID.Text = Server.HtmlEncode(ls_ProjectID)
         Me.txtEmployee.Text = ls_EmployeeID
         Session("ls_JournalID") = ""
         Select Case Ji_Type
@@ -762,7 +762,7 @@ Private Sub Page_Load(ByVal sender As System.Object, ByVal e As System.EventArgs
             Me.lnkNew.Enabled = False
             Me.cmdSave.Enabled = Session("AllowAddNew_ProjectJournal")
             Me.lnkSave.Enabled = Session("AllowAddNew_ProjectJournal")
-            txtProjID.Text = txtProjectID.Text.Trim
+            txtProjID.Text = Server.HtmlEncode(txtProjectID.Text.Trim)
             txtNewJournalNote.Text = ""
             txtNewJournalNote.Focus()
             txtEmployee.Text = Session("gs_UserID").ToString
@@ -1152,7 +1152,7 @@ Private Sub Page_Load(ByVal sender As System.Object, ByVal e As System.EventArgs
                     ls_Sql &= " '{" & ls_JournalID & "}','"
                 End If
 
-                ls_Sql &= Me.txtProjID.Text.Trim.Replace("'", "''") & "',"
+                ls_Sql &= Server.HtmlDecode(Me.txtProjID.Text.Trim).Replace("'", "''") & "',"
 
                 If UCase(Session("gs_DataProvider")) = "SQL" Then
                     ls_Sql &= "'" & MakeUSDATE(CDate(ls_jdate), False) & "','"

@@ -215,6 +215,15 @@ Public Class ProjectTests
     End Sub
 
     <Fact>
+    Public Sub A_journal_note_opened_for_a_project_id_with_an_ampersand_shows_and_saves_that_id()
+        Dim b As Browser = _site.LoggedIn()
+        b.Get("Project/ProjectJournal.aspx?jProjectID=" & Uri.EscapeDataString("R&D:01") & "&jLinkID=L731&JType=4")
+        Assert.Contains(">R&amp;D:01<", b.Html)
+        b.ClickImage("cmdNewJournalSave", Fields("txtNewJournalNote", "Research call"))
+        Assert.Equal("R&D:01", _site.Scalar("SELECT ProjectID FROM ProjectJournal WHERE Notes='Research call'"))
+    End Sub
+
+    <Fact>
     Public Sub A_budget_is_assigned_to_a_project()
         Dim b As Browser = _site.LoggedIn()
         NewProject(b, "P740", "Budgeted")
