@@ -471,6 +471,13 @@ Private Sub Page_Load(ByVal sender As System.Object, ByVal e As System.EventArgs
                 If lb_Security(3) = 0 Then Session("AllowPrint_ProjectJournal") = False
             End If
         Catch ex As Exception
+            If Session("gb_SecurityOn") = True Then
+                Session("AllowToUse_ProjectJournal") = False
+                Session("AllowUpdate_ProjectJournal") = False
+                Session("AllowDelete_ProjectJournal") = False
+                Session("AllowAddNew_ProjectJournal") = False
+                Session("AllowPrint_ProjectJournal") = False
+            End If
         End Try
     End Sub
 
