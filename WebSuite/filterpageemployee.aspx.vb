@@ -228,8 +228,14 @@ Public Class filterpageemployee
 
         Session("fs_LastSortField") = e.SortExpression.ToString
         Dim sSQLQuery As String
-        sSQLQuery = "SELECT EmployeeID, EmpFName, EmpLName, IsSub FROM Employee WHERE Status = 'Active' ORDER BY " & sSortOrder & ";"
-        ds = gf_GetDataTable(CType(Session("cnGlobal"), OleDbConnection), sSQLQuery, 0, 10, Session("MaximumRecords"), True)
+        sSQLQuery = "SELECT EmployeeID, EmpFName, EmpLName, IsSub FROM Employee WHERE Status = 'Active' "
+        If chkVendorOnly.Checked Then sSQLQuery = sSQLQuery & "AND IsSub=-1 "
+        ' The same limit to the user's own employee row as in fp_loadGrid.
+        If Session("giTERUDNUrTEs") = False Then sSQLQuery = sSQLQuery & "AND (EmployeeID = ?) "
+        sSQLQuery = sSQLQuery & "ORDER BY " & sSortOrder & ";"
+        Dim da As New OleDbDataAdapter(sSQLQuery, CType(Session("cnGlobal"), OleDbConnection))
+        If Session("giTERUDNUrTEs") = False Then da.SelectCommand.Parameters.AddWithValue("@EmployeeID", CStr(Session("gs_UserID")))
+        da.Fill(0, Session("MaximumRecords"), ds)
         gridEmployee.DataSource = ds
         gridEmployee.DataBind()
 

@@ -442,6 +442,48 @@ Public Class PeopleTests
         Assert.False(IsTicked(b, grid, box, "F1"))
     End Sub
 
+    ''' <summary>
+    ''' On a new data file: employee E900, a web user whose time-card flags (module 8) are set so, and
+    ''' security turned on. A browser logged in as E900.
+    ''' </summary>
+    Private Function LoggedInAsE900WithSecurityOn(ByVal timeCardFlags As String) As Browser
+        Dim b As Browser = _site.LoggedInToNewDataFile()
+        b.Get("Employee/Employee.aspx")
+        b.Post(Fields("txtEmpID", "E900", "txtEmpFName", "Ann", "txtEmpLName", "Lee", "txtEmpBR", "100", "txtEmpCR", "50"), "lnkSave")
+        b.Get("UserManagement.aspx")
+        b.Post(Fields(b.CheckBoxName("igridWebUsers", "ichkWebUsers", "E900"), "on"), "ilnkbtnSave")
+        b.Get("Security/FrmSecurity.aspx")
+        b.Post(Fields("ddlEmployee", "SUPERVISOR"), "ddlEmployee")
+        b.Click("cmdSave", Fields("rptModules$ctl00$chkFlags$0", "on"))
+        Assert.Equal(1, _site.Execute("UPDATE SecurityTable SET Settings=? WHERE ModuleID=8 AND EmployeeID='E900'", timeCardFlags))
+        Dim employee As Browser = _site.Browser()
+        employee.Get("default.aspx")
+        employee.Click("cmdOK", Fields("txtID", "E900", "txtPW", "E900"))
+        Return employee
+    End Function
+
+    ''' <summary>Sorts the employee filter page by its Employee ID column.</summary>
+    Private Shared Sub SortEmployeeFilterByID(ByVal b As Browser)
+        b.Post(Nothing, Regex.Match(b.Html, "__doPostBack\(&#39;(gridEmployee\$ctl\d+\$ctl\d+)&#39;,&#39;&#39;\)"">Employee ID<").Groups(1).Value)
+    End Sub
+
+    <Fact>
+    Public Sub The_employee_filter_page_keeps_its_own_row_limit_and_vendor_filter_when_sorted()
+        ' The fifth flag (other employees' entries) is off.
+        Dim employee As Browser = LoggedInAsE900WithSecurityOn("1|1|1|1|0|1|1|1|1|1|1|1|1|0|1|1|1|1|1|1|1|1|1|")
+        _site.Execute("INSERT INTO Employee(EmployeeID, EmpFName, EmpLName, Status, IsSub) VALUES('F1','a','b','Active',0),('V1','c','d','Active',-1)")
+        employee.Get("FilterPageEmployee.aspx")
+        SortEmployeeFilterByID(employee)
+        Assert.NotNull(employee.GridRow("gridEmployee", "E900"))
+        Assert.Null(employee.GridRow("gridEmployee", "F1"))
+        Dim b As Browser = _site.LoggedIn()
+        b.Get("FilterPageEmployee.aspx")
+        b.Post(Fields("chkVendorOnly", "on"), "chkVendorOnly")
+        SortEmployeeFilterByID(b)
+        Assert.NotNull(b.GridRow("gridEmployee", "V1"))
+        Assert.Null(b.GridRow("gridEmployee", "F1"))
+    End Sub
+
     <Fact>
     Public Sub A_search_without_a_ticked_criterion_asks_for_one()
         Dim b As Browser = _site.LoggedInToNewDataFile()
