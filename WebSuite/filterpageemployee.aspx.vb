@@ -331,7 +331,7 @@ Public Class filterpageemployee
             If bAryWebUser(7) = 0 Then Session("giAllowBN_NB") = False
             If bAryWebUser(9) = 0 Then Session("giTEAccesTopEval") = False
             If bAryWebUser(10) = 0 Then Session("giTEAllowPrint") = False
-            If bAryWebUser(13) <> 0 Then Session("gi_TEAllowBilledEdit") = True
+            If bAryWebUser(13) = 0 Then Session("gi_TEAllowBilledEdit") = False
             If bAryWebUser(14) = 0 Then Session("giTEAllowMemo") = False
             If bAryWebUser(15) = 0 Then Session("gi_TEShowBill_CostRates") = False
             If bAryWebUser(16) = 0 Then Session("gi_TEAllowPostedEdit") = False

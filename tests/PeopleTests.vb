@@ -485,6 +485,25 @@ Public Class PeopleTests
     End Sub
 
     <Fact>
+    Public Sub The_employee_filter_page_opened_beside_the_timecard_keeps_a_billed_entry_locked()
+        ' The default time-card flags: the fourteenth (edit billed entries) is off.
+        Dim employee As Browser = LoggedInAsE900WithSecurityOn("1|1|1|1|1|1|1|1|1|1|1|1|1|0|1|1|1|1|1|1|1|1|1|")
+        _site.Insert("Client", "ClientID", "C1", "ClientCompany", "Client One")
+        _site.Insert("Project", "ProjectID", "P1", "ClientID", "C1", "ProjectName", "One", "ProjectStatus", "Active", "ProjectConType", "Hourly")
+        _site.Insert("TimeEntry", "TEID", Guid.NewGuid().ToString(), "EmployeeID", "E900", "ProjectID", "P1", "ActivityID", "GEN:COMP", "TEDate", Today, "TEHours", 2, "aHours", 2, "WUD", 1, "TEBillStatus", "P", "TEDescription", "Billed work")
+        employee.Get("TimeExpense/TC1_AJAX.aspx")
+        employee.Post(Fields("txtEmpProj", "E900"), "lnkRefresh")
+        Dim timecard As String = employee.Html, url As String = employee.Url
+        ' The filter page is opened in its own window, and the timecard is then used again.
+        employee.Get("FilterPageEmployee.aspx")
+        employee.Html = timecard
+        employee.Url = url
+        employee.SelectRow("gridTE", "Billed work")
+        employee.Post(Fields("txtTEHours", "5", "txtaHours", "5"), "lnkUpdate")
+        Assert.Equal(2.0, _site.Scalar("SELECT TEHours FROM TimeEntry WHERE TEDescription='Billed work'"))
+    End Sub
+
+    <Fact>
     Public Sub A_search_without_a_ticked_criterion_asks_for_one()
         Dim b As Browser = _site.LoggedInToNewDataFile()
         b.Get("Wbfrm_Find.aspx")
