@@ -12,6 +12,11 @@ Partial Public Class FrmSecurity
             Response.Write("<center><font face=Arial><b>Session has been expired<br>Please login again.")
             Response.End()
         End If
+        If Session("MainSecurity_SECURITY") = False Then
+            Me.MaintainScrollPositionOnPostBack = False
+            Response.Write("<center><font face=Arial><b>You don't have Websuite permissions to access this page<br>Please contact your System Administrator.<br>Thank You!")
+            Response.End()
+        End If
         If Not Page.IsPostBack Then
             ddlEmployee.DataSource = mdlGProc.gf_GetDataTable(CType(Session("cnGlobal"), OleDbConnection), "SELECT DISTINCT EmployeeID FROM SecurityTable ORDER BY EmployeeID", 0, 10, 1000, True)
             ddlEmployee.DataBind()

@@ -171,7 +171,7 @@ Public Class AdminTests
     End Sub
 
     <Fact>
-    Public Sub CopyTo_is_refused_to_an_employee_without_the_security_right_and_kept_for_the_supervisor()
+    Public Sub CopyTo_and_the_security_screen_are_refused_to_an_employee_without_the_security_right_and_kept_for_the_supervisor()
         NewDataFileWithSecurityOnAndWebUserE900()
         Dim general As String = "SELECT Settings FROM SecurityTable WHERE ModuleID=0 AND EmployeeID='E900'"
         ' A general row with a flag for each toolbar button (up to 45); the fourth (security) is off.
@@ -181,6 +181,7 @@ Public Class AdminTests
         employee.Get("Security/CopyTo.aspx")
         employee.ClickImage("cmbSave", Fields("txtEmpClone", "SUPERVISOR", "txtCloneID", "E900"))
         Assert.Equal(before, CStr(_site.Scalar(general)))
+        Assert.Contains("You don't have Websuite permissions to access this page", employee.Get("Security/FrmSecurity.aspx"))
         Dim b As Browser = _site.LoggedIn()
         b.Get("Security/CopyTo.aspx")
         b.ClickImage("cmbSave", Fields("txtEmpClone", "SUPERVISOR", "txtCloneID", "E900"))
