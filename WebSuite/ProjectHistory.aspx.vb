@@ -175,6 +175,7 @@ Public Class ProjectHistory
                 grdProjectHistory.DataBind()
             End If
         Catch ex As Exception
+            Page.ClientScript.RegisterClientScriptBlock(GetType(ProjectHistory), "Alert Message", "<script language=Javascript> alert('Error! Ocurred while loading data.' ); </script>")
 
         End Try
     End Sub

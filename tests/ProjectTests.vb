@@ -450,6 +450,16 @@ Public Class ProjectTests
     End Sub
 
     <Fact>
+    Public Sub A_project_history_that_fails_to_load_says_so()
+        Dim b As Browser = _site.LoggedIn()
+        NewProject(b, "P840", "Unbilled")
+        _site.Execute("INSERT INTO TransactionTable (TransactionID, ProjectID, InvoiceDate, TransactionInvNum) VALUES ('" & Guid.NewGuid().ToString() & "', 'P840:01', '12/01/2026', 'INV840')")
+        SelectProject(b, "P840:01")
+        b.Get("Project/ProjectHistory.aspx")
+        Assert.Equal("Error! Ocurred while loading data.", b.Alerts())
+    End Sub
+
+    <Fact>
     Public Sub An_estimate_gets_a_line_that_is_edited_and_is_deleted_with_it()
         Dim b As Browser = _site.LoggedIn()
         b.Get("Estimate/NewEstimate.aspx")
