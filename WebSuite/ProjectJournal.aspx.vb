@@ -79,9 +79,24 @@ Public Class ProjectJournal
 
     Dim sortField As String = String.Empty
     Dim bToggle As Boolean
-    Private Shared fb_isNew As Boolean
-    Private Shared fb_isNewUpdate As Boolean
+    Private fb_isNew As Boolean
+    Private fb_isNewUpdate As Boolean
     Dim ls_tempdatefrom, ls_tempdateto As String
+
+    ''' <summary>
+    ''' Keeps the two new-note flags with the page's view state across its postbacks, so each
+    ''' user's page has its own.
+    ''' </summary>
+    Protected Overrides Function SaveViewState() As Object
+        Return New Object() {MyBase.SaveViewState(), fb_isNew, fb_isNewUpdate}
+    End Function
+
+    Protected Overrides Sub LoadViewState(ByVal savedState As Object)
+        Dim lo_State() As Object = savedState
+        MyBase.LoadViewState(lo_State(0))
+        fb_isNew = lo_State(1)
+        fb_isNewUpdate = lo_State(2)
+    End Sub
 
 #Region " Web Form Designer Generated Code "
 

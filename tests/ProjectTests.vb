@@ -215,6 +215,25 @@ Public Class ProjectTests
     End Sub
 
     <Fact>
+    Public Sub A_new_journal_note_is_saved_while_another_user_opens_a_note()
+        Dim b As Browser = _site.LoggedIn()
+        NewProject(b, "P735", "Shared journal")
+        b.Get("Project/ProjectJournal.aspx")
+        b.Post(Fields("txtProjectID", "P735:01"), "txtProjectID")
+        b.ClickImage("cmdNew")
+        b.ClickImage("cmdSave", Fields("txtNewJournalNote", "First call"))
+        b.Get("Project/ProjectJournal.aspx")
+        b.Post(Fields("txtProjectID", "P735:01"), "txtProjectID")
+        b.ClickImage("cmdNew")
+        Dim other As Browser = _site.LoggedIn()
+        other.Get("Project/ProjectJournal.aspx")
+        other.Post(Fields("txtProjectID", "P735:01"), "txtProjectID")
+        other.SelectRow("grdProjectJournal", "First call")
+        b.ClickImage("cmdSave", Fields("txtNewJournalNote", "Second call"))
+        Assert.Equal(1L, _site.Scalar("SELECT COUNT(*) FROM ProjectJournal WHERE Notes='Second call'"))
+    End Sub
+
+    <Fact>
     Public Sub A_journal_note_opened_for_a_project_id_with_an_ampersand_shows_and_saves_that_id()
         Dim b As Browser = _site.LoggedIn()
         b.Get("Project/ProjectJournal.aspx?jProjectID=" & Uri.EscapeDataString("R&D:01") & "&jLinkID=L731&JType=4")
