@@ -29,7 +29,7 @@ Partial Public Class ExpenseFeeSchedule
 #End Region
 
 
-    Private Shared num As Short
+    Private num As Short
 
 #Region " Page Load "
 
@@ -1084,6 +1084,7 @@ Partial Public Class ExpenseFeeSchedule
             Session("SortField") = e.SortExpression
             fp_setButtonCaption(e.SortExpression)
 
+            num = CShort(ViewState("num"))
             If num Mod 2 = 0 Then
                 dv_FSch.Sort = e.SortExpression & " ASC"
                 strsql = e.SortExpression & " ASC"
@@ -1093,6 +1094,7 @@ Partial Public Class ExpenseFeeSchedule
                 strsql = e.SortExpression & " DESC"
             End If
             num = CType(num + 1, Short)
+            ViewState("num") = num
             grdExpenseFeeSchedule.DataSource = dv_FSch
             grdExpenseFeeSchedule.DataBind()
             gf_WriteSettings(CType(Session("cnGlobal"), OleDb.OleDbConnection), "GRIDSORTFIELD_EFS", strsql, True, Session("gs_UserID").ToUpper)

@@ -270,6 +270,16 @@ Public Class AdminTests
     End Function
 
     <Fact>
+    Public Sub The_expense_fee_schedule_sorts_ascending_on_a_first_click_after_another_user_sorted()
+        Dim first As Browser = ExpenseFeeScheduleOfThreeLines()
+        first.Post(Nothing, first.SelectTarget("grdExpenseFeeSchedule", "", "Cost"))
+        Dim b As Browser = _site.LoggedIn()
+        b.Get("FeeSchedule/ExpenseFeeSchedule.aspx")
+        b.Post(Nothing, b.SelectTarget("grdExpenseFeeSchedule", "", "Cost"))
+        Assert.True(b.Html.IndexOf(">E3<") < b.Html.IndexOf(">E2<"))
+    End Sub
+
+    <Fact>
     Public Sub The_expense_fee_schedule_line_selected_after_a_sort_is_the_one_deleted()
         Dim b As Browser = ExpenseFeeScheduleOfThreeLines()
         b.Post(Nothing, b.SelectTarget("grdExpenseFeeSchedule", "", "Cost"))
