@@ -228,10 +228,11 @@ Partial Public Class Budget
 
             ' The URLs are built at render time from the current budget selection, so they follow
             ' the dropdown after each postback.
-            lnkInvoice.Attributes.Add("href", "JavaScript:var Nwnd= window.open('../Billing/ManualInvoice.aspx?BudgetID=" & HttpUtility.JavaScriptStringEncode(HttpUtility.UrlEncode(ddBudgetId.SelectedValue.Trim)) & "','CreateInvoice','status=0,top=100,left=50,toolbar=0,scrollbars=1,resizable=1,width=900');Nwnd.focus();")
-            cmdInvoice.Attributes.Add("onclick", "JavaScript:var Nwnd= window.open('../Billing/ManualInvoice.aspx?BudgetID=" & HttpUtility.JavaScriptStringEncode(HttpUtility.UrlEncode(ddBudgetId.SelectedValue.Trim)) & "','CreateInvoice','status=0,top=100,left=50,toolbar=0,scrollbars=1,resizable=1,width=900');Nwnd.focus();return false;")
-            cmdAssign.Attributes.Add("onclick", "JavaScript:var Nwnd= window.open('../Project/Assign.aspx?VWBY=Budget&SchdlID=" & HttpUtility.JavaScriptStringEncode(HttpUtility.UrlEncode(ddBudgetId.SelectedValue.Trim)) & "','Assign','status=0,top=100,left=50,toolbar=0,height=410,scrollbars=1,resizable=1,width=840');Nwnd.focus();return false;")
-            lnkAssign.Attributes.Add("href", "JavaScript:var Nwnd= window.open('../Project/Assign.aspx?VWBY=Budget&SchdlID=" & HttpUtility.JavaScriptStringEncode(HttpUtility.UrlEncode(ddBudgetId.SelectedValue.Trim)) & "','Assign','status=0,top=100,left=50,toolbar=0,height=410,scrollbars=1,resizable=1,width=840');Nwnd.focus();")
+            Dim ls_EncodedID As String = HttpUtility.JavaScriptStringEncode(HttpUtility.UrlEncode(ddBudgetId.SelectedValue.Trim))
+            lnkInvoice.Attributes.Add("href", "JavaScript:var Nwnd= window.open('../Billing/ManualInvoice.aspx?BudgetID=" & ls_EncodedID & "','CreateInvoice','status=0,top=100,left=50,toolbar=0,scrollbars=1,resizable=1,width=900');Nwnd.focus();")
+            cmdInvoice.Attributes.Add("onclick", "JavaScript:var Nwnd= window.open('../Billing/ManualInvoice.aspx?BudgetID=" & ls_EncodedID & "','CreateInvoice','status=0,top=100,left=50,toolbar=0,scrollbars=1,resizable=1,width=900');Nwnd.focus();return false;")
+            cmdAssign.Attributes.Add("onclick", "JavaScript:var Nwnd= window.open('../Project/Assign.aspx?VWBY=Budget&SchdlID=" & ls_EncodedID & "','Assign','status=0,top=100,left=50,toolbar=0,height=410,scrollbars=1,resizable=1,width=840');Nwnd.focus();return false;")
+            lnkAssign.Attributes.Add("href", "JavaScript:var Nwnd= window.open('../Project/Assign.aspx?VWBY=Budget&SchdlID=" & ls_EncodedID & "','Assign','status=0,top=100,left=50,toolbar=0,height=410,scrollbars=1,resizable=1,width=840');Nwnd.focus();")
         Else
             lnkInvoice.Enabled = False
             cmdInvoice.Enabled = False

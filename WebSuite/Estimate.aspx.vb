@@ -1610,10 +1610,11 @@ Public Class Estimate
             cmdInvoice.Enabled = True
             cmdAssign.Enabled = True
             lnkAssign.Enabled = True
-            lnkInvoice.Attributes.Add("href", "JavaScript:var Nwnd= window.open('../Billing/ManualInvoice.aspx?EstimateID=" & HttpUtility.JavaScriptStringEncode(HttpUtility.UrlEncode(ddEstimateId.SelectedValue.Trim())) & "','CreateInvoice','status=0,top=100,left=50,toolbar=0,scrollbars=1,resizable=1,width=900');Nwnd.focus();")
-            cmdInvoice.Attributes.Add("onclick", "JavaScript:var Nwnd= window.open('../Billing/ManualInvoice.aspx?EstimateID=" & HttpUtility.JavaScriptStringEncode(HttpUtility.UrlEncode(ddEstimateId.SelectedValue.Trim())) & "','CreateInvoice','status=0,top=100,left=50,toolbar=0,scrollbars=1,resizable=1,width=900');Nwnd.focus();return false;")
-            cmdAssign.Attributes.Add("onclick", "JavaScript:var Nwnd= window.open('../Project/Assign.aspx?VWBY=Estimate&SchdlID=" & HttpUtility.JavaScriptStringEncode(HttpUtility.UrlEncode(ddEstimateId.SelectedValue.Trim())) & "','Assign','status=0,top=100,left=50,toolbar=0,height=410,scrollbars=1,resizable=1,width=840');Nwnd.focus();return false;")
-            lnkAssign.Attributes.Add("href", "JavaScript:var Nwnd= window.open('../Project/Assign.aspx?VWBY=Estimate&SchdlID=" & HttpUtility.JavaScriptStringEncode(HttpUtility.UrlEncode(ddEstimateId.SelectedValue.Trim())) & "','Assign','status=0,top=100,left=50,toolbar=0,height=410,scrollbars=1,resizable=1,width=840');Nwnd.focus();")
+            Dim ls_EncodedID As String = HttpUtility.JavaScriptStringEncode(HttpUtility.UrlEncode(ddEstimateId.SelectedValue.Trim()))
+            lnkInvoice.Attributes.Add("href", "JavaScript:var Nwnd= window.open('../Billing/ManualInvoice.aspx?EstimateID=" & ls_EncodedID & "','CreateInvoice','status=0,top=100,left=50,toolbar=0,scrollbars=1,resizable=1,width=900');Nwnd.focus();")
+            cmdInvoice.Attributes.Add("onclick", "JavaScript:var Nwnd= window.open('../Billing/ManualInvoice.aspx?EstimateID=" & ls_EncodedID & "','CreateInvoice','status=0,top=100,left=50,toolbar=0,scrollbars=1,resizable=1,width=900');Nwnd.focus();return false;")
+            cmdAssign.Attributes.Add("onclick", "JavaScript:var Nwnd= window.open('../Project/Assign.aspx?VWBY=Estimate&SchdlID=" & ls_EncodedID & "','Assign','status=0,top=100,left=50,toolbar=0,height=410,scrollbars=1,resizable=1,width=840');Nwnd.focus();return false;")
+            lnkAssign.Attributes.Add("href", "JavaScript:var Nwnd= window.open('../Project/Assign.aspx?VWBY=Estimate&SchdlID=" & ls_EncodedID & "','Assign','status=0,top=100,left=50,toolbar=0,height=410,scrollbars=1,resizable=1,width=840');Nwnd.focus();")
         Else
             lnkInvoice.Enabled = False
             cmdInvoice.Enabled = False

@@ -1428,8 +1428,9 @@ Partial Public Class ExpenseFeeSchedule
                 If Not CBool(ff_CheckInActiveScheduleID()) Then
                     cmdAssign.Enabled = True
                     LnkAssign.Enabled = True
-                    cmdAssign.Attributes.Add("onclick", "JavaScript:var Nwnd= window.open('../Project/Assign.aspx?VWBY=EFS&SchdlID=" & HttpUtility.JavaScriptStringEncode(HttpUtility.UrlEncode(ddScheduleID.SelectedItem.Text)) & "','Assign','status=0,top=70,left=70,toolbar=0,height=410,scrollbars=1,resizable=1,width=840');Nwnd.focus();return false;")
-                    LnkAssign.Attributes.Add("onclick", "JavaScript:var Nwnd= window.open('../Project/Assign.aspx?VWBY=EFS&SchdlID=" & HttpUtility.JavaScriptStringEncode(HttpUtility.UrlEncode(ddScheduleID.SelectedItem.Text)) & "','Assign','status=0,top=70,left=70,toolbar=0,height=410,scrollbars=1,resizable=1,width=840');Nwnd.focus();return false;")
+                    Dim ls_EncodedID As String = HttpUtility.JavaScriptStringEncode(HttpUtility.UrlEncode(ddScheduleID.SelectedItem.Text))
+                    cmdAssign.Attributes.Add("onclick", "JavaScript:var Nwnd= window.open('../Project/Assign.aspx?VWBY=EFS&SchdlID=" & ls_EncodedID & "','Assign','status=0,top=70,left=70,toolbar=0,height=410,scrollbars=1,resizable=1,width=840');Nwnd.focus();return false;")
+                    LnkAssign.Attributes.Add("onclick", "JavaScript:var Nwnd= window.open('../Project/Assign.aspx?VWBY=EFS&SchdlID=" & ls_EncodedID & "','Assign','status=0,top=70,left=70,toolbar=0,height=410,scrollbars=1,resizable=1,width=840');Nwnd.focus();return false;")
                     cmdAssign.ToolTip = "Assign Expense Fee Schedule"
                 Else
                     cmdAssign.Attributes.Remove("onclick")

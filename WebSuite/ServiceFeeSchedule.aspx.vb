@@ -1642,8 +1642,9 @@ Public Class ServiceFeeSchedule : Inherits System.Web.UI.Page
                 If ff_CheckInActiveScheduleID() = False Then
                     cmdAssign.Enabled = True
                     LnkAssign.Enabled = True
-                    cmdAssign.Attributes.Add("onclick", "JavaScript:var Nwnd= window.open('../Project/Assign.aspx?VWBY=SFS&SchdlID=" & HttpUtility.JavaScriptStringEncode(HttpUtility.UrlEncode(FSID.SelectedItem.Text)) & "','Assign','status=0,top=70,left=70,toolbar=0,height=410,scrollbars=1,resizable=1,width=840');Nwnd.focus();return false;")
-                    LnkAssign.Attributes.Add("onclick", "JavaScript:var Nwnd= window.open('../Project/Assign.aspx?VWBY=SFS&SchdlID=" & HttpUtility.JavaScriptStringEncode(HttpUtility.UrlEncode(FSID.SelectedItem.Text)) & "','Assign','status=0,top=70,left=70,toolbar=0,height=410,scrollbars=1,resizable=1,width=840');Nwnd.focus();return false;")
+                    Dim ls_EncodedID As String = HttpUtility.JavaScriptStringEncode(HttpUtility.UrlEncode(FSID.SelectedItem.Text))
+                    cmdAssign.Attributes.Add("onclick", "JavaScript:var Nwnd= window.open('../Project/Assign.aspx?VWBY=SFS&SchdlID=" & ls_EncodedID & "','Assign','status=0,top=70,left=70,toolbar=0,height=410,scrollbars=1,resizable=1,width=840');Nwnd.focus();return false;")
+                    LnkAssign.Attributes.Add("onclick", "JavaScript:var Nwnd= window.open('../Project/Assign.aspx?VWBY=SFS&SchdlID=" & ls_EncodedID & "','Assign','status=0,top=70,left=70,toolbar=0,height=410,scrollbars=1,resizable=1,width=840');Nwnd.focus();return false;")
                     cmdAssign.ToolTip = "Assign Service Fee Schedule"
                 Else
                     cmdAssign.Attributes.Remove("onclick")
