@@ -181,7 +181,7 @@ Public Class VendorGroup
 
             If strAllowAccess <> "" Then
                 For i = 0 To intRowCount - 1
-                    If i < 10 Then
+                    If i + 2 <= 9 Then
                         TxtId = ("0" & i + 2)
                     Else
                         TxtId = i + 2
@@ -258,7 +258,7 @@ Public Class VendorGroup
                     txtEmpName.Text = ""
                 End If
                 For intCount = 0 To sCount
-                    If intCount < 10 Then
+                    If intCount + 2 <= 9 Then
                         strCtl = "0" & intCount + 2
                     Else
                         strCtl = intCount + 2
@@ -302,7 +302,7 @@ Public Class VendorGroup
             If l_DR.HasRows = True Then
                 Do While l_DR.Read
                     For intCount = 0 To sCount
-                        If intCount < 10 Then
+                        If intCount + 2 <= 9 Then
                             strCtl = "0" & intCount + 2
                         Else
                             strCtl = intCount + 2
@@ -317,7 +317,7 @@ Public Class VendorGroup
                 Loop
             Else
                 For intCount = 0 To sCount
-                    If intCount < 10 Then
+                    If intCount + 2 <= 9 Then
                         strCtl = "0" & intCount + 2
                     Else
                         strCtl = intCount + 2
@@ -367,7 +367,7 @@ Public Class VendorGroup
         Try
             ' read the value. get the value (selected and deselected )in a string
             For intRecCount = 0 To intRowCount - 1
-                If intRecCount < 10 Then
+                If intRecCount + 2 <= 9 Then
                     TxtId = ("0" & intRecCount + 2)
                 Else
                     TxtId = intRecCount + 2
@@ -459,7 +459,7 @@ Public Class VendorGroup
             Dim TxtId As String = String.Empty
             Dim intRecCount As Int16 = e.Item.ItemIndex
 
-            If intRecCount < 7 Then
+            If intRecCount + 2 <= 9 Then
                 TxtId = ("0" & intRecCount + 2)
                 Dim chk As CheckBox = FindControl("gridGroup$ctl" & TxtId & "$chkSel")
                 If Not chk Is Nothing Then

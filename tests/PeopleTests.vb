@@ -426,6 +426,27 @@ Public Class PeopleTests
         Assert.Equal(0L, _site.Scalar("SELECT COUNT(*) FROM EmployeeGroupDetail WHERE EmployeeID='V500' AND EGID LIKE 'VG%'"))
     End Sub
 
+    <Fact>
+    Public Sub A_vendor_group_grid_of_ten_rows_saves_and_shows_the_eighth_to_tenth_rows()
+        Dim b As Browser = _site.LoggedInToNewDataFile()
+        _site.Execute("INSERT INTO EmployeeGroup(EGID, EGName, IsVendorGroup, IsInActive) VALUES('A01','a',-1,0),('A02','b',-1,0),('A03','c',-1,0),('A04','d',-1,0),('A05','e',-1,0),('A06','f',-1,0),('A07','g',-1,0),('ALL V','All',-1,0),('VG09','i',-1,0),('VG10','j',-1,0)")
+        b.Get("Vendor/Vendor.aspx")
+        b.Post(Fields("txtEmpID", "V600", "txtEmpFName", "Vi", "txtEmpLName", "Lo", "txtEmpBR", "1", "txtEmpCR", "1"), "lnkSave")
+        b.SelectRow("gridEmp", "V600")
+        _site.Execute("INSERT INTO BQSTable (ParamName, ParamValue) VALUES ('DRARARA_SUPERVISOR_EMP_GROUP', 'VG10')")
+        b.Get("Vendor/VendorGroup.aspx")
+        Assert.Matches("<input[^>]*name=""" & Regex.Escape(b.CheckBoxName("gridGroup", "chkSel", "ALL V")) & """[^>]*disabled", b.Html)
+        Assert.True(IsTicked(b, "gridGroup", "chkSel", "VG10"))
+        _site.Execute("DELETE FROM BQSTable WHERE ParamName = 'DRARARA_SUPERVISOR_EMP_GROUP'")
+        b.Post(Fields(b.CheckBoxName("gridGroup", "chkSel", "VG09"), "on", b.CheckBoxName("gridGroup", "chkSel", "VG10"), "on"), "lnkSave")
+        Assert.Equal(2L, _site.Scalar("SELECT COUNT(*) FROM EmployeeGroupDetail WHERE EmployeeID='V600' AND EGID IN ('VG09','VG10')"))
+        b.Get("Vendor/VendorGroup.aspx")
+        Assert.True(IsTicked(b, "gridGroup", "chkSel", "VG09"))
+        Assert.True(IsTicked(b, "gridGroup", "chkSel", "VG10"))
+        b.Post(Fields(b.CheckBoxName("gridGroup", "chkSel", "VG09"), ""), "lnkSave")   ' an empty value posts a box unticked
+        Assert.Equal("VG10", _site.Scalar("SELECT group_concat(EGID) FROM EmployeeGroupDetail WHERE EmployeeID='V600' AND EGID LIKE 'VG%'"))
+    End Sub
+
     <Theory>
     <InlineData("FilterPageEmployee.aspx", "gridEmployee", "chkEmp", "INSERT INTO Employee(EmployeeID, EmpFName, EmpLName, Status) VALUES('F1','a','b','Active'),('F10','a','b','Active')")>
     <InlineData("FilterPageActivity.aspx", "gridActivity", "chkSel", "INSERT INTO Activity(ActivityID, ActivityDescription) VALUES('F1','a'),('F10','b')")>
