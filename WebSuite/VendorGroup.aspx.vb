@@ -415,6 +415,7 @@ Public Class VendorGroup
                 Next
             End If
         Catch ex As Exception
+            Page.ClientScript.RegisterClientScriptBlock(GetType(VendorGroup), "Save Error", "<script language=Javascript> alert('The vendor groups could not be saved completely.'); </script>")
         Finally
             l_Cmd = Nothing
             intRowCount = 0
