@@ -590,6 +590,10 @@ Partial Public Class WriteUpPage
                     Page.ClientScript.RegisterClientScriptBlock(GetType(WriteUpPage), "Alert Message", "<script language=Javascript> alert('Write-Up / Write Down Amount is incorrect'); </script>")
                     Return
                 End If
+                If Convert.ToSingle(strRateValue) < -100 Then
+                    Page.ClientScript.RegisterClientScriptBlock(GetType(WriteUpPage), "Alert Message", "<script language=Javascript> alert('You cannot Write down more than 100%'); </script>")
+                    Return
+                End If
                 Dim dcmWUDAmount As Decimal = 0
 
                 ' A plain number is a percentage change: 15 gives WUD 1.15 and -20 gives 0.8. The

@@ -98,7 +98,7 @@ Public Class BillingTests
     End Sub
 
     <Fact>
-    Public Sub The_write_up_page_takes_a_percent_or_a_plain_number_and_refuses_other_text()
+    Public Sub The_write_up_page_takes_a_percent_or_a_plain_number_and_refuses_other_text_or_a_write_down_beyond_100()
         Dim b As Browser = _site.LoggedIn()
         SeedProject("CWU", "PWU")
         _site.Execute("INSERT INTO TimeEntry (TEID, EmployeeID, ProjectID, ActivityID, TEDate, TEHours, TEBillRate, WUD, TETax1, TETax2, TETax3, TEBillStatus, TEBill, TEPosted, TEXtraWork, TEDescription) " &
@@ -112,6 +112,9 @@ Public Class BillingTests
         b.Post(Fields("txtWUDPercentage", "ten", row & "chkSelect", "on"), "lnkUpdate")
         Assert.Contains("Write-Up / Write Down Amount is incorrect", b.Alerts())
         b.Post(Fields("txtWUDPercentage", "-20", row & "chkSelect", "on"), "lnkUpdate")
+        Assert.Equal(0.8, CDbl(_site.Scalar("SELECT WUD FROM TimeEntry WHERE ProjectID='PWU'")), 3)
+        b.Post(Fields("txtWUDPercentage", "-150", RowPrefix(b.Html, "gridTE", "chkSelect") & "chkSelect", "on"), "lnkUpdate")
+        Assert.Contains("You cannot Write down more than 100%", b.Alerts())
         Assert.Equal(0.8, CDbl(_site.Scalar("SELECT WUD FROM TimeEntry WHERE ProjectID='PWU'")), 3)
         b.Post(Fields("txtWUDPercentage", "10%", RowPrefix(b.Html, "gridTE", "chkSelect") & "chkSelect", "on"), "lnkUpdate")
         Assert.Equal(1.1, CDbl(_site.Scalar("SELECT WUD FROM TimeEntry WHERE ProjectID='PWU'")), 3)
