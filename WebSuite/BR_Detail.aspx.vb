@@ -634,13 +634,13 @@ Partial Public Class WriteUpPage
                     drows(0).EndEdit()
                 End If
             Next
-            ' Update is skipped when no box was ticked. Any error while saving is ignored, and the
-            ' reload below then shows what the database holds.
+            ' Update is skipped when no box was ticked. Any error while saving is shown in an
+            ' alert, and the reload below then shows what the database holds.
             If Not dtTimeEntries.GetChanges() Is Nothing Then
                 oAdapter.Update(dtTimeEntries)
             End If
         Catch ex As Exception
-            '.:: do nothing
+            Page.ClientScript.RegisterClientScriptBlock(GetType(WriteUpPage), "Alert Message", "<script language=Javascript> alert('Write-Up / Write Down could not be saved'); </script>")
         Finally
             ' The cached table is disposed here and replaced by the reload that follows. The
             ' reload shows all entries again, unfiltered and unsorted.

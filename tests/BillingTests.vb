@@ -121,6 +121,20 @@ Public Class BillingTests
     End Sub
 
     <Fact>
+    Public Sub A_write_up_of_an_entry_another_user_deleted_meanwhile_tells_the_user_it_was_not_saved()
+        Dim b As Browser = _site.LoggedIn()
+        SeedProject("CWC", "PWC")
+        SeedTime("PWC", 2, 40)
+        b.Get("Billing/BReview.aspx")
+        b.Post(Fields("txtFrom", "CWC", "txtTo", "CWC"), "lnkRefresh")
+        b.SelectRow("gridBR")
+        b.Post(Nothing, "lnkWriteUp")
+        _site.Execute("DELETE FROM TimeEntry WHERE ProjectID='PWC'")
+        b.Post(Fields("txtWUDPercentage", "-20", RowPrefix(b.Html, "gridTE", "chkSelect") & "chkSelect", "on"), "lnkUpdate")
+        Assert.Contains("Write-Up / Write Down could not be saved", b.Alerts())
+    End Sub
+
+    <Fact>
     Public Sub A_manual_invoice_is_saved_with_its_lines_total()
         Dim b As Browser = ManualInvoiceWithASurveyLine("CMI", "PMI")
         Assert.True(b.FormFields().ContainsKey("Hidden1"), "the process confirm has no Hidden1 field to fill")
