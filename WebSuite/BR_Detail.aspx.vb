@@ -646,7 +646,7 @@ Partial Public Class WriteUpPage
             ' reload shows all entries again, unfiltered and unsorted.
             oAdapter.Dispose()
             oCmdBuilder.Dispose()
-            dtTimeEntries.Dispose()
+            If Not dtTimeEntries Is Nothing Then dtTimeEntries.Dispose()
         End Try
 
         '.:: rebind the grid

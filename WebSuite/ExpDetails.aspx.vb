@@ -161,7 +161,8 @@ Partial Class ExpDetails
             Throw
 
         Finally
-            dt.Dispose() : oda.Dispose() : odb.Dispose()
+            If Not dt Is Nothing Then dt.Dispose()
+            oda.Dispose() : odb.Dispose()
             sSQL = Nothing
         End Try
     End Sub

@@ -172,7 +172,7 @@ Public Class TEDetails
         Catch ex As Exception
             Throw
         Finally
-            TimeTable.Dispose()
+            If Not TimeTable Is Nothing Then TimeTable.Dispose()
             Adapt1.Dispose()
             cb1.Dispose()
             strSql = Nothing
