@@ -232,12 +232,12 @@ Partial Public Class Employee_Employee
 
                         ' Bill and cost rates are rounded for display to the session's decimal
                         ' places. For example, 45.5 with 2 places shows as 45.50, and digit
-                        ' grouping follows regional settings. The overtime rates next to them are
-                        ' shown as stored.
-                        txtEmpBR.Text = FormatNumber(dr.Item("EmpBillRate"), Session("Decimal_Places"), , , ) & ""
+                        ' grouping follows regional settings. A null rate leaves its box as the
+                        ' reset left it. The overtime rates next to them are shown as stored.
+                        If Not IsDBNull(dr.Item("EmpBillRate")) Then txtEmpBR.Text = FormatNumber(dr.Item("EmpBillRate"), Session("Decimal_Places"), , , ) & ""
                         txtEmpBROT.Text = dr.Item("EmpOTBillRate") & ""
 
-                        txtEmpCR.Text = FormatNumber(dr.Item("EmpCostRate"), Session("Decimal_Places"), , , ) & ""
+                        If Not IsDBNull(dr.Item("EmpCostRate")) Then txtEmpCR.Text = FormatNumber(dr.Item("EmpCostRate"), Session("Decimal_Places"), , , ) & ""
                         txtEmpCROT.Text = dr.Item("EmpOTCostRate") & ""
                         txtOverHeadMult.Text = dr.Item("OverheadFactor") & ""
                         txtEmpPayPeriod.Text = dr.Item("EPPayPeriod") & ""

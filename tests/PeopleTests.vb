@@ -138,6 +138,17 @@ Public Class PeopleTests
     End Sub
 
     <Fact>
+    Public Sub An_employee_stored_without_rates_opens_with_its_other_fields()
+        Dim b As Browser = _site.LoggedInToNewDataFile()
+        b.Get("Employee/Employee.aspx")
+        b.Post(Fields("txtEmpID", "E210", "txtEmpFName", "Di", "txtEmpLName", "Moss", "txtEmpBR", "100", "txtEmpCR", "50", "txtEmpFedAllow", "2"), "lnkSave")
+        _site.Execute("UPDATE Employee SET EmpBillRate = NULL, EmpCostRate = NULL WHERE EmployeeID='E210'")
+        b.SelectRow("gridEmp", "E210")
+        Assert.Equal({"", "", "2"}, {Value(b, "txtEmpBR"), Value(b, "txtEmpCR"), Value(b, "txtEmpFedAllow")})
+        Assert.Equal("", b.Alerts())
+    End Sub
+
+    <Fact>
     Public Sub A_vendor_is_added_as_a_vendor_and_its_id_cannot_be_reused()
         Dim b As Browser = _site.LoggedInToNewDataFile()
         b.Get("Vendor/Vendor.aspx")
