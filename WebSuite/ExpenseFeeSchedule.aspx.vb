@@ -699,6 +699,7 @@ Partial Public Class ExpenseFeeSchedule
             lnkNew.Enabled = CBool(Session("b_AllowAddNew"))
             Call fp_AddNewMode()
         Catch ex As Exception
+            Page.ClientScript.RegisterClientScriptBlock(GetType(ExpenseFeeSchedule), "Message", "<script language=Javascript> alert('Data Save / Update Error'); </script>")
         End Try
     End Sub
 #End Region
@@ -752,7 +753,7 @@ Partial Public Class ExpenseFeeSchedule
 
 #Region " cmdUpdate_Click "
     Private Sub cmdUpdate_Click(ByVal sender As System.Object, ByVal e As System.Web.UI.ImageClickEventArgs) Handles cmdUpdate.Click
-        Call fp_updateRecord()
+        If fp_updateRecord() = False Then Exit Sub
         Call fp_showDropdowns(False)
         Call fp_AddNewMode()
 
@@ -761,12 +762,12 @@ Partial Public Class ExpenseFeeSchedule
     End Sub
 #End Region
 #Region " fp_updateRecord "
-    Private Sub fp_updateRecord()
+    Private Function fp_updateRecord() As Boolean
         Try
 
             If ff_ReqFields() = False Then
                 Page.ClientScript.RegisterClientScriptBlock(GetType(ExpenseFeeSchedule), "Message", "<script language=Javascript> alert('some or all required fields are blank'); </script>")
-                Exit Sub
+                Exit Function
             End If
 
             Dim lv_dt_ScheduleDetails As DataTable = Session("dt_ExpScheduleDetails")
@@ -801,9 +802,11 @@ Partial Public Class ExpenseFeeSchedule
             lv_drArr(0).EndEdit()
             CType(Session("da_ExpScheduleDetails"), OleDb.OleDbDataAdapter).Update(CType(Session("dt_ExpScheduleDetails"), DataTable))
             Call fp_floodGrid()
+            Return True
         Catch ex As Exception
+            Page.ClientScript.RegisterClientScriptBlock(GetType(ExpenseFeeSchedule), "Message", "<script language=Javascript> alert('Data Save / Update Error'); </script>")
         End Try
-    End Sub
+    End Function
 #End Region
 
 #Region " cmdDelete_Click "
@@ -1029,7 +1032,7 @@ Partial Public Class ExpenseFeeSchedule
 
 #Region " lnkUpdate_Click "
     Private Sub lnkUpdate_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles lnkUpdate.Click
-        Call fp_updateRecord()
+        If fp_updateRecord() = False Then Exit Sub
         Call fp_AddNewMode()
 
         Call fp_floodEmpExpAndGroupsDropDowns()

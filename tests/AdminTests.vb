@@ -289,6 +289,19 @@ Public Class AdminTests
     End Sub
 
     <Fact>
+    Public Sub An_expense_fee_schedule_line_given_a_cost_that_is_no_number_says_so_and_keeps_the_entry()
+        Dim b As Browser = ExpenseFeeScheduleOfThreeLines()
+        b.SelectRow("grdExpenseFeeSchedule", "E1")
+        b.Post(Fields("txtcost", "two"), "lnkUpdate")
+        Assert.Equal("Data Save / Update Error", b.Alerts())
+        Assert.Equal({"E1", "two"}, {b.FormFields()("txtEmp"), b.FormFields()("txtcost")})
+        b.ClickImage("cmdNew")
+        b.ClickImage("cmdSave", Fields("txtEmp", "E4", "txtExp", "X4", "txtcost", "four"))
+        Assert.Equal("Data Save / Update Error", b.Alerts())
+        Assert.Equal(3L, _site.Scalar("SELECT COUNT(*) FROM FeeScheduleDetailExp"))
+    End Sub
+
+    <Fact>
     Public Sub Deleting_an_expense_fee_schedule_deletes_its_lines()
         Dim b As Browser = ExpenseFeeScheduleOfThreeLines()
         b.ClickImage("cmdDelScheduleID")
