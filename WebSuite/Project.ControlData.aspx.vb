@@ -164,8 +164,8 @@ Partial Public Class Project
             ' only the order of added parameters matters.
             ls_sql = "SELECT * FROM Project WHERE ProjectID = ?;"
 
-            ' Any exception during the load is swallowed, so fields after the failing one keep
-            ' their reset or earlier values.
+            ' Any exception during the load ends it with an alert, and fields after the failing
+            ' one keep their reset or earlier values.
             Try
                 ' The shared connection comes from the session and is neither opened nor closed
                 ' here, so it must already be open.
@@ -538,6 +538,7 @@ Partial Public Class Project
                 lo_reader.Close()
                 lo_reader = Nothing
             Catch ex As Exception
+                Page.ClientScript.RegisterClientScriptBlock(GetType(Project), "Load Error", "<script language=Javascript> alert('The record could not be loaded completely.'); </script>")
             Finally
                 If lo_reader IsNot Nothing Then lo_reader.Close()
                 lcmd_SQL.Dispose()
