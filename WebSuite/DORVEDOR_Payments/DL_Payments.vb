@@ -64,6 +64,13 @@ Public Class DL_Payments : Inherits DL_Payment_Variables
             _rtnMessage = ex.Message
         End Try
     End Sub
+
+    ''' <summary>
+    ''' Closes the connection opened in the constructor, once the page is done with this instance.
+    ''' </summary>
+    Public Sub Close()
+        m_OledbConnection.Close()
+    End Sub
 #End Region
 
 #Region "Public Functions"

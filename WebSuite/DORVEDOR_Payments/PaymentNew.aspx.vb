@@ -116,6 +116,10 @@ Public Class Payment
         End If
     End Sub
 
+    Private Sub Page_Unload(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Unload
+        If Obj_DL_Payment IsNot Nothing Then Obj_DL_Payment.Close()
+    End Sub
+
     Private Sub gridPreviousPayments_DataBinding(ByVal sender As Object, ByVal e As System.EventArgs) Handles gridPreviousPayments.DataBinding
         InitializeLayoutGridPayment()
     End Sub
