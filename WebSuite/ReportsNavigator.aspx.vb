@@ -313,7 +313,7 @@ Public Class ReportsNavigator
         ' opened.
         Dim sValue As String = gp_PrintReportNET(mPrintTo, SRptFullName, mFullString, mCopy, mDataName, mTableName, mRPTFile, mshowSelect, "", False)
         If sValue <> "" Then
-            Page.ClientScript.RegisterClientScriptBlock(GetType(ReportsNavigator), "Alert Message", "<script language=Javascript> alert('" & sValue.Replace("\", "\\").Replace(vbLf, "\n") & "' ); </script>")
+            Page.ClientScript.RegisterClientScriptBlock(GetType(ReportsNavigator), "Alert Message", "<script language=Javascript> alert('" & sValue.Replace("\", "\\").Replace("'", "\'").Replace(vbLf, "\n") & "' ); </script>")
         Else
             ' The viewer URL carries no report name or filter. The viewer window is opened only
             ' after gp_PrintReportNET returns an empty string.

@@ -601,6 +601,7 @@ Public Module mdlReports
         Exit Function
 
 Err_PrintReportNET:
+        gp_PrintReportNET = Err.Description
         On Error Resume Next
         m_crNetDoc.Close()
         m_crNetDoc = Nothing
