@@ -364,6 +364,7 @@ Public Module mdlReports
             If found <> 99 Then
                 Dim badReport As String = "Not a BillQuick compatible Report file"
                 badReport = badReport & ".Please ask your system administrator to contact technical support immediately."
+                gp_PrintReportNET = badReport
                 Exit Function
             End If
 
