@@ -11,8 +11,20 @@ Imports System.Web.HttpContext
 Public Module mdlReports
     Private gs_ReportDir As String = System.Web.HttpRuntime.AppDomainAppPath & "Reports"
 
-    Private gs_Company_CusLabels(15) As String
-    Private gs_Company_CusLabelsType(5) As String
+    ' The company labels are kept per request (in HttpContext.Items), as requests of other sessions,
+    ' on other data files, run reports at the same time.
+    Private ReadOnly Property gs_Company_CusLabels As String()
+        Get
+            If Current.Items("gs_Company_CusLabels") Is Nothing Then Current.Items("gs_Company_CusLabels") = New String(15) {}
+            Return Current.Items("gs_Company_CusLabels")
+        End Get
+    End Property
+    Private ReadOnly Property gs_Company_CusLabelsType As String()
+        Get
+            If Current.Items("gs_Company_CusLabelsType") Is Nothing Then Current.Items("gs_Company_CusLabelsType") = New String(5) {}
+            Return Current.Items("gs_Company_CusLabelsType")
+        End Get
+    End Property
 
     Sub gp_selStaticDate(ByVal Ps_Freq As String, ByRef ld_StaticStartDate As Date, ByRef ld_StaticEndDate As Date)
         ' Purpose : To convert Frequency into StartDate and EndDate.
@@ -487,6 +499,7 @@ Public Module mdlReports
                     m_crNetDoc.DataDefinition.FormulaFields(li_FileCount).Text = """" & Current.Session("gs_CoCity") & ", " & Current.Session("gs_CoState") & " " & Current.Session("gs_CoZip") & """"
                 Case "LABEL_COOTHER4"
                     Dim ls_coother5 As String
+                    gp_GetCompanyCustomLabel()
                     If gs_Company_CusLabels(4).Trim <> "" And gs_Company_CusLabels(4).Trim <> "Custom 4" Then
                         'Tfs:345
                         ls_coother5 = gs_Company_CusLabels(4) & ":"
