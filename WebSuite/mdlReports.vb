@@ -354,6 +354,7 @@ Public Module mdlReports
                 BadReportPath = BadReportPath & " Please make sure the Project or Global settings are pointing" & vbLf
                 BadReportPath = BadReportPath & " to the correct file." & vbLf & vbLf
                 gp_PrintReportNET = BadReportPath
+                m_crNetDoc.Close()
                 Exit Function
             End If
         End If
@@ -377,6 +378,7 @@ Public Module mdlReports
                 Dim badReport As String = "Not a BillQuick compatible Report file"
                 badReport = badReport & ".Please ask your system administrator to contact technical support immediately."
                 gp_PrintReportNET = badReport
+                m_crNetDoc.Close()
                 Exit Function
             End If
 
@@ -611,6 +613,7 @@ Public Module mdlReports
         ls_RptNamex = ls_RptNamex.Replace(".rpc", "")
         ls_RptNamex = ls_RptNamex.Replace(".rpl", "")
         ls_RptNamex = ls_RptNamex.Replace("(SQL)", "")
+        m_crNetDoc.Close()
 
         Exit Function
 
