@@ -121,7 +121,7 @@ Partial Class FilterPaeProjectBI
         Dim lsChkBoxSuffix As String = String.Empty
         If IsSession Then
             If Session("FilterPageList") <> "" Then
-                If Session("FilterPageList").IndexOf(PageNumber) >= 0 Then
+                If (";" & Session("FilterPageList") & ";").IndexOf(";" & PageNumber & ";") >= 0 Then
                     lbNewPage = False
                 Else
                     lbNewPage = True
@@ -206,7 +206,7 @@ Partial Class FilterPaeProjectBI
             Session("ProjFilter_" + PageNumber) = lsFilterStr
             Session("ProjShown_" + PageNumber) = lsShownStr
             If Session("FilterPageList") <> "" Then
-                If Session("FilterPageList").IndexOf(PageNumber) >= 0 Then
+                If (";" & Session("FilterPageList") & ";").IndexOf(";" & PageNumber & ";") >= 0 Then
                 Else
                     Session("FilterPageList") += ";" + PageNumber
                 End If

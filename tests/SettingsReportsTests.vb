@@ -141,6 +141,23 @@ Public Class SettingsReportsTests
     End Sub
 
     <Fact>
+    Public Sub A_project_ticked_on_the_second_page_after_a_sort_on_the_eleventh_is_saved()
+        Dim b As Browser = _site.LoggedInToNewDataFile()
+        _site.Execute("INSERT INTO Project(ProjectID, ProjectName, ProjectStatus) VALUES " & String.Join(",", Enumerable.Range(1, 1010).Select(Function(i) "('F" & i.ToString("0000") & "','x','Active')")))
+        b.Get("FilterPageProjectBI.aspx")
+        For i As Integer = 1 To 10
+            NextProjectFilterPage(b)
+        Next
+        ' A sort starts the list of pages seen anew; page index 1 is then opened after index 10.
+        b.Post(Nothing, Regex.Match(b.Html, "__doPostBack\(&#39;(gridProject\$ctl\d+\$ctl\d+)&#39;,&#39;&#39;\)"">Project ID<").Groups(1).Value)
+        For i As Integer = 1 To 9
+            b.Post(Nothing, Regex.Match(b.Html, "__doPostBack\(&#39;(gridProject\$ctl\d+\$ctl\d+)&#39;,&#39;&#39;\)"">&lt;<").Groups(1).Value)
+        Next
+        b.Post(Fields(b.CheckBoxName("gridProject", "chkProj", "F0150"), "on"), "lnkSaveProjFilters")
+        Assert.Contains("'F0150'", _site.Scalar("SELECT ParamValue FROM BQSTable WHERE ParamName='DRARARA_SUPERVISOR_PROJ_FILTERS'").ToString())
+    End Sub
+
+    <Fact>
     Public Sub An_employee_is_made_a_web_user_and_removed_again()
         Dim b As Browser = _site.LoggedInToNewDataFile()
         For Each id As String In {"E100", "E101"}
