@@ -496,8 +496,10 @@ Partial Public Class ManualInvoice
 
             If fb_DeleteJournalEntries = True Then
                 Dim strQuery As String
-                strQuery = "DELETE FROM ProjectJournal WHERE LinkID Like 'ManInv{}'"
-                mdlGProc.gf_ExecuteQuery(CType(Session("cnGlobal"), OleDbConnection), strQuery)
+                strQuery = "DELETE FROM ProjectJournal WHERE LinkID Like 'ManInv{}' AND ProjectID = ?"
+                Dim lcmd_ClearJournal As New OleDbCommand(strQuery, CType(Session("cnGlobal"), OleDbConnection))
+                lcmd_ClearJournal.Parameters.AddWithValue("?", txtProjectID.Text.Trim)
+                lcmd_ClearJournal.ExecuteNonQuery()
                 ' Cleared so the delete runs only once per setting of the flag.
                 fb_DeleteJournalEntries = False
             End If

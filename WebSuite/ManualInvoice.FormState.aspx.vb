@@ -426,6 +426,7 @@ Partial Public Class ManualInvoice
             fp_FillInvCombo()
             fp_PopulateComboitems()
 
+            Dim ls_NewInvProjectID As String = txtProjectID.Text.Trim
             txtProjectID.Text = ""
             ' SelectedValue = "" needs a list item whose value is "". fp_FillInvCombo inserts a
             ' blank first row for the invoice list for this reason.
@@ -497,9 +498,11 @@ Partial Public Class ManualInvoice
             If fb_DeleteJournalEntries Then
                 Dim strSQL As String
                 ' Like has no wildcard here, so this deletes only journal rows whose LinkID is
-                ' exactly 'ManInv{}'.
-                strSQL = "DELETE FROM ProjectJournal WHERE LinkID Like 'ManInv{}'"
-                gf_ExecuteQuery(CType(Session("cnGlobal"), OleDb.OleDbConnection), strSQL)
+                ' exactly 'ManInv{}', and only those of the project the form held.
+                strSQL = "DELETE FROM ProjectJournal WHERE LinkID Like 'ManInv{}' AND ProjectID = ?"
+                Dim lcmd_ClearJournal As New OleDb.OleDbCommand(strSQL, CType(Session("cnGlobal"), OleDb.OleDbConnection))
+                lcmd_ClearJournal.Parameters.AddWithValue("?", ls_NewInvProjectID)
+                lcmd_ClearJournal.ExecuteNonQuery()
                 fb_DeleteJournalEntries = False
             End If
         Catch ex As Exception

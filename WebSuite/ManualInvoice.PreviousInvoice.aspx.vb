@@ -276,6 +276,7 @@ Partial Public Class ManualInvoice
 
         Dim ary As DataRow()
         ary = CType(Session("MInvdtInvoice"), DataTable).Select("TransactionInvNum = '" & Trim(ddPrevInvoice.SelectedValue) & "'")
+        Dim ls_NewInvProjectID As String = txtProjectID.Text.Trim
         fp_GetOldInv(ary(0).Item("TransactionID"))
         'FREEZE THE Regular Mode BUTTONS CONTROLS
         cmdProcess.Enabled = False
@@ -291,8 +292,10 @@ Partial Public Class ManualInvoice
         'if we mark the TimeEntries and Expense Entries as billed using the update button
         'this line to clean up the ProjectJournal table
         If fb_DeleteJournalEntries Then
-            Dim ls_ClearJournalEntries As String = "DELETE FROM ProjectJournal WHERE LinkID Like 'ManInv{}'"
-            gf_ExecuteQuery(CType(Session("cnGlobal"), OleDbConnection), ls_ClearJournalEntries)
+            Dim ls_ClearJournalEntries As String = "DELETE FROM ProjectJournal WHERE LinkID Like 'ManInv{}' AND ProjectID = ?"
+            Dim lcmd_ClearJournal As New OleDbCommand(ls_ClearJournalEntries, CType(Session("cnGlobal"), OleDbConnection))
+            lcmd_ClearJournal.Parameters.AddWithValue("?", ls_NewInvProjectID)
+            lcmd_ClearJournal.ExecuteNonQuery()
             fb_DeleteJournalEntries = False
         End If
 

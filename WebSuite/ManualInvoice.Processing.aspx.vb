@@ -97,12 +97,14 @@ cmdProcess_Click_Error:
             If fb_DeleteJournalEntries = True Then
                 Dim lstr_djSQL As String
                 Dim lint_djInserted As Integer
-                ' Rows parked under the placeholder LinkID 'ManInv{}' are moved to the entered
-                ' invoice number. Quotes are doubled so the number stays inside the SQL
-                ' literal.
-                lstr_djSQL = "UPDATE ProjectJournal SET LinkID='" + Me.txtInv.Text.Replace("'", "''") + "' WHERE LinkID='" + "ManInv{}'"
+                ' Rows of this project parked under the placeholder LinkID 'ManInv{}' are moved
+                ' to the entered invoice number. Quotes are doubled so the number stays inside
+                ' the SQL literal.
+                lstr_djSQL = "UPDATE ProjectJournal SET LinkID='" + Me.txtInv.Text.Replace("'", "''") + "' WHERE LinkID='" + "ManInv{}' AND ProjectID = ?"
 
-                lint_djInserted = mdlGProc.gf_ExecuteQuery(CType(Session("cnGlobal"), OleDbConnection), lstr_djSQL)
+                Dim lcmd_dj As New OleDbCommand(lstr_djSQL, CType(Session("cnGlobal"), OleDbConnection))
+                lcmd_dj.Parameters.AddWithValue("?", txtProjectID.Text.Trim)
+                lint_djInserted = lcmd_dj.ExecuteNonQuery()
             End If
 
 
