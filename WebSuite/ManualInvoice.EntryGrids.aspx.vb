@@ -516,7 +516,7 @@ Partial Public Class ManualInvoice
     End Sub
     Private Sub fp_TD_Click()
         fb_TEDetailsClicked = True
-        ' Any error ends the handler silently at SaveErr with no message.
+        ' Any error ends the handler at SaveErr, which tells the user.
         On Error GoTo SaveErr
 
         If txtProjectID.Text.Trim = "" Then
@@ -568,6 +568,7 @@ Partial Public Class ManualInvoice
 
         Exit Sub
 SaveErr:
+        Page.ClientScript.RegisterClientScriptBlock(GetType(ManualInvoice), "DetailsError", "<script language=Javascript> alert('The time details could not be opened. " & HttpUtility.JavaScriptStringEncode(Err.Description) & "'); </script>")
     End Sub
     Private Sub fp_ED_Click()
         fb_ELDetailsClicked = True
@@ -620,5 +621,6 @@ SaveErr:
 
         Exit Sub
 SaveErr:
+        Page.ClientScript.RegisterClientScriptBlock(GetType(ManualInvoice), "DetailsError", "<script language=Javascript> alert('The expense details could not be opened. " & HttpUtility.JavaScriptStringEncode(Err.Description) & "'); </script>")
     End Sub
 End Class
