@@ -220,7 +220,7 @@ Partial Class FilterPaeProjectBI
                 Dim lsPageList() As String = Split(Session("FilterPageList"), ";")
                 For ls_Index As Int16 = 0 To UBound(lsPageList)
                     If lsFilterResult IsNot Nothing Then
-                        If Session("ProjFilter_" + lsPageList(ls_Index)) IsNot Nothing Then
+                        If Session("ProjFilter_" + lsPageList(ls_Index)) <> "" Then
                             lsFilterResult += Session("ProjFilter_" + lsPageList(ls_Index)) & ","
                         End If
                     Else

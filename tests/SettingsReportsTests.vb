@@ -141,6 +141,17 @@ Public Class SettingsReportsTests
     End Sub
 
     <Fact>
+    Public Sub Project_filters_ticked_only_on_the_second_page_are_saved_as_a_list_the_manual_invoice_reads()
+        Dim b As Browser = ProjectFilterOfTwoPages()
+        NextProjectFilterPage(b)
+        b.Post(Fields(b.CheckBoxName("gridProject", "chkProj", "F105"), "on"), "lnkSaveProjFilters")
+        Assert.Equal("'F105'", _site.Scalar("SELECT ParamValue FROM BQSTable WHERE ParamName='DRARARA_SUPERVISOR_PROJ_FILTERS'").ToString())
+        b.Get("Billing/ManualInvoice.aspx")
+        b.Post(Fields("chkFilters", "on"), "chkFilters")
+        Assert.Equal("", b.Alerts())
+    End Sub
+
+    <Fact>
     Public Sub A_project_ticked_on_the_second_page_after_a_sort_on_the_eleventh_is_saved()
         Dim b As Browser = _site.LoggedInToNewDataFile()
         _site.Execute("INSERT INTO Project(ProjectID, ProjectName, ProjectStatus) VALUES " & String.Join(",", Enumerable.Range(1, 1010).Select(Function(i) "('F" & i.ToString("0000") & "','x','Active')")))
