@@ -168,6 +168,13 @@ Namespace BQENUMS
 
 			End Try
 		End Sub
+
+		''' <summary>
+		''' Closes the connection opened in the constructor, once the page is done with this instance.
+		''' </summary>
+		Public Sub Close()
+			m_OledbConnection.Close()
+		End Sub
 #End Region
 
 #Region " Private Methods "

@@ -66,10 +66,12 @@ Public Class DL_Payments : Inherits DL_Payment_Variables
     End Sub
 
     ''' <summary>
-    ''' Closes the connection opened in the constructor, once the page is done with this instance.
+    ''' Closes the connection opened in the constructor, and that of the payment rules object it made,
+    ''' once the page is done with this instance.
     ''' </summary>
     Public Sub Close()
         m_OledbConnection.Close()
+        If obj_BL_Payment IsNot Nothing Then obj_BL_Payment.Close()
     End Sub
 #End Region
 

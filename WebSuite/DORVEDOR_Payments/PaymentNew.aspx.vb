@@ -118,6 +118,7 @@ Public Class Payment
 
     Private Sub Page_Unload(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Unload
         If Obj_DL_Payment IsNot Nothing Then Obj_DL_Payment.Close()
+        If Obj_BL_Payment IsNot Nothing Then Obj_BL_Payment.Close()
     End Sub
 
     Private Sub gridPreviousPayments_DataBinding(ByVal sender As Object, ByVal e As System.EventArgs) Handles gridPreviousPayments.DataBinding
