@@ -140,44 +140,24 @@ Public Class AdminTests
         Assert.Contains("<td class=""aspNetDisabled"">ALL</td>", b.Html)
     End Sub
 
-    ''' <summary>On a new data file: employee E900, a web user with the default rights, and security turned on.</summary>
-    Private Sub NewDataFileWithSecurityOnAndWebUserE900()
-        Dim b As Browser = _site.LoggedInToNewDataFile()
-        b.Get("Employee/Employee.aspx")
-        b.Post(Fields("txtEmpID", "E900", "txtEmpFName", "Ann", "txtEmpLName", "Lee", "txtEmpBR", "100", "txtEmpCR", "50"), "lnkSave")
-        b.Get("UserManagement.aspx")
-        b.Post(Fields(b.CheckBoxName("igridWebUsers", "ichkWebUsers", "E900"), "on"), "ilnkbtnSave")
-        b.Get("Security/FrmSecurity.aspx")
-        b.Post(Fields("ddlEmployee", "SUPERVISOR"), "ddlEmployee")
-        b.Click("cmdSave", Fields("rptModules$ctl00$chkFlags$0", "on"))
-    End Sub
-
-    ''' <summary>A browser logged in as E900 (password: its ID).</summary>
-    Private Function LoggedInAsE900() As Browser
-        Dim employee As Browser = _site.Browser()
-        employee.Get("default.aspx")
-        employee.Click("cmdOK", Fields("txtID", "E900", "txtPW", "E900"))
-        Return employee
-    End Function
-
     <Fact>
     Public Sub Vendor_groups_are_refused_to_an_employee_without_the_group_right()
-        NewDataFileWithSecurityOnAndWebUserE900()
+        _site.NewDataFileWithSecurityOnAndWebUserE900()
         ' The employee module's sixth flag (group use) is off.
         Assert.Equal(1, _site.Execute("UPDATE SecurityTable SET Settings='1|1|1|1|1|0|1|1|1|1|1|1|1|1|' WHERE ModuleID=9 AND EmployeeID='E900'"))
-        Dim employee As Browser = LoggedInAsE900()
+        Dim employee As Browser = _site.LoggedInAsE900()
         employee.Get("Groups.aspx?VWBY=Vendor")
         Assert.Contains("You don't have Websuite permissions to access this page.", employee.Html)
     End Sub
 
     <Fact>
     Public Sub CopyTo_and_the_security_screen_are_refused_to_an_employee_without_the_security_right_and_kept_for_the_supervisor()
-        NewDataFileWithSecurityOnAndWebUserE900()
+        _site.NewDataFileWithSecurityOnAndWebUserE900()
         Dim general As String = "SELECT Settings FROM SecurityTable WHERE ModuleID=0 AND EmployeeID='E900'"
         ' A general row with a flag for each toolbar button (up to 45); the fourth (security) is off.
         Dim before As String = CStr(_site.Scalar(general)).Split("|"c)(0) & "|1|1|1|0|" & String.Concat(Enumerable.Repeat("1|", 42))
         _site.Execute("UPDATE SecurityTable SET Settings=? WHERE ModuleID=0 AND EmployeeID='E900'", before)
-        Dim employee As Browser = LoggedInAsE900()
+        Dim employee As Browser = _site.LoggedInAsE900()
         employee.Get("Security/CopyTo.aspx")
         employee.ClickImage("cmbSave", Fields("txtEmpClone", "SUPERVISOR", "txtCloneID", "E900"))
         Assert.Equal(before, CStr(_site.Scalar(general)))
@@ -309,22 +289,15 @@ Public Class AdminTests
         Assert.Equal(0L, _site.Scalar("SELECT COUNT(*) FROM FeeScheduleDetailExp"))
     End Sub
 
-    <Fact>
-    Public Sub An_expense_fee_schedule_whose_id_has_an_apostrophe_is_assigned_under_that_id()
+    <Theory>
+    <InlineData("FeeScheduleExp", "FSExpID", "ExpenseFeeSchedule.aspx")>
+    <InlineData("FeeSchedule", "FSID", "ServiceFeeSchedule.aspx")>
+    Public Sub A_fee_schedule_whose_id_has_an_apostrophe_is_assigned_under_that_id(ByVal table As String, ByVal idColumn As String, ByVal page As String)
         Dim b As Browser = _site.LoggedInToNewDataFile()
-        _site.Insert("FeeScheduleExp", "FSExpID", "O'Neil", "FSName", "Site expenses", "Status", "Active")
-        b.Get("FeeSchedule/ExpenseFeeSchedule.aspx")
+        _site.Insert(table, idColumn, "O'Neil", "FSName", "Site work", "Status", "Active")
+        b.Get("FeeSchedule/" & page)
         Dim url As String = Regex.Unescape(Regex.Match(WebUtility.HtmlDecode(b.Html), "id=""cmdAssign""[^>]*window\.open\('((?:[^'\\]|\\.)*)'").Groups(1).Value)
         Assert.Equal("O'Neil", WebUtility.UrlDecode(Regex.Match(url, "SchdlID=([^&]*)").Groups(1).Value))
-    End Sub
-
-    <Fact>
-    Public Sub A_service_fee_schedule_whose_id_has_an_apostrophe_is_assigned_under_that_id()
-        Dim b As Browser = _site.LoggedInToNewDataFile()
-        _site.Insert("FeeSchedule", "FSID", "O'Hara", "FSName", "Site work", "Status", "Active")
-        b.Get("FeeSchedule/ServiceFeeSchedule.aspx")
-        Dim url As String = Regex.Unescape(Regex.Match(WebUtility.HtmlDecode(b.Html), "id=""cmdAssign""[^>]*window\.open\('((?:[^'\\]|\\.)*)'").Groups(1).Value)
-        Assert.Equal("O'Hara", WebUtility.UrlDecode(Regex.Match(url, "SchdlID=([^&]*)").Groups(1).Value))
     End Sub
 
     <Fact>

@@ -479,19 +479,9 @@ Public Class PeopleTests
     ''' security turned on. A browser logged in as E900.
     ''' </summary>
     Private Function LoggedInAsE900WithSecurityOn(ByVal timeCardFlags As String) As Browser
-        Dim b As Browser = _site.LoggedInToNewDataFile()
-        b.Get("Employee/Employee.aspx")
-        b.Post(Fields("txtEmpID", "E900", "txtEmpFName", "Ann", "txtEmpLName", "Lee", "txtEmpBR", "100", "txtEmpCR", "50"), "lnkSave")
-        b.Get("UserManagement.aspx")
-        b.Post(Fields(b.CheckBoxName("igridWebUsers", "ichkWebUsers", "E900"), "on"), "ilnkbtnSave")
-        b.Get("Security/FrmSecurity.aspx")
-        b.Post(Fields("ddlEmployee", "SUPERVISOR"), "ddlEmployee")
-        b.Click("cmdSave", Fields("rptModules$ctl00$chkFlags$0", "on"))
+        _site.NewDataFileWithSecurityOnAndWebUserE900()
         Assert.Equal(1, _site.Execute("UPDATE SecurityTable SET Settings=? WHERE ModuleID=8 AND EmployeeID='E900'", timeCardFlags))
-        Dim employee As Browser = _site.Browser()
-        employee.Get("default.aspx")
-        employee.Click("cmdOK", Fields("txtID", "E900", "txtPW", "E900"))
-        Return employee
+        Return _site.LoggedInAsE900()
     End Function
 
     ''' <summary>Sorts the employee filter page by its Employee ID column.</summary>

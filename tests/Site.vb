@@ -95,6 +95,26 @@ Public Class Site
         Return b
     End Function
 
+    ''' <summary>On a new data file: employee E900, a web user with the default rights, and security turned on.</summary>
+    Public Sub NewDataFileWithSecurityOnAndWebUserE900()
+        Dim b As Browser = LoggedInToNewDataFile()
+        b.Get("Employee/Employee.aspx")
+        b.Post(Fields("txtEmpID", "E900", "txtEmpFName", "Ann", "txtEmpLName", "Lee", "txtEmpBR", "100", "txtEmpCR", "50"), "lnkSave")
+        b.Get("UserManagement.aspx")
+        b.Post(Fields(b.CheckBoxName("igridWebUsers", "ichkWebUsers", "E900"), "on"), "ilnkbtnSave")
+        b.Get("Security/FrmSecurity.aspx")
+        b.Post(Fields("ddlEmployee", "SUPERVISOR"), "ddlEmployee")
+        b.Click("cmdSave", Fields("rptModules$ctl00$chkFlags$0", "on"))
+    End Sub
+
+    ''' <summary>A browser logged in as E900 (password: its ID).</summary>
+    Public Function LoggedInAsE900() As Browser
+        Dim employee As Browser = Browser()
+        employee.Get("default.aspx")
+        employee.Click("cmdOK", Fields("txtID", "E900", "txtPW", "E900"))
+        Return employee
+    End Function
+
     ''' <summary>Runs SQL on the data file straight; values fill its ? parameters in order.</summary>
     Public Function Execute(ByVal sql As String, ParamArray values() As Object) As Integer
         Using cn As SqliteConnection = OpenDataFile(), cmd As New SqliteCommand(sql, cn)
